@@ -1,0 +1,22 @@
+using System.ComponentModel.Design;
+using System.Diagnostics;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace clsListengeneratorLayout.My
+{
+    [HideModuleName]
+    [StandardModule]
+    [DebuggerNonUserCode]
+    internal sealed class MySettingsProperty
+    {
+        [HelpKeyword("My.Settings")]
+        internal static MySettings Settings
+        {
+            get
+            {
+                return MySettings.Default;
+            }
+        }
+    }
+}

@@ -1,0 +1,57 @@
+Partial Class FrmErststart
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Zusatz4 As System.Windows.Forms.CheckBox
+    Friend WithEvents Zusatz3 As System.Windows.Forms.CheckBox
+    Friend WithEvents Zusatz2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Zusatz1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents tbVatName5 As System.Windows.Forms.TextBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents tbVatName4 As System.Windows.Forms.TextBox
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents tbVatName3 As System.Windows.Forms.TextBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents tbVatName2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents tbVatName1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents combLand As System.Windows.Forms.ComboBox
+    Friend WithEvents combNation As System.Windows.Forms.ComboBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents lblZusatz1 As System.Windows.Forms.Label
+    Friend WithEvents lblZusatz2 As System.Windows.Forms.Label
+    Friend WithEvents lblZusatz3 As System.Windows.Forms.Label
+    Friend WithEvents lblZusatz4 As System.Windows.Forms.Label
+    Friend WithEvents lblZusatz5 As System.Windows.Forms.Label
+    Friend WithEvents lblPasswortText2 As System.Windows.Forms.Label
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents txtRechNr As System.Windows.Forms.TextBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents txtBestNr As System.Windows.Forms.TextBox
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents txtMeldeNr As System.Windows.Forms.TextBox
+    Friend WithEvents lblLandKurz As System.Windows.Forms.Label
+    Friend WithEvents lblNationKurz As System.Windows.Forms.Label
+    Friend WithEvents unPers4_7 As UniNum.UniNum
+    Friend WithEvents unPers4_6 As UniNum.UniNum
+    Friend WithEvents unPers4_5 As UniNum.UniNum
+    Friend WithEvents unPers4_1 As UniNum.UniNum
+    Friend WithEvents unPers4_2 As UniNum.UniNum
+    Friend WithEvents unPers4_3 As UniNum.UniNum
+    Friend WithEvents unPers4_4 As UniNum.UniNum
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents tbEmailFirma As System.Windows.Forms.TextBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents txtRechNr1 As System.Windows.Forms.TextBox
+    Friend WithEvents cbNummernkeis As System.Windows.Forms.CheckBox
+    Friend WithEvents lblRechnung As System.Windows.Forms.Label
+    Friend WithEvents lblPrivatRechnung As System.Windows.Forms.Label
+    Friend WithEvents cbDoppelterSteuersatz As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,50 @@
+Partial Class FrmManagerReport
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label49 As Label
+    Friend WithEvents Panel9 As Panel
+    Friend WithEvents Label28 As Label
+    Friend WithEvents Label30 As Label
+    Friend WithEvents Label37 As Label
+    Friend WithEvents Label38 As Label
+    Friend WithEvents Panel8 As Panel
+    Friend WithEvents Label16 As Label
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Label23 As Label
+    Friend WithEvents Label25 As Label
+    Friend WithEvents Panel7 As Panel
+    Friend WithEvents Label46 As Label
+    Friend WithEvents Label47 As Label
+    Friend WithEvents Label48 As Label
+    Friend WithEvents Label52 As Label
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents Label42 As Label
+    Friend WithEvents Label43 As Label
+    Friend WithEvents Label45 As Label
+    Friend WithEvents lblKopf As Label
+    Friend WithEvents lblOffenTotal As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Label53 As Label
+    Friend WithEvents Label54 As Label
+    Friend WithEvents Label50 As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label55 As Label
+    Friend WithEvents Label56 As Label
+    Friend WithEvents Label57 As Label
+    Friend WithEvents Label58 As Label
+    Friend WithEvents Label59 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents lblDoppelklick As Label
+    Friend WithEvents lblSchnittSonst As Label
+    Friend WithEvents lblSchnittLogis As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents lblSchnittSonstZimmer As Label
+    Friend WithEvents lblSchnittLogisZimmer As Label
+    Friend WithEvents Label60 As Label
+    Friend WithEvents Label61 As Label
+    Friend WithEvents lblTagesschnitt As Label
+    Friend WithEvents Label34 As Label
+End Class

@@ -1,0 +1,51 @@
+Imports Gma.QrCodeNet.Encoding
+Imports System.Drawing.Imaging
+Imports System.Drawing
+Imports System.IO
+Imports ResiGo.Gma.QrCodeNet.Rendering
+
+''' <summary>
+''' This class creates a QR code and saves it (using QrCode.Net)
+''' </summary>
+Public Class clsQRCodeCreate
+
+    Private ReadOnly m_Encoder As QrEncoder
+    Private ReadOnly m_Renderer As Renderer
+    Private m_QrCode As QrCode
+
+    Public Sub New()
+        ' Error correction level H is the highest QR level.
+        Me.New(New QrEncoder(ErrorCorrectionLevel.H),
+               New Renderer(4))
+    End Sub
+
+    Public Sub New(encoder As QrEncoder, renderer As Renderer)
+        m_Encoder = encoder
+        m_Renderer = renderer
+        ' An empty text is encoded up front, so m_QrCode is never Nothing before the first
+        ' NewText.
+        m_QrCode = m_Encoder.Encode(String.Empty)
+    End Sub
+    ''' <summary>
+    ''' Creates an image from the input text and saves it in a file.
+    ''' </summary>
+    Public Sub NewText(Text As String, DateiName As String, Size As Integer)
+
+        ' Encoding comes first, so Measure, Draw and the saved file all use the matrix of this
+        ' text.
+        Me.UpdateQrCodeCache(Text)
+        Dim L_Graphics As Graphics
+        L_Graphics = Graphics.FromImage(New Bitmap(Size, Size))
+        m_Renderer.Measure(m_QrCode.Matrix.Width)
+
+        m_Renderer.Draw(L_Graphics, m_QrCode.Matrix)
+        ' The file is always written as BMP, whatever extension DateiName carries.
+        m_Renderer.CreateImageFile(m_QrCode.Matrix, DateiName, ImageFormat.Bmp)
+
+    End Sub
+    Private Sub UpdateQrCodeCache(Text As String)
+        m_QrCode = m_Encoder.Encode(Text)
+    End Sub
+
+
+End Class

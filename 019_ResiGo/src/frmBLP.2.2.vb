@@ -1,0 +1,3 @@
+Partial Friend Class frmBLP
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmDialog
+    Inherits System.Windows.Forms.Form
+
+End Class
