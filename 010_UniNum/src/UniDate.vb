@@ -125,6 +125,9 @@ Public Class UniDate
         Vorne = 0
         Hinten = 1
         Markiert = 2
+        ' Standart and Mitte are set on every box of their forms, so they stand for the default.
+        Standart = Hinten
+        Mitte = Hinten
     End Enum
 
 
