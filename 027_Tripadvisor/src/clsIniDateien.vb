@@ -10,26 +10,26 @@ Public Class clsIniDateien
     ''' Ansi declarations convert every string to the system ANSI code page, so characters outside
     ''' it do not survive a write and read.
     ''' </summary>
-    Private Declare Ansi Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (<MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpApplicationName As String, _
-                                                                                                              <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpKeyName As String, _
-                                                                                                              <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpString As String, _
-                                                                                                              <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpFileName As String) As Integer
+    Private Declare Ansi Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
+                                                                                                              ByVal lpKeyName As String, _
+                                                                                                              ByVal lpString As String, _
+                                                                                                              ByVal lpFileName As String) As Integer
 
-    Private Declare Ansi Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (<MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpApplicationName As String, _
-                                                                                                           <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpKeyName As String, _
-                                                                                                           <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpDefault As String, _
+    Private Declare Ansi Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
+                                                                                                           ByVal lpKeyName As String, _
+                                                                                                           ByVal lpDefault As String, _
                                                                                                            ByVal lpReturnedString As StringBuilder, _
                                                                                                            ByVal nSize As Integer, _
-                                                                                                           <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpFileName As String) As Integer
+                                                                                                           ByVal lpFileName As String) As Integer
 
-    Private Declare Ansi Function WritePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileSectionA" (<MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpAppName As String, _
-                                                                                                                 <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpString As String, _
-                                                                                                                 <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpFileName As String) As Integer
+    Private Declare Ansi Function WritePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileSectionA" (ByVal lpAppName As String, _
+                                                                                                                 ByVal lpString As String, _
+                                                                                                                 ByVal lpFileName As String) As Integer
 
-    Private Declare Ansi Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionA" (<MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpAppName As String, _
+    Private Declare Ansi Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionA" (ByVal lpAppName As String, _
                                                                                                              ByVal lpReturnedString As StringBuilder, _
                                                                                                              ByVal nSize As Integer, _
-                                                                                                             <MarshalAs(UnmanagedType.VBByRefStr)> ByVal lpFileName As String) As Integer
+                                                                                                             ByVal lpFileName As String) As Integer
 
 #End Region
 
