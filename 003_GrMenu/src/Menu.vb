@@ -645,6 +645,21 @@ Public Class Menu
 #Region " Private Member "
 
     ''' <summary>
+    ''' Baut die sichtbaren Items neu auf und setzt die Rechtecke: iBasRec ist der ganze Hintergrund,
+    ''' iInRec die Fläche innerhalb des Rahmens, so hoch wie die sichtbaren Items mit ihren Abständen.
+    ''' Die oberste Ebene ist 0.
+    ''' </summary>
+    Private Sub Positionieren()
+        inItems = New iItems
+        TotaleItemHöhe = 0
+        CreateItems(cItems, -1)
+
+        iBasRec = New Rectangle(0, 0, Math.Max(Me.Width - 1, 1), Math.Max(Me.Height - 1, 1))
+        iInRec = New Rectangle(mBackFrameWidth, mBackFrameWidth, iBasRec.Width - mBackFrameWidth * 2, _
+                               TotaleItemHöhe + mAbstand * (inItems.Count + 1))
+    End Sub
+
+    ''' <summary>
     ''' Flattens the tree depth-first into inItems, so each expanded item's children follow it
     ''' directly, matching the top-to-bottom drawing order. Children are visited only when Expand is
     ''' True, and each level gets the caller's Ebene plus one. Both inItems and TotaleItemHöhe are

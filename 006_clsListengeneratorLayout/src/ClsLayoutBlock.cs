@@ -351,7 +351,9 @@ namespace clsListengeneratorLayout
             Berichtskopf,
             Bericht,
             Berichtsfuss,
-            Seitenfuss
+            Seitenfuss,
+            // die Namen, unter denen ResiGo dieselben Werte liest
+            BodyPage = Seitenbericht, Header = Seitenkopf, TableHeader = Berichtskopf, Table = Bericht, SummeIrgendwo = Berichtsfuss, Footer = Seitenfuss
         }
         #endregion
     }

@@ -379,15 +379,15 @@ namespace clsListengeneratorLayout
             }
         }
         /// FontStyle for text (normal, etc.)
-        public int FontStyle
+        public System.Drawing.FontStyle FontStyle
         {
             get
             {
-                return mFontStyle;
+                return (System.Drawing.FontStyle)mFontStyle;
             }
             set
             {
-                mFontStyle = value;
+                mFontStyle = (int)value;
             }
         }
 
@@ -733,7 +733,8 @@ namespace clsListengeneratorLayout
             Barcode,
             Chart,
             TextVertical,
-            VariableVertical
+            VariableVertical,
+            Platzhalter = Variable
         }
         #endregion
     }

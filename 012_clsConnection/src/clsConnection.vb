@@ -331,9 +331,10 @@ End Class
 
 ''' <summary>
 ''' Same contract as the SQL Server class, using one OleDbConnection and one shared
-''' OleDbCommand.
+''' OleDbCommand. Built from a Conn.cfg entry (through clsConnection) or from a whole OleDb
+''' connection string (the channel programs).
 ''' </summary>
-Friend Class ClsConnectionAccess
+Partial Public Class clsConnectionOleDB
     Private mConStr As OleDbConnection
     Private daAdapter As New OleDbDataAdapter
     Private Cmd As New OleDbCommand
@@ -345,7 +346,7 @@ Friend Class ClsConnectionAccess
     Private mIsOpen As Boolean = False
 
     Private iSQLStringSave As String = ""
-    Private MinDatum As Date = DateSerial(1900, 1, 1)
+    Private Shared ReadOnly MinDatum As Date = DateSerial(1900, 1, 1)
 
     Friend Function SchemaTable() As DataTable
         Dim Tabelle As New DataTable
@@ -359,15 +360,9 @@ Friend Class ClsConnectionAccess
         ' The file is gbl_AppPfad & DBDatenbank & ".mdb", so gbl_AppPfad must end with a
         ' separator. For example, "C:\App\" and "Kasse" give "C:\App\Kasse.mdb". The Jet 4.0
         ' provider exists only for 32-bit processes.
-        mConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" &
-                      gbl_AppPfad & ConCfg.DBDatenbank & ".mdb;Jet OLEDB:Database Password=" & ConCfg.DBPW
-
-        mConStr = New OleDbConnection(mConString)
-        mConStr.Open()
-        Cmd.Connection = mConStr
-        mIsOpen = True
-        ' Access always gets "ymd". SQL Server reads its format from the server instead.
-        mSQLDateFormat = "ymd"
+        Me.New("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" &
+                      gbl_AppPfad & ConCfg.DBDatenbank & ".mdb;Jet OLEDB:Database Password=" & ConCfg.DBPW)
+        OpenConnection()
     End Sub
 
     Friend Sub Dispose()
@@ -379,13 +374,19 @@ Friend Class ClsConnectionAccess
             Return mSQLDateFormat
         End Get
     End Property
-    Friend Sub OpenConection()
-        If IsNothing(mConStr) Then Exit Sub
+    ''' <summary>
+    ''' Opens a closed connection and then returns True, so a caller that opened it can close it
+    ''' again. An open connection stays as it is and gives False.
+    ''' </summary>
+    Public Function OpenConnection() As Boolean
+        If IsNothing(mConStr) Or mIsOpen Then Return False
         mConStr.Open()
         Cmd.Connection = mConStr
         mIsOpen = True
-    End Sub
-    Friend Sub CloseConection()
+        If mSQLServer And IsNothing(mSQLDateFormat) Then TestDateformat()
+        Return True
+    End Function
+    Public Sub CloseConnection()
         If Not IsNothing(mConStr) Then mConStr.Close()
         mIsOpen = False
     End Sub
@@ -396,7 +397,7 @@ Friend Class ClsConnectionAccess
         End Get
     End Property
 
-    Friend Function ReaderRead(ByVal SQL As String) As OleDbDataReader
+    Public Function ReaderRead(ByVal SQL As String) As OleDbDataReader
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
 
@@ -404,7 +405,7 @@ Friend Class ClsConnectionAccess
         daReader = Cmd.ExecuteReader
         Return daReader
     End Function
-    Friend Sub ReaderClos(ByVal Reader As OleDbDataReader)
+    Public Sub ReaderClos(ByVal Reader As OleDbDataReader)
         If Not Reader Is Nothing Then Reader.Close()
     End Sub
 
@@ -416,7 +417,7 @@ Friend Class ClsConnectionAccess
         Return dts
     End Function
 
-    Friend Function TableRead(ByVal TableName As String, ByVal SQL As String, Optional ByVal Schema As Boolean = False) As DataTable
+    Public Function TableRead(ByVal TableName As String, ByVal SQL As String, Optional ByVal Schema As Boolean = False) As DataTable
         Dim tabelle As DataTable
         iSQLStringSave = SQL
         tabelle = New DataTable(TableName)
@@ -426,13 +427,13 @@ Friend Class ClsConnectionAccess
         Return tabelle
     End Function
 
-    Friend Function ExecuteNQ(ByVal SQL As String) As Integer
+    Public Function ExecuteNQ(ByVal SQL As String) As Integer
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Dim RC As Integer = Cmd.ExecuteNonQuery()
         Return RC
     End Function
-    Friend Function ExecuteQKey(ByVal SQL As String) As Integer
+    Public Function ExecuteQKey(ByVal SQL As String) As Integer
         Dim ReturnCode As Integer = 0
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
@@ -442,7 +443,7 @@ Friend Class ClsConnectionAccess
         ReturnCode = CInt(Cmd.ExecuteScalar())
         Return ReturnCode
     End Function
-    Friend Function ExecuteSCString(ByVal SQL As String) As String
+    Public Function ExecuteSCString(ByVal SQL As String) As String
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Dim obj As Object = Cmd.ExecuteScalar
@@ -450,7 +451,7 @@ Friend Class ClsConnectionAccess
         If IsNothing(obj) Then Return ""
         Return CStr(obj)
     End Function
-    Friend Function ExecuteSCInt(ByVal SQL As String) As Integer
+    Public Function ExecuteSCInt(ByVal SQL As String) As Integer
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Dim obj As Object = Cmd.ExecuteScalar
@@ -461,14 +462,14 @@ Friend Class ClsConnectionAccess
             Return 0
         End If
     End Function
-    Friend Function ExecuteSCBool(ByVal SQL As String) As Boolean
+    Public Function ExecuteSCBool(ByVal SQL As String) As Boolean
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         ' This variant has no DBNull check, so a NULL value makes CBool throw. No row gives
         ' False.
         Return CBool(Cmd.ExecuteScalar)
     End Function
-    Friend Function ExecuteSCDate(ByVal SQL As String) As Date
+    Public Function ExecuteSCDate(ByVal SQL As String) As Date
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
 
@@ -476,7 +477,7 @@ Friend Class ClsConnectionAccess
         Return CDate(Cmd.ExecuteScalar)
 
     End Function
-    Friend Function ExecuteSCDbl(ByVal SQL As String) As Double
+    Public Function ExecuteSCDbl(ByVal SQL As String) As Double
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Dim obj As Object = Cmd.ExecuteScalar
@@ -487,7 +488,7 @@ Friend Class ClsConnectionAccess
             Return 0
         End If
     End Function
-    Friend Function ExecuteSCDec(ByVal SQL As String) As Decimal
+    Public Function ExecuteSCDec(ByVal SQL As String) As Decimal
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Dim obj As Object = Cmd.ExecuteScalar
@@ -503,19 +504,19 @@ Friend Class ClsConnectionAccess
             Return mLastFillCount
         End Get
     End Property
-    Friend ReadOnly Property IsTransaction As Boolean
+    Public ReadOnly Property IsTransaction As Boolean
         Get
             Return mIsTransaction
         End Get
     End Property
-    Friend Function TransactionStart() As Boolean
+    Public Function TransactionStart() As Boolean
         If mIsTransaction = False Then
             myTrans = mConStr.BeginTransaction(IsolationLevel.ReadCommitted)
             Cmd.Transaction = myTrans
             mIsTransaction = True
         End If
     End Function
-    Friend Function TransactionEnde() As Boolean
+    Public Function TransactionEnde() As Boolean
         If mIsTransaction = True Then
             Try
                 myTrans.Commit()

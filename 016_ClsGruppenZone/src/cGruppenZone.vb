@@ -1500,7 +1500,7 @@ Public Class cGruppenZone
 
             ' An empty path leaves the current image untouched.
             If dFile.Length > 0 Then
-                Dim btmP As System.Drawing.Image = System.Drawing.Image.FromFile(dFile)
+                Dim btmP As System.Drawing.Image = System.Drawing.Image.FromFile(dFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 Pic.Proportion = btmP.Width / btmP.Height
                 If Pic.ProportionBehalten = True Then
                     Pic.Width = Pic.Height * Pic.Proportion
@@ -1559,7 +1559,7 @@ Public Class cGruppenZone
                 ' in the catch, which clears mPicture and shows the message.
                 Dim bm As New System.Drawing.Bitmap(Me.pnlWorkArea.Width, Me.pnlWorkArea.Height)
                 Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bm)
-                g.DrawImage(System.Drawing.Image.FromFile(filename), 0, 0, Me.pnlWorkArea.Width, Me.pnlWorkArea.Height)
+                g.DrawImage(System.Drawing.Image.FromFile(filename.Replace("\"c, IO.Path.DirectorySeparatorChar)), 0, 0, Me.pnlWorkArea.Width, Me.pnlWorkArea.Height)
                 If Not Me.pnlWorkArea.BackgroundImage Is Nothing Then
                     Me.pnlWorkArea.BackgroundImage = Nothing
                 End If

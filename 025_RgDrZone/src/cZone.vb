@@ -650,7 +650,7 @@ Public Class cZone
 
             strBildname = strBildname & "##QR-A4##.bmp"
             Try
-                Dim newBild As System.Drawing.Image = Image.FromFile(strBildname)
+                Dim newBild As System.Drawing.Image = Image.FromFile(strBildname.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 ' The placeholder is stretched freely, not kept to the image shape.
                 .ProportionBehalten = False
                 .Image = newBild
@@ -862,7 +862,7 @@ Public Class cZone
 
             'Bild mit dem vorhandenen Namen anlegen
             If strbild.Length > 0 Then
-                Dim Bild As System.Drawing.Image = Image.FromFile(strbild)
+                Dim Bild As System.Drawing.Image = Image.FromFile(strbild.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 ' Width over height of the image file. Example: 800x600 gives about 1.333.
                 Pic.Proportion = CSng(Bild.Width / Bild.Height)
                 If Pic.ProportionBehalten Then
@@ -930,7 +930,7 @@ Public Class cZone
                 Dim newBitmap As Bitmap = New Bitmap(pnlWorkArea.Width, pnlWorkArea.Height)
                 ' The image is drawn into a bitmap of the panel size, so the background is fixed
                 ' at that size. cZone_Resize calls this again to redraw it.
-                Graphics.FromImage(newBitmap).DrawImage(System.Drawing.Image.FromFile(strbild), 0, 0, pnlWorkArea.Width, pnlWorkArea.Height)
+                Graphics.FromImage(newBitmap).DrawImage(System.Drawing.Image.FromFile(strbild.Replace("\"c, IO.Path.DirectorySeparatorChar)), 0, 0, pnlWorkArea.Width, pnlWorkArea.Height)
                 If Not pnlWorkArea.BackgroundImage Is Nothing Then pnlWorkArea.BackgroundImage = Nothing
                 pnlWorkArea.BackgroundImage = newBitmap
             End If

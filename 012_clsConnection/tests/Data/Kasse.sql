@@ -1,0 +1,1 @@
+CREATE TABLE Buchung (ID COUNTER PRIMARY KEY, Bezeichnung TEXT(50), Anzahl INTEGER, Storno BIT, Datum DATETIME, Preis CURRENCY);

@@ -1,0 +1,42 @@
+Imports Xunit
+
+Public Class ZonenPropertysTests
+
+    ''' The zone's "Eigenschaften" menu opens frmZonenPropertys; what is taken over there lands on the
+    ''' zone, and the zone's texts follow its new type.
+    <Fact>
+    Public Sub ZonePropertiesChangeThroughTheForm()
+        Dim Texte As New ArrayList
+        For i As Integer = 0 To 14
+            Texte.Add("Text " & i)
+        Next
+        Dim Zone As New cZone(Texte, True)
+        Zone.ZonenTypen = New ArrayList From {"00000 Keine", "00070 Empfänger", "01000 Rechnung"}
+        Zone.ZonenTyp = 70
+        Dim Fenster As New Form
+        Fenster.Controls.Add(Zone)
+        Fenster.Show()
+        Dim Text As cTextBox = Zone.AddNewText()
+
+        AddHandler Zone.PropZone.Shown,
+            Sub()
+                Assert.Equal("00070 Empfänger", Zone.PropZone.cbZonenTyp.SelectedItem)
+                Zone.PropZone.cbZonenTyp.SelectedIndex = 2
+                Zone.PropZone.lblColor.BackColor = Color.Yellow
+                Zone.PropZone.cbFrame.Checked = True
+                Zone.PropZone.cbFixBreite.Checked = True
+                Zone.PropZone.cbNoPrn.Checked = True
+                Zone.PropZone.btnOK.PerformClick()
+            End Sub
+        Zone.waContextMenu.MenuItems(0).PerformClick()
+
+        Assert.Equal(1000, Zone.ZonenTyp)
+        Assert.Equal(Color.Yellow.ToArgb, Zone.FillColor.ToArgb)
+        Assert.True(Zone.Frame)
+        Assert.True(Zone.FixBreite)
+        Assert.True(Zone.NichtDrucken)
+        Assert.Equal(1000, Text.ZonenTyp)
+        Fenster.Close()
+    End Sub
+
+End Class
