@@ -12,7 +12,7 @@ Public Class ClsFuncLib
     ' ###############################################################
 
     ' --- Get Datentyp <String> --------------------------
-    Public Shared Function GetString(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As String
+    Public Shared Function GetString(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As String
         Dim Dummy As String = ""
 
         If Not IsDBNull(DataOj(Index)) Then
@@ -22,7 +22,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetString(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As String
+    Public Shared Function GetString(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As String
         Dim Dummy As String = ""
 
         If Not IsDBNull(DataOj(FeldName)) Then
@@ -36,7 +36,7 @@ Public Class ClsFuncLib
 
 
     ' --- Get Datentyp <Integer> --------------------------
-    Public Shared Function GetInt(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Integer
+    Public Shared Function GetInt(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As Integer
         Dim Dummy As Integer = 0
 
         If Not IsDBNull(DataOj(Index)) Then
@@ -46,7 +46,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetInt(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Integer
+    Public Shared Function GetInt(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As Integer
         Dim Dummy As Integer = 0
 
         If Not IsDBNull(DataOj(FeldName)) Then
@@ -58,7 +58,7 @@ Public Class ClsFuncLib
     End Function
 
     ' --- Get Datentyp <Double> --------------------------
-    Public Shared Function GetDbl(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Double
+    Public Shared Function GetDbl(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As Double
         Dim Dummy As Double = 0.0
 
         If Not IsDBNull(DataOj(Index)) Then
@@ -68,7 +68,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetDbl(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Double
+    Public Shared Function GetDbl(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As Double
         Dim Dummy As Double = 0.0
 
         If Not IsDBNull(DataOj(FeldName)) Then
@@ -79,7 +79,7 @@ Public Class ClsFuncLib
     End Function
 
     ' --- Get Datentyp <Decimal> --------------------------
-    Public Shared Function GetDec(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Decimal
+    Public Shared Function GetDec(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As Decimal
         Dim Dummy As Decimal = 0
 
         If Not IsDBNull(DataOj(Index)) Then
@@ -89,7 +89,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetDec(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Decimal
+    Public Shared Function GetDec(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As Decimal
         Dim Dummy As Decimal = 0
 
         If Not IsDBNull(DataOj(FeldName)) Then
@@ -100,7 +100,7 @@ Public Class ClsFuncLib
     End Function
 
     ' --- Get Datentyp <Single> --------------------------
-    Public Shared Function GetSng(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Single
+    Public Shared Function GetSng(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As Single
         Dim Dummy As Single = 0
 
         If Not IsDBNull(DataOj(Index)) Then
@@ -110,7 +110,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetSng(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Single
+    Public Shared Function GetSng(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As Single
         Dim Dummy As Single = 0
 
         If Not IsDBNull(DataOj(FeldName)) Then
@@ -121,7 +121,7 @@ Public Class ClsFuncLib
     End Function
 
     ' --- Get Datentyp <Boolean> --------------------------
-    Public Shared Function GetBool(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Boolean
+    Public Shared Function GetBool(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As Boolean
         Dim Dummy As Boolean = False
 
         If Not IsDBNull(DataOj(Index)) Then
@@ -131,7 +131,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetBool(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Boolean
+    Public Shared Function GetBool(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As Boolean
         Dim Dummy As Boolean = False
 
         If Not IsDBNull(DataOj(FeldName)) Then
@@ -142,7 +142,7 @@ Public Class ClsFuncLib
     End Function
 
     ' --- Get Datentyp <DateTime> --------------------------
-    Public Shared Function GetDate(ByVal Index As Integer, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Date
+    Public Shared Function GetDate(ByVal Index As Integer, ByVal DataOj As OleDb.OleDbDataReader) As Date
         ' A null date returns MinDatum, so callers can test for that value instead of DBNull.
         Dim Dummy As Date = MinDatum
 
@@ -153,7 +153,7 @@ Public Class ClsFuncLib
         Return Dummy
     End Function
 
-    Public Shared Function GetDate(ByVal FeldName As String, ByVal DataOj As System.Data.OleDb.OleDbDataReader) As Date
+    Public Shared Function GetDate(ByVal FeldName As String, ByVal DataOj As OleDb.OleDbDataReader) As Date
         Dim Dummy As Date = MinDatum
 
         If Not IsDBNull(DataOj(FeldName)) Then

@@ -568,7 +568,7 @@ Public Class clsWebRessourcen
 
                 Dim FTP As clsFTPClient
 
-                Dim ftp_server As String = "ftp.webres.net"
+                Dim ftp_server As String = If(Configuration.ConfigurationManager.AppSettings("WebresFTP"), "ftp.webres.net")
                 Dim ftp_user As String = "<FTP_USER>"
                 Dim ftp_pasword As String = "<FTP_PASSWORD>"
 

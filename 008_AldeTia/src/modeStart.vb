@@ -139,7 +139,7 @@ Module modeStart
 
     Private Sub MakeConectionSys()
         Dim DBLokation As String
-        Const FName As String = "SyrerioSystem.UDL"
+        Const FName As String = "ResigoSystem.UDL"
 
         ' A data link file next to the program takes precedence over the built-in Jet connection
         ' string.
@@ -147,7 +147,7 @@ Module modeStart
             DBLokation = "File Name = " & AppPfad & FName
         Else
             DBLokation = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
-                        "Data Source=" & AppPfad & "SyreRioSystem.mdb;" & _
+                        "Data Source=" & AppPfad & "ResiGoSystem.mdb;" & _
                         "Jet OLEDB:Database Password=<password>"
         End If
         ConSys = New ClsConection(DBLokation)
@@ -156,13 +156,13 @@ Module modeStart
 
     Private Sub MakeConectionDB()
         Dim DBLokation As String
-        Const FName As String = "Syrerio.UDL"
+        Const FName As String = "Resigo.UDL"
 
         If System.IO.File.Exists(AppPfad & FName) Then
             DBLokation = "File Name = " & AppPfad & FName
         Else
             DBLokation = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
-                        "Data Source=" & AppPfad & "SyreRio.mdb;" & _
+                        "Data Source=" & AppPfad & "ResiGo.mdb;" & _
                         "Jet OLEDB:Database Password=<password>"
         End If
         ConDB = New ClsConection(DBLokation)

@@ -544,7 +544,7 @@ Public Class CMessage
         GetMessage = False
         Dim MTextID, ETextID, TTextID, B1TextID, B2TextID, B3TextID, B4TextID As Integer
 
-        Dim Reader As System.Data.OleDb.OleDbDataReader
+        Dim Reader As OleDb.OleDbDataReader
         Dim SQL As String
         SQL = "SELECT MTextID, ETextID, TTextID, " & _
               "B1TextID, B2TextID, B3TextID, B4TextID, " & _

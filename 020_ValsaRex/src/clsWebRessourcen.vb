@@ -565,7 +565,7 @@ Public Class clsWebRessourcen
         Dim ResiGoOK As String = AppPfad & "RESIGO_TRANS.OK"
         If IO.File.Exists(ResiGoSda) And IO.File.Exists(ResiGoOK) Then
 
-            Dim FTPClientResigo As New cFtpClient("ftp://upload.example/DataUpload")
+            Dim FTPClientResigo As New cFtpClient(If(Configuration.ConfigurationManager.AppSettings("GlobalFTP"), "ftp://upload.example/DataUpload"))
             FTPClientResigo.Password = "<FTP_PASSWORD>"
             FTPClientResigo.UserName = "<FTP_USER>"
 

@@ -14,7 +14,7 @@ Module modeStart
 
     Friend ConSys As ClsConection
     Friend ConDB As ClsConection
-    Friend Fl As ClsFuncLib
+    Friend Fl As New ClsFuncLib
     Friend Cnf As ClsConfiguration
     Friend Mu As clsMultiling
     Friend Mel As CMessage
@@ -146,14 +146,14 @@ Module modeStart
 
         Dim conStr As String
 
-        Dim File As String = "SyrerioSystem.UDL"
+        Dim File As String = "ResigoSystem.UDL"
 
         ' A UDL file next to the program overrides the built-in Jet connection string. "File Name"
         ' is OLE DB syntax for reading a UDL file.
         If System.IO.File.Exists(AppPfad & File) Then
             conStr = "File Name = " & AppPfad & File
         Else
-            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "SyreRioSystem.mdb;Jet OLEDB:Database Password=SYSTEM_DB_PASSWORD"
+            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=SYSTEM_DB_PASSWORD"
         End If
         ConSys = New ClsConection(conStr)
         Call ConSys.OpenConection()
@@ -163,12 +163,12 @@ Module modeStart
 
         Dim conStr As String
 
-        Dim File As String = "Syrerio.UDL"
+        Dim File As String = "Resigo.UDL"
 
         If System.IO.File.Exists(AppPfad & File) Then
             conStr = "File Name = " & AppPfad & File
         Else
-            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "SyreRio.mdb;Jet OLEDB:Database Password=MAIN_DB_PASSWORD"
+            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGo.mdb;Jet OLEDB:Database Password=MAIN_DB_PASSWORD"
         End If
         ConDB = New ClsConection(conStr)
         Call ConDB.OpenConection()

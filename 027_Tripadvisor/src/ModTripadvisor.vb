@@ -35,6 +35,7 @@ Module ModTripadvisor
     Dim mlocation As String = ""
     Dim mpartner As String = ""
     Dim mAPIKey As String = ""
+    Dim mServer As String = ""
     Dim mPath As String = ""
     Dim mLokalerExeStartPfad As String = ""
     Dim mAntwortDatei As String = ""
@@ -146,6 +147,7 @@ Module ModTripadvisor
             mlocation = ini.INIGetValue(iTripadvisorDatei, selection, "location")
             mpartner = ini.INIGetValue(iTripadvisorDatei, selection, "partner")
             mAPIKey = ini.INIGetValue(iTripadvisorDatei, selection, "apikey")
+            mServer = ini.INIGetValue(iTripadvisorDatei, selection, "server")
         End If
 
     End Sub
@@ -156,6 +158,10 @@ Module ModTripadvisor
 
         If mTestScenario Then
             server = test
+        End If
+        ' A server named in the INI file ("server") takes the place of both.
+        If mServer <> "" Then
+            server = mServer
         End If
 
         ' The base URL ends in /api/partner/1.0/, so endpoint names are appended directly.
