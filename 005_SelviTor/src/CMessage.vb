@@ -323,7 +323,7 @@ Friend Class CMessage
         mMsgTitel = mMsgTitel.Replace("[4]", mVar4)
 
         With frmavb
-            .lblHeadline.Text = mMsgTitel
+            .Raster1.ButtonText = mMsgTitel
             .Einleitung.Text = mMsgEinl
             .Meldung.Text = mMsgText
             .Verlauf = mMsgRichtung

@@ -537,7 +537,7 @@ Module StartWEB
       If Beenden = True Then
         ' NichtFragen is never reset here, so it stays True once the program has started to end.
         NichtFragen = True
-        FrmResiGoWEB.Close()
+        FrmSyreRioWEB.Close()
         Application.Exit()
       End If
     Catch

@@ -491,7 +491,7 @@ Public Class FrmSyreRioWEB
                     lblAktion.Text = Texte(4)
                     lblAktion.Refresh()
                     Dim rs As New ClsWEBReservierung
-                    Dim zd As New ClsBucheInSyreRio
+                    Dim zd As New ClsBucheInResiGo
                     StartWEB.pp.ConDB.OpenConnection()
                     StartWEB.pp.ConSys.OpenConnection()
 
@@ -526,7 +526,7 @@ Public Class FrmSyreRioWEB
                             .Optionsdatum = StartWEB.MinDatum
                         End If
                     End With
-                    iAenderungSetzen = zd.BucheReservierungInSyreRio(rs)
+                    iAenderungSetzen = zd.BucheReservierungInResiGo(rs)
                     Dim myMessage As String = ""
                     Dim builder As New System.Text.StringBuilder
                     If iAenderungSetzen Then

@@ -36,7 +36,7 @@ Friend Class ClsPauschale
 
     Private Sub LadePauschalen()
 
-        Dim D As System.Data.OleDb.OleDbDataReader
+        Dim D As OleDb.OleDbDataReader
         Dim Qry, temp As String
 
         Qry = "SELECT * FROM Pauschalen WHERE Artikel_ID={$};"

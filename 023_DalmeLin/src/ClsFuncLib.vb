@@ -503,8 +503,8 @@ Public Class ClsFuncLib
     Friend Sub waitSeconds(ByVal Second As Single)
         'Test auf Mitternacht
         If TimeOfDay < #11:59:55 PM# Then
-            Dim TimeAkt As Double = Timer + Second
-            While Timer < TimeAkt
+            Dim TimeAkt As Double = DateAndTime.Timer + Second
+            While DateAndTime.Timer < TimeAkt
                 ' DoEvents keeps the dialog responding while it waits.
                 Application.DoEvents()
             End While

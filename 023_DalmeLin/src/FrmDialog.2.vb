@@ -265,7 +265,7 @@ Partial Public Class FrmDialog
                 ' Code 5 with a list of unoccupied rooms is handled as a notice, not an error.
                 ' Message 141 shows the rooms and the blink flag is cleared.
                 If iWert = 5 And NichtBelegteZimmer.Trim.Length > 0 Then
-                    If ConSys.Status = ConnectionsStatus.Closed Then
+                    If ConSys.Status = ConnectionState.Closed Then
                         ConSys.OpenConection()
                     End If
                     ModStart.Mel.Variablele_1 = NichtBelegteZimmer
@@ -302,14 +302,14 @@ Partial Public Class FrmDialog
     ''' </summary>
     Private Sub FrmDialog_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Me.Visible Then
-            If ConDB.Status = ConnectionsStatus.Closed Then
+            If ConDB.Status = ConnectionState.Closed Then
                 ConDB.OpenConection()
             End If
 
-            If ConSys.Status = ConnectionsStatus.Closed Then
+            If ConSys.Status = ConnectionState.Closed Then
                 ConSys.OpenConection()
             End If
-            If ConSig.Status = ConnectionsStatus.Closed Then
+            If ConSig.Status = ConnectionState.Closed Then
                 ConSig.OpenConection()
             End If
 
@@ -334,7 +334,7 @@ Partial Public Class FrmDialog
     ''' timer running.
     ''' </summary>
     Private Sub FrmDialog_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        If ModStart.ConSys.Status = ConnectionsStatus.Closed Then
+        If ModStart.ConSys.Status = ConnectionState.Closed Then
             ModStart.ConSys.OpenConection()
         End If
 
@@ -475,7 +475,7 @@ Partial Public Class FrmDialog
         If Me.nudIntervall.Value < 0 Then Me.nudIntervall.Value = 0
     End Sub
 
-    Private Sub nudKasse_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub nudKasse_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles nudKasse.Validating
         If Me.nudKasse.Value > 99 Then Me.nudKasse.Value = 99
         If Me.nudKasse.Value < 0 Then Me.nudKasse.Value = 0
     End Sub
@@ -578,13 +578,13 @@ Partial Public Class FrmDialog
         iZaehler += 1
         If iZaehler >= kiuIntervall Then
             If File.Exists(kiuDateiname) Then
-                If ConDB.Status = ConnectionsStatus.Closed Then
+                If ConDB.Status = ConnectionState.Closed Then
                     ConDB.OpenConection()
                 End If
-                If ConSys.Status = ConnectionsStatus.Closed Then
+                If ConSys.Status = ConnectionState.Closed Then
                     ConSys.OpenConection()
                 End If
-                If ConSig.Status = ConnectionsStatus.Closed Then
+                If ConSig.Status = ConnectionState.Closed Then
                     ConSig.OpenConection()
                 End If
                 ' Leaving here returns 0 and skips the reset of iZaehler below, so the check runs

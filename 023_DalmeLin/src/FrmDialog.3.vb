@@ -103,7 +103,7 @@ Partial Public Class FrmDialog
         If Me.tbBuchartikel.Text.Trim.Length > 0 Then
             ' Only checked when the text differs from the value held on focus or after a search.
             If Me.TelOldText <> Me.tbBuchartikel.Text Then
-                Dim Article As New clsArticle(Me.kiuSuchFeld.Text)
+                Dim Article As New clsArticle(Me.tbBuchartikel.Text)
                 ' An unknown article clears the text instead of keeping focus in the box.
                 If Not Article.ArtikelGeladen Then
                     Me.ErrorProvider1.SetError(Me.tbBuchartikel, Texte(5))

@@ -153,6 +153,7 @@ Partial Class FrmDialog
     Private IconAktion As System.Drawing.Icon
     Private kiuDateiname As String = ""
     Private kiuIntervall As Integer = 0
+    Private iZaehler As Integer = 0
     Private kiuActiveKasse As Integer = 0
     Private kiuSuchFeld As System.Windows.Forms.TextBox
     Private kiuSuchFeldtext As System.Windows.Forms.TextBox

@@ -133,7 +133,7 @@ Friend Class ClsKonto
                 Sql = "SELECT Sum(Gpreis) AS Saldo FROM Buchungen WHERE KontenID ={#} AND Storno ={!};"
                 Sql = ConDB.ImplantSQL(Sql, mKontoNr, False)
                 mSaldo = 0
-                Dim myReader As System.Data.OleDb.OleDbDataReader
+                Dim myReader As OleDb.OleDbDataReader
                 myReader = ConDB.ReaderRead(Sql)
                 If myReader.Read Then
                     mSaldo = GetDec(0, myReader)
@@ -410,7 +410,7 @@ Friend Class ClsKonto
         If Not IsNothing(Buchungen) Then
             If Buchungen.Count > 0 Then
                 DateofBook = Date.Now.AddSeconds(ArticleSecondsOld)
-                SqlStr = "SELECT COUNT(BuchID) FROM Buchungen WHERE KontoID={#} AND Buchdatum <={$}"
+                SqlStr = "SELECT COUNT(BuchID) FROM Buchungen WHERE KontenID={#} AND Buchdatum <={$}"
                 SqlStr = ConDB.ImplantSQL(SqlStr, KontoNr, DateofBook)
                 Count = ConDB.ExecuteSCInt(SqlStr)
                 If Count > 0 Then blnReturn = True

@@ -47,6 +47,11 @@ Module ModStart
     ''' When set, ErrorHandler ignores exactly one ThreadException and clears the flag again.
     ''' </summary>
     Friend gbl_ErrorBehandelt As Boolean
+    ''' <summary>
+    ''' Set where the signature program is to keep the TSE open between requests; DalmeLin never
+    ''' holds it, so each request lets it close.
+    ''' </summary>
+    Friend gbl_TSE_ConnectionHold As Boolean
     Friend gbl_LokalerExeStartPfad As String
 
     Friend Enum KontoTypen
@@ -284,28 +289,28 @@ EndProg:
 
 #Region "Systemverbindungen"
     ''' <summary>
-    ''' A SyrerioSystem.UDL in AppPfad takes precedence over the built-in Jet connection string.
+    ''' A ResigoSystem.UDL in AppPfad takes precedence over the built-in Jet connection string.
     ''' The Jet 4.0 OLE DB provider exists only for 32-bit processes.
     ''' </summary>
     Private Sub MakeConectionSys()
 
         Dim ConString As String
-        Dim Udl As String = "SyrerioSystem.UDL"
+        Dim Udl As String = "ResigoSystem.UDL"
         If (System.IO.File.Exists(AppPfad & Udl)) Then
             ConString = "File Name = " & AppPfad & Udl
         Else
-            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "SyreRioSystem.mdb;Jet OLEDB:Database Password=YOUR_SYSTEM_DB_PASSWORD"
+            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=YOUR_SYSTEM_DB_PASSWORD"
         End If
         ConSys = New ClsConection(ConString)
         ConSys.OpenConection()
     End Sub
     Private Sub MakeConectionDB()
         Dim ConString As String
-        Dim Udl As String = "Syrerio.UDL"
+        Dim Udl As String = "Resigo.UDL"
         If (System.IO.File.Exists(AppPfad & Udl)) Then
             ConString = "File Name = " & AppPfad & Udl
         Else
-            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "SyreRio.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGo.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
         End If
 
         ConDB = New ClsConection(ConString)
@@ -315,7 +320,7 @@ EndProg:
     ''' Unlike the other two connections, this one has no UDL override.
     ''' </summary>
     Private Sub MakeConectionSignatur()
-        Dim ConString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "SyreRioSignatur.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+        Dim ConString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSignatur.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
         ConSig = New ClsConection(ConString)
         ConSig.OpenConection()
     End Sub

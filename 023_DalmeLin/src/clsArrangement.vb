@@ -94,7 +94,7 @@ Public Class clsArrangements
 		mStammArtikel = StammArtikel
 		List.Clear()
 		Dim Sql As String = ConDB.ImplantSQL("SELECT Artikel_ID, ZusatzArtikel_ID, AbwBezeichnung, EPreis, Anzahl, Typ FROM Arrangement WHERE Artikel_ID = {$};", Cnf.CID & StammArtikel)
-		Dim MyRdr As System.Data.OleDb.OleDbDataReader = ConDB.ReaderRead(Sql)
+		Dim MyRdr As OleDb.OleDbDataReader = ConDB.ReaderRead(Sql)
 		Dim Art As clsArrangement
 		Do While MyRdr.Read
 			Art = New clsArrangement

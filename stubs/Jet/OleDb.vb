@@ -198,6 +198,31 @@ Public Module OleDb
         End Sub
     End Class
 
+    ' The "?" parameters of a command, taken by position.
+    Public NotInheritable Class OleDbParameterCollection
+        Private ReadOnly mInner As DbParameterCollection
+
+        Friend Sub New(ByVal inner As DbParameterCollection)
+            mInner = inner
+        End Sub
+
+        Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As DbParameter
+            Dim p As New SqliteParameter With {.Value = value} ' by position: the name is not kept
+            mInner.Add(p)
+            Return p
+        End Function
+
+        Public Sub Clear()
+            mInner.Clear()
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return mInner.Count
+            End Get
+        End Property
+    End Class
+
     ''' <summary>
     ''' Each run translates the Jet text and runs it as a new SQLite command on the connection, so a
     ''' reader still open from an earlier run stays readable. SQLite's transaction is the connection's,
@@ -285,6 +310,12 @@ Public Module OleDb
             End Set
         End Property
 
+        Public Shadows ReadOnly Property Parameters As OleDbParameterCollection
+            Get
+                Return New OleDbParameterCollection(DbParameterCollection)
+            End Get
+        End Property
+
         Protected Overrides ReadOnly Property DbParameterCollection As DbParameterCollection
             Get
                 If mParameters Is Nothing Then mParameters = New SqliteCommand().Parameters
@@ -307,6 +338,15 @@ Public Module OleDb
             Dim con As SqliteConnection = mCon.Live()
             Dim c As New SqliteCommand(JetSql.Translate(mText, con), con)
             c.CommandTimeout = mTimeout
+            ' "?" parameters by position, with dates and booleans stored as the translated literals are.
+            If mParameters IsNot Nothing Then
+                For Each p As SqliteParameter In mParameters
+                    Dim v As Object = p.Value
+                    If TypeOf v Is Date Then v = CDate(v).ToString(JetSql.DateFormat, Globalization.CultureInfo.InvariantCulture)
+                    If TypeOf v Is Boolean Then v = If(CBool(v), -1, 0)
+                    c.Parameters.Add(New SqliteParameter With {.Value = v})
+                Next
+            End If
             Return c
         End Function
 
