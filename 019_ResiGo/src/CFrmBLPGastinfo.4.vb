@@ -238,7 +238,7 @@ Partial Friend Class CFrmBLPGastinfo
                     ' Set before GetAutozimmer is called, which receives the full stay and the
                     ' person count.
                     zm.NurDurchgehendFrei = True
-                    Dim nzm As String = zm.GetAutozimmer(dtpAnreise.Value, dtpAbreise.Value, cGs.GastID, unAnzPersonen.Value)
+                    Dim nzm As String = zm.GetAutozimmer(dtpAnreise.Value, dtpAbreise.Value, cGs.GastID, CInt(unAnzPersonen.Value))
                     ' An empty result leaves room and category empty and reports the person count
                     ' with message 37.
                     If nzm <> "" Then

@@ -34,8 +34,8 @@ Partial Class CFrmBLPGastinfo
     ''' throws a NullReferenceException.
     ''' </summary>
     Dim Texte() As String
-    Dim ptest As PlauFlags
-    Dim Ftest As PlauFields
+    Dim ptest As FrmReservKomplex.PlauFlags
+    Dim Ftest As FrmReservKomplex.PlauFields
 
     Dim mWartezimmer As Boolean
 

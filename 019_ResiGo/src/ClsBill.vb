@@ -763,7 +763,7 @@ Friend Class ClsBill
 
 				' Cancelled bookings are skipped completely.
 				If b.Storniert = False Then
-					If b.BuchArt = eBuchArten.Verkauf Then
+					If b.BuchArt = eBuchArten.Artikel Then
 						Dim bi As ClsBillItem = BillItems.AddNew
 						With bi
 							.Anzahl = b.Anzahl
@@ -2880,7 +2880,7 @@ Friend Class ClsBill
 				Zb = za.ZahlWegBetrag
 			End If
 			Select Case za.ZahlWegGruppe
-				Case eZahlArten.Bar
+				Case ZahlArten.Bar
 					ZoneM_Barzahlung = ZoneM_Barzahlung + Zb
 				Case Else
 					ZoneM_Unbar = ZoneM_Unbar + Zb
@@ -2894,7 +2894,7 @@ Friend Class ClsBill
 					' payment type decides between Bar and Unbar.
 					Dim tmpSummeItem As Decimal = aco.GPreis * -1
 					Select Case zz.Zahlartgruppe
-						Case eZahlArten.Bar
+						Case ZahlArten.Bar
 							ZoneM_Barzahlung += tmpSummeItem
 						Case Else
 							ZoneM_Unbar += tmpSummeItem
@@ -2927,7 +2927,7 @@ Friend Class ClsBill
 		' instead.
 		If lscTSE_Zahlarten = "" Then
 			For Each zz As ClsBillZahlartItem In pProcess2.ZahlartItems
-				If zz.ZahlWegGruppe = eZahlArten.Bar Then
+				If zz.ZahlWegGruppe = ZahlArten.Bar Then
 					lscTSE_Zahlarten = lscTSE_Zahlarten & zz.ZahlWegBetrag.ToString("F").Replace(".", "").Replace(",", ".") & lcSeparator3 & lcBar
 				Else
 					lscTSE_Zahlarten = lscTSE_Zahlarten & zz.ZahlWegBetrag.ToString("F").Replace(".", "").Replace(",", ".") & lcSeparator3 & lcUnbar

@@ -229,7 +229,7 @@ Friend Class ClsBuchung
             ' or not it is cash, and with no match nothing is booked.
             For Each RechnPos As clsZahlart In Bbl_Stm.Zahlart
                If RechnPos.Zahlart = ZahlartAconto Then
-                  If RechnPos.Zahlartgruppe = ZahlartGruppe.Bar Then Found = True
+                  If RechnPos.Zahlartgruppe = ZahlArten.Bar Then Found = True
                   Exit For
                End If
             Next

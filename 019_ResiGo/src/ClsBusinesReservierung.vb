@@ -1227,7 +1227,7 @@ Friend Class ClsBusinesReservierung
         End If
 
 
-        If bret = True And Cnf.Webres = True And Cnf.WebresIntervall = 0 Then
+        If bret = True And Cnf.Webres = True And Cnf.WebresIntervall = 8 Then
             StartWebres()
         End If
         If bret = True And Cnf.Global = True And Cnf.GlobalIntervall = 8 Then

@@ -546,7 +546,7 @@ Friend Class ClsGast
             ' BillType 1 is used only with the double numbering range and a private customer. In
             ' every other case it is 0.
             If Cnf.DoppelterNummernKreis = True Then
-                If Me.KundenArt = eKundenArt.Einzel Then
+                If Me.KundenArt = eKundenArt.Gast Then
                     NewKonto.BillType = 1
                 Else
                     NewKonto.BillType = 0

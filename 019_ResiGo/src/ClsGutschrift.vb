@@ -49,7 +49,7 @@ Public Class ClsGutschrift
         With cBillGut
             .IsGutschrift = True
             .GutschriftBillNr = Cnf.CID & Kto.BillNr
-            .SaveRechnung()
+            .SaveRechnung(False)
         End With
 
         Kto.GutschriftNr = Cnf.CID & cBillGut.BillNr

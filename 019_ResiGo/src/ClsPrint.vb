@@ -518,7 +518,7 @@ LoopPos:
         Dim tmpText As String
         For Each mZone In tmpBer.Zonen
             For Each mDoj In mZone.Objecte
-                If mDoj.ObjectTyp = DruckObjectTypen.Textfeld Then
+                If mDoj.ObjectTyp = DruckObjectTypen.Text Then
                     ' Only stretchable text fields with text are measured. Object and zone heights
                     ' only ever grow here, never shrink.
                     If mDoj.Strech Then
@@ -727,7 +727,7 @@ LoopPos:
                         Catch
                             gbl_ErrorBehandelt = True
                         End Try
-                    ElseIf mDoj.ObjectTyp = DruckObjectTypen.Textfeld Then
+                    ElseIf mDoj.ObjectTyp = DruckObjectTypen.Text Then
                         If Not mDoj.TextReal = "" Then
                             If Not (mDoj.Font Is Nothing) Then
                                 Try

@@ -106,7 +106,7 @@ Partial Public Class FrmBLP
 				End If
 			ElseIf art = ToolBoxArten.Bewegen Then
 				.Text = MelTxt(3)
-			ElseIf art = ToolBoxArten.Reservieren Then
+			ElseIf art = ToolBoxArten.RubberBoxen Then
 				.Text = MelTxt(4)
 			ElseIf art = ToolBoxArten.InfoFenster Then
 				.Text = MelTxt(5)
@@ -229,7 +229,7 @@ Partial Public Class FrmBLP
 			End If
 			ErstelleButtons(MelTxt(71), "splitten", lastpos, MelTxt(72))
 
-		ElseIf art = ToolBoxArten.Reservieren Then
+		ElseIf art = ToolBoxArten.RubberBoxen Then
 			If Lz.ModulRechte("Reservierung") Then
 				If MRahmen.Count = 1 Then
 					ErstelleButtons(MelTxt(18), "reserv", lastpos, MelTxt(60))

@@ -21,6 +21,7 @@ Partial Public Class FrmBLP
         Gastmarkierung = 1
         Bewegen = 2
         Zimmer = 3
+        Abbruch = 4
         InfoFenster = 9
     End Enum
 

@@ -739,10 +739,6 @@ Partial Public Class FrmBLP
             End If
         End If
     End Sub
-    Private Sub PicZimTag_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PicZimTag.MouseLeave
-    End Sub
-    Private Sub GinfoFenster_KillMarkierung() Handles GinfoFenster.KillMarkierung
-    End Sub
 
     Private Sub toolBox_abbruch() Handles toolBox.abbruch
         KeineGastmarkierung = True
@@ -753,7 +749,7 @@ Partial Public Class FrmBLP
     ''' Blinking and markings are stopped before DQ is dropped and the background images are
     ''' disposed. The toolbox is removed and the window is deregistered last.
     ''' </summary>
-    Private Sub frmBLP_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmBLP_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         BlinkStop()
 
         KillMarkierungen()

@@ -76,7 +76,7 @@ Public Class FrmCrystalReports
 
             CrystalReportViewer1.ReportSource = oRpt
             CrystalReportViewer1.ShowGroupTreeButton = GruppierungsLeiste
-            mu.TrasWindow(Me)
+            mu.TransWindow(Me)
             Cursor.Current = Cursors.Default
             ' ShowDialog blocks until the form closes. The Closing handler then disposes oRpt.
             Me.ShowDialog()

@@ -236,7 +236,7 @@ Public Class FrmGutschrift
             Case "druck" 'to Printer
                 If Me.SpeicherBeleg() Then
                     If SelectetDocumentenName <> "" Then
-                        cBill.PrintBill(SelectetDocumentenName)
+                        cBill.PrintBill(SelectetDocumentenName, False)
                     End If 'If SelectetDocumentenName <> ""
                     ' After a PayPal reversal, the confirmation, log entry and closing of the
                     ' dialog are skipped here.
@@ -262,7 +262,7 @@ Public Class FrmGutschrift
                     ' leaves the account unchanged.
                     If Me.SpeicherBeleg() Then
                         If SelectetDocumentenName <> "" Then
-                            cBill.PrintDuckerauswahl(SelectetDocumentenName, pDialog)
+                            cBill.PrintDuckerauswahl(SelectetDocumentenName, pDialog, False)
                         End If 'If SelectetDocumentenName <> ""
                         If Not iIsPaypal Then
                             ISBuchungOK()

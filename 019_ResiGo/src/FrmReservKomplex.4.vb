@@ -705,13 +705,13 @@ Partial Friend Class FrmReservKomplex
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If CheckBox1.Checked Then
-            cbPreisliste.Visible = True
+        If _2CheckBox1.Checked Then
+            _2cbPreisliste.Visible = True
         Else
             ' Hiding the price list also clears its selection, so the price check that follows
             ' sees no price list.
-            cbPreisliste.Visible = False
-            cbPreisliste.Text = ""
+            _2cbPreisliste.Visible = False
+            _2cbPreisliste.Text = ""
         End If
         ptest.Preisliste = True
         ptest.Preise = True

@@ -4,9 +4,9 @@ Partial Friend Class FrmReservKomplex
     Inherits System.Windows.Forms.Form
 
     'gebdat
-    Private WithEvents udOptionsDatumX, udGebdatGastX, udGebDatFirmaX, udGebDatPartnerGastX, udGebDatPartnerFirmaX As clsInputDate
+    Private WithEvents udOptionsDatumX As clsInputDate
     'Zahlen
-    Private WithEvents unOptionBisTageX, unAnzZimmerX, unAnzPersonenX, unNaechtex As clsInputNum
+    Private WithEvents unOptionBisTageX As clsInputNum
 
     Private Sub cbNationGast_SelectedIndexChanged(sender As Object, e As EventArgs)
         If Not PlzBearbeitung Then

@@ -455,7 +455,7 @@ Partial Class FrmReservKomplex
 
     End Sub
 
-    Private Structure PlauFields
+    Friend Structure PlauFields
         Dim Anreise As Date
         Dim Abreise As Date
         Dim Naechte As Integer
@@ -465,7 +465,7 @@ Partial Class FrmReservKomplex
         Dim Personen As Integer
         Dim AnzZimmer As Integer
     End Structure
-    Private Structure PlauFlags
+    Friend Structure PlauFlags
         Dim OptionsDatum As Boolean
         Dim DepositDatum As Boolean
         Dim Naechte As Boolean

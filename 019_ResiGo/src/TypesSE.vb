@@ -22,6 +22,7 @@ Public Enum SeReturnCode As Integer
     '    /** Execution */
     '    /** SeApi function call was successful. */
     ExecutionOk = &H0
+    ok = ExecutionOk
 
     '    /** General error class of error codes */
     '    /** A mandatory parameter is missing in a function call. */

@@ -227,7 +227,7 @@ Public Class clsExportCertificateList
                     ' Without waiting, success means only that the request was queued.
                     bRes = True
                 End If
-            Case ClsFuncLib.eSignaturUnit.Kein
+            Case ClsFuncLib.eSignaturUnit.None
                 bRes = True
         End Select
         Return bRes

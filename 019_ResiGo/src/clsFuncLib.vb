@@ -24,12 +24,6 @@ Friend Class ClsFuncLib
         SignaturAT
         SignaturDE
     End Enum
-    Public Enum eSignaturMessage
-        Start
-        Ende
-        Sammelbeleg
-        Andere
-    End Enum
 
     Public Enum eSignaturProtokollDB
         SignaturAT
@@ -47,8 +41,8 @@ Friend Class ClsFuncLib
         Dim timeNow As Date
         timeNow = TimeOfDay
         If timeNow < #11:59:55 PM# Then
-            waitTime = Timer + Second
-            Do While Timer < waitTime
+            waitTime = DateAndTime.Timer + Second
+            Do While DateAndTime.Timer < waitTime
                 System.Windows.Forms.Application.DoEvents()
             Loop
         End If
@@ -2799,10 +2793,10 @@ Friend Class ClsFuncLib
 #Region "Protokoll"
     Friend Sub Schreib_TSE_Eintrag(pText As String)
 
-        Schreibe_TSEEintrag(pText, "", eSignaturProtokollDB.SignaturDE, eSignaturMessage.Andere, True)
+        Schreibe_TSEEintrag(pText, "", eSignaturProtokollDB.SignaturDE, clsSignaturMessage.eSignaturMessage.Andere, True)
 
     End Sub
-    Private Sub Schreibe_TSEEintrag(pWorkText As String, pUser As String, pDBType As eSignaturProtokollDB, Optional pMessageTyp As eSignaturMessage = eSignaturMessage.Andere, Optional ByVal pErfassungDaten As Boolean = True)
+    Private Sub Schreibe_TSEEintrag(pWorkText As String, pUser As String, pDBType As eSignaturProtokollDB, Optional pMessageTyp As clsSignaturMessage.eSignaturMessage = clsSignaturMessage.eSignaturMessage.Andere, Optional ByVal pErfassungDaten As Boolean = True)
         Dim PProdID As String = ""
         Dim PSerienNr As String = ""
         Dim SBType As eSignierTyp = eSignierTyp.Kein

@@ -25,7 +25,7 @@ Friend Class clsFussText
     Private Sub LeseFussText()
         Dim ReadSQL As String = "SELECT * FROM FussText WHERE FussText={$};"
         ReadSQL = Fl.ImplantSQL(ReadSQL, mKennung)
-        Dim FussTextReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim FussTextReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         ' Only the first matching row is used. Without a match, Kennung keeps the given key, the
         ' text stays empty and LayoutArt stays 1.
         If FussTextReader.Read Then

@@ -14,7 +14,7 @@ Friend Class clsFussTexte
 #Region "Lesen"
     Private Sub LeseFussTexte()
         ' Every row is loaded, with no filter on key or layout.
-        Dim FussTexteReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead("SELECT * FROM FussText;")
+        Dim FussTexteReader As OleDb.OleDbDataReader = Con.ReaderRead("SELECT * FROM FussText;")
         While FussTexteReader.Read
             CItem = New clsFussText
             With CItem

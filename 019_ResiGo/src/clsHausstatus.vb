@@ -104,7 +104,7 @@ Friend Class ClsHausstatus
     Private Sub GetAnreisenAlle()
         Dim ReadSQL As String = "SELECT Count(GastID) AS AnzahlZimmer, Sum(PersonenZahl) AS AnzahlBetten FROM Guests WHERE Anreise ={@} AND GastArt=0 AND CID={$} AND GInaktiv={!};"
         ReadSQL = Fl.ImplantSQL(ReadSQL, mDatum, Cnf.CID, False)
-        Dim HausstatusReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim HausstatusReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         ' An aggregate query without GROUP BY yields one row, so this loop body runs once.
         While HausstatusReader.Read
             mAnreisenZimmerAlle = Fl.GetInt(0, HausstatusReader)
@@ -123,7 +123,7 @@ Friend Class ClsHausstatus
         ' The arguments fill the placeholders in the order they appear: date, CheckIn True, CID,
         ' GInaktiv False.
         ReadSQL = Fl.ImplantSQL(ReadSQL, mDatum, True, Cnf.CID, False)
-        Dim HausstatusReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim HausstatusReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         While HausstatusReader.Read
             mAnreisenZimmer = Fl.GetInt(0, HausstatusReader)
             If Fl.SQLServer Then
@@ -137,7 +137,7 @@ Friend Class ClsHausstatus
     Private Sub GetAbreisenAlle()
         Dim ReadSQL As String = "SELECT Count(Guests.GastID) AS AnzahlZimmer, Sum(Guests.PersonenZahl) AS AnzahlBetten FROM Guests WHERE Guests.Abreise ={@} AND Guests.GastArt=0 AND Guests.CID={$} AND GInaktiv={!};"
         ReadSQL = Fl.ImplantSQL(ReadSQL, mDatum, Cnf.CID, False)
-        Dim HausstatusReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim HausstatusReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         While HausstatusReader.Read
             mAbreisenZimmerAlle = Fl.GetInt(0, HausstatusReader)
             If Fl.SQLServer Then
@@ -153,7 +153,7 @@ Friend Class ClsHausstatus
         ' The argument order must follow the placeholders: date, CheckOut True, CID, GInaktiv
         ' False.
         ReadSQL = Fl.ImplantSQL(ReadSQL, mDatum, True, Cnf.CID, False)
-        Dim HausstatusReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim HausstatusReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         While HausstatusReader.Read
             mAbreisenZimmer = Fl.GetInt(0, HausstatusReader)
             If Fl.SQLServer Then

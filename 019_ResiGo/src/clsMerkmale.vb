@@ -61,7 +61,7 @@ Friend Class clsMerkmale
             IsActive = True
             Try
                 Dim ReadSQL As String = "SELECT Merkmal, Picture FROM Merkmale;"
-                Dim BertragReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+                Dim BertragReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
                 While BertragReader.Read
                     MM = New clsMerkmal
                     With MM

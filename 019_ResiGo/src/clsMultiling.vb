@@ -212,7 +212,7 @@ Friend Class clsMultiling
             ' every language in use.
             Dim sTmp As String = "SELECT Text_ID, T0, T" & TranslateIn & " FROM Multiling WHERE HashCode =" & iHashCode.ToString & ";"
 
-            Dim LDR As System.Data.OleDb.OleDbDataReader = ConSys.ReaderRead(sTmp)
+            Dim LDR As OleDb.OleDbDataReader = ConSys.ReaderRead(sTmp)
             IdFound = 0
             While LDR.Read
                 ' LastTextID is set from every row read, but it ends on the matching row. If no
@@ -273,7 +273,7 @@ Friend Class clsMultiling
         If FindText Is Nothing Then Exit Function
         Dim iHashCode As Integer = FindText.GetHashCode
         Dim sTmp As String = "SELECT T0, Text_ID FROM Multiling WHERE HashCode =" & iHashCode.ToString & ";"
-        Dim LDR As System.Data.OleDb.OleDbDataReader = ConSys.ReaderRead(sTmp)
+        Dim LDR As OleDb.OleDbDataReader = ConSys.ReaderRead(sTmp)
         toReturn = 0
         While LDR.Read
             If Fl.GetString(0, LDR) = FindText Then
@@ -291,7 +291,7 @@ Friend Class clsMultiling
         Dim toReturn As String = ""
         If Index > 0 Then
             Dim sTmp As String = "SELECT T0, T" & Sprache.ToString & " FROM Multiling WHERE Text_ID =" & Index.ToString & ";"
-            Dim LDR As System.Data.OleDb.OleDbDataReader = ConSys.ReaderRead(sTmp)
+            Dim LDR As OleDb.OleDbDataReader = ConSys.ReaderRead(sTmp)
 
             While LDR.Read
                 Dim sDefault As String = LDR.GetString(0)
@@ -383,7 +383,7 @@ Friend Class clsMultiling
         End If
         If FormName <> "" And cName <> "" Then
             Dim sTmp As String
-            Dim LDR As System.Data.OleDb.OleDbDataReader
+            Dim LDR As OleDb.OleDbDataReader
             Dim txtID As Integer = 0
             Dim t0 As String = ""
             Dim t1 As String = ""

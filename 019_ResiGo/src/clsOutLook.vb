@@ -221,7 +221,7 @@ Public Class clsOutLook
 
          Else
             For Each gst As ClsGast In res.Guests
-               If gst.GastArt = GastArt.zimmer Then
+               If gst.GastArt = Gastarten.Gast Then
                   ' The booker's address already heads the letter, so only other guests get an
                   ' address line. The names are compared ignoring case and surrounding spaces.
                   If gst.Kurzname.ToUpper.Trim <> res.Kurzname.ToUpper.Trim Then

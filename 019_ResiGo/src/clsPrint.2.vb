@@ -111,7 +111,7 @@ Class ClsPrintParm
                 .Height = CInt(BereichHeight * D.RelativHeight)
                 .Top = CInt(BereichHeight * D.RelativTop)
                 ' Head and footer areas always start at top 0, whatever RelativTop holds.
-                If D.BereichsTyp = drBereichsTypen.Footer Or D.BereichsTyp = drBereichsTypen.Head Then
+                If D.BereichsTyp = drBereichsTypen.Fuss1 Or D.BereichsTyp = drBereichsTypen.Kopf1 Then
                     .Top = 0
                 End If
                 aktHeight = .Height
@@ -139,7 +139,7 @@ Class ClsPrintParm
                     VarWidth = .Width
                     ' Zones in head and footer areas start as exclusive. The SonderFall rules
                     ' below may change this.
-                    If D.BereichsTyp = drBereichsTypen.Footer Or D.BereichsTyp = drBereichsTypen.Head Then
+                    If D.BereichsTyp = drBereichsTypen.Fuss1 Or D.BereichsTyp = drBereichsTypen.Kopf1 Then
                         .Exklusiv = True
                     Else
                         .Exklusiv = False

@@ -762,7 +762,7 @@ TSEFILLED2:
                             Mel.Message("Konto konnte nicht signiert werden")
                             Fl.SchreibProblemLog("Konto konnte nicht signiert werden" & pProcess.KontoNr)
                         Else
-                            pProcess.KontoSignatur.SaveKontoSignatur(pProcess.KontoNr)
+                            pProcess.KontoSignatur.SaveKontoSignatur(pProcess.KontoNr, False)
                         End If
                     End If
                     ' Runs whether or not starting the transaction succeeded.

@@ -15,7 +15,7 @@ Friend Class clsZahlart
     Friend Sub New(ByVal Zahlart As String)
         Dim ReadSQL As String = "SELECT ZahlartID,Bezeichnung,Zahlartgruppe FROM Zahlarten WHERE ZahlartID={$};"
         ReadSQL = Fl.ImplantSQL(ReadSQL, Zahlart)
-        Dim BertragReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim BertragReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         While BertragReader.Read
             mZahlart = Fl.GetString(0, BertragReader)
             mBezeichnung = Fl.GetString(1, BertragReader)

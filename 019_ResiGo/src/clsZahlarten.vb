@@ -13,7 +13,7 @@ Friend Class clsZahlarten
 #End Region
 #Region "Lesen"
     Private Sub LeseZahlarten()
-        Dim ZahlartenReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead("SELECT * FROM Zahlarten ORDER BY ListPos;")
+        Dim ZahlartenReader As OleDb.OleDbDataReader = Con.ReaderRead("SELECT * FROM Zahlarten ORDER BY ListPos;")
         While ZahlartenReader.Read
             ' The flag is read by position from SELECT *, so the table's column order decides
             ' which column is tested.

@@ -51,7 +51,7 @@ Friend Class clsZahlungsbedingung
     Private Sub LeseZahlungsbedingung()
         Dim ReadSQL As String = "SELECT * FROM Zahlungsbedingungen WHERE ZahlungsBedingung={$};"
         ReadSQL = Fl.ImplantSQL(ReadSQL, mZahlungsbedingung)
-        Dim ZahlungsbedingungenReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
+        Dim ZahlungsbedingungenReader As OleDb.OleDbDataReader = Con.ReaderRead(ReadSQL)
         If ZahlungsbedingungenReader.Read Then
             mZahlungsbedingung = Fl.GetString("Zahlungsbedingung", ZahlungsbedingungenReader)
             mBezeichnung = Fl.GetString("Bezeichnung", ZahlungsbedingungenReader)

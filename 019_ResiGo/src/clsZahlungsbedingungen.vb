@@ -14,7 +14,7 @@ Friend Class clsZahlungsbedingungen
 #End Region
 #Region "Lesen"
     Private Sub LeseZahlungsbedingungen()
-        Dim ZahlungsbedingungenReader As System.Data.OleDb.OleDbDataReader = Con.ReaderRead("SELECT * FROM Zahlungsbedingungen ORDER BY Zahlungsbedingung;")
+        Dim ZahlungsbedingungenReader As OleDb.OleDbDataReader = Con.ReaderRead("SELECT * FROM Zahlungsbedingungen ORDER BY Zahlungsbedingung;")
         While ZahlungsbedingungenReader.Read
             ' Items are filled through the properties after the parameterless constructor.
             ' BildeRechnungsText never runs here, so Rechnungstext stays empty and no invoice date

@@ -7,7 +7,7 @@ Imports ResiGoListengen
 Imports UniSort
 Imports ResiGo.Barcode.MessageBoxEx
 
-Partial Friend Class frmBLP
+Partial Public Class FrmBLP
     Inherits System.Windows.Forms.Form
 
     Private hz As Boolean

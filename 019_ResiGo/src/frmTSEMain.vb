@@ -26,39 +26,6 @@ Imports BERcodec.libBERcodec
 Partial Public Class frmTSEMain
     Inherits System.Windows.Forms.Form
 
-    'Werte müssen mit was aus der MESSAGES-TABELLE der Signaturbox übereinstimmen
-    Friend Enum eSignaturMessage
-
-
-        ''' <summary>
-        ''' Die Starttransaktion wird bei der ersten Nutzung einer Signatureinheit angelegt. Der Startvorgang dokumentiert das erstmalige Inbetriebnahmedatum eine Signatureinheit
-        ''' </summary>
-        ''' <remarks></remarks>
-        Start
-
-
-        ' Zusammenfassung:
-        '     Die Endtransaktion wird bei der Ausserbetriebnahme einer Signatureinheit angelegt.
-        '     Der Vorgang markiert das Außerbetriebnahmedatum einer Signatureinheit.
-        Ende
-
-        ' Die Sammelbelegtransaktion dient der Dokumentation aller Umsätze die vor einer
-        ' Inbetriebnahme eines TSE-Systems bzw. einer Autralisierung nicht vollständig TSE-konform
-        ' aufgezeichnet wurden. Beim Start bzw. Ende von RegistrierKasssenDaten muss zwingend eine
-        ' Sammelbelegtransaktion erfolgen. Der Sammelbeleg dokumentiert einen Balance-Forward von Startzustand
-        ' bis zum Start der Kasse bzw. vom Ende der Kasse in einem Endzustand. Ausserdem kann die
-        ' Sammelbelegtransaktion benutzt werden, um Abweichungen vom Ist-Zustand zu korrigieren. Sollten
-        ' zluätzliche TSE-Transaktionen während einer Sammelbelegtransaktion geöffnet sein können Umsätze
-        ' die zwischen Beginn und Ende des Sammelbeleges auftreten in der Sammelbelegtransaktion freigegeben werden.
-        Sammelbeleg
-
-        ''' <summary>
-        ''' Sonstige Vorgänge werden vom Kassensystem definiert
-        ''' </summary>
-        ''' <remarks></remarks>
-        Andere
-
-    End Enum
 
 
     ''' <summary>

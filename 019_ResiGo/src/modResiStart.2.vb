@@ -1,4 +1,4 @@
-Module modResiStart
+Partial Module modResiStart
     Friend gbl_AppPfad As String
 
 #Region "Server-Variablen&Funktionen"
@@ -9,9 +9,6 @@ Module modResiStart
     Friend Blog As ClsBusines
     Friend Xlz As ClsLizezNeu
 
-    Friend gbl_ErrorBehandelt As Boolean
-    Private FensterArray As ArrayList
-    Friend gbl_LizenzEndgültigAbgelaufen As Boolean
 
 #End Region
 

@@ -15,20 +15,12 @@ Imports System.Xml.Serialization
 Imports System.Reflection
 Imports System.Resources
 
-Module modResiStart
+Partial Module modResiStart
 
-    Friend gbl_AppPfad As String
     Friend gbl_LokalerExeStartPfad As String
-    Friend Const DemoPrivatKey = "00000000"
     Friend Con As ClsConection
     Friend Fl As ClsFuncLib
-    Friend Cnf As Configuration
-    Friend Mel As CMessage
-    Friend Xlz As ClsLizezNeu
     Private liErrorListe As Generic.List(Of String)
-    Friend gbl_ErrorBehandelt As Boolean
-    Friend verDaten As clsVDaten.clsVDaten
-    Friend gbl_TimerStop As Boolean
 
     Private Function Get_CONSTRAINT_Name(ByVal TabellenName As String, ByVal FeldName As String) As String
         ' Finds the name of the default constraint on a dbo column. Quotes in names are doubled.

@@ -4,7 +4,7 @@ Imports System.Data.OleDb
 ''' One daily room record of a guest. ZimmerNr, KommtVon and GehtNach are held without the
 ''' pp.CID prefix and stored with it.
 ''' </summary>
-Friend Class ClsBaseSyreRio
+Friend Class ClsBaseResiGo
     Private mBaseID As Integer = 0
     Private mGastID As Integer = 0
     Private mDatum As Date = MinDatum
@@ -180,7 +180,7 @@ End Class
 ''' <summary>
 ''' Active daily records of a guest, meaning BInaktiv is False, ordered by date.
 ''' </summary>
-Friend Class clsBasesSyreRio
+Friend Class clsBasesResiGo
     Inherits System.Collections.CollectionBase
 
     Private Structure RettUmzugZimmer
@@ -202,7 +202,7 @@ Friend Class clsBasesSyreRio
 
     Private Sub LoadBase(ByVal GastID As Integer)
         List.Clear()
-        Dim O As ClsBaseSyreRio
+        Dim O As ClsBaseResiGo
         Dim ZList As String
         Dim READER As OleDbDataReader
         Dim BILS As String
@@ -214,7 +214,7 @@ Friend Class clsBasesSyreRio
         "From Base WHERE GastID = " & GastID.ToString & BILS & " ORDER BY Datum;")
 
         While READER.Read
-            O = New ClsBaseSyreRio
+            O = New ClsBaseResiGo
             With pp.ConDB
                 O.BaseID = .GetInt(0, READER)
                 O.GastID = .GetInt(1, READER)
@@ -248,12 +248,12 @@ Friend Class clsBasesSyreRio
 
     End Sub
 
-    Friend Sub Add(ByVal Basis As ClsBaseSyreRio)
+    Friend Sub Add(ByVal Basis As ClsBaseResiGo)
         List.Add(Basis)
     End Sub
 
     Friend Sub SaveAll()
-        For Each B As ClsBaseSyreRio In List
+        For Each B As ClsBaseResiGo In List
             B.SaveBase()
         Next
     End Sub
@@ -275,19 +275,19 @@ Friend Class clsBasesSyreRio
     End Sub
 
 
-    Default Friend ReadOnly Property Item(ByVal index As Integer) As ClsBaseSyreRio
+    Default Friend ReadOnly Property Item(ByVal index As Integer) As ClsBaseResiGo
         Get
-            Return CType(List.Item(index), ClsBaseSyreRio)
+            Return CType(List.Item(index), ClsBaseResiGo)
         End Get
     End Property
 
     ''' <summary>
     ''' Matches the full Date including time, and returns Nothing when no record has that date.
     ''' </summary>
-    Default Friend ReadOnly Property Item(ByVal Datum As Date) As ClsBaseSyreRio
+    Default Friend ReadOnly Property Item(ByVal Datum As Date) As ClsBaseResiGo
         Get
-            Dim B As ClsBaseSyreRio = Nothing
-            For Each BAs As ClsBaseSyreRio In List
+            Dim B As ClsBaseResiGo = Nothing
+            For Each BAs As ClsBaseResiGo In List
                 If BAs.Datum = Datum Then
                     B = BAs
                     Exit For

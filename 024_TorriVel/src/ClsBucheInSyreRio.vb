@@ -5,7 +5,7 @@ Imports System.Data.OleDb
 ''' GetKategorie and GetZimmer hand their results to the main loop through the class fields below,
 ''' so those helpers must be called right before the fields are read.
 ''' </summary>
-Public Class ClsBucheInSyreRio
+Public Class ClsBucheInResiGo
 
     ''' <summary>
     ''' Holds one date and category entry per booked night, added on import and on cancellation. It
@@ -30,7 +30,7 @@ Public Class ClsBucheInSyreRio
     ''' cancellations. A uid above 0 limits the work to that one channel UID, and all other rows are
     ''' passed over. Returns True if at least one booking was written or cancelled.
     ''' </summary>
-    Function BucheReservierungInSyreRio(Optional ByVal uid As Integer = 0) As Boolean
+    Function BucheReservierungInResiGo(Optional ByVal uid As Integer = 0) As Boolean
         Dim NurSucheUID As Boolean = False
 
         iBuchList = New List(Of FrmSylaza.iBuchSave)
@@ -40,7 +40,7 @@ Public Class ClsBucheInSyreRio
         Dim ActAuto As New ClsAutoZimmer
         Dim ReservCol As New clsd21ReservationCol
 
-        Dim AnzRes As Integer = ReservCol.LoadAllOhneSyreRioNr
+        Dim AnzRes As Integer = ReservCol.LoadAllOhneResiGoNr
         Dim AnzGef As Integer = ReservCol.Count
 
         iPersonen = 0
@@ -1096,7 +1096,7 @@ lWeiter1:
 
                         ' Links the channel row to the new number. DeletedSyreRio reads this
                         ' column to find the booking on a later change or cancellation.
-                        Dim Sql = pp.ConD21DB.ImplantSQL("UPDATE Reservations SET SyreRioResNr={#} WHERE UID={#}", neueRes, Zimy.UID)
+                        Dim Sql = pp.ConD21DB.ImplantSQL("UPDATE Reservations SET ResiGoResNr={#} WHERE UID={#}", neueRes, Zimy.UID)
                         pp.ConD21DB.ExecuteNQ(Sql)
 
 
@@ -1122,7 +1122,7 @@ lWeiter1:
                             DeletedSyreRio = -1
                         End If
 
-                        Sql = pp.ConD21DB.ImplantSQL("UPDATE Reservations SET SyreRioResNr={#} WHERE UID={#}", DeletedSyreRio, Zimy.UID)
+                        Sql = pp.ConD21DB.ImplantSQL("UPDATE Reservations SET ResiGoResNr={#} WHERE UID={#}", DeletedSyreRio, Zimy.UID)
                         pp.ConD21DB.ExecuteNQ(Sql)
 
                         mAenderungSetzen = True
@@ -1237,7 +1237,7 @@ lWeiter1:
         Dim SyreRioResnr As Integer = 0
         Dim Sql As String
 
-        Sql = pp.ConD21DB.ImplantSQL("SELECT SyreRioResNr FROM Reservations WHERE UID={#};", UID)
+        Sql = pp.ConD21DB.ImplantSQL("SELECT ResiGoResNr FROM Reservations WHERE UID={#};", UID)
 
         SyreRioResnr = CType(pp.ConD21DB.ExecuteSCInt(Sql), Integer)
 

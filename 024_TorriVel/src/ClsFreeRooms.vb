@@ -57,12 +57,13 @@ Public Class ClsFreeRooms
         ' Nun nur die relevanten Sätze lesen
         GastID = New List(Of Integer)
         ' Channel guests are those whose whole stay lies inside the range. Their rooms are counted
-        ' as contingent rather than occupied.
+        ' as contingent rather than occupied. The booking writes ReservDurch as "Lanlavik - <channel>
+        ' (<UID>)".
         If cConfig.Kontingentfreigabe = "1" Then
             Sql = "SELECT Guests.GastID FROM Reservations INNER JOIN Guests ON Reservations.ReservNr = Guests.ReservNr " &
                 "WHERE Guests.GastArt=0 AND Reservations.CID={$} AND Guests.Anreise >={@} AND Guests.Abreise <={@} " &
-                "AND Reservations.ReservDurch={$} AND Reservations.ReservWie={$} AND Reservations.RInaktiv={!} AND Guests.GInaktiv={!} "
-            Sql = pp.ConDB.ImplantSQL(Sql, pp.CID, mVon, mBis, "Lanlavik", "Internet", False, False)
+                "AND Reservations.ReservDurch LIKE {$} AND Reservations.ReservWie={$} AND Reservations.RInaktiv={!} AND Guests.GInaktiv={!} "
+            Sql = pp.ConDB.ImplantSQL(Sql, pp.CID, mVon, mBis, "Lanlavik%", "Internet", False, False)
             R = pp.ConDB.ReaderRead(Sql)
             While R.Read
                 GastID.Add(pp.ConDB.GetInt(0, R))

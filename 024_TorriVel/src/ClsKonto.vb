@@ -9,7 +9,7 @@ Friend Class ClsKonto
 
     Friend Buchungen As ClsBuchungen
 
-    Private Rdr As Data.OleDb.OleDbDataReader
+    Private Rdr As OleDb.OleDbDataReader
 
     'Private Variablen
     Private mKontoNr As Integer = 0
@@ -137,7 +137,7 @@ Friend Class ClsKonto
                 sql = "SELECT Sum(Gpreis) AS Saldo FROM Buchungen WHERE KontenID ={#} AND Storno ={!};"
                 sql = pp.ConDB.ImplantSQL(sql, New Object() {mKontoNr, False})
                 mSaldo = 0
-                Dim rdrSaldo As Data.OleDb.OleDbDataReader
+                Dim rdrSaldo As OleDb.OleDbDataReader
                 rdrSaldo = pp.ConDB.ReaderRead(sql)
                 If rdrSaldo.Read Then
                     mSaldo = pp.ConDB.GetDec(0, rdrSaldo)

@@ -248,6 +248,20 @@ Module Dris21StartModul
         ''' Sperre is 9, not 4.
         ''' </summary>
         Sperre = 9
+        ''' <summary>
+        ''' The booking record of a reservation, stored as GastArt 1 like Besteller.
+        ''' </summary>
+        Buchung = 1
+    End Enum
+    ''' <summary>
+    ''' Status of a booking read from Lanlavik, as stored in Lanlavik.mdb: the values of the
+    ''' service's ReservationStatus (Active, Cancelled, NoShow, Modified).
+    ''' </summary>
+    Friend Enum D21ResStates
+        NewEvent = 0
+        CancelledEvent = 1
+        ImNumeroUnoAber = 2
+        ChangeEvent = 3
     End Enum
     Friend Enum HauptgruppenArten
         Logis

@@ -22,7 +22,7 @@ Public Class FrmSylaza
     Const SND_ASYNC = &H1
     Const SND_NODEFAULT = &H2
 
-    Private cBuchen As New ClsBucheInSyreRio
+    Private cBuchen As New ClsBucheInResiGo
 
     Private ContextMenu1 As New ContextMenu
     Private iErrorIcon As Boolean = False
@@ -347,7 +347,7 @@ Public Class FrmSylaza
                     If cConfig.Autobuchen Then
                         ' A True result triggers the sound and NewRes.txt below. The booked days
                         ' are passed on so the following Aufgehts marks them as changed.
-                        iAenderungSetzen = cBuchen.BucheReservierungInSyreRio(0)
+                        iAenderungSetzen = cBuchen.BucheReservierungInResiGo(0)
                         For Each inn As iBuchSave In cBuchen.iBuchList
                             iBuchList.Add(inn)
                         Next
@@ -929,7 +929,7 @@ Public Class FrmSylaza
         pp.ConSys.OpenConnection()
         pp.ConD21DB.OpenConnection()
 
-        cBuchen.BucheReservierungInSyreRio(0)
+        cBuchen.BucheReservierungInResiGo(0)
         pp.ConDB.CloseConnection()
         pp.ConSys.CloseConnection()
         pp.ConD21DB.CloseConnection()

@@ -443,8 +443,8 @@ Public Class FunctionLib
         ' Timer counts seconds since midnight. A wait that ran past midnight would never reach its
         ' end value, so waits are skipped in the last five seconds of the day.
         If TimeOfDay < #11:59:55 PM# Then
-            Dim d As Double = Timer + Second
-            While (Timer < d)
+            Dim d As Double = DateAndTime.Timer + Second
+            While (DateAndTime.Timer < d)
                 Application.DoEvents()
             End While
         End If

@@ -16,6 +16,12 @@ Public Class clsD21AddOn
     Private mPricePerPice As Decimal = 0
     Private mPrice As Decimal = 0
 
+    ''' <summary>
+    ''' Category (AddOnCategories) of an add-on counted per day and piece, whose pieces are shared
+    ''' among the rooms of a booking.
+    ''' </summary>
+    Public Const cpromMixedAddOns As Integer = de.lanlavik.pmsif.AddOnCategories.PerDayAndPiece
+
     Private MyCon As clsConnectionOleDB = pp.ConD21DB
     Private rdr As OleDbDataReader
     Private FeldString As String

@@ -4,7 +4,7 @@ Imports System.Data.OleDb
 ''' One booked fixed service of a guest on one day. Artikel and Hauptgruppe are held without the
 ''' pp.CID prefix; the prefix is added on save and removed on load.
 ''' </summary>
-Friend Class clsFixLeistungSyreRio
+Friend Class clsFixLeistungResiGo
     Private mFixID As Integer = 0
     Private mGastID As Integer = 0
     Private mDatum As Date = MinDatum
@@ -335,7 +335,7 @@ End Class
 ''' Fixed services of one guest, ordered by date. Without a date all of them load; with a date,
 ''' only that day's.
 ''' </summary>
-Friend Class clsFixLeistungenSyreRio
+Friend Class clsFixLeistungenResiGo
     Inherits System.Collections.CollectionBase
     Private Rdr As OleDbDataReader
 
@@ -370,13 +370,13 @@ Friend Class clsFixLeistungenSyreRio
         Else
             SQL = "SELECT " & strFieldList & " From Fixleistungen WHERE GastID = " & GastID.ToString & " ORDER BY Datum;"
         End If
-        Dim I As clsFixLeistungSyreRio
+        Dim I As clsFixLeistungResiGo
         Dim HG As String
 
         Rdr = pp.ConDB.ReaderRead(SQL)
 
         While Rdr.Read
-            I = New clsFixLeistungSyreRio
+            I = New clsFixLeistungResiGo
             With pp.ConDB
                 I.FixID = .GetInt(0, Rdr)
                 I.GastID = .GetInt(1, Rdr)
@@ -420,13 +420,13 @@ Friend Class clsFixLeistungenSyreRio
 
     End Sub
 
-    Default Friend ReadOnly Property Item(ByVal Index As Integer) As clsFixLeistungSyreRio
+    Default Friend ReadOnly Property Item(ByVal Index As Integer) As clsFixLeistungResiGo
         Get
-            Return CType(List.Item(Index), clsFixLeistungSyreRio)
+            Return CType(List.Item(Index), clsFixLeistungResiGo)
         End Get
     End Property
 
-    Friend Sub Add(ByVal Fixleistung As clsFixLeistungSyreRio)
+    Friend Sub Add(ByVal Fixleistung As clsFixLeistungResiGo)
         List.Add(Fixleistung)
     End Sub
 
@@ -435,7 +435,7 @@ Friend Class clsFixLeistungenSyreRio
     ''' a zero unit price are skipped.
     ''' </summary>
     Friend Sub SaveAll()
-        For Each FXL As clsFixLeistungSyreRio In List
+        For Each FXL As clsFixLeistungResiGo In List
             FXL.SaveFixLeistungenNeu()
         Next
     End Sub

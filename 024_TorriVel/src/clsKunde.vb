@@ -583,7 +583,7 @@ Kontrolle:
 	''' </summary>
 	Friend Function GetKunde(ByVal Kurzname As String) As Boolean
 		Dim SQL As String
-		Dim r As Data.OleDb.OleDbDataReader
+		Dim r As OleDb.OleDbDataReader
 		Dim Cursor As String
 		Dim Ret As Boolean = False
 			

@@ -46,7 +46,7 @@ Public Class clsWebPreisfindung
     Private Rt3 As String
 
     Private mStatus As Integer
-    Private Rdr As System.Data.OleDb.OleDbDataReader
+    Private Rdr As OleDb.OleDbDataReader
 
     '=== Mit Pauschalen gelieferte Werte. 
     Private ZwangsPreisliste As Boolean  'Um sicher zu gehen dass es keinen konflikt mit feld Mitbuchen gibt ...
@@ -650,7 +650,7 @@ Public Class clsArticle
              "WHERE Artikel.CID={$} AND Artikel.Artikel_ID={$} " & _
              "ORDER BY Artikel_ID;"
         WQ = pp.ConDB.ImplantSQL(WQ, New Object() {pp.CID, pp.CID & mArtikel})
-        Dim dr As System.Data.OleDb.OleDbDataReader = pp.ConDB.ReaderRead(WQ)
+        Dim dr As OleDb.OleDbDataReader = pp.ConDB.ReaderRead(WQ)
         While dr.Read
             mArtikel = pp.ConDB.GetString("Artikel_ID", dr).Substring(2)
             mBasispreis = pp.ConDB.GetDec("Basispreis", dr)
@@ -804,7 +804,7 @@ Public Class ClsPauschale
     Private Sub LadePauschalen()
         Dim WQ As String = "SELECT * FROM Pauschalen WHERE Artikel_ID={$};"
         WQ = pp.ConDB.ImplantSQL(WQ, New Object() {pp.CID & mArtikel})
-        Dim Rdr As System.Data.OleDb.OleDbDataReader = pp.ConDB.ReaderRead(WQ)
+        Dim Rdr As OleDb.OleDbDataReader = pp.ConDB.ReaderRead(WQ)
         Dim lclTmp As String
         With Fl
             While Rdr.Read

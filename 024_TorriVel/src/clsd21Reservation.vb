@@ -115,6 +115,16 @@ Public Class clsd21Reservation
 #End Region
 
 #Region "Props"
+    ''' <summary>
+    ''' Type of a booking, as stored in Typ: the values of the service's ReservationTypes (Normal,
+    ''' External, Package). FirmAgency is the booking of an outside agency.
+    ''' </summary>
+    Public Enum ReservationTyp
+        Normal = 0
+        FirmAgency = 1
+        Package = 2
+    End Enum
+
     Public Property ResID() As Integer
         Get
             Return mResID

@@ -58,12 +58,13 @@ Public Class clsd21ReservationCol : Inherits CollectionBase
         LoadAll(MySQL)
     End Sub
 
-    Public Sub LoadAllOhneResiGoNr()
+    Public Function LoadAllOhneResiGoNr() As Integer
         Dim MySQL As String
         ' Selects bookings still holding the starting value 0 in ResiGoResNr.
         MySQL = "SELECT " & FeldString & " FROM Reservations WHERE ResiGoResNr=0 ;"
         LoadAll(MySQL)
-    End Sub
+        Return Count
+    End Function
 
     Public Sub LoadAll()
         Dim MySQL As String

@@ -1,7 +1,6 @@
 Imports ResiGo
 Imports System.IO
 Imports System.Text
-Namespace Global.SyreRio
 Friend Class ClsLizezNeu
 #Region "Innere Daten"
     Private mStartDatum As Date = DateSerial(2006, 1, 1)
@@ -392,4 +391,3 @@ Friend Class ClsLizezNeu
 
 #End Region
 End Class
-End Namespace

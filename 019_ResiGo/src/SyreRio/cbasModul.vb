@@ -1,5 +1,4 @@
 Imports ResiGo
-Namespace Global.SyreRio
 Friend Class cbasBerechtigt
     Private mName As String = ""
     Private mBeschreibung As String = ""
@@ -40,4 +39,3 @@ Friend Class cbasModul
     Inherits cbasBerechtigt
     Friend Aufgaben As New ArrayList
 End Class
-End Namespace

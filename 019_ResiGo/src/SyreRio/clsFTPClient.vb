@@ -4,7 +4,6 @@ Imports System.IO
 Imports System.Text
 Imports System.Collections.Generic
 Imports Microsoft.VisualBasic
-Namespace Global.SyreRio
 Public Class clsFTPClient
     Private mHost As String = ""  'Host Name or IP
     Private mUser As String = ""
@@ -200,4 +199,3 @@ Public Class clsFTPClient
         Return mListFiles
     End Function
 End Class
-End Namespace

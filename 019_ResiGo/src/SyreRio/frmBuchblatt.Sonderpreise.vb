@@ -2,7 +2,6 @@ Imports ResiGo
 Imports System.Drawing
 Imports System.Windows.Forms
 
-Namespace Global.SyreRio
 ''' <summary>
 ''' Klasse zum aufbau eines Daten-Adapters bei der Eingabe von Tagespreisen
 ''' </summary>
@@ -207,4 +206,3 @@ Friend Class cSonderpreisKategorien
         Next
     End Sub
 End Class
-End Namespace

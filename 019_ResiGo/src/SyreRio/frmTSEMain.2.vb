@@ -3,17 +3,14 @@ Imports System.IO
 Imports System.Data.SqlClient
 Imports System.Text
 Imports PBUtilitys
-Namespace Global.SyreRio
 Partial Public Class frmTSEMain
     Inherits System.Windows.Forms.Form
 
     Dim cryptovisionSerialFileName As String
     Private UniqIDausState As String
 
-    Dim dd As clsCryptovisionVB
 
 
-    Private mTSEDBInformations As clsTSEUnit
 
     Friend WithEvents txtbTSESecret As System.Windows.Forms.TextBox
     Friend WithEvents txtbTimeAdminPuk As System.Windows.Forms.TextBox
@@ -24,7 +21,6 @@ Partial Public Class frmTSEMain
 
     Friend WithEvents txtbTSEAlgorithm As System.Windows.Forms.TextBox
     Friend WithEvents txtbTSESerial As System.Windows.Forms.TextBox
-    Friend WithEvents txtbTSEState As System.Windows.Forms.TextBox
     Friend WithEvents uConnection As HGUniTextBox.cTextBoxNum
     Friend WithEvents uProvider As HGUniTextBox.cTextBoxNum
 
@@ -485,7 +481,7 @@ Partial Public Class frmTSEMain
         Con.ExecuteNQ(SQL)
         Dim protoText As String = "Dem Arbeitsplatz ""#"" wurde autom. die Signatureinheit zugewiesen."
         protoText = protoText.Replace("#", pWorkstationID)
-        SchreibeEintrag(protoText, "", eSignaturProtokollDB.SignaturDE, eSignaturMessage.Andere, True)
+        SchreibeEintrag(protoText, "", eSignaturProtokollDB.SignaturDE, clsSignaturMessage.eSignaturMessage.Andere, True)
         SQL = Fl.ImplantSQL("UPDATE WORKSTATIONS SET SignaturStart={!} WHERE Workstations_ID={$};", True, pWorkstationID)
         Con.ExecuteNQ(SQL)
     End Sub
@@ -635,4 +631,3 @@ Partial Public Class frmTSEMain
     End Function
 
 End Class
-End Namespace

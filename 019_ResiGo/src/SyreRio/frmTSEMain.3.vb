@@ -11,7 +11,6 @@ Imports System.Diagnostics
 
 #End Region
 
-Namespace Global.SyreRio
 Partial Public Class frmTSEMain
     Inherits System.Windows.Forms.Form
 
@@ -599,7 +598,7 @@ Partial Public Class frmTSEMain
                         ' Only a company still on the Signatur unit is switched to SignaturDE with
                         ' the stored provider and has all devices registered. Otherwise the
                         ' settings are just saved.
-                        If modResiStart.Fl.TSE_GetSignaturUnitCompany = ClsFuncLib.eSignaturUnit.Signatur Then
+                        If modResiStart.Fl.TSE_GetSignaturUnitCompany = ClsFuncLib.eSignaturUnit.SignaturDE Then
                             'Anpassung TSE
 
                             If tmpAdminUser AndAlso tmpTimeUser Then
@@ -854,7 +853,7 @@ Partial Public Class frmTSEMain
     ''' </summary>
     Friend Sub InitialisiereSignaturEXE()
 
-        Dim tmpPathSignaturEXE As String = System.IO.Path.Combine(Application.StartupPath, "SyreRioSignatur.EXE")
+        Dim tmpPathSignaturEXE As String = System.IO.Path.Combine(Application.StartupPath, "ResiGoSignatur.exe")
         Try
             Me.StartBatch(tmpPathSignaturEXE)
         Catch ex As Exception
@@ -1004,4 +1003,3 @@ Partial Public Class frmTSEMain
 
 
 End Class
-End Namespace

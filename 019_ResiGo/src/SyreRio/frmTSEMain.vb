@@ -5,34 +5,18 @@ Imports System.Data.OleDb
 Imports System.Security
 Imports System.IO
 Imports System.Drawing.Printing
-Namespace Global.SyreRio
 Partial Public Class frmTSEMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents txtbConPath As System.Windows.Forms.TextBox
-    Friend WithEvents lvDevices As System.Windows.Forms.ListView
-    Friend WithEvents pnlExportTransactions As System.Windows.Forms.Panel
     Friend WithEvents Label19 As System.Windows.Forms.Label
-    Friend WithEvents nudExportBis As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label18 As System.Windows.Forms.Label
-    Friend WithEvents nudExportVon As System.Windows.Forms.NumericUpDown
-    Friend WithEvents pnlExportDate As System.Windows.Forms.Panel
-    Friend WithEvents pnlExportKomplett As System.Windows.Forms.Panel
     Friend WithEvents Label17 As System.Windows.Forms.Label
-    Friend WithEvents cbExportDelete As System.Windows.Forms.CheckBox
     Friend WithEvents pnlExportAuswahl As System.Windows.Forms.Panel
-    Friend WithEvents rbtnExportSingleTransaction As RadioButton
-    Friend WithEvents rbtnExportTransactions As RadioButton
-    Friend WithEvents rbtnExportDate As RadioButton
-    Friend WithEvents rbtnExportComplete As RadioButton
     Friend WithEvents grbpExport As GroupBox
     Friend WithEvents pnlMessage As GroupBox
     Friend WithEvents lblMessage As Label
-    Friend WithEvents lblMessageLink As LinkLabel
     Friend WithEvents lblWorkstationCurrent As Label
-    Friend WithEvents lblExportInfo As Label
 
-    Dim proTexte() As String
 
     Private Sub SetProTexte()
         proTexte(0) = Mu.TransText("Initialisierung der TSE erfolgreich durchgeführt")
@@ -128,14 +112,14 @@ Partial Public Class frmTSEMain
     ''' captured.
     ''' </summary>
     Private Sub SchreibTSEEintrag(ByVal pText As String)
-        SchreibeEintrag(pText, "", eSignaturProtokollDB.SignaturDE, eSignaturMessage.Andere, True)
+        SchreibeEintrag(pText, "", eSignaturProtokollDB.SignaturDE, clsSignaturMessage.eSignaturMessage.Andere, True)
     End Sub
 
     ''' <summary>
     ''' Writes one protocol row to the table chosen by pDBType. An empty pWorkText writes nothing.
     ''' An empty pUser falls back to the logged-in user.
     ''' </summary>
-    Private Sub SchreibeEintrag(pWorkText As String, pUser As String, pDBType As eSignaturProtokollDB, Optional pMessageTyp As eSignaturMessage = eSignaturMessage.Andere, Optional pErfassungDaten As Boolean = True)
+    Private Sub SchreibeEintrag(pWorkText As String, pUser As String, pDBType As eSignaturProtokollDB, Optional pMessageTyp As clsSignaturMessage.eSignaturMessage = clsSignaturMessage.eSignaturMessage.Andere, Optional pErfassungDaten As Boolean = True)
         Dim lPVers As String = ""
         Dim lTSE As String = ""
         Dim lTypID As ClsFuncLib.eSignierTyp = ClsFuncLib.eSignierTyp.Kein
@@ -320,8 +304,8 @@ Partial Public Class frmTSEMain
     Dim DialogExeRunning As Boolean
     Dim Dirs21ExeRunning As Boolean
 
-    Dim DialogExeName As String
-    Dim Dirs21ExeName As String
+    Dim DialogExeName As String = "DalmeLin"
+    Dim Dirs21ExeName As String = "TorriVel"
 
     ''' <summary>
     ''' This check only ever sets the flags to True. They are reset at the end of
@@ -520,4 +504,3 @@ Partial Public Class frmTSEMain
     End Sub
 
 End Class
-End Namespace

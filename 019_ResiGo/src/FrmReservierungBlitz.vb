@@ -1,0 +1,97 @@
+''' <summary>
+''' Quick reservation from the rooms marked on the plan: one reservation, one guest per marked
+''' room for the marked days. Art 0 books without a booker (the guest's name is the reservation's),
+''' Art 1 with a booker who is asked for as well. Returns the new reservation number, or "" when
+''' nothing was booked.
+''' </summary>
+Friend Class FrmReservierungBlitz
+    Inherits System.Windows.Forms.Form
+
+    Private ReadOnly lblName As New Label With {.Location = New Point(12, 15), .AutoSize = True}
+    Private ReadOnly tbName1 As New TextBox With {.Location = New Point(130, 12), .Width = 200}
+    Private ReadOnly lblVorname As New Label With {.Location = New Point(12, 43), .AutoSize = True}
+    Private ReadOnly tbVorname As New TextBox With {.Location = New Point(130, 40), .Width = 200}
+    Private ReadOnly lblPersonen As New Label With {.Location = New Point(12, 71), .AutoSize = True}
+    Private ReadOnly nudPersonen As New NumericUpDown With {.Location = New Point(130, 68), .Width = 50, .Minimum = 1, .Maximum = 9, .Value = 1}
+    Private ReadOnly lblBesteller As New Label With {.Location = New Point(12, 99), .AutoSize = True}
+    Private ReadOnly tbBesteller As New TextBox With {.Location = New Point(130, 96), .Width = 200}
+    Private ReadOnly lblZimmer As New Label With {.Location = New Point(12, 126), .Size = New Size(320, 34)}
+    Private ReadOnly btnOK As New Button With {.Location = New Point(174, 166), .Size = New Size(75, 25), .DialogResult = DialogResult.OK}
+    Private ReadOnly btnAbbruch As New Button With {.Location = New Point(255, 166), .Size = New Size(75, 25), .DialogResult = DialogResult.Cancel}
+
+    Public Sub New()
+        Controls.AddRange(New Control() {lblName, tbName1, lblVorname, tbVorname, lblPersonen, nudPersonen, lblBesteller, tbBesteller, lblZimmer, btnOK, btnAbbruch})
+        AcceptButton = btnOK
+        CancelButton = btnAbbruch
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        StartPosition = FormStartPosition.CenterScreen
+        ClientSize = New Size(344, 202)
+    End Sub
+
+    Friend Function StarteBlitzreservierung(ByVal Art As Integer, ByVal Rahmen As ArrayList) As String
+        If Rahmen Is Nothing OrElse Rahmen.Count = 0 Then Return ""
+        Select Case Blog.Reservierung.IsZimmerRahmenOK(Rahmen)
+            Case 1 : Mel.Message(Mu.TransText("Markierung unvollständig")) : Return ""
+            Case 2 : Mel.Message(Mu.TransText("Zimmer nicht vorhanden")) : Return ""
+            Case 3 : Mel.Message(Mu.TransText("Zimmer überbelegt")) : Return ""
+        End Select
+
+        Text = Mu.TransText("Blitzreservierung")
+        lblName.Text = Mu.TransText("Name")
+        lblVorname.Text = Mu.TransText("Vorname")
+        lblPersonen.Text = Mu.TransText("Personen")
+        lblBesteller.Text = Mu.TransText("Besteller")
+        lblBesteller.Visible = (Art = 1)
+        tbBesteller.Visible = (Art = 1)
+        btnOK.Text = Mu.TransText("OK")
+        btnAbbruch.Text = Mu.TransText("Abbruch")
+        Dim sb As New System.Text.StringBuilder
+        For Each r As FrmBLP.MarkierungsMerker In Rahmen
+            sb.Append(Mu.TransText("Zimmer") & " " & r.Zimmer & ": " & r.Von.ToShortDateString & " - " & r.Bis.ToShortDateString & "  ")
+        Next
+        lblZimmer.Text = sb.ToString
+
+        Do
+            If ShowDialog() <> DialogResult.OK Then Return ""
+            If Not Fl.IsLeerStr(tbName1.Text) AndAlso (Art = 0 OrElse Not Fl.IsLeerStr(tbBesteller.Text)) Then Exit Do
+            Mel.Message(Mu.TransText("Bitte einen Namen eingeben"))
+        Loop
+
+        Dim Res As New ClsReservierung
+        With Res
+            .Name1 = If(Art = 1, tbBesteller.Text.Trim, tbName1.Text.Trim)
+            If Art = 0 Then .Vorname = tbVorname.Text.Trim
+            .Kurzname = Blog.Reservierung.Autokurzname(.Name1, "", .Vorname)
+            .ReservArt = If(Rahmen.Count > 1, ResArten.Gruppe, ResArten.Normal)
+            .SaveReservierung()
+        End With
+
+        If Art = 1 Then
+            Dim Besteller As New ClsGast
+            With Besteller
+                .ReservierungsNr = Res.ReservierungsNr
+                .GastArt = Gastarten.Besteller
+                .Name1 = tbBesteller.Text.Trim
+                .Kurzname = Res.Kurzname
+                .SaveGast(False)
+            End With
+        End If
+        For Each r As FrmBLP.MarkierungsMerker In Rahmen
+            Dim g As New ClsGast
+            With g
+                .ReservierungsNr = Res.ReservierungsNr
+                .GastArt = Gastarten.Gast
+                .Name1 = tbName1.Text.Trim
+                .Vorname = tbVorname.Text.Trim
+                .AktuellesZimmer = r.Zimmer
+                .Anreise = r.Von
+                .Abreise = r.Bis
+                .PersonenZahl = CInt(nudPersonen.Value)
+                .SaveGast(False)
+            End With
+        Next
+        Fl.SchreibArbeitsProtokoll(Mu.TransText("Blitzreservierung"), 0, Res.ReservierungsNr, 0)
+        DatenGeaendert()
+        Return Res.ReservierungsNr
+    End Function
+End Class

@@ -1,0 +1,121 @@
+Imports System.IO
+Imports System.Web.Script.Serialization
+Imports Xunit
+
+''' <summary>
+''' TorriVel's jobs as its timer and buttons run them (FrmSylaza, see Lauf.vb), against the SOAP
+''' stand-in with the hotel file Hotel.json (booking 9001: Anna Berger, Lanlavik room 101, nights of
+''' 20 and 21 December) and the hotel data of Daten.sql.
+''' </summary>
+Public Class ConnectorTests
+    Implements IDisposable
+
+    Private ReadOnly Ordner As String = NeuerOrdner()
+    Private ReadOnly Port As Integer = FreierPort()
+    Private ReadOnly Dienst As Process
+
+    Public Sub New()
+        Dienst = StarteDienst(Ausgabe & "Hotel.json", Port, Ordner & "dienst.log")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Beende(Dienst)
+        Directory.Delete(Ordner, True)
+    End Sub
+
+    Private Function Stand() As Dictionary(Of String, Object)
+        Return New JavaScriptSerializer().Deserialize(Of Dictionary(Of String, Object))(DienstStand(Port))
+    End Function
+
+    Private Function UIDs(ByVal Liste As String) As Integer()
+        Return CType(Stand()(Liste), ArrayList).Cast(Of Integer).ToArray
+    End Function
+
+    Private Function Tag(ByVal Raum As String, ByVal Datum As String) As Dictionary(Of String, Object)
+        Return Stand()("availability")(Raum)(Datum)
+    End Function
+
+    Private Function Gesendet() As String()
+        Return File.ReadAllLines(Ordner & "dienst.log").Where(Function(z) z.Contains("""WriteDateSpanRateDetails""")).ToArray
+    End Function
+
+    <Fact>
+    Public Sub APendingBookingIsStoredCommittedAndBookedWithItsGuestAndNights()
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        ' Lanlavik.mdb holds the booking, linked to reservation 1001 of the hotel.
+        Assert.Equal(1001, Wert(Ordner, "Lanlavik.mdb", "SELECT ResiGoResNr FROM Reservations WHERE UID=9001"))
+        Assert.Equal("Berger", Wert(Ordner, "Lanlavik.mdb", "SELECT FamilyName FROM Guests"))
+        Assert.Equal(2, CInt(Wert(Ordner, "Lanlavik.mdb", "SELECT Count(*) FROM Nights")))
+        Assert.Equal({9001}, UIDs("committed"))
+
+        ' ResiGo.mdb: the reservation, its booker and room guest, and a night in a DZ room each.
+        Assert.Equal("Lanlavik - Booking (9001)", Wert(Ordner, "ResiGo.mdb", "SELECT ReservDurch FROM Reservations WHERE ReservNr='011001'"))
+        Assert.Equal(1, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Guests WHERE ReservNr='011001' AND GastArt=1 AND Name1='Berger'")))
+        Dim GastID As Integer = Wert(Ordner, "ResiGo.mdb", "SELECT GastID FROM Guests WHERE ReservNr='011001' AND GastArt=0 AND Name1='Berger' AND Vorname='Anna' AND Anreise=#12/20/2026# AND Abreise=#12/22/2026#")
+        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Base INNER JOIN Rooms ON Base.Rooms_ID=Rooms.Rooms_ID WHERE Base.GastID=" & GastID & " AND Rooms.Categorys_ID='01DZ' AND Base.Datum BETWEEN #12/20/2026# AND #12/21/2026#")))
+        ' The main program is told through NewRes.txt; the booked room leaves one of two released.
+        Assert.True(File.Exists(Ordner & "NewRes.txt"))
+        Assert.Equal("1", Tag("101", "2026-12-20")("Available"))
+    End Sub
+
+    <Fact>
+    Public Sub ACancellationMarksTheBookedReservationAndKeepsItsNights()
+        Lauf(Ordner, Port, "Timer1_Tick")
+        GibBuchung(Port, "{""UID"": 9001, ""Status"": ""Cancelled"", ""Type"": ""Normal"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
+                   """Customer"": {""FamilyName"": ""Berger"", ""Address"": {""City"": ""Innsbruck""}}, ""Guests"": [], ""Channel"": {""UID"": 7, ""Name"": ""Booking""}, " &
+                   """Rooms"": [], ""AddOns"": [], ""ThirdPartyAddOns"": []}")
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.Equal(1, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT DIRSCANCEL FROM Reservations WHERE ReservNr='011001'")))
+        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Base INNER JOIN Guests ON Base.GastID=Guests.GastID WHERE Guests.ReservNr='011001'")))
+        ' The cancellation is stored and linked to the cancelled reservation.
+        Assert.Equal(1001, Wert(Ordner, "Lanlavik.mdb", "SELECT ResiGoResNr FROM Reservations WHERE UID=9001 AND Status=1"))
+        Assert.Equal({9001, 9001}, UIDs("committed"))
+    End Sub
+
+    <Fact>
+    Public Sub TheAvailabilityOfTwoCategoriesIsSentThenOnlyTheDaysThatChanged()
+        ' Two DZ rooms taken on 15 December; on 16 December a DZ room booked through Lanlavik, which
+        ' uses up one of the two rooms released.
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/15/2026#, '0101', 500, 2, False, False)")
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/15/2026#, '0102', 501, 2, False, False)")
+        Ausfuehren(Ordner, "INSERT INTO Reservations (ReservNr, CID, ReservDurch, ReservWie, RInaktiv) VALUES ('01900', '01', 'Lanlavik - Booking (1)', 'Internet', False)")
+        Ausfuehren(Ordner, "INSERT INTO Guests (GastID, CID, ReservNr, GastArt, Anreise, Abreise, GInaktiv) VALUES (600, '01', '01900', 0, #12/16/2026#, #12/17/2026#, False)")
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/16/2026#, '0101', 600, 2, False, False)")
+        File.WriteAllText(Ordner & "Dirs21Config.ini", File.ReadAllText(Ordner & "Dirs21Config.ini").Replace("ResTrans=1", "ResTrans=0"))
+
+        ' A run, and a later one the same day with nothing changed, which sends nothing.
+        Lauf(Ordner, Port, "Timer1_Tick", "Timer1_Tick")
+
+        Assert.Equal(2, Gesendet.Length)
+        Assert.Equal("2", Tag("101", "2026-12-14")("Available"))
+        Assert.Equal("100", Tag("101", "2026-12-14")("Price"))
+        Assert.Equal("1", Tag("101", "2026-12-15")("Available"))
+        Assert.Equal("1", Tag("101", "2026-12-16")("Available"))
+        Assert.Equal("2", Tag("101", "2026-12-17")("Available"))
+        Assert.Equal("1", Tag("102", "2026-12-15")("Available"))
+        Assert.Equal("70", Tag("102", "2026-12-15")("Price"))
+
+        ' Then one day of DZ changes: only that day is sent.
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/14/2026#, '0102', 502, 2, False, False)")
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/14/2026#, '0103', 503, 2, False, False)")
+        Lauf(Ordner, Port, "Timer1_Tick")
+        Assert.Equal(3, Gesendet.Length)
+        Assert.Contains("""roomID"": ""101"", ""dateSpanRateDetails"": [{""From"": ""2026-12-14T00:00:00"", ""Until"": ""2026-12-14T00:00:00"", ""Available"": ""1""", Gesendet.Last)
+    End Sub
+
+    <Fact>
+    Public Sub AMalformedAnswerIsLoggedAndNothingIsStoredOrCommitted()
+        ' A status the service's types don't know makes the whole answer unreadable.
+        GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Unbekannt"", ""Created"": ""2026-12-15T09:00:00"", ""Customer"": {""FamilyName"": ""Maier""}}")
+
+        Lauf(Ordner, Port, "btnReservierunglesen_Click")
+
+        Assert.NotEmpty(File.ReadAllText(Ordner & "Dirs21TEST.LOG"))
+        Assert.Equal(0, CInt(Wert(Ordner, "Lanlavik.mdb", "SELECT Count(*) FROM Reservations")))
+        Assert.Empty(UIDs("committed"))
+        Assert.Equal({9001, 9002}, UIDs("pending"))
+    End Sub
+
+End Class

@@ -1,0 +1,35 @@
+Imports System.Reflection
+
+''' <summary>
+''' The job runner the tests start from a data folder: TorriVel.Tests.exe PORT HANDLER... sets up
+''' the program as Dris21StartModul.Initialisierung and FrmSylaza_Load do after the command line
+''' (company 01, the service at 127.0.0.1:PORT) and runs the handlers of FrmSylaza in turn, each as
+''' a later run of the timer on the same day.
+''' </summary>
+Friend Module LaufModul
+
+    Friend Function Main(ByVal args() As String) As Integer
+        pp = New clsDirs21Parameter
+        pp.CID = "01"
+        DatinameConfig = pp.Path & "Dirs21Config.ini"
+        Mu = New clsMultiling
+        Mel = New CMessage
+        pp.Usersprache = pp.SystemSpracheNummer
+        pp.MakeSystemSpracheDisplay()
+        pp.GetZusatzWebParameter()
+        pp.ConDB.CloseConnection()
+        pp.ConSys.CloseConnection()
+        pp.ConD21DB.CloseConnection()
+        cConfig = New clsDirs21Config(DatinameConfig)
+        TorriVel.My.MyProject.WebServices.DIRS21PMSInterfaceVersion20.Url = "http://127.0.0.1:" & args(0) & "/PMSInterface.asmx"
+        Using Form As New FrmSylaza
+            For Each Handler As String In args.Skip(1)
+                cConfig.LastAktion = Today
+                GetType(FrmSylaza).GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic) _
+                    .Invoke(Form, New Object() {Form, EventArgs.Empty})
+            Next
+        End Using
+        Return 0
+    End Function
+
+End Module
