@@ -96,6 +96,7 @@ Friend Module modStart
                Mel = New CMessage
 
                AddHandler Application.ThreadException, AddressOf ErrorHandler
+               AddHandler Application.Idle, AddressOf DialogEnde
                ' Indexes 0 to 8 fill the whole array declared as ErrorText(8). The array is
                ' handed to FrmErrorPartner in one piece.
                ErrorText(0) = Mu.TransText("Es ist ein Fehler aufgetreten. Bitte senden Sie das Fehlerprotokoll an SyreRio Solution. Sie helfen uns damit, zukünftig SyreRio noch zuverlässiger zu machen.")
@@ -131,18 +132,18 @@ Friend Module modStart
            End If
        End Function
        ''' <summary>
-       ''' A SyrerioSystem.UDL file in the working folder takes precedence over the built-in Jet
+       ''' A ResigoSystem.UDL file in the working folder takes precedence over the built-in Jet
        ''' connection string.
        ''' </summary>
        Private Sub MakeConection()
            ' Verbindungsparameter zusammensteln
            Dim sConnString As String
-           Dim sUdlFile As String = "SyrerioSystem.UDL"
+           Dim sUdlFile As String = "ResigoSystem.UDL"
 
            If System.IO.File.Exists(AppPfad & sUdlFile) Then
                sConnString = "File Name = " & AppPfad & sUdlFile
            Else
-               sConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "SyreRioSystem.mdb;Jet OLEDB:Database Password=<DATABASE_PASSWORD>"
+               sConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=<DATABASE_PASSWORD>"
            End If
 
            ConSys = New ClsConection(sConnString)
@@ -177,5 +178,18 @@ Friend Module modStart
                Application.Exit()
            End If
 
+       End Sub
+       ''' <summary>
+       ''' The dialogs end with Hide. Mono gives the windows that ShowDialog disabled back only when
+       ''' the dialog is closed, so they are enabled here once the dialog above them is gone.
+       ''' </summary>
+       Friend Sub DialogEnde(ByVal sender As Object, ByVal e As EventArgs)
+           Dim Oben As Form = Nothing
+           For Each f As Form In Application.OpenForms
+               If f.Modal AndAlso f.Visible Then Oben = f
+           Next
+           For Each f As Form In Application.OpenForms
+               If Oben Is Nothing OrElse f Is Oben Then f.Enabled = True
+           Next
        End Sub
    End Module
