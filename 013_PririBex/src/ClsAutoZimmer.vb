@@ -180,7 +180,7 @@ Friend Class ClsAutoZimmer
     ' Holt keiner bedeutet Prio, zuerst Zimmer mit grössten Prioritäten
     Private Sub Autozimmer(ByVal SQL As String)
         Dim Datum As Date, i As Integer, z As Integer, Zimmer As String
-        Dim Rdr As Data.OleDb.OleDbDataReader, letztesZimmer As String = ""
+        Dim Rdr As OleDb.OleDbDataReader, letztesZimmer As String = ""
         Rdr = StartModulNordanex.pp.ConDB.ReaderRead(SQL)
         ' ar is rebuilt for every query, and SucheZimmer reads only the latest result.
         ar = New ArrayList

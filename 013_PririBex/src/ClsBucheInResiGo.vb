@@ -381,7 +381,7 @@ Public Class ClsBucheInResiGo
     ''' </summary>
     Private Sub GetKategorie(ByVal KatID As Integer)
         Dim sql As String
-        Dim rdr As System.Data.OleDb.OleDbDataReader
+        Dim rdr As OleDb.OleDbDataReader
         sql = StartModulNordanex.pp.ConDB.ImplantSQL("SELECT Categorys_ID,Betten FROM Categorys WHERE WebresKennung={$};", KatID.ToString)
         rdr = StartModulNordanex.pp.ConDB.ReaderRead(sql)
 

@@ -38,7 +38,7 @@ Public Class ClsNordanexReservierung
     ''' seen by this object.
     ''' </summary>
     Private MyCon As clsConnectionOleDB = pp.ConNordanexDB
-    Private rdr As System.Data.OleDb.OleDbDataReader
+    Private rdr As OleDb.OleDbDataReader
     Private FeldString As String = "ResiGoResNr,CreateDateTime,RoomStayReservation,ID,Typ,NumberOfUnits,RoomTypeCode,RoomName,BookingCode," & _
                                    "AmountAfterTax,CurrencyCode,Abreise,Anreise,ResGuestRPH,ProfileType,Gender,GivenName,Surname,Telephone," & _
                                    "Email,FormattedInd,StreetNmbr,CityName,PostalCode,CountryName,Personen,GuestViewable,Bemerkung"
@@ -311,7 +311,7 @@ End Class
 Public Class clsClsNordanexReservierungCol
     Inherits CollectionBase
     Private MyCon As clsConnectionOleDB = pp.ConNordanexDB
-    Private rdr As System.Data.OleDb.OleDbDataReader
+    Private rdr As OleDb.OleDbDataReader
     ''' <summary>
     ''' Starts with ResID, unlike the insert list, so LoadAll reads ResID at index 0 and every other
     ''' column one position later than in Insert. The order here must match the indexes in LoadAll.

@@ -120,7 +120,7 @@ Public Class FrmListeReservierungen
         Dim col As New clsClsNordanexReservierungCol()
 
         If rbOhneNr.Checked = True Then
-            col.LoadAllOhneSyreRioNr()
+            col.LoadAllOhneResiGoNr()
         ElseIf rbAlle.Checked = True Then
             col.LoadAll()
         ElseIf rbStorno.Checked = True Then
@@ -144,7 +144,7 @@ Public Class FrmListeReservierungen
                 item.Tag = iOBJ
 
                 With item.SubItems
-                    .Add(iOBJ.SyreRioResNr.ToString)
+                    .Add(iOBJ.ResiGoResNr.ToString)
                     .Add(iOBJ.CreateDateTime.ToShortDateString)
                     .Add(iOBJ.RoomName)
                     .Add(iOBJ.NumberOfUnits.ToString)
@@ -190,7 +190,7 @@ Public Class FrmListeReservierungen
 
             If BuchenErlabt Then
                 ' A row that already has a SyreRio number cannot be booked a second time.
-                If iOBJ.SyreRioResNr > 0 Then
+                If iOBJ.ResiGoResNr > 0 Then
                     btnInSyreRio.Enabled = False
                 Else
                     btnInSyreRio.Enabled = True
@@ -264,7 +264,7 @@ Public Class FrmListeReservierungen
 
             ' Booked and unbooked rows ask for confirmation with different messages. Only an
             ' answer of 1 deletes.
-            If _ClsCul.SyreRioResNr <> 0 Then
+            If _ClsCul.ResiGoResNr <> 0 Then
                 If Mel.Message(192) = 1 Then
                     OK = True
                 End If
@@ -326,9 +326,9 @@ Public Class FrmListeReservierungen
             Dim _ClsCul As ClsNordanexReservierung = lvReserv.SelectedItems(0).Tag
 
             Dim iID As Integer = _ClsCul.ID
-            Dim iBucheInDBWs As New ClsBucheInSyreRio
+            Dim iBucheInDBWs As New ClsBucheInResiGo
             ' This result decides whether NewRes.txt is written when the form closes.
-            iAenderungSetzen = iBucheInDBWs.BucheReservierungInSyreRio(iID)
+            iAenderungSetzen = iBucheInDBWs.BucheReservierungInResiGo(iID)
             If iAenderungSetzen Then
                 Mel.Variablele_1 = iBucheInDBWs.LetztesZimmer
                 Mel.Message(194)

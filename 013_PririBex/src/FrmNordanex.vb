@@ -638,7 +638,7 @@ Public Class FrmNordanex
             Dim postData As String = "otaRQ=" & X
             Dim byteSender As New Text.UTF8Encoding()
             Dim dataX As Byte() = byteSender.GetBytes(postData)
-            request = WebRequest.Create("http://aquilae.nordanex.de:8080/cultswitch/processOTA")
+            request = WebRequest.Create(My.Settings.NordanexServiceURL)
             request.Timeout = 60000
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
@@ -654,7 +654,7 @@ Public Class FrmNordanex
             readStream.Close()
             If request Is Nothing Then
             Else
-                request.GetRequestStream.Close()
+                newStream.Close() ' the request stream itself: Mono refuses GetRequestStream once the request is sent
             End If
             If mResulst Is Nothing Then
             Else

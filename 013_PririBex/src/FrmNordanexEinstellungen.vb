@@ -269,7 +269,7 @@ Public Class FrmNordanexEinstellungen
         End If
     End Sub
 
-    Private Sub tbxHotelID_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub tbxHotelID_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbxHotellID.KeyPress
         If (e.KeyChar >= "0" And e.KeyChar <= "9") Or (e.KeyChar = ControlChars.Back) Then
         Else
             e.Handled = True
@@ -338,7 +338,7 @@ Public Class FrmNordanexEinstellungen
             Dim sendBytes As Byte() = encoding.GetBytes(postData)
 
 
-            myHttpWebRequest = System.Net.WebRequest.Create("http://aquilae.nordanex.de:8080/cultswitch/processOTA")
+            myHttpWebRequest = System.Net.WebRequest.Create(My.Settings.NordanexServiceURL)
             myHttpWebRequest.Timeout = 60000
             myHttpWebRequest.Method = "POST"
             myHttpWebRequest.ContentType = "application/x-www-form-urlencoded"
@@ -352,7 +352,7 @@ Public Class FrmNordanexEinstellungen
 
             sr.Close()
             If Not (myHttpWebRequest Is Nothing) Then
-                myHttpWebRequest.GetRequestStream().Close()
+                newStream.Close() ' the request stream itself: Mono refuses GetRequestStream once the request is sent
             End If
             If Not (myHttpWebResponse Is Nothing) Then
                 myHttpWebResponse.GetResponseStream().Close()

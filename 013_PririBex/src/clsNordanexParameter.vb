@@ -125,7 +125,7 @@ Public Class clsNordanexParameter
 
             mConDB = New clsConnectionOleDB(ConnectionString)
             mConDB.OpenConnection()
-        Catch ex As System.Data.OleDb.OleDbException
+        Catch ex As OleDb.OleDbException
             mStatusDB = ex.Message
             ErfolgreichOpen = False
         End Try
@@ -148,7 +148,7 @@ Public Class clsNordanexParameter
             End If
             mConSYS = New clsConnectionOleDB(ConnectionString)
             mConSYS.OpenConnection()
-        Catch ex As System.Data.OleDb.OleDbException
+        Catch ex As OleDb.OleDbException
             ErfolgreichOpen = False
             mStatusSysDB = ex.Message '** wird auf das Startformular übertragen
         End Try
@@ -177,7 +177,7 @@ Public Class clsNordanexParameter
 
             mNordanexDB = New clsConnectionOleDB(ConnectionString)
             mNordanexDB.OpenConnection()
-        Catch ex As System.Data.OleDb.OleDbException
+        Catch ex As OleDb.OleDbException
             mStatusDB = ex.Message
             ErfolgreichOpen = False
         End Try

@@ -15,7 +15,7 @@ Public Class clsReservation
     Private mVermittler As String = ""
 
     Private MyCon As clsConnectionOleDB
-    Private rdr As System.Data.OleDb.OleDbDataReader
+    Private rdr As OleDb.OleDbDataReader
     Private FeldString As String
     ''' <summary>
     ''' Uses the shared connection that exists when the object is created.

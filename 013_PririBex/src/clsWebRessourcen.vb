@@ -536,7 +536,7 @@ Public Class clsWebRessourcen
             Dim postData As String = "otaRQ=" & X
             Dim enc As New System.Text.UTF8Encoding
             Dim byteData As Byte() = enc.GetBytes(postData)
-            request = System.Net.WebRequest.Create("http://aquilae.nordanex.de:8080/cultswitch/processOTA")
+            request = System.Net.WebRequest.Create(My.Settings.NordanexServiceURL)
             request.Timeout = 60000
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
@@ -548,7 +548,7 @@ Public Class clsWebRessourcen
             Dim sr As New System.IO.StreamReader(response.GetResponseStream())
             Res = sr.ReadToEnd
             sr.Close()
-            If Not request Is Nothing Then request.GetRequestStream.Close()
+            If Not request Is Nothing Then newStream.Close() ' the request stream itself: Mono refuses GetRequestStream once the request is sent
             If Not response Is Nothing Then
                 response.GetResponseStream.Close()
             End If

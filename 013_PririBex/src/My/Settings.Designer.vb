@@ -43,6 +43,20 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        '''<summary>
+        '''  Address of the channel's OTA endpoint, where OTA_ReadRQ, OTA_HotelInvCountNotifRQ and
+        '''  OTA_PingRQ are posted. PririBex.exe.config holds it.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://aquilae.nordanex.de:8080/cultswitch/processOTA")>  _
+        Public ReadOnly Property NordanexServiceURL() As String
+            Get
+                Return CType(Me("NordanexServiceURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
