@@ -258,6 +258,9 @@ Friend Class ClsProgrammParameter
 		End Set
 	End Property
 
+	''' <summary>When True, the TSE steps are written to TSE_Signatur.txt (pro.CommandList_Save).</summary>
+	Friend Property TSELog As Boolean
+
 	Friend ReadOnly Property HelpBase() As String
 		Get
 			Return mHelpBase

@@ -56,6 +56,7 @@ Public Enum eTSEExportType
     MonatsAbschlag = 3
     Transactions = 4
     SingleTransactions = 5
+    SignSessions_SinglePeriod = 6
 End Enum
 
 Public Enum eTSEprovider
@@ -252,6 +253,7 @@ End Enum
 Public Enum eWormError
     'alle verwenden, kein fehler
     WORM_ERROR_NOERROR = &H0 'Alle funktionieren, kein Fehler
+    Success = WORM_ERROR_NOERROR
     'Standard statusworte für SD-Karte
     WORM_ERROR_INVALID_PARAMETER = &H1
     WORM_ERROR_NO_WORM_CARD = &H2

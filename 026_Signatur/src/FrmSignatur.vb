@@ -967,9 +967,9 @@ Partial Public Class FrmSignatur
 
         Timer1.Enabled = False
         If mSignaturUnit = eSignaturUnit.SignaturAT Then
-            ' In Austrian mode the fiskaltrust path is switched off before Form_LoadingSignaturAT
-            ' reads the flag.
-            pp.IsFiskaltrust = False
+            ' In Austrian mode Fiskal.Fiskaltyp chooses fiskaltrust or the local device before
+            ' Form_LoadingSignaturAT reads the flag.
+            pp.IsFiskaltrust = pp.Signature_GetSignierungTyp(eSignierTyp.Fiskaltrust)
         ElseIf mSignaturUnit = eSignaturUnit.SignaturDE Then
             ' LoadTSEInit writes into mTSEDBInformations, so the object must exist before that
             ' call.

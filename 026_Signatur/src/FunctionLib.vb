@@ -324,8 +324,8 @@ Public Class FunctionLib
     ''' </summary>
     Friend Sub waitSeconds(ByVal Second As Single)
         If TimeOfDay < #11:59:55 PM# Then
-            Dim t1 As Double = Timer + Second
-            While Timer < t1 : Application.DoEvents() : End While
+            Dim t1 As Double = DateAndTime.Timer + Second
+            While DateAndTime.Timer < t1 : Application.DoEvents() : End While
         End If
     End Sub
 

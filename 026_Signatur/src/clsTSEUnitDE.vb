@@ -19,7 +19,7 @@ Public Class clsTSEUnitDE
     ''' <summary>
     ''' Replaced from TSE_UnitZeichen by SetTestdaten before every new connection.
     ''' </summary>
-    Private AIP As String = "10.200.0.146"
+    Private AIP As String = "127.0.0.1"
     Private APort As Int32 = 8009
     Private connectionSocketID As String
     Public CurrentDeviceData As String
@@ -142,7 +142,7 @@ Public Class clsTSEUnitDE
         ' The fallback values apply only when the query throws, not when it returns no rows.
         ' serialNumber, signatureAlgorithm and tsePublicKey are not set here.
         If LoadTSEInit() = False Then
-            TSE_UnitZeichen.IPAddress = "10.200.0.146"
+            TSE_UnitZeichen.IPAddress = "127.0.0.1"
             TSE_UnitZeichen.Port = "8009"
             TSE_UnitZeichen.adminPuk = "123456"
             TSE_UnitZeichen.adminPin = "11111"

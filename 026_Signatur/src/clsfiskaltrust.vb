@@ -135,6 +135,10 @@ Public Class clsfiskaltrust
 
     Private Sub SetConnection()
 
+        ' Mono's HTTP client, called synchronously on the window's thread, waits for work that it
+        ' posts to this thread's synchronization context and hangs until the call times out. The
+        ' program uses that context nowhere, so the service is called without it.
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         Dim binding As Binding
 
 
