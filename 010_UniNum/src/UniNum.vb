@@ -14,14 +14,7 @@ Public Class UniNum
 
     Private mValue As Double = 0
 
-    Public Shadows Event Click(ByVal Sender As Object, ByVal e As System.EventArgs)
-    Public Shadows Event DoubleClick(ByVal Sender As Object, ByVal e As System.EventArgs)
     Public Shadows Event Validating(ByVal Sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-    Public Shadows Event GotFocus(ByVal Sender As Object, ByVal e As System.EventArgs)
-    Public Shadows Event LostFocus(ByVal Sender As Object, ByVal e As System.EventArgs)
-    Public Shadows Event KeyPress(ByVal Sender As Object, ByVal e As System.EventArgs)
-    Public Shadows Event KeyDown(ByVal Sender As Object, ByVal e As System.EventArgs)
-    Public Shadows Event Resize(ByVal Sender As Object, ByVal e As System.EventArgs)
     Public Shadows Event TextChanged(ByVal Sender As Object, ByVal e As System.EventArgs)
 
     Public Sub New()
@@ -59,7 +52,6 @@ Public Class UniNum
                                   Handles TextBox1.GotFocus
         FormatierungAufheben()
         SetzeCursor()
-        RaiseEvent GotFocus(Me, e)
     End Sub
 
     'Call TextBox1_KeyPress Event
@@ -77,7 +69,6 @@ Public Class UniNum
         Else
             e.Handled = True
         End If
-        RaiseEvent KeyPress(Me, e)
     End Sub
 
 
@@ -212,33 +203,11 @@ Public Class UniNum
         ' single-line TextBox derives from its font.
         Me.Width = TextBox1.Width
         Me.Height = TextBox1.Height
-        RaiseEvent Resize(Me, e)
     End Sub
 
     'Call TextChanged Event
     Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
         RaiseEvent TextChanged(Me, e)
-    End Sub
-
-    'Call Keydown Event
-    Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
-                                  Handles TextBox1.KeyDown
-
-        RaiseEvent KeyDown(Me, e)
-    End Sub
-    'Call Click Event
-    Private Sub TextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.Click
-        RaiseEvent Click(Me, e)
-    End Sub
-
-    'Call DobleClick Event
-    Private Sub TextBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.DoubleClick
-        RaiseEvent DoubleClick(Me, e)
-    End Sub
-
-    'Call LostFocus Event
-    Private Sub TextBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
-        RaiseEvent LostFocus(Me, e)
     End Sub
 
 

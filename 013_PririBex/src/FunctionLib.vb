@@ -6,29 +6,9 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 ''' <summary>
-''' Shared helpers for INI access, text cleanup, fonts, rounding, database compacting and the work
-''' log. IsRappenrundung chooses how CommercialRound rounds.
+''' Shared helpers for INI access, text checks, database compacting and the work log.
 ''' </summary>
 Public Class FunctionLib
-
-#Region "Declarations"
-    ''' <summary>
-    ''' Taken once from the current culture when the instance is created. CreateFont relies on it so
-    ''' that a stored font size parses under this culture.
-    ''' </summary>
-    Private iDecimalSeparator As String = CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator
-    Private iRappenrundung As Boolean = False
-
-    Public Property IsRappenrundung() As Boolean
-        Get
-            Return iRappenrundung
-        End Get
-        Set(ByVal Value As Boolean)
-            iRappenrundung = Value
-        End Set
-    End Property
-
-#End Region 'Declarations
 
 #Region "INI-Funktions"
 
@@ -110,18 +90,6 @@ Public Class FunctionLib
 
     End Function
 
-    Public Sub INIDeleteKey(ByVal IniName As String, ByVal Sect As String, ByVal Key As String)
-        'delete key in ini file
-        WritePrivateProfileString(Sect, Key, "", IniName)
-
-    End Sub
-
-    Public Sub INIDeleteSection(ByVal IniName As String, ByVal Sect As String)
-        'delete Section in ini file
-        WritePrivateProfileString(Sect, "", "", IniName)
-
-    End Sub
-
 #End Region 'INI-Funktions
 
 #Region "sonstige Funktionen"
@@ -138,109 +106,6 @@ Public Class FunctionLib
 
     End Function
 
-    Public Function ClearNumericStringToFload(ByVal InSt As String) As String
-        'alle Nichtnummerischen Zeichen aus einem String abhalten
-        Static myRegex As New System.Text.RegularExpressions.Regex("[^0-9.,-]")
-        Dim OutString As String = ""
-
-        ' Empty input returns "" without running the regex.
-        If InSt.Length > 0 Then
-            OutString = myRegex.Replace(InSt, "")
-            ' Repeated signs and separators collapse to single ones, e.g. "CHF 1'250.--" becomes
-            ' "1250.-". Mixed separators such as "1.2,3" are left as they are.
-            While OutString.IndexOf("--") > -1 : OutString = OutString.Replace("--", "-") : End While
-            While OutString.IndexOf(",,") > -1 : OutString = OutString.Replace(",,", ",") : End While
-            While OutString.IndexOf("..") > -1 : OutString = OutString.Replace("..", ".") : End While
-        End If
-        Return OutString
-
-    End Function
-
-    Public Function ClearNumericStringToInt(ByVal InSt As String) As String
-        'alle Nichtnummerischen Zeichen aus einem String abhalten
-        Static myRegex As New System.Text.RegularExpressions.Regex("[^0-9-]")
-        Dim OutString As String = ""
-
-        If InSt.Length > 0 Then
-            OutString = myRegex.Replace(InSt, "")
-            While OutString.IndexOf("--") > -1 : OutString = OutString.Replace("--", "-") : End While
-        End If
-        Return OutString
-
-    End Function
-
-    Public Function ClearNumericStringToAbs(ByVal InSt As String) As String
-        'alle Nichtnummerischen Zeichen aus einem String abhalten
-        Static myRegex As New System.Text.RegularExpressions.Regex("[^0-9]")
-        Dim OutString As String = ""
-
-        If InSt.Length > 0 Then OutString = myRegex.Replace(InSt, "")
-        Return OutString
-
-    End Function
-
-    Public Function IsValidEmail(ByVal EmailText As String) As Boolean
-        ' The host must end in a 2–4 letter top-level part or a bracketed IPv4 literal. Longer
-        ' top-level names are rejected.
-        If System.Text.RegularExpressions.Regex.IsMatch(EmailText, "^([\w-\.]+)@((\[[0-9]{1,3}\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([\w-]+\.)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)$") Then
-            Return True
-        End If
-        Return False
-    End Function
-
-    Public Function MachFontstring(ByVal XFont As Font) As String
-        If (XFont Is Nothing) = False Then
-            Dim MySb As New System.Text.StringBuilder(128)
-            Dim CurrentDecimalSeparator As String
-            MySb.Append(XFont.Name)
-            MySb.Append(";")
-            ' The size is formatted with the current culture, and a comma is turned into a point
-            ' so the stored text is culture-independent. Example: 8.25 gives "Arial;8.25;1".
-            CurrentDecimalSeparator = XFont.Size.ToString
-            CurrentDecimalSeparator = CurrentDecimalSeparator.Replace(",", ".")
-            MySb.Append(CurrentDecimalSeparator)
-            MySb.Append(";")
-            ' The style is stored as its numeric flag value, which CreateFont reads back bit by
-            ' bit.
-            MySb.Append(CType(XFont.Style, String))
-            Return MySb.ToString
-        Else
-            Return ""
-        End If
-
-    End Function
-
-    Public Function CreateFont(ByVal FontString As String) As Font
-        Dim St() As String = Split(FontString, ";")
-        Dim MyFontSize As Single
-        Dim FontSize As Single
-        Dim MyFontType As FontStyle
-        Dim FontType As Integer
-
-        ' Without a size part the font is 8 pt. Without a style part it is Regular.
-        If St.GetUpperBound(0) > 0 Then
-            ' Both separators are mapped to the current one before the string is converted to
-            ' Single under the current culture.
-            FontSize = St(1).Replace(".", iDecimalSeparator).Replace(",", iDecimalSeparator)
-            ' A size above 100 is taken to have lost its separator, e.g. "825" becomes 8.25.
-            If FontSize > 100 Then FontSize = FontSize / 100
-            MyFontSize = CType(FontSize, Single)
-        Else
-            MyFontSize = 8.0!
-        End If
-        If St.GetUpperBound(0) > 1 Then
-            FontType = CType(St(2), Integer)
-            MyFontType = FontStyle.Regular
-            If (FontType And 1) > 0 Then MyFontType = MyFontType Or FontStyle.Bold
-            If (FontType And 2) > 0 Then MyFontType = MyFontType Or FontStyle.Italic
-            If (FontType And 4) > 0 Then MyFontType = MyFontType Or FontStyle.Underline
-            If (FontType And 8) > 0 Then MyFontType = MyFontType Or FontStyle.Strikeout
-        Else
-            MyFontType = FontStyle.Regular
-        End If
-        Return New Font(St(0), MyFontSize, MyFontType, GraphicsUnit.Point)
-    End Function
-
     Public Function TeststringLen(ByVal TString As String, ByVal SLen As Integer) As String
         'Begrenzt den String auf die angegebenen Stellen
         If IsNothing(TString) Then TString = ""
@@ -251,44 +116,6 @@ Public Class FunctionLib
     End Function
 
 #End Region
-
-#Region "Kaufmännishces Runden"
-    Friend Function CommercialRound(ByVal value As Decimal, ByVal dec As Integer) As Decimal
-        If iRappenrundung = True Then
-            Return Rappenrundung(value, dec)
-        Else
-            Return Runden(value, dec)
-        End If
-
-    End Function
-
-    Private Function Runden(ByVal value As Decimal, ByVal dec As Integer) As Decimal
-        ' Halves round toward positive infinity, because Floor is used. 2.345 with dec 2 becomes
-        ' 234.5, then 235, then 2.35. -2.345 becomes -234.5; Floor gives -235, the remainder 0.5
-        ' lifts it to -234, giving -2.34.
-        Dim x As Decimal = value * System.Convert.ToDecimal(Math.Pow(10, dec))
-        Dim y As Decimal = Math.Floor(x)
-
-        If System.Convert.ToDouble(x - y) >= 0.5 Then y += 1
-        Return y / System.Convert.ToDecimal(Math.Pow(10, dec))
-
-    End Function
-
-    ''' <summary>
-    ''' Rounds to 0.05 and ignores dec. 12.37 × 20 = 247.4, which gives 247, then 12.35. 12.38 gives
-    ''' 247.6, then 248, then 12.40.
-    ''' </summary>
-    Private Function Rappenrundung(ByVal value As Decimal, ByVal dec As Integer) As Decimal
-        ' veraendert die Rappenstellen auf 5 oder 0
-        Dim X As Decimal
-        X = value * 20
-        X = Runden(X, 0)
-        X = X / 20
-        Return X
-
-    End Function
-
-#End Region ' CommercialRound
 
     Friend Sub CompactDatabaseJet()
         ' Compress database in MS Access 2000
@@ -438,16 +265,5 @@ Public Class FunctionLib
         Next
         SHA1StringHash = sOut
     End Function
-
-    Friend Sub waitSeconds(ByVal Second As Single)
-        ' Timer counts seconds since midnight. A wait that ran past midnight would never reach its
-        ' end value, so waits are skipped in the last five seconds of the day.
-        If TimeOfDay < #11:59:55 PM# Then
-            Dim d As Double = DateAndTime.Timer + Second
-            While (DateAndTime.Timer < d)
-                Application.DoEvents()
-            End While
-        End If
-    End Sub
 
 End Class

@@ -17,9 +17,10 @@ Public Class FrmPatch
     ''' </summary>
     Private Texte(22) As String
     ''' <summary>
-    ''' Used to split off the last path segment.
+    ''' Used to split off the last path segment: the separator of the paths the system hands back
+    ''' ("\" on Windows, "/" under Mono).
     ''' </summary>
-    Private Const cBS As Char = CChar("\")
+    Private ReadOnly cBS As Char = Path.DirectorySeparatorChar
 
     Private MajorVersionOld As Integer = 0
     Private DBVersionOld As Integer = 0
@@ -111,7 +112,7 @@ Public Class FrmPatch
         _ResiGoFolder &= "\ZenlaZo\Resigo9"
 
         If Directory.Exists(_ResiGoFolder) Then
-            If File.Exists(_ResiGoFolder & "\" & "Resigo.exe") Then
+            If File.Exists(_ResiGoFolder & "\" & "ResiGo.exe") Then
                 Me.ResiGoEXEPfad = _ResiGoFolder
                 Me.ResiGoEXEPfadOK = True
             End If
@@ -123,7 +124,7 @@ Public Class FrmPatch
             ' 64-bit folder.
             _ResiGoFolder &= " (x86)\ZenlaZo\Resigo9"
             If Directory.Exists(_ResiGoFolder) Then
-                If File.Exists(_ResiGoFolder & "\" & "Resigo.exe") Then
+                If File.Exists(_ResiGoFolder & "\" & "ResiGo.exe") Then
                     Me.ResiGoEXEPfad = _ResiGoFolder
                     Me.ResiGoEXEPfadOK = True
                 End If
@@ -159,7 +160,7 @@ Public Class FrmPatch
         If Me.ResiGoEXEPfad.Length > 0 Then
             ' The path must contain "\RESIGO.EXE" after the first character. "C:\X\ResiGo.exe" is
             ' cut to the folder "C:\X".
-            Dim tmpCount As Integer = Me.ResiGoEXEPfad.ToUpper.IndexOf("\RESIGO.EXE")
+            Dim tmpCount As Integer = Me.ResiGoEXEPfad.ToUpper.IndexOf(cBS & "RESIGO.EXE")
             If tmpCount > 0 Then
                 If File.Exists(Me.ResiGoEXEPfad) Then
                     Me.ResiGoEXEPfad = Me.ResiGoEXEPfad.Substring(0, tmpCount)
@@ -347,12 +348,13 @@ Public Class FrmPatch
     Private Sub TestEXEVersion()
 
         Dim tmpVersion As FileVersionInfo
-        ' Windows file names are case-insensitive, so "ResiGo.exe" finds "Resigo.exe".
+        ' File names are spelt as the programs are built (ResiGo.exe, Data\, PayPal.exe), since they
+        ' are case-sensitive under Mono.
         tmpVersion = FileVersionInfo.GetVersionInfo(Me.ResiGoEXEPfad & "\" & "ResiGo.exe")
         Me.MajorVersionOld = tmpVersion.FileMajorPart
         Me.DBVersionOld = tmpVersion.FileBuildPart
 
-        tmpVersion = FileVersionInfo.GetVersionInfo(Me.PubPfad & "\" & "DATA\" & "ResiGo.exe")
+        tmpVersion = FileVersionInfo.GetVersionInfo(Me.PubPfad & "\" & "Data\" & "ResiGo.exe")
         Me.MajorVersionNew = tmpVersion.FileMajorPart
         Me.DBVersionNew = tmpVersion.FileBuildPart
 
@@ -424,46 +426,46 @@ Public Class FrmPatch
                         ' renamed over it. If no unprefixed file exists in the target, the X file
                         ' stays as it is.
                         If tmpFiles(i).ToUpper.IndexOf("XDALMELIN.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "DALMELIN.EXE") Then
-                                File.Delete(NewPath & "\" & "DALMELIN.EXE")
+                            If File.Exists(NewPath & "\" & "DalmeLin.exe") Then
+                                File.Delete(NewPath & "\" & "DalmeLin.exe")
                                 File.Move(NewPath & "\" & "XDALMELIN.EXE", NewPath & "\" & "DalmeLin.exe")
                             End If
                         End If
                         If tmpFiles(i).ToUpper.IndexOf("XTORRIVEL.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "TORRIVEL.EXE") Then
-                                File.Delete(NewPath & "\" & "TORRIVEL.EXE")
+                            If File.Exists(NewPath & "\" & "TorriVel.exe") Then
+                                File.Delete(NewPath & "\" & "TorriVel.exe")
                                 File.Move(NewPath & "\" & "XTORRIVEL.EXE", NewPath & "\" & "TorriVel.exe")
                             End If
                         End If
                         If tmpFiles(i).ToUpper.IndexOf("XVALSAREX.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "VALSAREX.EXE") Then
-                                File.Delete(NewPath & "\" & "VALSAREX.EXE")
+                            If File.Exists(NewPath & "\" & "ValsaRex.exe") Then
+                                File.Delete(NewPath & "\" & "ValsaRex.exe")
                                 File.Move(NewPath & "\" & "XVALSAREX.EXE", NewPath & "\" & "ValsaRex.exe")
                             End If
                         End If
                         If tmpFiles(i).ToUpper.IndexOf("XALDETIA.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "ALDETIA.EXE") Then
-                                File.Delete(NewPath & "\" & "ALDETIA.EXE")
+                            If File.Exists(NewPath & "\" & "AldeTia.exe") Then
+                                File.Delete(NewPath & "\" & "AldeTia.exe")
                                 File.Move(NewPath & "\" & "XALDETIA.EXE", NewPath & "\" & "AldeTia.exe")
                             End If
                         End If
                         If tmpFiles(i).ToUpper.IndexOf("XPRIRIBEX.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "PRIRIBEX.EXE") Then
-                                File.Delete(NewPath & "\" & "PRIRIBEX.EXE")
+                            If File.Exists(NewPath & "\" & "PririBex.exe") Then
+                                File.Delete(NewPath & "\" & "PririBex.exe")
                                 File.Move(NewPath & "\" & "XPRIRIBEX.EXE", NewPath & "\" & "PririBex.exe")
                             End If
                         End If
 
                         If tmpFiles(i).ToUpper.IndexOf("XPAYPAL.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "PAYPAL.EXE") Then
-                                File.Delete(NewPath & "\" & "PAYPAL.EXE")
+                            If File.Exists(NewPath & "\" & "PayPal.exe") Then
+                                File.Delete(NewPath & "\" & "PayPal.exe")
                                 File.Move(NewPath & "\" & "XPAYPAL.EXE", NewPath & "\" & "PayPal.exe")
                             End If
                         End If
 
                         If tmpFiles(i).ToUpper.IndexOf("XSELVITOR.EXE") > -1 Then
-                            If File.Exists(NewPath & "\" & "SELVITOR.EXE") Then
-                                File.Delete(NewPath & "\" & "SELVITOR.EXE")
+                            If File.Exists(NewPath & "\" & "SelviTor.exe") Then
+                                File.Delete(NewPath & "\" & "SelviTor.exe")
                                 File.Move(NewPath & "\" & "XSELVITOR.EXE", NewPath & "\" & "SelviTor.exe")
                             End If
                         End If
@@ -476,13 +478,13 @@ Public Class FrmPatch
                 ' itself.
                 If tmpDirs(i) <> NewPath Then
                     Dim tmpTest As Boolean = True
-                    ' The match runs on the full subfolder path, so no folder containing BACKUP or
-                    ' RGBA is ever descended into. This keeps the RGBA backup out of both the
-                    ' backup and the restore.
-                    If tmpDirs(i).ToUpper.IndexOf("BACKUP") > -1 Then
+                    ' The match runs on the subfolder's own name, so no folder named with BACKUP
+                    ' or RGBA is descended into. This keeps the RGBA backup out of the backup and
+                    ' the patch, while the restore still descends into the backup's subfolders.
+                    If IO.Path.GetFileName(tmpDirs(i)).ToUpper.IndexOf("BACKUP") > -1 Then
                         tmpTest = False
                     End If
-                    If tmpDirs(i).ToUpper.IndexOf("RGBA") > -1 Then
+                    If IO.Path.GetFileName(tmpDirs(i)).ToUpper.IndexOf("RGBA") > -1 Then
                         tmpTest = False
                     End If
                     If tmpTest Then

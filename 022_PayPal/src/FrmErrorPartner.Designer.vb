@@ -29,6 +29,7 @@ Partial Class FrmErrorPartner
         Me.txtMeldung = New System.Windows.Forms.TextBox
         Me.lblEmail = New System.Windows.Forms.Label
         Me.btEmail = New System.Windows.Forms.TextBox
+        Me.btmIgnore = New System.Windows.Forms.Button
         Me.SuspendLayout()
         '
         'lblHinweis
@@ -129,11 +130,21 @@ Partial Class FrmErrorPartner
         Me.btEmail.Size = New System.Drawing.Size(377, 20)
         Me.btEmail.TabIndex = 18
         '
+        'btmIgnore
+        '
+        Me.btmIgnore.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.btmIgnore.Location = New System.Drawing.Point(12, 328)
+        Me.btmIgnore.Name = "btmIgnore"
+        Me.btmIgnore.Size = New System.Drawing.Size(139, 34)
+        Me.btmIgnore.TabIndex = 19
+        Me.btmIgnore.Tag = "NOMULT"
+        '
         'FrmErrorPartner
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(559, 328)
+        Me.ClientSize = New System.Drawing.Size(559, 368)
+        Me.Controls.Add(Me.btmIgnore)
         Me.Controls.Add(Me.btEmail)
         Me.Controls.Add(Me.lblEmail)
         Me.Controls.Add(Me.lblHinweis)
@@ -163,5 +174,6 @@ Partial Class FrmErrorPartner
     Friend WithEvents txtMeldung As System.Windows.Forms.TextBox
     Friend WithEvents lblEmail As System.Windows.Forms.Label
     Friend WithEvents btEmail As System.Windows.Forms.TextBox
+    Friend WithEvents btmIgnore As System.Windows.Forms.Button
 
 End Class

@@ -24,6 +24,7 @@ Friend Class FrmErrorPartner
         ' before anything is shown.
         lbl1.Text = ErrorText(0)
         lbl2.Text = ErrorText(1)
+        btmIgnore.Text = ErrorText(2)
         btmBeneden.Text = ErrorText(3)
         btmDrucken.Text = ErrorText(4)
         btmSenden.Text = ErrorText(5)
@@ -51,8 +52,9 @@ Friend Class FrmErrorPartner
             pp.ErrorBehandelt = True
             txtMeldung.Text &= "ERROR IN Errorlog schreiben " & vbCrLf
         End Try
-        ' Blocks until a button hides the form. Closing through the title bar leaves iRaus at its
-        ' current value, True by default.
+        ' Blocks until a button closes the form (a modal form is only hidden by that; Hide would
+        ' leave the other forms disabled under Mono). Closing through the title bar leaves iRaus
+        ' at its current value, True by default.
         Me.ShowDialog()
         ErrorPartner = iRaus
     End Function
@@ -119,14 +121,14 @@ Friend Class FrmErrorPartner
         End Try
     End Function
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmIgnore.Click
         iRaus = False
-        Hide()
+        Close()
     End Sub
 
     Private Sub btmBeneden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmBeneden.Click
         iRaus = True
-        Hide()
+        Close()
     End Sub
 
     Private Sub btmDrucken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmDrucken.Click

@@ -83,7 +83,7 @@ Public Class FrmPayPal
     ''' If a tick is still working, the close is cancelled and only remembered. The next tick clears
     ''' the busy flag and calls Close again.
     ''' </summary>
-    Private Sub FrmPBPrinter_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub FrmPBPrinter_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If BinAmArbeiten = True Then
             JetztBeenden = True
             e.Cancel = True
@@ -331,7 +331,7 @@ Public Class FrmPayPal
         SQL = "SELECT ID,KontoNr,TabID,Typ FROM PayPalList WHERE Erledigt={!} AND Error={!} AND OK={!};"
         ' The three values are listed in the same order as the three {!} placeholders.
         SQL = pp.ConDB.ImplantSQL(SQL, {False, False, True})
-        Dim Reader As Data.OleDb.OleDbDataReader
+        Dim Reader As OleDb.OleDbDataReader
         Reader = pp.ConDB.ReaderRead(SQL)
         Dim mJob As Job
         While Reader.Read
@@ -509,7 +509,7 @@ Public Class FrmPayPal
         Dim Liste As New List(Of String)
         SQL = "SELECT ID FROM PayPalCustomer;"
         SQL = pp.ConDB.ImplantSQL(SQL, False, False, True)
-        Dim Reader As Data.OleDb.OleDbDataReader
+        Dim Reader As OleDb.OleDbDataReader
         Reader = pp.ConDB.ReaderRead(SQL)
         While Reader.Read
             Liste.Add(pp.ConDB.GetString(0, Reader))

@@ -144,7 +144,7 @@ Module PBPayPalStartModul
 
         ErrorText(0) = Mu.TransText("Es ist ein Fehler aufgetreten. Bitte senden Sie uns das Fehlerprotokoll. Sie helfen uns damit, zukünftig ZenlaZo noch zuverlässiger zu machen.")
         ErrorText(1) = Mu.TransText("Wenn eine Lösung des Problems vorliegt, erhalten Sie umgehend Hilfestellung. Beenden Sie danach das Programm und starten es erneut.")
-        ErrorText(2) = ""
+        ErrorText(2) = Mu.TransText("Fehler ignorieren und weiter machen.")
         ErrorText(3) = Mu.TransText("Programm beenden und neu starten.")
         ErrorText(4) = Mu.TransText("Fehlerprotokoll zum Drucker senden.")
 

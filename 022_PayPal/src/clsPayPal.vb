@@ -173,7 +173,7 @@ Public Class clsCreateJson
     Private Function LadeItems(ByVal KontoNr As Integer) As List(Of Item)
 
         Dim Sql As String 'String mit dem SQL-Statement
-        Dim Reader As System.Data.OleDb.OleDbDataReader 'Reader der die Daten ausliest
+        Dim Reader As OleDb.OleDbDataReader 'Reader der die Daten ausliest
         Dim Updater As String 'Updater, der das SQL-Statement ausfüllt
         Dim Artikel As Item
 
@@ -211,7 +211,7 @@ Public Class clsCreateJson
     Private Function LadeCompany() As clsCompany
 
         Dim Sql As String 'String mit dem SQL-Statement
-        Dim Reader As System.Data.OleDb.OleDbDataReader 'Reader der die Daten ausliest
+        Dim Reader As OleDb.OleDbDataReader 'Reader der die Daten ausliest
         Dim Updater As String 'Updater, der das SQL-Statement ausfüllt
         Dim Company As New clsCompany
 

@@ -47,7 +47,7 @@ Public Class SignaturTests
         Dim Start = JsonConvert.DeserializeObject(Of clsTSE_SignaturDE.clsTSEContentClass)(CStr(Anfragen.Rows(0)("Signatur")))
         Assert.Equal(CInt(clsTSE_SignaturDE.eTseTransaction.StartWait), CInt(Anfragen.Rows(0)("BelegType")))
         Assert.Equal("Bestellung-V1", Start.ProcessType)
-        Dim Signatur As DataRow = Lies("SELECT TSETransID, TSESignatur, TSESerialNumber, TSEBegin FROM KontenSignatur WHERE KontoID=" & Konto).Rows(0)
+        Dim Signatur As DataRow = Lies(ConDB.ImplantSQL("SELECT TSETransID, TSESignatur, TSESerialNumber, TSEBegin FROM KontenSignatur WHERE KontoID={#}", Konto)).Rows(0)
         Assert.Equal("17", Signatur("TSETransID"))
         Assert.Equal("Signatur 1", Signatur("TSESignatur"))
         Assert.Equal("2024-05-17T10:00:00", Signatur("TSEBegin"))

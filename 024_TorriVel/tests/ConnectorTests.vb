@@ -53,7 +53,7 @@ Public Class ConnectorTests
         Assert.Equal("Lanlavik - Booking (9001)", Wert(Ordner, "ResiGo.mdb", "SELECT ReservDurch FROM Reservations WHERE ReservNr='011001'"))
         Assert.Equal(1, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Guests WHERE ReservNr='011001' AND GastArt=1 AND Name1='Berger'")))
         Dim GastID As Integer = Wert(Ordner, "ResiGo.mdb", "SELECT GastID FROM Guests WHERE ReservNr='011001' AND GastArt=0 AND Name1='Berger' AND Vorname='Anna' AND Anreise=#12/20/2026# AND Abreise=#12/22/2026#")
-        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Base INNER JOIN Rooms ON Base.Rooms_ID=Rooms.Rooms_ID WHERE Base.GastID=" & GastID & " AND Rooms.Categorys_ID='01DZ' AND Base.Datum BETWEEN #12/20/2026# AND #12/21/2026#")))
+        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Base INNER JOIN Rooms ON Base.Rooms_ID=Rooms.Rooms_ID WHERE Base.GastID=? AND Rooms.Categorys_ID='01DZ' AND Base.Datum BETWEEN #12/20/2026# AND #12/21/2026#", GastID)))
         ' The main program is told through NewRes.txt; the booked room leaves one of two released.
         Assert.True(File.Exists(Ordner & "NewRes.txt"))
         Assert.Equal("1", Tag("101", "2026-12-20")("Available"))

@@ -111,8 +111,11 @@ Friend Module Stand
     End Sub
 
     ''' <summary>One value of a query on a database of the data folder.</summary>
-    Friend Function Wert(ByVal Ordner As String, ByVal Datenbank As String, ByVal Sql As String) As Object
+    Friend Function Wert(ByVal Ordner As String, ByVal Datenbank As String, ByVal Sql As String, ByVal ParamArray Werte() As Object) As Object
         Using c As OleDb.OleDbConnection = Verbindung(Ordner, Datenbank), cmd As New OleDb.OleDbCommand(Sql, c)
+            For Each w As Object In Werte
+                cmd.Parameters.AddWithValue("?", w)
+            Next
             Return cmd.ExecuteScalar()
         End Using
     End Function

@@ -1,6 +1,7 @@
 ' Stand-in for the card terminal library Terminal.BSCard (a payment device, not to be had here).
-' It plays a terminal that accepts every card: each payment, credit and cancellation gets the next
-' receipt number and goes into the terminal's journal for this run; a cancellation needs the
+' It plays a terminal that refuses every card payment ("Karte abgelehnt") unless a test's own call
+' sets Annehmen; each payment, credit and cancellation it takes gets the next receipt number and
+' goes into the terminal's journal for this run; a cancellation needs the
 ' receipt of a payment with that amount. returnwerte holds the answer of the last call as
 ' "code@text@receipt@amount" (code 0 done, -1 refused). Only the members the callers use.
 Namespace Terminal
@@ -16,7 +17,9 @@ Namespace Terminal
         End Class
 
         Private Shared ReadOnly sJournal As New List(Of Buchung)
-        Private Shared sAngemeldet As Boolean
+
+        ''' <summary>Set only by a test: the terminal then takes card payments.</summary>
+        Public Shared Property Annehmen As Boolean
 
         Private mReturnwerte As String = ""
 
@@ -39,17 +42,16 @@ Namespace Terminal
         End Function
 
         Public Function anmelden(ByRef iapsiz As Integer, ByRef iappar As String) As Boolean
-            sAngemeldet = True
             Return Antwort(True, "Anmeldung OK")
         End Function
 
         Public Function abmelden(ByRef iapsiz As Integer, ByRef iappar As String) As Boolean
-            sAngemeldet = False
             Return Antwort(True, "Abmeldung OK")
         End Function
 
         Public Function betrag(ByRef iapsiz As Integer, ByRef iappar As String, betragCent As Integer, druck As String) As Boolean
             If betragCent <= 0 Then Return Antwort(False, "Betrag ungültig")
+            If Not Annehmen Then Return Antwort(False, "Karte abgelehnt")
             Return Antwort(True, "Zahlung erfolgt", Neu("Zahlung", betragCent))
         End Function
 

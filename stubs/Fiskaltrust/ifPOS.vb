@@ -124,10 +124,13 @@ Namespace fiskaltrust.ifPOS.v0
                 Console.WriteLine("fiskaltrust.ifPOS.exe http://127.0.0.1:<Port>/<Pfad>")
                 Return
             End If
-            Dim host As New ServiceHost(New Kasse(), New Uri(args(0)))
-            host.AddServiceEndpoint(GetType(IPOS), New BasicHttpBinding(BasicHttpSecurityMode.None), "")
+            ' Only this machine: the host of the address given is always 127.0.0.1, and Exact keeps
+            ' the listener from taking every interface.
+            Dim adresse As Uri = New UriBuilder(args(0)) With {.Host = "127.0.0.1"}.Uri
+            Dim host As New ServiceHost(New Kasse(), adresse)
+            host.AddServiceEndpoint(GetType(IPOS), New BasicHttpBinding(BasicHttpSecurityMode.None) With {.HostNameComparisonMode = HostNameComparisonMode.Exact}, "")
             host.Open()
-            Console.WriteLine("Signaturdienst an " & args(0))
+            Console.WriteLine("Signaturdienst an " & adresse.ToString)
             Threading.Thread.Sleep(Threading.Timeout.Infinite)
         End Sub
     End Module

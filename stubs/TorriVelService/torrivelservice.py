@@ -22,11 +22,10 @@ must match, else the answer is a SOAP fault. The hotel file is JSON:
 
 with the member names of the service's types; a booking is sent as it is given. More bookings can
 be handed in while it runs with POST /bookings (a JSON object or list). GET /state answers the
-pending and committed UIDs and the availability received, as JSON; with --state FILE the same is
-written to FILE after every call. Every call received is printed as one JSON line and, with
---log FILE, appended to it.
+pending and committed UIDs and the availability received, as JSON. Every call received is
+printed as one JSON line and, with --log FILE, appended to it.
 
-    /usr/bin/python3 torrivelservice.py HOTEL.json [--port 8021] [--log FILE] [--state FILE]
+    /usr/bin/python3 torrivelservice.py HOTEL.json [--port 8021] [--log FILE]
 """
 import argparse
 import datetime
@@ -126,9 +125,8 @@ def value_of(el):
 
 
 class Service:
-    def __init__(self, hotel, state_file):
+    def __init__(self, hotel):
         self.hotel = hotel
-        self.state_file = state_file
         self.pending = list(hotel.get("Bookings", []))
         self.committed = []
         self.availability = {}
@@ -137,11 +135,6 @@ class Service:
     def state(self):
         return {"pending": [b.get("UID") for b in self.pending], "committed": self.committed,
                 "availability": self.availability}
-
-    def save_state(self):
-        if self.state_file:
-            with open(self.state_file, "w", encoding="utf-8") as f:
-                json.dump(self.state(), f, indent=1)
 
     def check_access(self, header):
         want_id = self.hotel.get("PropertyID")
@@ -198,11 +191,9 @@ def main():
     parser.add_argument("hotel")
     parser.add_argument("--port", type=int, default=8021)
     parser.add_argument("--log")
-    parser.add_argument("--state")
     args = parser.parse_args()
     with open(args.hotel, encoding="utf-8") as f:
-        service = Service(json.load(f), args.state)
-    service.save_state()
+        service = Service(json.load(f))
 
     class Handler(BaseHTTPRequestHandler):
         def send(self, status, data, ctype):
@@ -244,7 +235,6 @@ def main():
                 given = json.loads(body)
                 with service.lock:
                     service.pending += given if isinstance(given, list) else [given]
-                    service.save_state()
                 self.record({"admin": "bookings", "body": given})
                 return self.send(200, b"{}", "application/json")
             try:
@@ -265,7 +255,6 @@ def main():
                     result, item = service.call(op, call_args)
                 except KeyError:
                     return self.fault("Unbekannte Operation " + op)
-                service.save_state()
             env, soap_body = self.envelope()
             response = ET.SubElement(soap_body, q(op + "Response"))
             put(response, op + "Result", result, item)
