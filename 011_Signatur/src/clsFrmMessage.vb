@@ -8,7 +8,7 @@ Friend Class clsFrmMessage
     Private Declare Function ReleaseCapture Lib "user32" Alias "ReleaseCapture" () As Integer
 
     Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" _
-                            (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Object) As Integer
+                            (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
 
     Private Const HTCAPTION As Short = 2
@@ -190,25 +190,25 @@ Friend Class clsFrmMessage
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Tag must convert to Integer. The form is hidden, not closed, so ReturnButton stays
-        ' readable.
+        ' Tag must convert to Integer. Closing a modal form only hides it, so ReturnButton stays
+        ' readable (Hide would end the dialog too, but Mono then leaves the other forms disabled).
         ReturnButton = CInt(Button1.Tag)
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ReturnButton = CInt(Button2.Tag)
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ReturnButton = CInt(Button3.Tag)
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         ReturnButton = CInt(Button4.Tag)
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub FrmMessage_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
@@ -218,27 +218,27 @@ Friend Class clsFrmMessage
         ' Button1 is checked first, so if two captions share a first letter, Button1 wins.
         If Button1.Text.ToUpper.Substring(0, 1) = ZeichenString.ToUpper Then
             ReturnButton = CInt(Button1.Tag)
-            Me.Hide()
+            Me.Close()
             Exit Sub
         End If
         ' If only Button1 has a caption, any key returns its value.
         If Button2.Text = "" And Button3.Text = "" And Button4.Text = "" Then
             ReturnButton = CInt(Button1.Tag)
-            Me.Hide()
+            Me.Close()
             Exit Sub
         End If
         ' Empty captions are skipped, because Substring(0, 1) on an empty string throws.
         If Button2.Text.Length > 0 Then
             If Button2.Text.ToUpper.Substring(0, 1) = ZeichenString.ToUpper Then
                 ReturnButton = CInt(Button2.Tag)
-                Me.Hide()
+                Me.Close()
                 Exit Sub
             End If
         End If
         If Button3.Text.Length > 0 Then
             If Button3.Text.ToUpper.Substring(0, 1) = ZeichenString.ToUpper Then
                 ReturnButton = CInt(Button3.Tag)
-                Me.Hide()
+                Me.Close()
                 Exit Sub
             End If
         End If
@@ -246,7 +246,7 @@ Friend Class clsFrmMessage
         If Button4.Text.Length > 0 Then
             If Button4.Text.ToUpper.Substring(0, 1) = ZeichenString.ToUpper Then
                 ReturnButton = CInt(Button4.Tag)
-                Me.Hide()
+                Me.Close()
 
             End If
         End If
