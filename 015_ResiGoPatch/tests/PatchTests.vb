@@ -49,8 +49,13 @@ Public Class PatchTests
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         psi.EnvironmentVariables("LANG") = Kultur
         psi.EnvironmentVariables("LC_ALL") = Kultur
+        ' Mono's file dialog opens on the desktop (Program Files is empty here) and refuses Open
+        ' while that folder is missing, as ~/Desktop is on a server: the made-up root stands as it.
+        psi.EnvironmentVariables("XDG_DESKTOP_DIR") = Wurzel
         Using p As Process = Process.Start(psi)
-            Assert.True(p.WaitForExit(60000), "the patch did not end")
+            Dim Beendet As Boolean = p.WaitForExit(60000)
+            If Not Beendet Then p.Kill()
+            Assert.True(Beendet, "the patch did not end")
         End Using
         Return File.ReadAllLines(Path.Combine(Patch, "Ergebnis.txt"))
     End Function

@@ -1106,7 +1106,8 @@ CREATE TABLE PaypalConfig (
     AccessTokenDate DATETIME,
     Live YESNO DEFAULT No,
     LocationID TEXT(255),
-    MerchantMail TEXT(255)
+    MerchantMail TEXT(255),
+    Server TEXT(255)
 );
 
 CREATE TABLE PaypalCustomer (
