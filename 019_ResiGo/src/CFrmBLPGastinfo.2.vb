@@ -330,7 +330,7 @@ Partial Friend Class CFrmBLPGastinfo
 
     End Sub
 
-    Private Sub ToolStrip1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStrip1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStrip1.MouseHover
         ToolStrip1.Focus()
     End Sub
 
@@ -652,15 +652,15 @@ Partial Friend Class CFrmBLPGastinfo
 
     End Sub
 
-    Private Sub dtpAbreise_CloseUp(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpAbreise_CloseUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpAbreise.CloseUp
         cbKategorie.Focus()
     End Sub
 
-    Private Sub dtpAnreise_CloseUp(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dtpAnreise_CloseUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtpAnreise.CloseUp
         unNaechte.Focus()
     End Sub
 
-    Private Sub CFrmBLPGastinfo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub CFrmBLPGastinfo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Ctrl+Alt+L shows the control view at the mouse position.
         If e.Alt And e.Control And e.KeyCode = Keys.L Then Mu.ViewFormControl(Me, MousePosition.X, MousePosition.Y) : Exit Sub
         ' Escape and F4 do the same as Beenden: release the lock, hide the form and drop the
@@ -694,7 +694,7 @@ Partial Friend Class CFrmBLPGastinfo
 
     End Sub
 
-    Private Sub cbNationGast_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cbNationGast_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbNationGast.SelectedIndexChanged
         ' PlzBearbeitung is True while the postcode lookup sets the nation. This handler then does
         ' not rebuild the state list and overwrite the state just found.
         If Not PlzBearbeitung Then
@@ -705,7 +705,7 @@ Partial Friend Class CFrmBLPGastinfo
         End If
     End Sub
 
-    Private Sub tbPlzGast_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbPlzGast_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbPLZGast.Validating
         'Ort suchen
         PlzBearbeitung = True
         If Plz Is Nothing = False Then

@@ -15,7 +15,7 @@ Partial Friend Class CFrmBLPGastinfo
     ''' Fills postal code, nation and state from the town only when no postal code is entered yet.
     ''' PlzBearbeitung is set around the lookup.
     ''' </summary>
-    Private Sub tbOrtGast_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbOrtGast_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles tbOrtGast.Validating
 
         PlzBearbeitung = True
 
@@ -62,7 +62,7 @@ Partial Friend Class CFrmBLPGastinfo
             End If
         End If
     End Sub
-    Private Sub tbKurznameGast_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbKurznameGast_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbKurznameGast.Validating
 
         Dim Ma As Boolean
         If Not cGs Is Nothing Then
@@ -556,7 +556,7 @@ Partial Friend Class CFrmBLPGastinfo
         im = False
     End Sub
 
-    Private Sub chkOption_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkOption_CheckedChanged(sender As Object, e As EventArgs) Handles chkOption.CheckedChanged
         'Option 
         Dim Chk As CheckBox = CType(sender, CheckBox)
         If Chk.Checked Then
@@ -619,14 +619,14 @@ Partial Friend Class CFrmBLPGastinfo
         End If
     End Function
 
-    Private Sub udOptionsDatum_Validating(Sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub udOptionsDatum_Validating(Sender As Object, e As System.ComponentModel.CancelEventArgs) Handles udOptionsDatum.Validating
         If OptionsDatumFalsch() Then
             udOptionsDatum.Text = ""
         End If
 
     End Sub
 
-    Private Sub unOptionBisTage_Validating(Sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub unOptionBisTage_Validating(Sender As Object, e As System.ComponentModel.CancelEventArgs) Handles unOptionBisTage.Validating
 
         ' Here the day count drives the date. If the result is invalid, both fields are cleared.
         udOptionsDatum.Value = DateAdd(DateInterval.Day, unOptionBisTage.Value * -1, dtpAnreise.Value)

@@ -766,12 +766,15 @@ Partial Friend Class CFrmBLPGastinfo
         Zimmersuche()
     End Sub
 
-    Private Sub CFrmBLPGastinfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub CFrmBLPGastinfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Closing is refused while the checks are running.
         If mPlausibilitaetInArbeit Then
             e.Cancel = True
             Return
         End If
+        ' Mono validates every field on closing (.NET only the active one) and refuses to close when
+        ' one of them fails; the window closes as it does under .NET.
+        e.Cancel = False
 
         ' The record is released before the references are dropped.
         SatzFreigeben()

@@ -29,6 +29,17 @@ Partial Friend Class CFrmBLPGastinfo
     ' Re-entry guards of the toolbar, the plausibility check and the search.
     Private ij, ik, il, im As Boolean
 
+    ''' <summary>Closing (WM_CLOSE): the checks stay quiet while Mono validates every field, as FrmReservKomplex.WndProc.</summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg <> &H10 Then
+            MyBase.WndProc(m)
+            Exit Sub
+        End If
+        Vorbereitung = True
+        MyBase.WndProc(m)
+        Vorbereitung = False
+    End Sub
+
 End Class
 
 Partial Friend Class CFrmBLPGastinfo
@@ -89,17 +100,36 @@ Partial Friend Class CFrmBLPGastinfo
         Mel.Message(59)
     End Sub
 
-    ''' <summary>Cancels the guest's stay (toolbar "storno"), then closes like check-in and check-out do.</summary>
+    ''' <summary>
+    ''' Cancels the guest's stay (toolbar "storno") after message 31, as FrmReservKomplex.Storno does with
+    ''' its answers; done, the window closes like check-in and check-out do.
+    ''' </summary>
     Private Sub Storno()
         If cGs.Checkin Then Exit Sub
-        Dim GId As Integer = cGs.GastID
-        Blog.Reservierung.StornoGast(GId)
-        RaiseEvent KillMarkierung(Me)
-        SatzFreigeben()
-        Me.Visible = False
-        DatenGeaendert()
-        cGs = Nothing
-        Cursor.Current = Cursors.Default
+        Mel.Variablele_1 = cGs.Kurzname
+        If Mel.Message(31) <> 1 Then Exit Sub
+        Select Case cGs.Storno("")
+            Case 0
+                RaiseEvent KillMarkierung(Me)
+                SatzFreigeben()
+                Me.Visible = False
+                DatenGeaendert()
+                cGs = Nothing
+                Cursor.Current = Cursors.Default
+            Case 1 : Mel.Message(32)
+            Case 2 : Mel.Message(112)
+            Case 3 : Mel.Message(206)
+        End Select
+    End Sub
+
+    ''' <summary>The tab "Konten": a double click opens the guest's accounts.</summary>
+    Private Sub TreeView1_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles TreeView1.DoubleClick
+        KontenBearbeiten(cGs.GastID)
+    End Sub
+
+    ''' <summary>"Adresse in Stammdaten speichern".</summary>
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+        GastInStammSpeichern()
     End Sub
 
 End Class

@@ -1542,7 +1542,7 @@ Friend Class ClsBusinesReservierung
         Dim iIstNurRechnungszahlung As Integer
         Dim ogast As ClsGast = New ClsGast(GastID, False)
         Dim timeNow As DateTime = DateTime.Now
-        Dim intEmpID As Integer = Cnf.Users_ID
+        Dim intEmpID As String = Cnf.Users_ID
         Dim bResNrloesch As Boolean = False
 
         Fl.TeststringLen(StornoGrund, 100)
@@ -1853,7 +1853,7 @@ aclverlaesst:
         End If
 
         Dim timeNow As DateTime = DateTime.Now
-        Dim intEmpID As Integer = Cnf.Users_ID
+        Dim intEmpID As String = Cnf.Users_ID
         Fl.TeststringLen(StornoGrund, 100)
 
         'Rechnungsadresse storno'

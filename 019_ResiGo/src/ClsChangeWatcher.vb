@@ -10,7 +10,7 @@ Public Class ClsChangeWatcher
     Private watcher As New FileSystemWatcher
     
     Public Sub New()
-        watcher.Path = gbl_AppPfad
+        watcher.Path = gbl_AppPfad.Replace("\"c, Path.DirectorySeparatorChar) ' Mono watches no path with backslashes (MONO_IOMAP does not reach it).
         watcher.Filter = "NewRes.txt"
         watcher.NotifyFilter = NotifyFilters.LastWrite            
         watcher.EnableRaisingEvents = True

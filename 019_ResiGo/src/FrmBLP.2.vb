@@ -37,7 +37,7 @@ Partial Public Class FrmBLP
     Private mFocusPosY As Integer
     Private grZimTag As Graphics
 
-    Private DQ As ZimmerspiegelDatenQuelle
+    Private DQ As New ZimmerspiegelDatenQuelle
     Private rubbersize As Size
     Private rubberpos_orig As Point
     Private GInfo As GuestInfo

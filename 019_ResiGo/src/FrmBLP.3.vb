@@ -9,11 +9,11 @@ Partial Public Class FrmBLP
     Private mInfozeile As String
 
     Private NavigationenVonDraussen As Boolean
-    Private ToolboxAktiv As ToolBoxArten
-    Private MarierteResNr As String
-    Private cKAT As ClsReservKategorieTest
+    Private ToolboxAktiv As ToolBoxArten = ToolBoxArten.Keine
+    Private MarierteResNr As String = ""
+    Private cKAT As New ClsReservKategorieTest
     Private prf As clsPreisFindung
-    Private MelTxt() As String
+    Private MelTxt(76) As String
 
     ''' <summary>
     ''' Shows the prices of the room's category for von to Bis. Nothing happens while cKAT is

@@ -208,6 +208,7 @@ Partial Public Class FrmBLP
 
 					If Not blResEqu Then
 						If Lz.AufgabenRechte("Reservierung", "Zusammen") Then
+							ErstelleButtons(MelTxt(40), "zusammen", lastpos, MelTxt(58))
 						End If
 					End If
 

@@ -15,6 +15,8 @@ Partial Public Class FrmBLP
         Dim ii As Integer = -1
         Dim present As Boolean
 
+        ' Each call collects anew; IDs left from an earlier marking would count as already there.
+        Gids = Nothing
         For Each mark As MarkierungsMerker In MRahmen
 
             jv = mark.GastID
@@ -668,6 +670,7 @@ Partial Public Class FrmBLP
             Case 7
                 ss = gbl_AppPfad & "Icons\Schwarz\"
         End Select
+        ss = ss.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         Dim img As Image
         ' Image.FromFile throws if a file is missing, and nothing here catches it. The file stays

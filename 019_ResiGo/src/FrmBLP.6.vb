@@ -256,7 +256,7 @@ Partial Public Class FrmBLP
     ''' In the test below, "WindowState = Minimized = False" reads as (WindowState = Minimized) =
     ''' False, which means not minimized. Markings and the toolbox are redrawn only then.
     ''' </summary>
-    Private Sub frmBLP_LocationChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmBLP_LocationChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LocationChanged
 
         Static LocationLock As Boolean
         If LocationLock Then Exit Sub
@@ -444,7 +444,7 @@ Partial Public Class FrmBLP
 
     End Sub
 
-    Private Sub frmBLP_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmBLP_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
         BlinkStop()
     End Sub
 
@@ -467,7 +467,7 @@ Partial Public Class FrmBLP
     ''' Paints the background gradient from the layout colours. The brush is disposed after each
     ''' paint.
     ''' </summary>
-    Private Sub frmBLP_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub frmBLP_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
 
         Me.ForeColor = lay.ForeColorTool

@@ -209,6 +209,7 @@ Partial Public Class FrmBLP
             ' SofortRaus is checked again after drawing. If it is set by then, the form is closed
             ' instead of shown.
             If Not SofortRaus Then
+                Fensterverwaltung(Me, True)
                 Me.Show()
             Else
                 mStartLaeuft = False

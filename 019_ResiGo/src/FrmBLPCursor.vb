@@ -1,7 +1,8 @@
 ''' <summary>
 ''' A marking frame on the room plan: a frameless window over the marked cells of one room row
-''' (a guest's stay or free days). With the keyboard it moves by cells inside its bounds (arrows,
-''' when BewegenErlaubt and not Verankert), grows and shrinks (Shift+Right/Left, up to MaxBreite),
+''' (a guest's stay or free days). Dragged with the mouse or with the arrow keys (when
+''' BewegenErlaubt and not Verankert; Enter or a double click starts the move) it moves by whole
+''' cells inside its bounds, grows and shrinks (Shift+Right/Left, up to MaxBreite),
 ''' and reports to the plan: RahmenNavigation when it runs into the plan's edge, RahmenExpand when
 ''' it grows past it, RahmenStatus (1 start moving, 2 close this guest's frames, 3 take the move,
 ''' -1 close all) and TelefonGast (Ctrl+T).
@@ -32,6 +33,9 @@ Friend Class FrmBLPCursor
     Private mInfoText As String = ""
     Private mMarkierung As Boolean
     Private mBewegen As Boolean
+    Private mZiehen As Boolean
+    Private mZiehStart As Point
+    Private mZiehLage As Point
 
     Public Sub New()
         FormBorderStyle = FormBorderStyle.None
@@ -121,6 +125,8 @@ Friend Class FrmBLPCursor
         mBewegen = True
         Invalidate()
         RaiseEvent RahmenStatus(Me, 1)
+        ' The plan's move toolbox takes the focus; the keys go on moving this frame.
+        Activate()
     End Sub
 
     ''' <summary>Moves by whole cells; at the left or right edge the plan scrolls by a day instead.</summary>
@@ -140,6 +146,31 @@ Friend Class FrmBLPCursor
         ElseIf Zeilen <> 0 Then
             RaiseEvent RahmenNavigation(Me, Nav.Zimmer, Zeilen)
         End If
+    End Sub
+
+    Private Sub FrmBLPCursor_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseDown
+        If e.Button <> MouseButtons.Left Then Return
+        mZiehen = True
+        mZiehStart = MousePosition
+        mZiehLage = Location
+    End Sub
+
+    ''' <summary>A drag moves the frame by whole cells, from where the button went down.</summary>
+    Private Sub FrmBLPCursor_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
+        If Not mZiehen OrElse Schrittbreite < 1 OrElse SchrittHoehe < 1 Then Return
+        Dim Spalten As Integer = CInt(Math.Round((MousePosition.X - mZiehStart.X) / Schrittbreite))
+        Dim Zeilen As Integer = CInt(Math.Round((MousePosition.Y - mZiehStart.Y) / SchrittHoehe))
+        If Spalten = 0 AndAlso Zeilen = 0 Then Return
+        If Not mBewegen Then StarteBewegen()
+        If Not mBewegen Then mZiehen = False : Return
+        Dim x As Integer = mZiehLage.X + Spalten * Schrittbreite
+        Dim y As Integer = mZiehLage.Y + Zeilen * SchrittHoehe
+        If x >= LinkeRandPosition AndAlso x + Width <= RechteRandPosition Then Left = x
+        If y >= ObereRandPosition AndAlso y <= UntereRandPosition Then Top = y
+    End Sub
+
+    Private Sub FrmBLPCursor_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseUp
+        mZiehen = False
     End Sub
 
     ''' <summary>Grows or shrinks by one day; growing past the plan's right edge asks the plan for one more day.</summary>

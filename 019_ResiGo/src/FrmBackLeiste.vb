@@ -19,9 +19,10 @@ Friend Class FrmBackLeiste
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         MyBase.OnLoad(e)
         Text = Mu.TransText("Bereiche")
-        Top = gbl_ApplTop
+        ' Below the main window, where the room plan places itself beside it (FrmBLP.Platzierung).
+        Top = gbl_ApplTop + gbl_ApplHight
         Left = gbl_ApplLeft
-        Height = If(gbl_ApplHight > 0, gbl_ApplHight, gbl_WindowH)
+        Height = If(gbl_Vollbild, Screen.GetWorkingArea(New Point(0, 0)).Height, gbl_WindowH) - gbl_ApplHight
         mLeiste.Controls.Clear()
         For Each me1 As FrmHauptmenu.MenuEintrag In FrmHauptmenu.Eintraege()
             Dim a As Action = me1.Aktion

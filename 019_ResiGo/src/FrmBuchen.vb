@@ -2,10 +2,14 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' The guest account: the guest's accounts (left) with their bookings (right). A charge is posted
-''' with an article, a quantity and a price (ClsBuchung on the selected account), a booking is
-''' cancelled (ClsBuchung.Stornieren), and the account is billed with a payment type
-''' (ClsBill.SaveRechnung, printed with the chosen bill layout). StarteBuchen opens it for a guest;
-''' from check-out (Modal) it waits until the window is closed. KontenLaden reloads it.
+''' with an article, a quantity and a price (ClsBuchung on the selected account), a chosen booking is
+''' changed or cancelled (ClsBuchung.SaveBuchung / Stornieren), the guest's fixed services are posted
+''' in advance (ClsBusinesBuchung.Vorausbuchung), a billed guest gets a new account (KontoNeu), and
+''' the account is billed with a payment type (a card payment first through the card terminal,
+''' FrmCardService; ClsBill.SaveRechnung and OPSchreiben, printed with the chosen bill layout through
+''' ClsPrint), and a billed account is reversed by a credit note (FrmGutschrift). Posting, changing and cancelling follow the rights of the
+''' module "Leistungbuchen". StarteBuchen opens it for a guest; from check-out (Modal) it waits until
+''' the window is closed. KontenLaden reloads it.
 ''' </summary>
 Friend Class FrmBuchen
     Inherits System.Windows.Forms.Form
@@ -15,29 +19,34 @@ Friend Class FrmBuchen
     Private mKonten As ClsKonten
 
     Private ReadOnly lblGast As New Label With {.Dock = DockStyle.Top, .Height = 24, .Font = New Font(SystemFonts.DefaultFont, FontStyle.Bold)}
-    Private WithEvents lvKonten As New ListView With {.Dock = DockStyle.Left, .Width = 260, .View = View.Details, .FullRowSelect = True, .MultiSelect = False, .HideSelection = False}
-    Private WithEvents lvBuchungen As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = False, .HideSelection = False}
-    Private ReadOnly pnlBuchen As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 64}
-    Private ReadOnly tbArtikel As New TextBox With {.Width = 90}
-    Private ReadOnly lblArtikel As New Label With {.Width = 160, .TextAlign = ContentAlignment.MiddleLeft}
-    Private ReadOnly nudAnzahl As New NumericUpDown With {.Width = 50, .Minimum = 1, .Maximum = 999, .Value = 1}
-    Private ReadOnly tbPreis As New TextBox With {.Width = 70}
+    Friend WithEvents lvKonten As New ListView With {.Dock = DockStyle.Left, .Width = 260, .View = View.Details, .FullRowSelect = True, .MultiSelect = False, .HideSelection = False}
+    Friend WithEvents lvBuchungen As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = False, .HideSelection = False}
+    Private ReadOnly pnlBuchen As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 66}
+    Friend WithEvents tbArtikel As New TextBox With {.Width = 90}
+    Private ReadOnly lblArtikel As New Label With {.Width = 150, .TextAlign = ContentAlignment.MiddleLeft}
+    Friend ReadOnly nudAnzahl As New NumericUpDown With {.Width = 50, .Minimum = 1, .Maximum = 999, .Value = 1}
+    Friend ReadOnly tbPreis As New TextBox With {.Width = 70}
     Private WithEvents btnSuche As New Button With {.Width = 28, .Text = "..."}
-    Private WithEvents btnBuchen As New Button With {.AutoSize = True}
-    Private WithEvents btnStorno As New Button With {.AutoSize = True}
-    Private ReadOnly cbZahlart As New ComboBox With {.Width = 130, .DropDownStyle = ComboBoxStyle.DropDownList}
-    Private ReadOnly cbLayout As New ComboBox With {.Width = 130, .DropDownStyle = ComboBoxStyle.DropDownList}
-    Private WithEvents btnRechnung As New Button With {.AutoSize = True}
+    Friend WithEvents btnBuchen As New Button With {.AutoSize = True}
+    Friend WithEvents btnAendern As New Button With {.AutoSize = True}
+    Friend WithEvents btnStorno As New Button With {.AutoSize = True}
+    Friend WithEvents btnVorausbuchung As New Button With {.AutoSize = True}
+    Friend WithEvents btnNeuesKonto As New Button With {.AutoSize = True}
+    Friend ReadOnly cbZahlart As New ComboBox With {.Width = 120, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend ReadOnly cbLayout As New ComboBox With {.Width = 120, .DropDownStyle = ComboBoxStyle.DropDownList}
+    Friend WithEvents btnRechnung As New Button With {.AutoSize = True}
+    Friend WithEvents btnGutschrift As New Button With {.AutoSize = True}
     Private WithEvents btnSchliessen As New Button With {.AutoSize = True}
-    Private mLayouts As ArrayList
+    Private mLayouts As New ArrayList
 
     Public Sub New()
-        pnlBuchen.Controls.AddRange(New Control() {tbArtikel, btnSuche, lblArtikel, nudAnzahl, tbPreis, btnBuchen, btnStorno, cbZahlart, cbLayout, btnRechnung, btnSchliessen})
+        pnlBuchen.Controls.AddRange(New Control() {tbArtikel, btnSuche, lblArtikel, nudAnzahl, tbPreis, btnBuchen, btnAendern, btnStorno,
+                                                   btnVorausbuchung, btnNeuesKonto, cbZahlart, cbLayout, btnRechnung, btnGutschrift, btnSchliessen})
         Controls.Add(lvBuchungen)
         Controls.Add(lvKonten)
         Controls.Add(pnlBuchen)
         Controls.Add(lblGast)
-        ClientSize = New Size(900, 480)
+        ClientSize = New Size(960, 480)
         StartPosition = FormStartPosition.CenterScreen
     End Sub
 
@@ -45,8 +54,12 @@ Friend Class FrmBuchen
         mGastID = GastID
         Text = Mu.TransText("Konto")
         btnBuchen.Text = Mu.TransText("Buchen")
+        btnAendern.Text = Mu.TransText("Ändern")
         btnStorno.Text = Mu.TransText("Storno")
+        btnVorausbuchung.Text = Mu.TransText("Fixleistungen buchen")
+        btnNeuesKonto.Text = Mu.TransText("Neues Konto")
         btnRechnung.Text = Mu.TransText("Rechnung")
+        btnGutschrift.Text = Mu.TransText("Gutschrift")
         btnSchliessen.Text = Mu.TransText("Schließen")
         lvKonten.Columns.Add(Mu.TransText("Konto"), 70)
         lvKonten.Columns.Add(Mu.TransText("Saldo"), 90, HorizontalAlignment.Right)
@@ -61,7 +74,7 @@ Friend Class FrmBuchen
             cbZahlart.Items.Add(z.Bezeichnung)
         Next
         If cbZahlart.Items.Count > 0 Then cbZahlart.SelectedIndex = 0
-        mLayouts = New ClsPrintParm().LoadDocuNamen(drDocumentenTypen.Rechnung)
+        If IO.Directory.Exists(gbl_AppPfad & "Layouts") Then mLayouts = New ClsPrintParm().LoadDocuNamen(drDocumentenTypen.Rechnung)
         For Each d As Dokumente In mLayouts
             cbLayout.Items.Add(d.DisplayName)
         Next
@@ -87,12 +100,15 @@ Friend Class FrmBuchen
         For Each k As ClsKonto In mKonten
             Dim it As New ListViewItem(New String() {k.KontoNr.ToString, FormatCurrency(k.Saldo), k.BillNr}) With {.Tag = k}
             lvKonten.Items.Add(it)
-            If k.KontoNr = Gewaehlt OrElse (Gewaehlt = 0 AndAlso lvKonten.Items.Count = 1) Then it.Selected = True
+            ' Without a choice the first open account is selected, else the first one.
+            If k.KontoNr = Gewaehlt OrElse (Gewaehlt = 0 AndAlso Not k.Berechnet AndAlso lvKonten.SelectedItems.Count = 0) Then it.Selected = True
         Next
+        If lvKonten.SelectedItems.Count = 0 AndAlso lvKonten.Items.Count > 0 Then lvKonten.Items(0).Selected = True
+        btnNeuesKonto.Enabled = Not mKonten.Cast(Of ClsKonto)().Any(Function(k) Not k.Berechnet)
         BuchungenLaden()
     End Sub
 
-    Private Function AktuellesKonto() As Integer
+    Friend Function AktuellesKonto() As Integer
         If lvKonten.SelectedItems.Count = 0 Then Return 0
         Return CType(lvKonten.SelectedItems(0).Tag, ClsKonto).KontoNr
     End Function
@@ -100,14 +116,21 @@ Friend Class FrmBuchen
     Private Sub BuchungenLaden()
         lvBuchungen.Items.Clear()
         Dim KontoNr As Integer = AktuellesKonto()
-        If KontoNr = 0 Then Return
-        For Each b As ClsBuchung In New ClsBuchungen(KontoNr)
-            lvBuchungen.Items.Add(New ListViewItem(New String() {b.Buchdatum.ToShortDateString, b.Anzahl.ToString, b.Bezeichnung,
-                                  FormatCurrency(b.EPreis), FormatCurrency(b.GPreis), If(b.Storniert, "X", "")}) With {.Tag = b.BuchID})
-        Next
-        Dim berechnet As Boolean = CType(lvKonten.SelectedItems(0).Tag, ClsKonto).Berechnet
-        btnBuchen.Enabled = Not berechnet
-        btnStorno.Enabled = Not berechnet
+        Dim berechnet As Boolean = True
+        btnGutschrift.Enabled = False
+        If KontoNr > 0 Then
+            For Each b As ClsBuchung In New ClsBuchungen(KontoNr)
+                lvBuchungen.Items.Add(New ListViewItem(New String() {b.Buchdatum.ToShortDateString, b.Anzahl.ToString, b.Bezeichnung,
+                                      FormatCurrency(b.EPreis), FormatCurrency(b.GPreis), If(b.Storniert, "X", "")}) With {.Tag = b.BuchID})
+            Next
+            Dim k As ClsKonto = CType(lvKonten.SelectedItems(0).Tag, ClsKonto)
+            berechnet = k.Berechnet
+            btnGutschrift.Enabled = k.Berechnet AndAlso Not k.IsGutschrift AndAlso Fl.IsLeerStr(k.GutschriftNr)
+        End If
+        btnBuchen.Enabled = Not berechnet AndAlso Lz.AufgabenRechte("Leistungbuchen", "Buchen")
+        btnAendern.Enabled = Not berechnet AndAlso Lz.AufgabenRechte("Leistungbuchen", "Aendern")
+        btnStorno.Enabled = Not berechnet AndAlso Lz.AufgabenRechte("Leistungbuchen", "Storno")
+        btnVorausbuchung.Enabled = btnBuchen.Enabled
         btnRechnung.Enabled = Not berechnet
     End Sub
 
@@ -115,9 +138,18 @@ Friend Class FrmBuchen
         If lvKonten.SelectedItems.Count > 0 Then BuchungenLaden()
     End Sub
 
+    ''' <summary>A chosen booking fills the article, quantity and price fields, so that it can be changed.</summary>
+    Private Sub lvBuchungen_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvBuchungen.SelectedIndexChanged
+        If lvBuchungen.SelectedItems.Count = 0 Then Return
+        Dim b As New ClsBuchung(CInt(lvBuchungen.SelectedItems(0).Tag))
+        tbArtikel.Text = b.Artikel
+        lblArtikel.Text = b.Bezeichnung
+        nudAnzahl.Value = Math.Max(nudAnzahl.Minimum, Math.Min(nudAnzahl.Maximum, CDec(b.Anzahl)))
+        tbPreis.Text = b.EPreis.ToString("0.00")
+    End Sub
+
     Private Sub btnSuche_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSuche.Click
         Dim f As New FrmLeistungSuche
-        f.Leistung = tbArtikel.Text
         Dim art As String = f.StartLeistungSuche(False)
         f.Close()
         If art <> "" Then
@@ -126,32 +158,41 @@ Friend Class FrmBuchen
         End If
     End Sub
 
+    Private Sub tbArtikel_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles tbArtikel.Validated
+        If Not Fl.IsLeerStr(tbArtikel.Text) Then ArtikelAnzeigen()
+    End Sub
+
     Private Sub ArtikelAnzeigen()
         Dim a As New clsArticle(tbArtikel.Text)
         lblArtikel.Text = a.Bezeichnung
         tbPreis.Text = a.BasisPreis.ToString("0.00")
     End Sub
 
+    ''' <summary>The price field, or the article's base price when it holds no number.</summary>
+    Private Function Preis(ByVal a As clsArticle) As Decimal
+        Dim p As Decimal
+        If Decimal.TryParse(tbPreis.Text, p) Then Return p
+        Return a.BasisPreis
+    End Function
+
     Private Sub btnBuchen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBuchen.Click
         Dim KontoNr As Integer = AktuellesKonto()
         If KontoNr = 0 OrElse Fl.IsLeerStr(tbArtikel.Text) Then Return
         Dim a As New clsArticle(tbArtikel.Text)
-        If Fl.IsLeerStr(a.Bezeichnung) Then
+        If Not a.ArtikelGeladen Then
             Mel.Message(Mu.TransText("Artikel nicht vorhanden"))
             Return
         End If
-        Dim Preis As Decimal
-        If Not Decimal.TryParse(tbPreis.Text, Preis) Then Preis = a.BasisPreis
         Dim b As New ClsBuchung
         With b
             .GastID = mGastID
             .KontoNr = KontoNr
-            .Anzahl = CSng(nudAnzahl.Value)
             .Artikel = a.Artikel
             .Bezeichnung = a.Bezeichnung
-            .EPreis = Preis
             .BasisPreis = a.BasisPreis
-            .GPreis = Fl.CommercialRound(Preis * nudAnzahl.Value, 2)
+            .Anzahl = CSng(nudAnzahl.Value)
+            .EPreis = Preis(a)
+            .AbweichenderPreis = (.EPreis <> a.BasisPreis)
             .Zimmer = mGast.AktuellesZimmer
             .BelegDatum = Cnf.Arbeitsdatum
             .Buchdatum = Cnf.Arbeitsdatum
@@ -162,11 +203,28 @@ Friend Class FrmBuchen
             .HauptgruppenArt = a.HauptgruppenBereich
             .MwStKey = a.MwStSchluessel
             .MwStKeyZusatz = a.MwStSchluesselZusatz
+            .Zusatztext = a.RechnungZusatztext
             .Pauschale = a.Pauschale
             .SaveBuchung()
         End With
-        Fl.SchreibArbeitsProtokoll(Mu.TransText("Buchung") & " " & a.Bezeichnung, mGastID, "", KontoNr)
-        tbArtikel.Text = "" : lblArtikel.Text = "" : tbPreis.Text = "" : nudAnzahl.Value = 1
+        Fl.SchreibArbeitsProtokoll(Mu.TransText("Artikel /Leistung gebucht:") & " " & a.Bezeichnung & " " & b.Anzahl.ToString & " X " & Format(b.EPreis, "f"), mGastID, "", KontoNr)
+        Call New clsTSE_SignaturDE(KontoNr).CheckSendTSEData(Nothing)
+        FelderLeeren()
+        KontenLaden()
+    End Sub
+
+    ''' <summary>The chosen booking takes the quantity and price of the fields.</summary>
+    Private Sub btnAendern_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAendern.Click
+        If lvBuchungen.SelectedItems.Count = 0 Then Return
+        Dim b As New ClsBuchung(CInt(lvBuchungen.SelectedItems(0).Tag))
+        If b.Storniert Then Return
+        b.Anzahl = CSng(nudAnzahl.Value)
+        b.EPreis = Preis(New clsArticle(b.Artikel))
+        b.AbweichenderPreis = (b.EPreis <> b.BasisPreis)
+        b.SaveBuchung()
+        Fl.SchreibArbeitsProtokoll(Mu.TransText("Artikel /Leistung geändert:") & " " & b.Bezeichnung & " " & b.Anzahl.ToString & " X " & Format(b.EPreis, "f"), mGastID, "", b.KontoNr)
+        Call New clsTSE_SignaturDE(b.KontoNr).CheckSendTSEData(Nothing)
+        FelderLeeren()
         KontenLaden()
     End Sub
 
@@ -175,13 +233,35 @@ Friend Class FrmBuchen
         Dim b As New ClsBuchung(CInt(lvBuchungen.SelectedItems(0).Tag))
         If b.Storniert Then Return
         b.Stornieren()
-        Blog.Buchung.SaldoEintragen(mGastID, b.KontoNr)
+        FelderLeeren()
         KontenLaden()
     End Sub
 
+    Private Sub btnVorausbuchung_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnVorausbuchung.Click
+        If Blog.Buchung.Vorausbuchung(mGastID, AktuellesKonto()) Then KontenLaden()
+    End Sub
+
+    ''' <summary>Once every account is billed, further charges go to a new one.</summary>
+    Private Sub btnNeuesKonto_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNeuesKonto.Click
+        Dim KontoNr As Integer = Blog.Buchung.KontoNeu(mGastID)
+        If KontoNr = 0 Then Return
+        KontenLaden()
+        For Each it As ListViewItem In lvKonten.Items
+            it.Selected = (CType(it.Tag, ClsKonto).KontoNr = KontoNr)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Bills the account with the chosen payment type for the whole amount, writes its open item
+    ''' and prints it with the chosen layout. A bill dated in a closed cash book period is refused.
+    ''' </summary>
     Private Sub btnRechnung_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRechnung.Click
         Dim KontoNr As Integer = AktuellesKonto()
         If KontoNr = 0 OrElse cbZahlart.SelectedIndex < 0 Then Return
+        If Blog.Buchung.IsPeriodeFuerRechnungAbgeschlossen(Cnf.Arbeitsdatum) Then
+            Mel.Message(Mu.TransText("Die Kassenbuchperiode ist abgeschlossen."))
+            Return
+        End If
         Dim Rechnung As New ClsBill(KontoNr)
         Dim z As clsZahlart = Bbl_Stm.Zahlart(cbZahlart.SelectedIndex)
         Dim zi As ClsBillZahlartItem = Rechnung.ZahlartItems.AddNew()
@@ -189,12 +269,28 @@ Friend Class FrmBuchen
         zi.ZahlWegText = z.Bezeichnung
         zi.ZahlWegGruppe = z.Zahlartgruppe
         zi.ZahlWegBetrag = Rechnung.Zahlbetrag
+        ' A card payment is taken on the terminal first; no bill when it refuses.
+        If z.Zahlartgruppe = ZahlArten.Kreditkarte AndAlso Not New FrmCardService().StarteCardService(Rechnung.Zahlbetrag) Then Return
         Rechnung.SaveRechnung(False)
+        Rechnung.OPSchreiben()
+        Fl.SchreibArbeitsProtokoll(Mu.TransText("Rechnung") & " " & Rechnung.BillNr, mGastID, "", KontoNr)
         If cbLayout.SelectedIndex >= 0 Then
             Rechnung.PrintBill(CType(mLayouts(cbLayout.SelectedIndex), Dokumente).FullName, False)
         End If
         KontenNeuLaden()
         KontenLaden()
+    End Sub
+
+    ''' <summary>The billed account's bill is reversed by a credit note on a new account.</summary>
+    Private Sub btnGutschrift_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGutschrift.Click
+        Dim f As New FrmGutschrift
+        f.StarteGutschrift(AktuellesKonto())
+        f.Close()
+        KontenLaden()
+    End Sub
+
+    Private Sub FelderLeeren()
+        tbArtikel.Text = "" : lblArtikel.Text = "" : tbPreis.Text = "" : nudAnzahl.Value = 1
     End Sub
 
     Private Sub btnSchliessen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSchliessen.Click

@@ -4,7 +4,7 @@ Partial Class FrmErststart
 #Region "Methoden"
 
 
-    Private Sub tbOrt_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbOrt_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbOrt.Validating
         Dim r As Boolean
 
         ' The flag stops the combo SelectedIndexChanged handlers from reacting while this lookup
@@ -44,7 +44,7 @@ Partial Class FrmErststart
     End Sub
 
 
-    Private Sub tbPlz_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbPlz_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbPlz.Validating
         Dim r As Boolean
         PlzBearbeiten = True
         If Not Plz Is Nothing Then
@@ -357,7 +357,7 @@ Partial Class FrmErststart
 
     End Function
 
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         If Vorbereitung Then Return
 
         mAktivRegisterIndex = TabControl1.SelectedIndex
@@ -488,12 +488,12 @@ Partial Class FrmErststart
     End Function
 
 
-    Private Sub btmAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btmAbbruch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmAbbruch.Click
         OK = False
         Hide()
     End Sub
 
-    Private Sub btmFertig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btmFertig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmFertig.Click
         Dim S As Boolean = True
         Dim i As Integer
         ' With no rooms or only one room, the user must confirm. Any answer other than 1 keeps the
@@ -512,7 +512,7 @@ Partial Class FrmErststart
 
     End Sub
 
-    Private Sub btnZurueck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnZurueck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZurueck.Click
         ' Clamped to the tab range. Setting SelectedIndex raises the tab handler, which updates
         ' the buttons.
         mAktivRegisterIndex -= 1
@@ -520,17 +520,17 @@ Partial Class FrmErststart
         TabControl1.SelectedIndex = mAktivRegisterIndex
     End Sub
 
-    Private Sub btmWeiter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btmWeiter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmWeiter.Click
         mAktivRegisterIndex += 1
         If mAktivRegisterIndex > (TabControl1.TabCount - 1) Then mAktivRegisterIndex = TabControl1.TabCount - 1
         TabControl1.SelectedIndex = mAktivRegisterIndex
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ZimmerTabelleFuellen()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         FelderLeer()
         ZeileInAenderung = False
     End Sub
@@ -652,7 +652,7 @@ Partial Class FrmErststart
     ''' <param name="sender">wird weitergegeben</param>
     ''' <param name="e">wird weitergegeben</param>
     ''' <remarks>löscht anschliessend die Zeile aus der Zimmertabelle</remarks>
-    Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
         Dim Merker As Integer
         Dim dr As DataRow
 
@@ -698,7 +698,7 @@ Partial Class FrmErststart
         tbZimmer.Focus()
     End Sub
 
-    Private Sub tbZimmer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub tbZimmer_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbZimmer.KeyPress
         ' Lets only digits and backspace through. Text that is pasted does not raise KeyPress, so
         ' the IsNumeric check is still needed when saving.
         If CStr(e.KeyChar) <> vbBack AndAlso (CStr(e.KeyChar) < "0" Or CStr(e.KeyChar) > "9") Then
@@ -707,7 +707,7 @@ Partial Class FrmErststart
     End Sub
 
 
-    Private Sub tbTelefon_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub tbTelefon_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbTelefon.KeyPress
         If CStr(e.KeyChar) <> vbBack AndAlso (CStr(e.KeyChar) < "0" Or CStr(e.KeyChar) > "9") Then
             e.Handled = True
         End If

@@ -10,7 +10,7 @@ Partial Class FrmErststart
     ''' is reset to 1 and focus moves to that name box, so an unused row never blocks leaving the
     ''' field. If a name is given, the error is shown and the focus stays.
     ''' </summary>
-    Private Sub unBett1_Validating(ByVal Sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub unBett1_Validating(ByVal Sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles unBett1.Validating, unBett2.Validating, unBett3.Validating, unBett4.Validating, unBett5.Validating, unBett6.Validating, unBett7.Validating
         Dim nm As UniNum.UniNum = Sender
         Select Case nm.Name
             Case "unBett1"
@@ -104,7 +104,7 @@ Partial Class FrmErststart
     ''' Duplicate check for a category name, ignoring case through ToUpper: "Suite" and "SUITE"
     ''' count as the same. An empty box clears its error and never cancels.
     ''' </summary>
-    Private Sub tbKat1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbKat1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbKat1.Validating, tbKat2.Validating, tbKat3.Validating, tbKat4.Validating, tbKat5.Validating, tbKat6.Validating, tbKat7.Validating
         Dim dubl As Boolean = False
         Dim tb As TextBox = sender
         ErrorProvider1.SetError(tb, "")
@@ -145,7 +145,7 @@ Partial Class FrmErststart
     ''' Copies the bed count of the category whose name equals the chosen entry. The first matching
     ''' case wins. If no name matches, unBetten keeps its old value.
     ''' </summary>
-    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
         Dim MStr As String = ComboBox1.Text
         Select Case MStr
             Case tbKat1.Text
@@ -230,7 +230,7 @@ Partial Class FrmErststart
     ''' <summary>
     ''' Drops the reference to the postcode form when this window closes.
     ''' </summary>
-    Private Sub FrmErststart_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub FrmErststart_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If Not Plz Is Nothing Then
             Plz = Nothing
         End If
@@ -271,7 +271,7 @@ Partial Class FrmErststart
         End If
     End Sub
 
-    Private Sub Zusatz5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Zusatz5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Zusatz5.CheckedChanged
         If Zusatz5.Checked Then
             lblZusatz5.Text = Mu.TransText("Ja")
         Else
@@ -279,7 +279,7 @@ Partial Class FrmErststart
         End If
     End Sub
 
-    Private Sub FrmErststart_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmErststart_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Only Ctrl+Alt+L is acted on, at the current mouse position. Other keys pass through
         ' unchanged.
         If e.Alt And e.Control Then
@@ -330,7 +330,7 @@ Partial Class FrmErststart
     ''' Only the button that becomes checked writes mNetto. The other button also raises
     ''' CheckedChanged when it is unchecked, and it must not overwrite the value.
     ''' </summary>
-    Private Sub rbBrutto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rbBrutto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbBrutto.CheckedChanged
         If rbBrutto.Checked Then
             mNetto = False
         End If
@@ -340,7 +340,7 @@ Partial Class FrmErststart
     ''' RadioButton1 checked means net prices (mNetto = True); rbBrutto checked sets it back to
     ''' False.
     ''' </summary>
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         If RadioButton1.Checked Then
             mNetto = True
         End If

@@ -8,10 +8,10 @@ Imports System.Data.OleDb
 Friend Class FrmGastSuche
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly tbSuche As New TextBox With {.Location = New Point(12, 12), .Width = 300}
-    Private WithEvents btnSuchen As New Button With {.Location = New Point(318, 10), .Width = 90}
-    Private WithEvents lvGaeste As New ListView With {.Location = New Point(12, 42), .Size = New Size(560, 260), .View = View.Details, .FullRowSelect = True, .MultiSelect = False}
-    Private ReadOnly btnOK As New Button With {.Location = New Point(416, 310), .Size = New Size(75, 25), .DialogResult = DialogResult.OK}
+    Friend ReadOnly tbSuche As New TextBox With {.Location = New Point(12, 12), .Width = 300}
+    Friend WithEvents btnSuchen As New Button With {.Location = New Point(318, 10), .Width = 90}
+    Friend WithEvents lvGaeste As New ListView With {.Location = New Point(12, 42), .Size = New Size(560, 260), .View = View.Details, .FullRowSelect = True, .MultiSelect = False}
+    Friend ReadOnly btnOK As New Button With {.Location = New Point(416, 310), .Size = New Size(75, 25), .DialogResult = DialogResult.OK}
     Private ReadOnly btnAbbruch As New Button With {.Location = New Point(497, 310), .Size = New Size(75, 25), .DialogResult = DialogResult.Cancel}
     Private mNurAktive As Boolean
 

@@ -18,8 +18,26 @@ Friend Class FrmMessage
     Private mReturnButton As Integer = 0
 
     Friend Property Verlauf As CMessage.Verlauf = CMessage.Verlauf.NurFarbe1
-    Friend Property Color1 As Color = SystemColors.Control
-    Friend Property Color2 As Color = SystemColors.Control
+    Private mColor1 As Color = SystemColors.Control
+    Private mColor2 As Color = SystemColors.Control
+
+    ''' <summary>CMessage hands over Color.Empty when no colour was set (a message by text): the window keeps its own.</summary>
+    Friend Property Color1 As Color
+        Get
+            Return mColor1
+        End Get
+        Set(ByVal value As Color)
+            If Not value.IsEmpty Then mColor1 = value
+        End Set
+    End Property
+    Friend Property Color2 As Color
+        Get
+            Return mColor2
+        End Get
+        Set(ByVal value As Color)
+            If Not value.IsEmpty Then mColor2 = value
+        End Set
+    End Property
 
     Friend ReadOnly Property ReturnButton() As Integer
         Get

@@ -62,6 +62,9 @@ Friend Class FrmOutLook
         chkSofort.Text = Mu.TransText("Sofort senden")
         chkSmtp.Text = Mu.TransText("Über SMTP senden")
         chkSmtp.Checked = Not Fl.IsLeerStr(Cnf.SmtpServer)
+        ' The company's introduction and closing (FrmStmCompany): a text block or a text of its own.
+        tbEinleitung.Text = If(Cnf.BlockStart, New clsTextblock(Cnf.BlockStartName).TextBlock, Cnf.StartText)
+        tbSchluss.Text = If(Cnf.BlockEnd, New clsTextblock(Cnf.BlockEndName).TextBlock, Cnf.EndText)
         btnSenden.Text = Mu.TransText("Senden")
         btnAbbruch.Text = Mu.TransText("Abbruch")
         Return ShowDialog() = DialogResult.OK

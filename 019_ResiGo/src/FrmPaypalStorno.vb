@@ -28,8 +28,8 @@ Friend Class FrmPaypalStorno
         Text = "PayPal"
         lblText.Text = Mu.TransText("PayPal Rückzahlung") & " " & BillNr
         Dim KontoNr As Integer = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT KontoNr FROM Bills WHERE BillNr={$};", Cnf.CID & BillNr))
-        Dim ID As Integer = Con.ExecuteQKey(Fl.ImplantSQL("INSERT INTO PayPalList (KontoNr, TabID, Typ, Erledigt, Error, OK) VALUES ({#},{$},{#},{!},{!},{!});",
-                                                          KontoNr, PayPalID, 2, False, False, True))
+        Dim ID As Integer = Con.ExecuteQKey(Fl.ImplantSQL("INSERT INTO PayPalList (KontoNr, TabID, Typ, SaveDate, Erledigt, Error, OK) VALUES ({#},{$},{#},{§},{!},{!},{!});",
+                                                          KontoNr, PayPalID, 2, Now, False, False, True))
         Show()
         Refresh()
         Dim Ende As Date = Now.AddSeconds(WarteSekunden)

@@ -167,12 +167,15 @@ Partial Friend Class FrmReservKomplex
 
     End Sub
 
-    Private Sub FrmReservierung_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub FrmReservierung_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Closing is refused while the plausibility check is running.
         If mPlausiInArbeit Then
             e.Cancel = True
             Exit Sub
         End If
+        ' Mono validates every field on closing (.NET only the active one) and refuses to close when
+        ' one of them fails; the window closes as it does under .NET.
+        e.Cancel = False
 
         ' hc stops the cleanup from running twice if closing is triggered again while it is in
         ' progress.
@@ -672,6 +675,9 @@ Partial Friend Class FrmReservKomplex
                         FuelleListView()
                         cGS = cRS.Guests.AddNew
                         lblStatusText.Text = Texte(7) & " " & cRS.ReservierungsNr & " " & Texte(9)
+                        ' With its last guest the reservation is cancelled too (StornoGast): the form starts a new
+                        ' one, as after cancelling the reservation, so that no guest is added to a cancelled one.
+                        If cRS.Guests.Count = 1 Then NeueReservierung()
                         Cursor.Current = System.Windows.Forms.Cursors.Default
                     ElseIf erg = 2 Then
                         Mel.Message(112)
@@ -704,7 +710,7 @@ Partial Friend Class FrmReservKomplex
         hg = False
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _2CheckBox1.CheckedChanged
         If _2CheckBox1.Checked Then
             _2cbPreisliste.Visible = True
         Else
@@ -718,7 +724,7 @@ Partial Friend Class FrmReservKomplex
         If Not mPlausiInArbeit Then Plausibilitaet()
     End Sub
 
-    Private Sub cbPreisliste_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbPreisliste_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _2cbPreisliste.SelectedIndexChanged
         ' Ignored while fields are being filled in by code.
         If Vorbereitung Then Exit Sub
         ptest.Preisliste = True
@@ -726,7 +732,7 @@ Partial Friend Class FrmReservKomplex
         If Not mPlausiInArbeit Then Plausibilitaet()
     End Sub
 
-    Private Sub cbKategorie_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbKategorie_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbKategorie.SelectedIndexChanged
         If Vorbereitung Then Exit Sub
         ' The error is cleared as soon as either a category or a room number is present, matching
         ' the rule checked on save.
@@ -758,7 +764,7 @@ Partial Friend Class FrmReservKomplex
     ''' Ctrl+Alt+L shows control information at the mouse position. Escape and F4 release the record
     ''' before closing.
     ''' </summary>
-    Private Sub FrmReservierung_KeyDown(ByVal sender As Object, e As KeyEventArgs)
+    Private Sub FrmReservierung_KeyDown(ByVal sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If hi Then Exit Sub
         hi = True
         If e.Alt And e.Control And e.KeyCode = Keys.L Then

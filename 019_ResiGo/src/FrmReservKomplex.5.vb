@@ -8,7 +8,7 @@ Partial Friend Class FrmReservKomplex
     'Zahlen
     Private WithEvents unOptionBisTageX As clsInputNum
 
-    Private Sub cbNationGast_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbNationGast_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbNationGast.SelectedIndexChanged
         If Not PlzBearbeitung Then
             Plz.SetComboBundesland(cbNationGast.Text, cbLandGast)
             lblNationKurz.Text = Plz.NationKurz
@@ -18,7 +18,7 @@ Partial Friend Class FrmReservKomplex
     End Sub
 
     'Kundeninformation holen
-    Private Sub tbPlzGast_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub tbPlzGast_Validating(sender As Object, e As CancelEventArgs) Handles tbPLZGast.Validating
         ' Setting the combo texts below can raise their change handlers; this flag keeps them from
         ' reloading state lists or short labels while the lookup writes the fields. It must be
         ' reset at the end.
@@ -50,7 +50,7 @@ Partial Friend Class FrmReservKomplex
         PlzBearbeitung = False
     End Sub
 
-    Private Sub tbOrtGast_Validating(sender As Object, e As CancelEventArgs)
+    Private Sub tbOrtGast_Validating(sender As Object, e As CancelEventArgs) Handles tbOrtGast.Validating
         PlzBearbeitung = True
         If Plz IsNot Nothing Then
             ' The town lookup runs only when the postal code is empty; otherwise the postal-code
@@ -91,7 +91,7 @@ Partial Friend Class FrmReservKomplex
     End Sub
 
     ' 'Optionsgedöns
-    Private Sub chkOption_CheckedChanged(M_sender As Object, M_e As EventArgs)
+    Private Sub chkOption_CheckedChanged(M_sender As Object, M_e As EventArgs) Handles chkOption.CheckedChanged
         ' The sender must be a CheckBox, or DirectCast throws.
         If (DirectCast(M_sender, CheckBox)).Checked Then
             ' Zero days would put the option date on the arrival day, which OptionsDatumFalsch
@@ -276,7 +276,7 @@ Partial Friend Class FrmReservKomplex
         End If
     End Sub
 
-    Private Sub tbKurznameGast_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub tbKurznameGast_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbKurznameGast.Validating
 
         If Not cGS Is Nothing Then
             tbKurznameFirma.Text = tbKurznameFirma.Text.Trim

@@ -310,7 +310,7 @@ Partial Class FrmReservKomplex
     End Sub
 #End Region
 #Region "Rabatt Gast/Firma"
-    Private Sub unRabattFirma_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub unRabattFirma_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles unRabattFirma.TextChanged
         Static IsRabattFlag As Boolean
         ' The Static flag stops re-entry, because setting Value below raises TextChanged again;
         ' Vorbereitung skips the handler while the form is being loaded.
@@ -332,7 +332,7 @@ Partial Class FrmReservKomplex
             IsRabattFlag = False
         End If
     End Sub
-    Private Sub unRabattGast_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub unRabattGast_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles unRabattGast.TextChanged
         Static IsGastFlag As Boolean
         ' Same re-entry guard as the company handler; RabattText and Plausibilitaet run only for
         ' changes made outside loading.
@@ -444,7 +444,7 @@ Partial Class FrmReservKomplex
         End If
     End Sub
 
-    Private Sub FrmReservKomplex_Shown(sender As System.Object, e As System.EventArgs)
+    Private Sub FrmReservKomplex_Shown(sender As System.Object, e As System.EventArgs) Handles Me.Shown
         ' Focus is set only when the field is visible, since an invisible control cannot take it.
         If tbName1Gast.Visible Then
             tbName1Gast.Focus()

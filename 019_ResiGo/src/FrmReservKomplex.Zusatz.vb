@@ -2,8 +2,10 @@ Partial Friend Class FrmReservKomplex
 
     ''' <summary>As the designer makes it, then the helpers Initialisieren and the checks use, and Initialisieren itself.</summary>
     Public Sub New()
-        InitializeComponent()
+        ' The handlers joined to the controls stay quiet while the designer sets their values.
+        Vorbereitung = True
         ReDim Texte(25)
+        InitializeComponent()
         Plz = New FrmPlzOrt
         BrAnr = New ClsBriefAnrede
         cZT = New ClsReservZimmerTest
@@ -14,6 +16,21 @@ Partial Friend Class FrmReservKomplex
 
     ' Re-entry guards of the handlers (closing, searches, plausibility check, room search ...).
     Private hc, hd, he, hf, hg, hi As Boolean
+
+    ''' <summary>
+    ''' Closing the window (WM_CLOSE): Mono validates every field then (.NET only the active one), so
+    ''' the checks stay quiet as while the form is filled, and ask no questions about a booking that is
+    ''' left.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg <> &H10 Then
+            MyBase.WndProc(m)
+            Exit Sub
+        End If
+        Vorbereitung = True
+        MyBase.WndProc(m)
+        Vorbereitung = False
+    End Sub
 
     ''' <summary>The toolbar (ToolStripInit): each button's Tag names its job.</summary>
     Private Sub ToolStripButton_Click(ByVal sender As Object, ByVal e As EventArgs)
@@ -27,17 +44,28 @@ Partial Friend Class FrmReservKomplex
             Case "ol" : OutLook()
             Case "mschein" : Meldeschein()
             Case "instamm"
-                ' The guest's address goes into the customer master data under its short name.
-                If Not IsNothing(cGS) AndAlso Not Fl.IsLeerStr(tbKurznameGast.Text) Then
+                ' The guest's address goes into the customer master data, as CFrmBLPGastinfo.GastInStammSpeichern does.
+                If Not IsNothing(cGS) AndAlso (tbName1Gast.Text.Trim.Length > 0 Or tbKurznameGast.Text.Trim.Length > 0) Then
                     TransGastInKlasse(True)
                     cGS.SaveKunden(tbKurznameGast.Text)
                     tbKurznameGast.Text = cGS.Kurzname
+                    lblKurznameGastInfo.ForeColor = Color.Green
+                    lblKurznameGastInfo.Text = Texte(0)
                 End If
             Case "zumkonto"
-                ' The guest's account, once the guest is saved.
-                If Not IsNothing(cGS) AndAlso cGS.GastID > 0 Then
+                ' Saves the reservation, then the guest's account in its place (as CFrmBLPGastinfo.KontenBearbeiten).
+                ' A new guest is the last one saved, with the highest GastID.
+                Dim GId As Integer = If(IsNothing(cGS), 0, cGS.GastID)
+                If GId = 0 AndAlso SpeichernReservierung() Then
+                    For Each g As ClsGast In cRS.Guests
+                        GId = Math.Max(GId, g.GastID)
+                    Next
+                End If
+                If GId > 0 Then
+                    SatzFreigeben()
+                    Close()
                     Dim f As New FrmBuchen
-                    f.StarteBuchen(cGS.GastID, False)
+                    f.StarteBuchen(GId, False)
                 End If
             Case "ende" : Close()
         End Select
@@ -49,9 +77,66 @@ Partial Friend Class FrmReservKomplex
         Mel.Message(59)
     End Sub
 
-    ''' <summary>A number field left with a value it does not take: marked at the field.</summary>
+    ''' <summary>A number outside its field's range (clsInputNum.EndTest empties the field): said as TextError says a wrong format.</summary>
     Private Sub TextValueError(ByVal ErrTextBox As System.Windows.Forms.TextBox)
-        ErrorProvider1.SetError(ErrTextBox, Texte(2))
+        Mel.Message(Mu.TransText("Der Wert liegt außerhalb des erlaubten Bereichs."))
+    End Sub
+
+    ''' <summary>A line of the reservation's guest list: that guest is loaded for editing (cancelling, printing ...).</summary>
+    Private Sub LvReszeile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LvReszeile.Click
+        If IsNothing(cRS) OrElse LvReszeile.SelectedItems.Count = 0 Then Exit Sub
+        Dim GastID As Integer = CInt(LvReszeile.SelectedItems(0).SubItems(10).Text)
+        Vorbereitung = True
+        cGS = cRS.Guests.GetGast(GastID)
+        LadeGastdatenAusKlasse()
+        Vorbereitung = False
+    End Sub
+
+    ''' <summary>
+    ''' Room or category reservation: the room number (Texte(15)), or the number of rooms of the
+    ''' category (the designer's "Anzahl Zimmer"), in the same place.
+    ''' </summary>
+    Private Sub rbZimRes_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rbZimRes.CheckedChanged
+        tbZimmerNr.Visible = rbZimRes.Checked
+        unAnzZimmer.Visible = Not rbZimRes.Checked
+        lblZimmerNr.Text = If(rbZimRes.Checked, Texte(15), Mu.TransText("Anzahl Zimmer"))
+    End Sub
+
+    ''' <summary>The booker's state: its short form, as cbLandGast_SelectedIndexChanged does for the guest.</summary>
+    Private Sub cbLandFirma_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbLandFirma.SelectedIndexChanged
+        If Not PlzBearbeitung Then lblLandKurzFirma.Text = Plz.GetBundeslandKurz(cbLandFirma.Text)
+    End Sub
+
+    ''' <summary>The guest or the booker page: the focus goes to its name.</summary>
+    Private Sub tcGastFirma_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tcGastFirma.SelectedIndexChanged
+        If tcGastFirma.SelectedTab Is tpg Then tbName1Gast.Focus()
+        If tcGastFirma.SelectedTab Is tpf Then tbName1Firma.Focus()
+    End Sub
+
+    ''' <summary>A deposit asked for takes the house's percentage and days before arrival (Cnf) where none is entered yet.</summary>
+    Private Sub chkDeposit_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkDeposit.CheckedChanged
+        If Vorbereitung OrElse Not chkDeposit.Checked Then Exit Sub
+        If unDepositProzentX.Value = 0 Then unDepositProzentX.Value = Cnf.DepositProzent
+        If udDepositDatumX.Value <= MinDatum Then udDepositDatumX.Value = DateAdd(DateInterval.Day, -Cnf.DepositVorAnreise, dtpAnreise.Value)
+        BerechneDepositBetrag()
+    End Sub
+
+    Private Sub chkDepositProzentBerechnen_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkDepositProzentBerechnen.CheckedChanged
+        If Not Vorbereitung Then BerechneDepositBetrag()
+    End Sub
+
+    Private Sub unDepositProzent_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles unDepositProzent.Validating
+        BerechneDepositBetrag()
+    End Sub
+
+    ''' <summary>A resubmission date before the working date is refused, as an option date is (udOptionsDatum_Validating).</summary>
+    Private Sub udWiederVorlage_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles udWiederVorlage.Validating
+        If udWiederVorlageX.Value > MinDatum AndAlso udWiederVorlageX.Value < Cnf.Arbeitsdatum Then
+            ErrorProvider1.SetError(udWiederVorlage, Texte(10))
+            udWiederVorlage.Text = ""
+        Else
+            ErrorProvider1.SetError(udWiederVorlage, "")
+        End If
     End Sub
 
     ''' <summary>A double click on a short name, daily service or room field opens its search (Suchen works on the focused field).</summary>
@@ -122,7 +207,7 @@ Partial Friend Class FrmReservKomplex
                     lblKurznameGastInfo.Text = Texte(0)
                 Else
                     lblKurznameGastInfo.ForeColor = Color.Red
-                    lblKurznameGastInfo.Text = Texte(1)
+                    lblKurznameGastInfo.Text = Texte(2)
                 End If
 
                 ' The customer's own price list overrides the booking's and ticks _2CheckBox1. An
@@ -252,7 +337,6 @@ Partial Friend Class FrmReservKomplex
                 cbVermittler.Text = .Vermittler
             End With
             Call SetzeWochentagname()
-            Me.Text = Texte(6) & " " & tbKurznameGast.Text & " " & Texte(7)
 
         End If
 
@@ -317,6 +401,8 @@ Partial Friend Class FrmReservKomplex
             .LandKurz = lblLandKurz.Text
 
             If Not NurAdresse Then
+                ' The guest belongs to the reservation in the mask (saved before its guests).
+                .ReservierungsNr = cRS.ReservierungsNr
                 ' Neu ab 19.01.2015
                 .OptionGesetzt = chkOption.Checked
                 .OptionsDatum = udOptionsDatumX.Value
@@ -489,15 +575,15 @@ Partial Friend Class FrmReservKomplex
                 unRabattFirma.Value = .Rabatt
                 tbSteuerNrFirma.Text = .SteuerNr
                 tbSteuerIDFirma.Text = .UmsatzSteuerID
-                lblNationKurz.Text = .NationKurz
-                lblLandKurz.Text = .LandKurz
+                lblNationKurzFirma.Text = .NationKurz
+                lblLandKurzFirma.Text = .LandKurz
 
                 If .IstKundeInStamm Then
                     lblKurznameFirmaInfo.ForeColor = Color.Green
-                    lblKurznameFirmaInfo.Text = Texte(0)
+                    lblKurznameFirmaInfo.Text = Texte(1)
                 Else
                     lblKurznameFirmaInfo.ForeColor = Color.Red
-                    lblKurznameFirmaInfo.Text = Texte(1)
+                    lblKurznameFirmaInfo.Text = Texte(3)
                 End If
 
                 ' The customer's own price list overrides the booking's and ticks _2CheckBox1. An
@@ -1273,10 +1359,25 @@ Partial Friend Class FrmReservKomplex
         End With
     End Sub
 
-    ''' <summary>The deposit from the percentage of the reservation's total price, when it is to be computed (chkDepositProzentBerechnen).</summary>
+    ''' <summary>
+    ''' The deposit from the percentage of the reservation's total price, when it is to be computed
+    ''' (chkDepositProzentBerechnen): the saved guests' totals, and the total of a guest with services in
+    ''' the mask (the special total where there is one, as TransGastInKlasse takes it).
+    ''' </summary>
     Private Sub BerechneDepositBetrag()
         If Not chkDepositProzentBerechnen.Checked OrElse IsNothing(cRS) Then Exit Sub
-        unDepositBetragX.Value = Fl.CommercialRound(CDec(cRS.Gesamtpreis) * CDec(unDepositProzentX.Value) / 100D, 2)
+        Dim Gesamt As Decimal = 0
+        For Each g As ClsGast In cRS.Guests
+            If g IsNot cGS Then Gesamt += g.Gesamtpreis
+        Next
+        If tbTagesleistung1.Text <> "" Then
+            If IsNumeric(lblGesamtTotalSonder.Text) Then
+                Gesamt += CDec(lblGesamtTotalSonder.Text)
+            ElseIf IsNumeric(lblGesamtTotal.Text) Then
+                Gesamt += CDec(lblGesamtTotal.Text)
+            End If
+        End If
+        unDepositBetragX.Value = Fl.CommercialRound(Gesamt * CDec(unDepositProzentX.Value) / 100D, 2)
     End Sub
 
     ''' <summary>The guests of the reservation, one line each (columns as Initialisieren sets them up); the last column holds the GastID.</summary>

@@ -8,16 +8,16 @@ Friend Class FrmReservierungBlitz
     Inherits System.Windows.Forms.Form
 
     Private ReadOnly lblName As New Label With {.Location = New Point(12, 15), .AutoSize = True}
-    Private ReadOnly tbName1 As New TextBox With {.Location = New Point(130, 12), .Width = 200}
+    Friend ReadOnly tbName1 As New TextBox With {.Location = New Point(130, 12), .Width = 200}
     Private ReadOnly lblVorname As New Label With {.Location = New Point(12, 43), .AutoSize = True}
-    Private ReadOnly tbVorname As New TextBox With {.Location = New Point(130, 40), .Width = 200}
+    Friend ReadOnly tbVorname As New TextBox With {.Location = New Point(130, 40), .Width = 200}
     Private ReadOnly lblPersonen As New Label With {.Location = New Point(12, 71), .AutoSize = True}
-    Private ReadOnly nudPersonen As New NumericUpDown With {.Location = New Point(130, 68), .Width = 50, .Minimum = 1, .Maximum = 9, .Value = 1}
+    Friend ReadOnly nudPersonen As New NumericUpDown With {.Location = New Point(130, 68), .Width = 50, .Minimum = 1, .Maximum = 9, .Value = 1}
     Private ReadOnly lblBesteller As New Label With {.Location = New Point(12, 99), .AutoSize = True}
-    Private ReadOnly tbBesteller As New TextBox With {.Location = New Point(130, 96), .Width = 200}
+    Friend ReadOnly tbBesteller As New TextBox With {.Location = New Point(130, 96), .Width = 200}
     Private ReadOnly lblZimmer As New Label With {.Location = New Point(12, 126), .Size = New Size(320, 34)}
-    Private ReadOnly btnOK As New Button With {.Location = New Point(174, 166), .Size = New Size(75, 25), .DialogResult = DialogResult.OK}
-    Private ReadOnly btnAbbruch As New Button With {.Location = New Point(255, 166), .Size = New Size(75, 25), .DialogResult = DialogResult.Cancel}
+    Friend ReadOnly btnOK As New Button With {.Location = New Point(174, 166), .Size = New Size(75, 25), .DialogResult = DialogResult.OK}
+    Friend ReadOnly btnAbbruch As New Button With {.Location = New Point(255, 166), .Size = New Size(75, 25), .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
         Controls.AddRange(New Control() {lblName, tbName1, lblVorname, tbVorname, lblPersonen, nudPersonen, lblBesteller, tbBesteller, lblZimmer, btnOK, btnAbbruch})

@@ -8,7 +8,7 @@ Partial Friend Class FrmStmCompany
     ''' the record. It is only reset at the end, so an exception before that leaves those handlers
     ''' muted.
     ''' </summary>
-    Private Sub Initialisierung(Optional ByVal ShowDialog As Boolean = False)
+    Friend Sub Initialisierung(Optional ByVal ShowDialog As Boolean = False)
 
         'Vorbereitung für ein Neuladen aus dns Hauptmenue
         Vorbereitung = True
@@ -354,7 +354,7 @@ Partial Friend Class FrmStmCompany
         CheckBox9.Checked = False
     End Sub
 
-    Private Sub txtZeit_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtZeit_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtZeit.KeyPress
         'Zahlen, Zeittrenner und Backspace erlauben
         If e.KeyChar = ChrW(Keys.Back) Or e.KeyChar = Cnf.TimeSeparator Or e.KeyChar >= "0" And e.KeyChar <= "9" Then
             e.Handled = False
@@ -363,7 +363,7 @@ Partial Friend Class FrmStmCompany
         End If
     End Sub
 
-    Private Sub FrmStmCompany_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub FrmStmCompany_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If Not Plz Is Nothing Then
             Plz = Nothing
         End If
@@ -457,7 +457,7 @@ Partial Friend Class FrmStmCompany
     ''' A two-character entry is taken as hours only; for example "08" becomes " 08:00". The text is
     ''' appended to today's date string and checked with IsDate.
     ''' </summary>
-    Private Sub txtZeit_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub txtZeit_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtZeit.Validating
         'Gültigkeit der Zeitangabe prüfen
         Dim TimeVor As String = ""
         'Wenn nur Stun

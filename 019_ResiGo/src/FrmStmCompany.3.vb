@@ -66,7 +66,7 @@ Partial Class FrmStmCompany
         End If
     End Sub
 
-    Private Sub rbUmsatzStaffel_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rbUmsatzStaffel_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbUmsatzStaffel.CheckedChanged
         If rbUmsatzStaffel.Checked = True Then
             unBettenStrTyp.Value = 5
 
@@ -190,7 +190,7 @@ Partial Class FrmStmCompany
         End If
     End Sub
 
-    Private Sub btnNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNeu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNeu.Click
         AktivKS = New ClsKurtaxeSaison
         UniDateVon.Focus()
     End Sub
@@ -229,7 +229,7 @@ Partial Class FrmStmCompany
         Return True
     End Function
 
-    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         EditorLeeren()
         AktivKS = Nothing
         btnDelete.Visible = False
@@ -298,7 +298,7 @@ Partial Class FrmStmCompany
 
 #End Region
 
-    Private Sub cbxSonderTip_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbxSonderTip_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxSonderTip.CheckedChanged
         If cbxSonderTip.Checked Then
             pnlTip.Visible = True
         Else
@@ -306,7 +306,7 @@ Partial Class FrmStmCompany
         End If
     End Sub
 
-    Private Sub cbxSonderVorauszahlung_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbxSonderVorauszahlung_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxSonderVorauszahlung.CheckedChanged
         If cbxSonderVorauszahlung.Checked Then
             pnlVorauszahlung.Visible = True
         Else
@@ -320,7 +320,7 @@ Partial Class FrmStmCompany
     ''' ew blocks nested runs of this handler, for example when the reset to 0 below fires
     ''' TextChanged again. Without it the handler could call itself repeatedly.
     ''' </summary>
-    Private Sub TxbMwstTip_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TxbMwstTip_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles TxbMwstTip.TextChanged
 
         If ew Then
             Exit Sub
@@ -349,7 +349,7 @@ Partial Class FrmStmCompany
     ''' ex guards this handler the same way ew guards the tip handler, so the reset to 0 cannot
     ''' start a nested run.
     ''' </summary>
-    Private Sub TxbMwstVorauszahlung_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TxbMwstVorauszahlung_TextChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles TxbMwstVorauszahlung.TextChanged
 
         If ex Then
             Exit Sub

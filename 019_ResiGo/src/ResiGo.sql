@@ -421,7 +421,11 @@ CREATE TABLE Categorys (
     Bis4 DATETIME,
     InternetZimmerpreis CURRENCY DEFAULT 0,
     AbDatum DATETIME,
-    PreisAb CURRENCY DEFAULT 0
+    PreisAb CURRENCY DEFAULT 0,
+    ResBestText1 TEXT(255),
+    ResBestText2 TEXT(255),
+    ResBestText3 TEXT(255),
+    ResBestText4 TEXT(255)
 );
 
 CREATE TABLE Companys (

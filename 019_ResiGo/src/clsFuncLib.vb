@@ -1480,7 +1480,7 @@ Friend Class ClsFuncLib
 
         If SignUnit = eSignaturUnit.SignaturAT Then
             If Not pOnlyDECheck Then
-                Sql = Fl.ImplantSQL("INSERT INTO Signatur (Text) VALUES ({$});", "**EXEPRUEFUNG**")
+                Sql = Fl.ImplantSQL("INSERT INTO Signatur (Txt) VALUES ({$});", "**EXEPRUEFUNG**")
                 myNr = ConSig.ExecuteQKey(Sql)
                 For i = 0 To 74
                     Sql = Fl.ImplantSQL("SELECT Signatur FROM Signatur WHERE ID={#} AND Erledigt={!}", myNr, True)

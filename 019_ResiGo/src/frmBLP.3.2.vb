@@ -572,8 +572,11 @@ Partial Public Class FrmBLP
                 ' becomes 0.6.
                 resFactor *= 2
                 Gradient = New LinearGradientBrush(tmpFrameRectangle, Color.SandyBrown, PicFreieZimmer.BackColor, LinearGradientMode.Vertical)
-                Dim factorumbruch As New Blend()
+                ' A blend runs from position 0 to position 1, so it needs both ends.
+                Dim factorumbruch As New Blend(2)
                 factorumbruch.Factors(0) = resFactor
+                factorumbruch.Factors(1) = 1
+                factorumbruch.Positions(1) = 1
                 Gradient.Blend = factorumbruch
                 grFreieZimmer.FillRectangle(Gradient, tmpFrameRectangle)
             Else

@@ -1,10 +1,10 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' The category plan: one row per room category, one column per day, each cell the number of
-''' free rooms of that category on that night (clsKatRessourcen). The window starts at the working
-''' date; the buttons move it by a week. NeuzeichnenKategorieSpigel recomputes it (also when data
-''' changed elsewhere, through AllesNeuZeicchnen).
+''' free rooms of that category on that night, with its free beds and average price as tip
+''' (clsKatRessourcen.GetKatRessourcen); above them a row with the day's events, as the room plan
+''' shows them (ClsKatPLDatenquelle). The window starts at the working date; the buttons move it
+''' by a week. NeuzeichnenKategorieSpigel recomputes it (also when data changed elsewhere, through
+''' AllesNeuZeicchnen).
 ''' </summary>
 Friend Class frmKategorieSpiegel
     Inherits System.Windows.Forms.Form
@@ -28,13 +28,6 @@ Friend Class frmKategorieSpiegel
     End Sub
 
     Friend Sub NeuzeichnenKategorieSpigel()
-        Dim Kategorien As New List(Of String)
-        Dim rd As OleDbDataReader = Con.ReaderRead(Fl.ImplantSQL("SELECT Categorys_ID FROM Categorys WHERE CID={$} ORDER BY Categorys_ID;", Cnf.CID))
-        While rd.Read
-            Kategorien.Add(Fl.GetString(0, rd).Substring(2))
-        End While
-        Con.ReaderClos(rd)
-
         dgv.Columns.Clear()
         dgv.Rows.Clear()
         For t As Integer = 0 To AnzTage - 1
@@ -42,14 +35,39 @@ Friend Class frmKategorieSpiegel
             dgv.Columns.Add("T" & t.ToString, Tag.ToString("ddd dd.MM."))
             dgv.Columns(t).Width = 58
         Next
-        Dim Res As New clsKatRessourcen
-        For Each Kat As String In Kategorien
-            Dim Zeile As Integer = dgv.Rows.Add()
-            dgv.Rows(Zeile).HeaderCell.Value = Kat
+
+        ' The events of each day, on the weekdays they are set for (columns Mo..So).
+        Dim AnzEreignisse As Integer
+        Dim Ereignisse As DataTable = New ClsKatPLDatenquelle().getBPLEreignisse(AnzEreignisse, AnzTage, mStart)
+        If AnzEreignisse > 0 Then
+            Dim z As Integer = dgv.Rows.Add()
+            dgv.Rows(z).HeaderCell.Value = Mu.TransText("Ereignisse")
             For t As Integer = 0 To AnzTage - 1
-                Res.GetFreieResorsen(mStart.AddDays(t), mStart.AddDays(t), Kat)
-                dgv.Rows(Zeile).Cells(t).Value = Res.FreieZimmer
-                If Res.FreieZimmer <= 0 Then dgv.Rows(Zeile).Cells(t).Style.BackColor = Color.LightCoral
+                Dim Tag As Date = mStart.AddDays(t)
+                For Each e As DataRow In Ereignisse.Rows
+                    If Tag >= CDate(e("Von")) AndAlso Tag <= CDate(e("Bis")) AndAlso CBool(e(3 + Weekday(Tag, FirstDayOfWeek.Monday))) Then
+                        Dim c As DataGridViewCell = dgv.Rows(z).Cells(t)
+                        c.Value = (CStr(c.Value) & " " & CStr(e("Ereignis"))).Trim
+                        If c.Style.BackColor.IsEmpty Then c.Style.BackColor = Color.FromArgb(255, Color.FromArgb(CInt(e("Farbe"))))
+                    End If
+                Next
+            Next
+        End If
+
+        Dim Res As New clsKatRessourcen
+        Dim Zeilen As New Dictionary(Of String, Integer)
+        For t As Integer = 0 To AnzTage - 1
+            Dim Tag As Date = mStart.AddDays(t)
+            For Each r As DataRow In Res.GetKatRessourcen(Tag, Tag).Rows
+                Dim Kat As String = CStr(r("Kategorie"))
+                If Not Zeilen.ContainsKey(Kat) Then
+                    Zeilen(Kat) = dgv.Rows.Add()
+                    dgv.Rows(Zeilen(Kat)).HeaderCell.Value = Kat
+                End If
+                Dim c As DataGridViewCell = dgv.Rows(Zeilen(Kat)).Cells(t)
+                c.Value = r("Zimmer")
+                c.ToolTipText = Mu.TransText("Betten") & " " & r("Betten").ToString & "   " & Mu.TransText("Schnittpreis") & " " & r("Schnittpreis").ToString
+                If CInt(r("Zimmer")) <= 0 Then c.Style.BackColor = Color.LightCoral
             Next
         Next
     End Sub

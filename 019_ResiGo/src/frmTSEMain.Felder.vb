@@ -4,6 +4,8 @@ Partial Public Class frmTSEMain
 
     Public Sub New()
         InitializeComponent()
+        ' The texts SetProTexte fills (0 to 22).
+        ReDim proTexte(22)
     End Sub
 
     Friend WithEvents btnConPath As System.Windows.Forms.Button

@@ -933,12 +933,12 @@ Exit_Sub:
     End Sub
 
 
-    Private Sub frmTSEMain_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub frmTSEMain_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         BuiltListview()
         DeviceRefresh()
     End Sub
 
-    Private Sub frmTSEMain_Shown(sender As Object, e As System.EventArgs)
+    Private Sub frmTSEMain_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
 
         ' Reset before FristStartCheck.
         firststart = False
@@ -1054,7 +1054,7 @@ Exit_Sub:
     End Sub
 
 
-    Private Sub frmTSEMain_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmTSEMain_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If inarbeit Then
 

@@ -31,14 +31,14 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing
         End Sub
 
         Public Sub Print(printForm As Form, printFormOption As PrintOption)
-            Dim bild As New Bitmap(printForm.Width, printForm.Height)
-            printForm.DrawToBitmap(bild, New Rectangle(0, 0, bild.Width, bild.Height))
-            If printFormOption = PrintOption.ClientAreaOnly Then
-                Dim ursprung As Point = printForm.PointToScreen(Point.Empty) - New Size(printForm.Location)
-                Dim client As Bitmap = bild.Clone(New Rectangle(ursprung, printForm.ClientSize), bild.PixelFormat)
-                bild.Dispose()
-                bild = client
-            End If
+            ' Mono's DrawToBitmap draws a control without its children, so the image is drawn control
+            ' by control over the form's background, each visible one over its parent, the bottom one
+            ' first. There is no window frame to draw here, so both options give the client area.
+            Dim bild As New Bitmap(printForm.ClientSize.Width, printForm.ClientSize.Height)
+            Using g As Graphics = Graphics.FromImage(bild)
+                g.Clear(printForm.BackColor)
+            End Using
+            ZeichneKinder(printForm, bild, Point.Empty)
 
             If PrintAction = PrintAction.PrintToFile Then
                 bild.Save(PrintFileName, Imaging.ImageFormat.Png)
@@ -61,6 +61,16 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing
                 doc.Print()
             End If
             bild.Dispose()
+        End Sub
+
+        Private Shared Sub ZeichneKinder(c As Control, bild As Bitmap, ursprung As Point)
+            For i As Integer = c.Controls.Count - 1 To 0 Step -1
+                Dim k As Control = c.Controls(i)
+                If Not k.Visible Then Continue For
+                Dim ort As Point = ursprung + New Size(k.Location)
+                k.DrawToBitmap(bild, New Rectangle(ort, k.Size))
+                ZeichneKinder(k, bild, ort)
+            Next
         End Sub
     End Class
 

@@ -168,7 +168,7 @@ Friend Class ClsLizezNeu
         If (IsNumeric(mKundenNr)) = True Then
             neueKunde = CInt(mKundenNr)
             Dim mSQL As String
-            mSQL = Fl.ImplantSQL("UPDATE Companys Set SyreRioKundenNR={#};", neueKunde)
+            mSQL = Fl.ImplantSQL("UPDATE Companys Set ResiGoKundenNR={#};", neueKunde)
             Con.ExecuteNQ(mSQL)
             Cnf.KundenNummer = neueKunde
         End If

@@ -1,0 +1,110 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Issue 10: the booking window FrmReservKomplex and the guest pop-up CFrmBLPGastinfo, driven through
+''' their own toolbars as a user does, on the test hotel (Hotel.NeuesHotel: rooms 101 DZ, 102 EZ).
+''' </summary>
+Public Class ReservierungTests
+
+    ''' <summary>Clicks the toolbar button with this Tag, as the user does.</summary>
+    Private Shared Sub Klick(ByVal f As Form, ByVal Tag As String)
+        Dim ts As ToolStrip = f.Controls.OfType(Of ToolStrip)().First()
+        ts.Items.OfType(Of ToolStripButton)().First(Function(b) CStr(b.Tag) = Tag).PerformClick()
+    End Sub
+
+    ''' <summary>Answers the next message box with its button Nr (1 = Ja/OK).</summary>
+    Private Shared Sub Antworte(ByVal Nr As Integer)
+        Hotel.Bediene(Of FrmMessage)(Sub(m) Call (New Button() {m.Button1, m.Button2, m.Button3})(Nr - 1).PerformClick())
+    End Sub
+
+    ''' <summary>The room plan's way in: room 102 from tomorrow for two nights, guest Max Muster.</summary>
+    Private Shared Function NeueBuchung() As FrmReservKomplex
+        Hotel.NeuesHotel()
+        Dim f As New FrmReservKomplex
+        f.StarteReservierung(Cnf.Arbeitsdatum.AddDays(1), Cnf.Arbeitsdatum.AddDays(3), "102")
+        f.tbVornameGast.Text = "Max"
+        f.tbName1Gast.Text = "Muster"
+        Return f
+    End Function
+
+    Private Shared Function EinzigerGast(ByVal ResNr As String) As ClsGast
+        Return New ClsReservierung(ResNr).Guests.Cast(Of ClsGast)().Single(Function(g) g.GastID > 0 AndAlso g.GastArt = Gastarten.Gast)
+    End Function
+
+    Private Shared Function ResNr() As String
+        Return Con.ExecuteSCString("SELECT ReservNr FROM Reservations;").Substring(2)
+    End Function
+
+    <Fact>
+    Public Sub Speichern_LegtReservierungMitGastAnUndListetIhn()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        Dim g As ClsGast = EinzigerGast(ResNr())
+        Assert.Equal("Muster", g.Name1)
+        Assert.Equal("102", g.AktuellesZimmer)
+        Assert.Equal(Cnf.Arbeitsdatum.AddDays(1), g.Anreise)
+        Assert.Equal(Cnf.Arbeitsdatum.AddDays(3), g.Abreise)
+        Assert.True(g.Gesamtpreis > 0)
+        Assert.Equal(1, f.LvReszeile.Items.Count)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Deposit_AusProzentDesGesamtpreises()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Dim Gesamt As Decimal = CDec(f.lblGesamtTotal.Text)
+        f.chkDeposit.Checked = True
+        f.unDepositProzent.Text = "30"
+        f.tcReservierung.SelectedIndex = 1
+        Assert.Equal(Gesamt * 0.3D, CDec(f.unDepositBetrag.Text))
+        Klick(f, "save")
+        Dim r As New ClsReservierung(ResNr())
+        Assert.True(r.Deposit)
+        Assert.Equal(Gesamt * 0.3D, r.DepositBetrag)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Speichern_OhneNamen_WirdAbgelehnt()
+        Hotel.NeuesHotel()
+        Dim f As New FrmReservKomplex
+        f.StarteReservierung(Cnf.Arbeitsdatum.AddDays(1), Cnf.Arbeitsdatum.AddDays(3), "102")
+        Klick(f, "save")
+        Assert.Equal(0, Con.ExecuteSCInt("SELECT Count(*) FROM Reservations;"))
+        Assert.Equal(0, Con.ExecuteSCInt("SELECT Count(*) FROM Guests;"))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Gastinfo_SpeichertGeaendertenGast()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Dim GastID As Integer = EinzigerGast(ResNr()).GastID
+        Dim p As New CFrmBLPGastinfo
+        p.ZeigGastInfo(GastID)
+        p.tbTelefonGast.Text = "089 123456"
+        p.tbName2Gast.Text = "Musterfirma"
+        Klick(p, "save")
+        Dim g As New ClsGast(GastID)
+        Assert.Equal("089 123456", g.Telefon)
+        Assert.Equal("Musterfirma", g.Name2)
+        Assert.Equal("102", g.AktuellesZimmer)
+        p.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Storno_NachDemSpeichernStorniertDieReservierung()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        Dim Nr As String = ResNr()
+        Antworte(1)
+        Klick(f, "storno")
+        Assert.True(Con.ExecuteSCBool(Fl.ImplantSQL("SELECT RInaktiv FROM Reservations WHERE ReservNr={$};", Cnf.CID & Nr)))
+        Assert.Equal(0, Con.ExecuteSCInt(Fl.ImplantSQL("SELECT Count(*) FROM Guests WHERE ReservNr={$} AND GInaktiv={!};", Cnf.CID & Nr, False)))
+        Assert.Equal(0, f.LvReszeile.Items.Count)
+        f.Close()
+    End Sub
+
+End Class

@@ -1,0 +1,275 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>Issue 11: company data, messages, manager report, credit note, card payment, exports.</summary>
+Public Class ScreenTests
+
+    ''' <summary>The toolbar button with Tag of the mask control (ClsMaskCtrl) on Fenster, clicked as a user does.</summary>
+    Private Shared Sub Knopf(ByVal Fenster As Form, ByVal Tag As String)
+        For Each ts As ToolStrip In Fenster.Controls.OfType(Of ToolStrip)()
+            For Each b As ToolStripItem In ts.Items
+                If CStr(b.Tag) = Tag Then b.PerformClick() : Return
+            Next
+        Next
+        Throw New InvalidOperationException(Tag)
+    End Sub
+
+    ''' <summary>
+    ''' A guest booked as the reservation window saves one (FrmReservKomplex.SpeichernReservierung):
+    ''' the reservation with its booker, then the guest with room, stay and persons.
+    ''' </summary>
+    Private Shared Function Reserviere(ByVal Name As String, ByVal Zimmer As String, ByVal Anreise As Date, ByVal Abreise As Date, ByVal Personen As Integer) As Integer
+        Dim r As New ClsReservierung
+        r.Kurzname = Name
+        r.Name1 = Name
+        r.SaveReservierung()
+        Dim g As ClsGast = r.Guests.AddNew
+        With g
+            .ReservierungsNr = r.ReservierungsNr
+            .Kurzname = Name
+            .Name1 = Name
+            .GastArt = Gastarten.Gast
+            .Anreise = Anreise
+            .Abreise = Abreise
+            .AktuellesZimmer = Zimmer
+            .PersonenZahl = Personen
+            .SaveGast(False)
+        End With
+        Return g.GastID
+    End Function
+
+    ''' <summary>The guest's first open account, as the account window selects it.</summary>
+    Private Shared Function Konto(ByVal GastID As Integer) As Integer
+        For Each k As ClsKonto In New ClsKonten(GastID)
+            If Not k.Berechnet Then Return k.KontoNr
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>Posts an article on the guest's open account on the working date, as FrmBuchen.btnBuchen_Click does.</summary>
+    Private Shared Sub Buche(ByVal GastID As Integer, ByVal Artikel As String, ByVal Anzahl As Integer)
+        Dim a As New clsArticle(Artikel)
+        Dim b As New ClsBuchung
+        With b
+            .GastID = GastID
+            .KontoNr = Konto(GastID)
+            .Anzahl = Anzahl
+            .Artikel = a.Artikel
+            .Bezeichnung = a.Bezeichnung
+            .EPreis = a.BasisPreis
+            .BasisPreis = a.BasisPreis
+            .GPreis = a.BasisPreis * Anzahl
+            .Zimmer = New ClsGast(GastID, False).AktuellesZimmer
+            .BelegDatum = Cnf.Arbeitsdatum
+            .Buchdatum = Cnf.Arbeitsdatum
+            .UserID = Cnf.Users_ID
+            .BuchArt = eBuchArten.Artikel
+            .FixPreis = a.Fixpreis
+            .Hauptgruppe = a.Hauptgruppe
+            .HauptgruppenArt = a.HauptgruppenBereich
+            .MwStKey = a.MwStSchluessel
+            .MwStKeyZusatz = a.MwStSchluesselZusatz
+            .Pauschale = a.Pauschale
+            .SaveBuchung()
+        End With
+    End Sub
+
+    ''' <summary>Bills the guest's open account with the payment type (its Zahlartgruppe), as FrmBuchen.btnRechnung_Click does; the bill.</summary>
+    Private Shared Function Rechnung(ByVal GastID As Integer, ByVal Gruppe As ZahlArten) As ClsBill
+        Dim KontoNr As Integer = Konto(GastID)
+        Dim b As New ClsBill(KontoNr)
+        Dim z As clsZahlart = Bbl_Stm.Zahlart.Cast(Of clsZahlart)().First(Function(x) x.Zahlartgruppe = Gruppe)
+        Dim zi As ClsBillZahlartItem = b.ZahlartItems.AddNew()
+        zi.Zahlweg = z.Zahlart
+        zi.ZahlWegText = z.Bezeichnung
+        zi.ZahlWegGruppe = z.Zahlartgruppe
+        zi.ZahlWegBetrag = b.Zahlbetrag
+        b.SaveRechnung(False)
+        Return b
+    End Function
+
+    ''' <summary>The day's work: sets the working date as the day-end closing leaves it.</summary>
+    Private Shared Sub Tag(ByVal Datum As Date)
+        Cnf.Arbeitsdatum = Datum
+    End Sub
+
+    <Fact>
+    Public Sub Managerbericht_ZahlenEinesMonats()
+        Hotel.NeuesHotel()
+        ' March a year earlier: one guest, two nights, 2 x 60.
+        Tag(#3/5/2025#)
+        Dim d As Integer = Reserviere("Dorn", "101", #3/5/2025#, #3/7/2025#, 1)
+        Blog.Reservierung.CheckIn(d, False)
+        Buche(d, "DZ1", 2)
+        ' March this year: A 3 nights for 2 (billed on departure), C 2 nights for 2 (left without bill), B in house on the 14th.
+        Tag(#3/1/2026#)
+        Dim a As Integer = Reserviere("Adler", "101", #3/1/2026#, #3/4/2026#, 2)
+        Blog.Reservierung.CheckIn(a, False)
+        Buche(a, "DZ2", 3)
+        Buche(a, "FRÜ", 2)
+        Tag(#3/4/2026#)
+        Rechnung(a, ZahlArten.Bar)
+        Blog.Reservierung.CheckOut(a, False)
+        Tag(#3/10/2026#)
+        Dim c As Integer = Reserviere("Cordes", "101", #3/10/2026#, #3/12/2026#, 2)
+        Blog.Reservierung.CheckIn(c, False)
+        Buche(c, "DZ2", 2)
+        Tag(#3/12/2026#)
+        ' Message 120 (open balance): Abreisen.
+        Hotel.Bediene(Of FrmMessage)(Sub(m) m.Button1.PerformClick())
+        Blog.Reservierung.CheckOut(c, False)
+        Tag(#3/13/2026#)
+        Dim b As Integer = Reserviere("Berger", "102", #3/13/2026#, #3/15/2026#, 1)
+        Blog.Reservierung.CheckIn(b, False)
+        Buche(b, "EZ1", 1)
+        Tag(#3/14/2026#)
+
+        Dim f As New FrmManagerReport
+        f.FuelleBericht()
+        Dim Zeile = Function(n As String) f.Controls.Find(n, True).Single().Text
+        ' Day: room 102 taken, 101 free.
+        Assert.Equal({"1", "1", "1", "50,0 %"}, {Zeile("lblLBelegtD"), Zeile("lblLFreiD"), Zeile("lblLUebernD"), Zeile("lblLAuslastungD")})
+        ' Month 1-14 March: 2 rooms x 14 days, 3+2+2 room nights, 6+4+2 guest nights.
+        Assert.Equal({"7", "21", "12", "25,0 %"}, {Zeile("lblLBelegtM"), Zeile("lblLFreiM"), Zeile("lblLUebernM"), Zeile("lblLAuslastungM")})
+        Assert.Equal({"3", "5", "2", "4"}, {Zeile("lblLAnreiseZimmerM"), Zeile("lblLAnreisePersM"), Zeile("lblLAbreiseZimmerM"), Zeile("lblLAbreisePersM")})
+        Assert.Equal({FormatCurrency(600), FormatCurrency(20), FormatCurrency(620)}, {Zeile("LGebuchtLogisM"), Zeile("LGebuchtSonstM"), Zeile("LGebuchtTotalM")})
+        Assert.Equal({FormatCurrency(330), FormatCurrency(20), FormatCurrency(350)}, {Zeile("LBerechnetLogisM"), Zeile("LBerechnetSonstM"), Zeile("LBerechnetTotalM")})
+        ' The same days a year earlier.
+        Assert.Equal({"2", "2", FormatCurrency(120), FormatCurrency(0)}, {Zeile("lblVBelegtM"), Zeile("lblvUebernM"), Zeile("VGebuchtLogisM"), Zeile("VBerechnetTotalM")})
+        Assert.Equal({"2025", "2026"}, {Zeile("lblVorJahr2"), Zeile("lblLfdJahr2")})
+        ' Year so far: 600 logis over 12 guest nights and 7 room nights; stays of 3, 2 and 2 nights.
+        Assert.Equal({FormatCurrency(50), FormatCurrency(600 / 7), "2,3"}, {Zeile("lblSchnittLogis"), Zeile("lblSchnittLogisZimmer"), Zeile("lblTagesschnitt")})
+        ' Gone without a bill: Cordes; open accounts: Berger 50, Cordes 220, Dorn 120.
+        Assert.Equal({"1", FormatCurrency(220), FormatCurrency(390)}, {Zeile("lblNichtAnzahl"), Zeile("lblNichtSaldo"), Zeile("lblOffenTotal")})
+        Assert.Equal("CORDES", f.ListView1.Items.Cast(Of ListViewItem)().Single().SubItems(1).Text)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>The button with Tag on the tool strip of a dialog (FrmGutschrift), clicked as a user does.</summary>
+    Private Shared Sub Werkzeug(ByVal Leiste As ToolStrip, ByVal Tag As String)
+        Leiste.Items.Cast(Of ToolStripItem)().First(Function(b) CStr(b.Tag) = Tag).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Gutschrift_FuerEineRechnung()
+        Hotel.NeuesHotel()
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(2), 2)
+        Buche(g, "DZ2", 2)
+        Dim KontoNr As Integer = Konto(g)
+        Dim r As ClsBill = Rechnung(g, ZahlArten.Bar)
+        ' The data folder's layouts (DocuEdit's); the start does not make the folder yet (asked of issue 8).
+        IO.Directory.CreateDirectory(Hotel.Datenordner & "Layouts")
+        ' No bill layout yet: message 81, then the dialog books only.
+        Hotel.Bediene(Of FrmMessage)(Sub(m) m.Button1.PerformClick())
+        Hotel.Bediene(Of FrmGutschrift)(Sub(d) Werkzeug(d.ToolStrip1, "buch"))
+        ' From the guest's account, where the billed account is selected.
+        Dim Kontofenster As New FrmBuchen
+        Kontofenster.StarteBuchen(g, False)
+        Assert.True(Kontofenster.btnGutschrift.Enabled)
+        Kontofenster.btnGutschrift.PerformClick()
+        Assert.False(Kontofenster.btnGutschrift.Enabled)
+        Kontofenster.Dispose()
+        Dim Gut As New ClsKonto(KontoNr)
+        Assert.NotEqual("", Gut.GutschriftNr)
+        Dim Beleg As New ClsBill(Gut.GutschriftNr.Substring(2))
+        Assert.True(Beleg.IsGutschrift)
+        Assert.Equal(-r.Brutto, Beleg.Brutto)
+        Assert.Equal(-220D, Beleg.Zahlbetrag)
+        Assert.Equal(Cnf.CID & r.BillNr, Beleg.GutschriftBillNr)
+    End Sub
+
+    <Fact>
+    Public Sub Kartenzahlung_AmTerminal()
+        Hotel.NeuesHotel()
+        Terminal.BSCard.Annehmen = True
+        Assert.True(New FrmCardService().StarteCardService(12.34D))
+        ' The terminal refuses an amount of 0: the dialog shows its answer until OK.
+        Dim Antwort As String = ""
+        Hotel.Bediene(Of FrmCardService)(Sub(f) AddHandler f.Button1.VisibleChanged, Sub()
+                                                                                     Antwort = f.Label2.Text
+                                                                                     f.Button1.PerformClick()
+                                                                                 End Sub)
+        Assert.False(New FrmCardService().StarteCardService(0D))
+        Assert.Equal("Betrag ungültig", Antwort)
+    End Sub
+
+    <Fact>
+    Public Sub DatevExport_ZweiBuchungenEinerRechnung()
+        Hotel.NeuesHotel()
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(1), 2)
+        Buche(g, "DZ2", 1)
+        Buche(g, "FRÜ", 2)
+        Rechnung(g, ZahlArten.Bar)
+        ' The accounts as the export's settings hold them (DatevExport.ini), one revenue line per VAT rate.
+        Dim e As New ClsDatevExport With {.Zusammenfassen = True, .Kasse = 1000, .Verrechnung = 1360, .Erlöse_1 = 8400, .Erlöse_2 = 8300, .Pfad = Hotel.Datenordner}
+        e.SpeicherEinstellungen()
+        Assert.Equal("", New ClsDatevExport().StartExport("EXTF_Buchungsstapel.csv", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum))
+        Dim Zeilen() As String = IO.File.ReadAllLines(Hotel.Datenordner & "EXTF_Buchungsstapel.csv", Text.Encoding.GetEncoding(1252))
+        Dim Tag As String = Cnf.Arbeitsdatum.ToString("ddMM")
+        Dim Felder = Function(z As String) String.Join(";", z.Split(";"c).Take(14))
+        Assert.StartsWith("""EXTF"";""300"";""21"";""Buchungsstapel"";""4""", Zeilen(0))
+        ' The title of the first column holds a line break, so the titles take two lines.
+        Assert.Equal(6, Zeilen.Length)
+        Assert.Equal("""20"";""H"";"""";"""";"""";"""";""8400"";""1360"";"""";""" & Tag & """;"""";"""";"""";""Umsatzerlöse19%""", Felder(Zeilen(3)))
+        Assert.Equal("""110"";""H"";"""";"""";"""";"""";""8300"";""1360"";"""";""" & Tag & """;"""";"""";"""";""Umsatzerlöse7%""", Felder(Zeilen(4)))
+        Assert.Equal("""130,00"";""S"";"""";"""";"""";"""";""1000"";""1360"";"""";""" & Tag & """;"""";"""";"""";""bar""", Felder(Zeilen(5)))
+        ' The bill is marked as passed on.
+        Assert.Equal(1, Con.ExecuteSCInt(Fl.ImplantSQL("SELECT Count(*) FROM Bills WHERE FiBuTrans={!};", True)))
+    End Sub
+
+    <Fact>
+    Public Sub Message_ZeigtZeileUndGibtDenGeklicktenKnopf()
+        Hotel.NeuesHotel()
+        Dim Gezeigt As String = ""
+        Hotel.Bediene(Of FrmMessage)(Sub(f)
+                                         Gezeigt = f.Meldung.Text & "|" & f.Button1.Text & "|" & f.Button2.Text & "|" & f.Button3.Visible
+                                         f.Button2.PerformClick()
+                                     End Sub)
+        Mel.Variablele_1 = "Meier"
+        Assert.Equal(2, Mel.Message(31))
+        Assert.Equal("Soll Meier storniert werden?|Ja|Nein|False", Gezeigt)
+        ' A number without a row shows nothing and answers 0.
+        Assert.Equal(0, Mel.Message(999))
+    End Sub
+
+    <Fact>
+    Public Sub Firmendaten_GespeichertUndWiederGelesen()
+        Hotel.NeuesHotel()
+        Dim f As New FrmStmCompany
+        f.Initialisierung(False)
+        Knopf(f, "edit")
+        f.TextBox12.Text = "089 123456"
+        Knopf(f, "save")
+        f.Close()
+        Assert.Equal("089 123456", Con.ExecuteSCString("SELECT Telefon FROM Companys WHERE Companys_ID='TEST';"))
+        Dim g As New FrmStmCompany
+        g.Initialisierung(False)
+        Assert.Equal("089 123456", g.TextBox12.Text)
+        Assert.Equal("Hotel Test", g.TextBox6.Text)
+        g.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Firmendaten_LeererReferenzartikelWirdAbgewiesen()
+        Hotel.NeuesHotel()
+        Dim f As New FrmStmCompany
+        f.Initialisierung(False)
+        Knopf(f, "edit")
+        f.TextBox12.Text = "089 999"
+        ' Tourist tax collected, but no reference article chosen.
+        f.cbxNoKurtaxe.Checked = False
+        Dim Meldung As String = ""
+        Hotel.Bediene(Of FrmMessage)(Sub(m)
+                                         Meldung = m.Meldung.Text
+                                         m.Button1.PerformClick()
+                                     End Sub)
+        Knopf(f, "save")
+        Assert.Equal("Die Eingaben sind unvollständig. Der Datensatz wurde nicht gespeichert.", Meldung)
+        Assert.Same(f.tpKurtaxe, f.TabControl.SelectedTab)
+        Assert.Equal("", Con.ExecuteSCString("SELECT Telefon FROM Companys WHERE Companys_ID='TEST';"))
+        ' Closing asks whether to keep the changes: Nein drops them.
+        Hotel.Bediene(Of FrmMessage)(Sub(m) m.Button2.PerformClick())
+        f.Close()
+    End Sub
+
+End Class

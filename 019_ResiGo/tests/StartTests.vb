@@ -1,0 +1,59 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>Issue 8: the start on a new database, the first-start wizard, the login and the room plan.</summary>
+Public Class StartTests
+
+    <Fact>
+    Public Sub NeueDatenbank_WizardUndAnmeldung_SetzenFirmaUndBenutzer()
+        Hotel.NeueDatenbank()
+        Assert.Equal(120, Cnf.DBVersion)
+        Assert.Equal(0, Con.ExecuteSCInt("SELECT Count(*) FROM Companys;"))
+        Hotel.NeuesHotel()
+        Assert.Equal(Hotel.Firma, Cnf.Companys_ID)
+        Assert.Equal("01", Cnf.CID)
+        Assert.Equal("Hotel Test", Cnf.CompanyName1)
+        Assert.Equal(Hotel.Benutzer, Cnf.Users_ID)
+        Assert.Equal("MANAGER", Cnf.Usergroups_ID)
+        Assert.True(Lz.ModulRechte("Zimmerspiegel"))
+        ' No key in Resi.cfg: the program runs as the demo LizensTest lets through.
+        Assert.Equal(DemoPrivatKey, Xlz.PrivatKey)
+    End Sub
+
+    <Fact>
+    Public Sub Anmeldung_LeeresUndFalschesPasswortAbgewiesen()
+        Hotel.NeuesHotel()
+        Cnf.Users_IDOhneGetUser = ""
+        Dim Abgewiesen As New List(Of Boolean)
+        Hotel.Bediene(Of FrmAnmeldung)(Sub(f)
+                                           f.cbUser.SelectedItem = Hotel.Benutzer
+                                           For Each pw As String In {"", "RESIGO", Hotel.Passwort}
+                                               f.tbPasswort.Text = pw
+                                               f.btnOK.PerformClick()
+                                               Abgewiesen.Add(f.DialogResult = DialogResult.None)
+                                           Next
+                                       End Sub)
+        Assert.True(New FrmAnmeldung().StarteAnmeldung())
+        Assert.Equal({True, True, False}, Abgewiesen.ToArray)
+        Assert.Equal(Hotel.Benutzer, Cnf.Users_ID)
+    End Sub
+
+    <Fact>
+    Public Sub Zimmerspiegel_ZeigtDieZimmerDesAssistenten()
+        Hotel.NeuesHotel()
+        Assert.Equal(2, Con.ExecuteSCInt("SELECT Count(*) FROM Rooms;"))
+        Dim Vorher As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        StarteFenster()
+        Dim Neu As List(Of Form) = Application.OpenForms.Cast(Of Form)().Except(Vorher).ToList()
+        Try
+            Dim Plan As FrmBLP = Neu.OfType(Of FrmBLP)().Single()
+            Dim Zimmer = CType(GetType(FrmBLP).GetField("dtZim", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Plan), List(Of clsZimmer))
+            Assert.Equal({101, 102}, Zimmer.Select(Function(z) z.ZimmerNr).OrderBy(Function(n) n).ToArray)
+            Assert.True(Application.OpenForms.OfType(Of FrmBackLeiste)().Single().Visible)
+        Finally
+            Neu.OfType(Of FrmHauptmenu)().Single().Close()
+        End Try
+    End Sub
+
+End Class
