@@ -182,7 +182,11 @@ Public Class ScreenTests
     Public Sub Kartenzahlung_AmTerminal()
         Hotel.NeuesHotel()
         Terminal.BSCard.Annehmen = True
-        Assert.True(New FrmCardService().StarteCardService(12.34D))
+        Try
+            Assert.True(New FrmCardService().StarteCardService(12.34D))
+        Finally
+            Terminal.BSCard.Annehmen = False
+        End Try
         ' The terminal refuses an amount of 0: the dialog shows its answer until OK.
         Dim Antwort As String = ""
         Hotel.Bediene(Of FrmCardService)(Sub(f) AddHandler f.Button1.VisibleChanged, Sub()

@@ -1,7 +1,7 @@
 ' Stand-in for the card terminal library Terminal.BSCard (a payment device, not to be had here).
-' It plays a terminal that refuses every card payment ("Karte abgelehnt") unless a test's own call
-' sets Annehmen; each payment, credit and cancellation it takes gets the next receipt number and
-' goes into the terminal's journal for this run; a cancellation needs the
+' It plays a terminal that refuses every card payment and credit ("Karte abgelehnt") unless a
+' test's own call sets Annehmen; each payment, credit and cancellation it takes gets the next
+' receipt number and goes into the terminal's journal for this run; a cancellation needs the
 ' receipt of a payment with that amount. returnwerte holds the answer of the last call as
 ' "code@text@receipt@amount" (code 0 done, -1 refused). Only the members the callers use.
 Namespace Terminal
@@ -57,6 +57,7 @@ Namespace Terminal
 
         Public Function gutschrift(ByRef iapsiz As Integer, ByRef iappar As String, betragCent As Integer, druck As String) As Boolean
             If betragCent <= 0 Then Return Antwort(False, "Betrag ungültig")
+            If Not Annehmen Then Return Antwort(False, "Karte abgelehnt")
             Return Antwort(True, "Gutschrift erfolgt", Neu("Gutschrift", betragCent))
         End Function
 
