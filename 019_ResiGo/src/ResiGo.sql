@@ -1643,4 +1643,5 @@ CREATE TABLE Zahlungsbedingungen (
 INSERT INTO VersionsKontrolle (DBVersion, KundenNr, UserID, RettAblauf, RettZimmer, RettVersion, RettModule, AnzTagWechsel) VALUES (120, 0, 0, 0, 0, 0, 0, 0);
 INSERT INTO Fiskal (DataID, Passwort, FISKALTYP, JahresBelegFehler, AutoBeleg) VALUES ('1', '123456', 1, 0, 0);
 INSERT INTO TSEInfos (TSE_IP, ChangeTSEVersion) VALUES ('', 0);
+INSERT INTO Status (Fehlerzaehler, Sammelbeleg, Status) VALUES ('0', 0, 0);
 INSERT INTO TaxonomieDatenExport (Anfangsbestand) VALUES ('');

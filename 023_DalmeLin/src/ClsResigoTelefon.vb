@@ -483,11 +483,11 @@ Public Class ClsResigoTelefon
                 mMwStZusatz = mArtikel.MwStSchluesselZusatz
                 If mBFlags = "" Then mBFlags = BuchText
 
-                MySql = "INSERT INTO Buchungen ( CID, KontenID, BuchGastID, Users_ID, BuchArt, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, BuchDatum, MwStKey, MwStKeyZusatz, Hauptgruppen_ID, HauptgruppenArt,  BelegDatum"
-                MySql &= " ) VALUES({$}, {#}, {#}, {$}, {#}, {$}, {$}, {$}, {%}, {€} ,{@} ,{#} ,{#} ,{$} ,{#} ,{@} );"
+                MySql = "INSERT INTO Buchungen ( CID, KontenID, BuchGastID, Users_ID, BuchArt, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, BuchDatum, MwStKey, MwStKeyZusatz, Hauptgruppen_ID, HauptgruppenArt,  BelegDatum, GPreis"
+                MySql &= " ) VALUES({$}, {#}, {#}, {$}, {#}, {$}, {$}, {$}, {%}, {€} ,{@} ,{#} ,{#} ,{$} ,{#} ,{@}, {€} );"
                 ' Anzahl is the unit count at the derived unit price. BuchDatum is the working
                 ' date, while BelegDatum is the call date.
-                MySql = ConDB.ImplantSQL(MySql, CID, mKonto, mGastID, "AUTO", 0, CID & mZimmer, CID & mBuchartikel, mBFlags, mEinheiten, mEpreis, Cnf.Arbeitsdatum, mMwSt, mMwStZusatz, mHauptgruppeBuchen, mHauGruArt, mDatum)
+                MySql = ConDB.ImplantSQL(MySql, CID, mKonto, mGastID, "AUTO", 0, CID & mZimmer, CID & mBuchartikel, mBFlags, mEinheiten, mEpreis, Cnf.Arbeitsdatum, mMwSt, mMwStZusatz, mHauptgruppeBuchen, mHauGruArt, mDatum, mEinheiten * mEpreis)
                 ConDB.ExecuteNQ(MySql)
 
                 ' This runs only after the insert, and an exception in the insert skips it.

@@ -66,7 +66,7 @@ Public Class BuchungTests
 
         Assert.Equal(0, New clsResigoPOSUniversal().ReadFile(Datei))
 
-        Dim t As DataTable = Lies("SELECT KontenID, BuchGastID, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, Users_ID FROM Buchungen ORDER BY BuchID")
+        Dim t As DataTable = Lies("SELECT KontenID, BuchGastID, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, Users_ID, GPreis FROM Buchungen ORDER BY BuchID")
         Assert.Equal(2, t.Rows.Count)
         For Each r As DataRow In t.Rows
             Assert.Equal(OffenesKonto(), CInt(r("KontenID")))
@@ -78,6 +78,7 @@ Public Class BuchungTests
         Next
         Assert.Equal(12.5D, t.Rows(0)("EPreis"))
         Assert.Equal(8.9D, t.Rows(1)("EPreis"))
+        Assert.Equal(8.9D, t.Rows(1)("GPreis"))
         Assert.Equal(21.4D, Lies("SELECT Saldo FROM Konten").Rows(0)(0))
         Assert.Equal(21.4D, Lies("SELECT Saldo FROM Guests WHERE GastID=1").Rows(0)(0))
         ' The file is taken away, so the next poll does not post it again.
@@ -91,7 +92,7 @@ Public Class BuchungTests
 
         Assert.Equal(0, New ClsResigoTelefon().ReadFileTelefon(Datei))
 
-        Dim t As DataTable = Lies("SELECT KontenID, BuchGastID, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, Hauptgruppen_ID FROM Buchungen")
+        Dim t As DataTable = Lies("SELECT KontenID, BuchGastID, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, Hauptgruppen_ID, GPreis FROM Buchungen")
         Assert.Equal(1, t.Rows.Count)
         Assert.Equal(OffenesKonto(), CInt(t.Rows(0)("KontenID")))
         Assert.Equal("01101", t.Rows(0)("Rooms_ID"))
@@ -100,6 +101,7 @@ Public Class BuchungTests
         Assert.Equal(4.0F, t.Rows(0)("Anzahl"))
         ' No amount in the line: the units are charged at the article's price.
         Assert.Equal(0.25D, t.Rows(0)("EPreis"))
+        Assert.Equal(1D, t.Rows(0)("GPreis"))
         Assert.Equal("01TEL", t.Rows(0)("Hauptgruppen_ID"))
         Assert.Equal(1D, Lies("SELECT Saldo FROM Guests WHERE GastID=1").Rows(0)(0))
         Assert.Single(Directory.GetFiles(AppPfad & "TELARC"))
