@@ -17,6 +17,8 @@ Partial Friend Class CFrmBLPGastinfo
     ''' <summary>As the designer makes it, then the helpers Initialisierung and the checks use, and Initialisierung itself.</summary>
     Public Sub New()
         InitializeComponent()
+        ' Controls named _<n>... belong to version n and up: hidden below the licensed version.
+        Call New ClsBusinesLizenz().VersionsTest(Controls)
         ReDim Texte(18)
         Plz = New FrmPlzOrt
         BrAnr = New ClsBriefAnrede

@@ -136,8 +136,8 @@ Friend Class ClsPrint
         Dim clipX, clipY, clipW, clipH As Integer 'In 1/100 Inch
         Dim ClipRechts, ClipUnten, ClipOben, ClipLinks As Integer 'In mm
 
-        ' Ränder festlegen
-        If clipLeft < 0 Or ClipTop < 0 Then
+        ' Ränder festlegen (a printer's graphics under Mono report an empty clip: the page then)
+        If clipLeft < 0 Or ClipTop < 0 Or e.Graphics.VisibleClipBounds.IsEmpty Then
             clipX = e.PageBounds.X
             clipY = e.PageBounds.Y
             clipW = e.PageBounds.Width
@@ -741,7 +741,12 @@ LoopPos:
                             Dim tmpSTringF As New StringFormat
                             tmpSTringF.Alignment = mDoj.Ausrichtung
                             Dim CurrentRectangle As New RectangleF(_x, _y, _W, _h)
-
+                            ' Mono's printer graphics (empty clip) place text in points, ignoring the
+                            ' page unit, and clip it at the scaled box: the box is given in points then.
+                            If e.VisibleClipBounds.IsEmpty Then
+                                CurrentRectangle = New RectangleF(_x * 0.72F, _y * 0.72F, _W * 0.72F, _h * 0.72F)
+                                tmpSTringF.FormatFlags = StringFormatFlags.NoClip
+                            End If
                             e.DrawString(tmpText, tmpFont, Brushes.Black, CurrentRectangle, tmpSTringF)
                         End If
                     ElseIf mDoj.ObjectTyp = DruckObjectTypen.Linie Then

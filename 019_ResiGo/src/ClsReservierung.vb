@@ -751,9 +751,7 @@ Friend Class ClsReservierung
         'ReceiverAdresse, Reservierungsdaten
         For Each Dob In Document.Bereiche
             For Each Doz In Dob.Zonen
-                ' The guest and service zones are filled below, per guest (their guest is not set yet).
-                If Doz.ZonenTyp = drZonenTypen.TargetGastReservierung Or Doz.ZonenTyp = drZonenTypen.LeistungsPosten Then
-                ElseIf Not Doz.Exklusiv Then
+                If Not Doz.Exklusiv Then
                     For Each Dojo In Doz.Objecte
                         TauscheVariablenAlle(Dojo, Doz.ZonenTyp)
                     Next

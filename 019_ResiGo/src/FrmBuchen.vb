@@ -74,7 +74,7 @@ Friend Class FrmBuchen
             cbZahlart.Items.Add(z.Bezeichnung)
         Next
         If cbZahlart.Items.Count > 0 Then cbZahlart.SelectedIndex = 0
-        If IO.Directory.Exists(gbl_AppPfad & "Layouts") Then mLayouts = New ClsPrintParm().LoadDocuNamen(drDocumentenTypen.Rechnung)
+        mLayouts = New ClsPrintParm().LoadDocuNamen(drDocumentenTypen.Rechnung)
         For Each d As Dokumente In mLayouts
             cbLayout.Items.Add(d.DisplayName)
         Next

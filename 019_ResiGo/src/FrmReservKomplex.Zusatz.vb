@@ -6,6 +6,8 @@ Partial Friend Class FrmReservKomplex
         Vorbereitung = True
         ReDim Texte(25)
         InitializeComponent()
+        ' Controls named _<n>... belong to version n and up: hidden below the licensed version.
+        Call New ClsBusinesLizenz().VersionsTest(Controls)
         Plz = New FrmPlzOrt
         BrAnr = New ClsBriefAnrede
         cZT = New ClsReservZimmerTest

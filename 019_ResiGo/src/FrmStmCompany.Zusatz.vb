@@ -7,6 +7,8 @@ Partial Friend Class FrmStmCompany
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        ' Controls named _<n>... belong to version n and up: hidden below the licensed version.
+        Call New ClsBusinesLizenz().VersionsTest(Controls)
         Plz = New FrmPlzOrt
         MC = New ClsMaskCtrl(Me)
         ReDim Intervalle(8)

@@ -81,7 +81,7 @@ Public Class clsLayout
     Private mHintergrundZimmer As String = ""
     Private mHintergrundRaster As String = ""
 
-    Private cForeColorTool As Color = Color.LightSkyBlue
+    Private cForeColorTool As Color = Color.Black
     Private cBackColor1Tool As Color = Color.LightSkyBlue
     Private cBackColor2Tool As Color = Color.LightSkyBlue
     Private cFramColor1Tool As Color = Color.LightSkyBlue

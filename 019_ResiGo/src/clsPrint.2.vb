@@ -110,8 +110,9 @@ Class ClsPrintParm
                 ' RelativHeight 0.2 give 200.
                 .Height = CInt(BereichHeight * D.RelativHeight)
                 .Top = CInt(BereichHeight * D.RelativTop)
-                ' Head and footer areas always start at top 0, whatever RelativTop holds.
-                If D.BereichsTyp = drBereichsTypen.Fuss1 Or D.BereichsTyp = drBereichsTypen.Kopf1 Then
+                ' The body and its footer (Mitte1, MitteFuss1) always start at top 0, whatever
+                ' RelativTop holds: they are stacked under the area printed before them.
+                If D.BereichsTyp = drBereichsTypen.MitteFuss1 Or D.BereichsTyp = drBereichsTypen.Mitte1 Then
                     .Top = 0
                 End If
                 aktHeight = .Height
@@ -137,9 +138,9 @@ Class ClsPrintParm
                     .BackColor = druckzone.BackColor
                     VarHeight = .Height
                     VarWidth = .Width
-                    ' Zones in head and footer areas start as exclusive. The SonderFall rules
-                    ' below may change this.
-                    If D.BereichsTyp = drBereichsTypen.Fuss1 Or D.BereichsTyp = drBereichsTypen.Kopf1 Then
+                    ' Zones of the body and its footer start as exclusive (the documents fill them
+                    ' per guest, item or table row). The SonderFall rules below may change this.
+                    If D.BereichsTyp = drBereichsTypen.MitteFuss1 Or D.BereichsTyp = drBereichsTypen.Mitte1 Then
                         .Exklusiv = True
                     Else
                         .Exklusiv = False

@@ -62,6 +62,8 @@ Partial Module modResiStart
         DatenKonsistenzTesten()
         ReperaturWartelisten()
         Directory.CreateDirectory(gbl_AppPfad & "Reports_DEU")
+        ' The layouts DocuEdit writes and the print lists (ClsPrintParm.LoadDocuNamen).
+        Directory.CreateDirectory(gbl_AppPfad & "Layouts")
         MachDataset()
         TestSchriftFont()
         InitialisiereDLL()

@@ -157,8 +157,6 @@ Public Class ScreenTests
         Buche(g, "DZ2", 2)
         Dim KontoNr As Integer = Konto(g)
         Dim r As ClsBill = Rechnung(g, ZahlArten.Bar)
-        ' The data folder's layouts (DocuEdit's); the start does not make the folder yet (asked of issue 8).
-        IO.Directory.CreateDirectory(Hotel.Datenordner & "Layouts")
         ' No bill layout yet: message 81, then the dialog books only.
         Hotel.Bediene(Of FrmMessage)(Sub(m) m.Button1.PerformClick())
         Hotel.Bediene(Of FrmGutschrift)(Sub(d) Werkzeug(d.ToolStrip1, "buch"))
