@@ -27,9 +27,9 @@ Public Class AuftragTests
         c = S.Datenbank()
         Assert.Equal(resNr, c.ExecuteSCString("SELECT ReservNr FROM Guests WHERE Name1='Mustermann' AND GastArt=0"))
         Assert.Equal(resNr.Substring(2), c.ExecuteSCString("SELECT ReservierungsNr FROM Companys"))
-        Assert.Equal(1, c.ExecuteSCInt(c.ImplantSQL("SELECT COUNT(*) FROM Reservations WHERE ReservNr={$} AND ReservWie='Internet'", resNr)))
-        Assert.Equal(3, c.ExecuteSCInt(c.ImplantSQL("SELECT COUNT(*) FROM Base INNER JOIN Guests ON Base.GastID=Guests.GastID WHERE Guests.ReservNr={$} AND Base.Rooms_ID='01101'", resNr)))
-        Assert.Equal(3, c.ExecuteSCInt(c.ImplantSQL("SELECT COUNT(*) FROM Fixleistungen INNER JOIN Guests ON Fixleistungen.GastID=Guests.GastID WHERE Guests.ReservNr={$} AND Fixleistungen.Artikel_ID='01LOGIS'", resNr)))
+        Assert.Equal(1, c.ExecuteSCInt("SELECT COUNT(*) FROM Reservations WHERE ReservNr=? AND ReservWie='Internet'", resNr))
+        Assert.Equal(3, c.ExecuteSCInt("SELECT COUNT(*) FROM Base INNER JOIN Guests ON Base.GastID=Guests.GastID WHERE Guests.ReservNr=? AND Base.Rooms_ID='01101'", resNr))
+        Assert.Equal(3, c.ExecuteSCInt("SELECT COUNT(*) FROM Fixleistungen INNER JOIN Guests ON Fixleistungen.GastID=Guests.GastID WHERE Guests.ReservNr=? AND Fixleistungen.Artikel_ID='01LOGIS'", resNr))
         c.CloseConnection()
     End Sub
 

@@ -51,11 +51,11 @@ Public Class Stand
         v.FTPWeb.Passwort = "web"
         v.Save(Path.Combine(Programm, "VDaten"))
 
-        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, Arbeitsdatum, ReservierungsNr, WebSalesForce, Mwst1, VatName1) VALUES ({$},{$},{$},{@},{$},{$},{#},{$});", "01", "01", "Hotel am See", Arbeitsdatum, "1000", SalesForce, 7, "ermäßigt")
-        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES ({$},{#},{$},{$});", "01LOG", 0, "Logis", "01")
-        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES ({$},{$},{$},{$},{#},{€});", "01LOGIS", "Übernachtung", "01", "01LOG", 1, 80D)
-        Schreibe("INSERT INTO Categorys (Categorys_ID, CID, Betten, ALeistung1, ALeistung2) VALUES ({$},{$},{#},{$},{$});", "01DZ", "01", 2, "01LOGIS", "01LOGIS")
-        Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Categorys_ID, Betten, RoomNr, Prioritaet) VALUES ({$},{$},{$},{$},{#},{#},{#});", "01101", "01", "101", "01DZ", 2, 101, 1)
+        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, Arbeitsdatum, ReservierungsNr, WebSalesForce, Mwst1, VatName1) VALUES (?,?,?,?,?,?,?,?);", "01", "01", "Hotel am See", Arbeitsdatum, "1000", SalesForce, 7, "ermäßigt")
+        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES (?,?,?,?);", "01LOG", 0, "Logis", "01")
+        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES (?,?,?,?,?,?);", "01LOGIS", "Übernachtung", "01", "01LOG", 1, 80D)
+        Schreibe("INSERT INTO Categorys (Categorys_ID, CID, Betten, ALeistung1, ALeistung2) VALUES (?,?,?,?,?);", "01DZ", "01", 2, "01LOGIS", "01LOGIS")
+        Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Categorys_ID, Betten, RoomNr, Prioritaet) VALUES (?,?,?,?,?,?,?);", "01101", "01", "101", "01DZ", 2, 101, 1)
 
         Dim psi As New ProcessStartInfo("mono", "SelviTor.exe") With {.UseShellExecute = False, .WorkingDirectory = Programm}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
@@ -71,7 +71,7 @@ Public Class Stand
 
     Private Sub Schreibe(ByVal Sql As String, ByVal ParamArray Werte As Object())
         Dim c As clsConnectionOleDB = Datenbank()
-        c.ExecuteNQ(c.ImplantSQL(Sql, Werte))
+        c.ExecuteNQ(Sql, Werte)
         c.CloseConnection()
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Text
 
 ''' <summary>
 ''' The rest of clsConnectionOleDB: the connection string the channel programs hand in, the SQL
-''' text with placeholders and the typed readers of a row. The readers and ImplantSQLText are
+''' text with placeholders, the calls with "?" parameters and the typed readers of a row. The readers and ImplantSQLText are
 ''' shared, so clsConnection uses them for its SQL Server reader as well.
 ''' </summary>
 Partial Public Class clsConnectionOleDB
@@ -134,6 +134,78 @@ Partial Public Class clsConnectionOleDB
 
         Return sb.ToString
     End Function
+
+#Region "Mit Parametern"
+    ''' <summary>
+    ''' Binds Werte in order to the "?" placeholders of the command; Nothing and MinDatum as NULL,
+    ''' as ImplantSQL writes them.
+    ''' </summary>
+    Private Shared Sub Binde(ByVal Befehl As OleDbCommand, ByVal Werte() As Object)
+        Befehl.Parameters.Clear()
+        For Each Wert As Object In Werte
+            If Wert Is Nothing OrElse (TypeOf Wert Is Date AndAlso CDate(Wert) = MinDatum) Then Wert = DBNull.Value
+            Befehl.Parameters.AddWithValue("?", Wert)
+        Next
+    End Sub
+
+    Public Function ReaderRead(ByVal SQL As String, ByVal ParamArray Werte() As Object) As OleDbDataReader
+        Binde(Cmd, Werte)
+        Try
+            Return ReaderRead(SQL)
+        Finally
+            Cmd.Parameters.Clear()
+        End Try
+    End Function
+
+    Public Function TableRead(ByVal TableName As String, ByVal SQL As String, ByVal ParamArray Werte() As Object) As DataTable
+        Dim tabelle As New DataTable(TableName)
+        iSQLStringSave = SQL
+        daAdapter.SelectCommand = New OleDbCommand(SQL, mConStr)
+        Binde(daAdapter.SelectCommand, Werte)
+        mLastFillCount = daAdapter.Fill(tabelle)
+        Return tabelle
+    End Function
+
+    Public Function ExecuteNQ(ByVal SQL As String, ByVal ParamArray Werte() As Object) As Integer
+        Binde(Cmd, Werte)
+        Try
+            Return ExecuteNQ(SQL)
+        Finally
+            Cmd.Parameters.Clear()
+        End Try
+    End Function
+
+    Public Function ExecuteQKey(ByVal SQL As String, ByVal ParamArray Werte() As Object) As Integer
+        Binde(Cmd, Werte)
+        Try
+            iSQLStringSave = SQL
+            Cmd.CommandText = SQL
+            Cmd.ExecuteNonQuery()
+        Finally
+            Cmd.Parameters.Clear()
+        End Try
+        Cmd.CommandText = "SELECT @@IDENTITY;"
+        Return CInt(Cmd.ExecuteScalar())
+    End Function
+
+    Public Function ExecuteSCString(ByVal SQL As String, ByVal ParamArray Werte() As Object) As String
+        Binde(Cmd, Werte)
+        Try
+            Return ExecuteSCString(SQL)
+        Finally
+            Cmd.Parameters.Clear()
+        End Try
+    End Function
+
+    Public Function ExecuteSCInt(ByVal SQL As String, ByVal ParamArray Werte() As Object) As Integer
+        Binde(Cmd, Werte)
+        Try
+            Return ExecuteSCInt(SQL)
+        Finally
+            Cmd.Parameters.Clear()
+        End Try
+    End Function
+#End Region
 
     ''' <summary>
     ''' SQL Server gets a quoted string in the server's date order; Access gets

@@ -13,11 +13,13 @@ Public Class ConnectionTests
 
     <Fact>
     Public Sub NeueDatenbankSchreibtUndLiestMitPlatzhaltern()
-        Dim con As New clsConnection(NeuerOrdner(), "Kasse")
+        Dim dir As String = NeuerOrdner()
+        Dim con As New clsConnection(dir, "Kasse")
         Assert.Equal("", con.iError)
-        Dim sql As String = con.ImplantSQL("INSERT INTO Buchung (Bezeichnung, Anzahl, Storno, Datum, Preis) VALUES ({$},{#},{!},{§},{€})",
-                                           "O'Neil", 3, True, New Date(2024, 3, 5, 14, 30, 0), 12.5D)
-        Assert.Equal(1, con.ExecuteNQ(sql))
+        Dim acc As New clsConnectionOleDB("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dir & "Kasse.mdb")
+        acc.OpenConnection()
+        Assert.Equal(1, acc.ExecuteNQ("INSERT INTO Buchung (Bezeichnung, Anzahl, Storno, Datum, Preis) VALUES (?,?,?,?,?)",
+                                      "O'Neil", 3, True, New Date(2024, 3, 5, 14, 30, 0), 12.5D))
 
         con.ReaderRead("SELECT Bezeichnung, Anzahl, Storno, Datum, Preis FROM Buchung")
         Assert.True(con.Read())
@@ -29,7 +31,8 @@ Public Class ConnectionTests
         Assert.False(con.Read())
         con.ReaderClos()
 
-        Assert.Equal(1, con.ExecuteSCInt(con.ImplantSQL("SELECT COUNT(*) FROM Buchung WHERE Storno={!} AND Datum>={@}", True, New Date(2024, 3, 5))))
+        Assert.Equal(1, acc.ExecuteSCInt("SELECT COUNT(*) FROM Buchung WHERE Storno=? AND Datum>=?", True, New Date(2024, 3, 5)))
+        acc.CloseConnection()
         con.CloseConection()
     End Sub
 
@@ -54,7 +57,7 @@ Public Class ConnectionTests
         Assert.Equal(0, andere.ExecuteSCInt("SELECT COUNT(*) FROM Buchung"))
         con.TransactionEnde()
         Assert.False(con.IsTransaction)
-        Assert.Equal("B", andere.ExecuteSCString(andere.ImplantSQL("SELECT Bezeichnung FROM Buchung WHERE ID={#}", key)))
+        Assert.Equal("B", andere.ExecuteSCString("SELECT Bezeichnung FROM Buchung WHERE ID=?", key))
         con.CloseConnection()
         andere.CloseConnection()
     End Sub

@@ -28,14 +28,14 @@ Public Class NordanexTests
 
         Dim Res = S.Zeilen("ResiGo", "SELECT ReservNr, ReservDurch, Kurzname FROM Reservations;")
         Assert.Equal({"011001", "Nordanex", "MUSTER"}, Res.Single)
-        Dim Gaeste = S.Zeilen("ResiGo", "SELECT GastArt, Name1, Vorname, Rooms_ID, PersonenZahl, GastID FROM Guests WHERE ReservNr={$} ORDER BY GastArt DESC;", "011001")
+        Dim Gaeste = S.Zeilen("ResiGo", "SELECT GastArt, Name1, Vorname, Rooms_ID, PersonenZahl, GastID FROM Guests WHERE ReservNr=? ORDER BY GastArt DESC;", "011001")
         Assert.Equal(2, Gaeste.Count)
         Assert.Equal({"1", "Muster", "Max"}, Gaeste(0).Take(3))
         Assert.Equal({"0", "Muster", "Max", "01101", "2"}, Gaeste(1).Take(5))
-        Dim Naechte = S.Zeilen("ResiGo", "SELECT Datum, Rooms_ID FROM Base WHERE GastID={#} ORDER BY Datum;", CInt(Gaeste(1)(5)))
+        Dim Naechte = S.Zeilen("ResiGo", "SELECT Datum, Rooms_ID FROM Base WHERE GastID=? ORDER BY Datum;", CInt(Gaeste(1)(5)))
         Assert.Equal({"2024-06-10", "2024-06-11", "2024-06-12"}, Naechte.Select(Function(n) n(0)))
         Assert.All(Naechte, Sub(n) Assert.Equal("01101", n(1)))
-        Dim Preise = S.Zeilen("ResiGo", "SELECT EPreis, Artikel_ID FROM Fixleistungen WHERE GastID={#};", CInt(Gaeste(1)(5)))
+        Dim Preise = S.Zeilen("ResiGo", "SELECT EPreis, Artikel_ID FROM Fixleistungen WHERE GastID=?;", CInt(Gaeste(1)(5)))
         Assert.Equal(3, Preise.Count)
         Assert.All(Preise, Sub(p) Assert.Equal({"100", "01DZ"}, p))
         Assert.True(File.Exists(S.Ordner & "NewRes.txt"))
@@ -58,7 +58,7 @@ Public Class NordanexTests
 
     <Fact>
     Public Sub FreieZimmerWerdenJeKategorieGesendetUndNurGeaendertWiederholt()
-        S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES ({#},{@},{$},{#},{$},{!});", 1, New Date(2024, 6, 5), "01102", 2, "01", False)
+        S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", 1, New Date(2024, 6, 5), "01102", 2, "01", False)
         Dim f As FrmNordanex = S.Hauptfenster()
 
         S.Takt(f)

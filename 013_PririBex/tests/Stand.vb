@@ -35,14 +35,14 @@ Public Class Stand
         File.Copy(Path.Combine(repo.FullName, "013_PririBex", "src", "Nordanex.sql"), Ordner & "Nordanex.sql")
         File.WriteAllText(NetDrive, Ordner & vbCrLf)
 
-        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, Arbeitsdatum, ReservierungsNr, Mwst1, VatName1) VALUES ({$},{$},{$},{@},{$},{#},{$});", "01", "01", "Hotel am See", Arbeitsdatum, "1000", 7, "ermäßigt")
-        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES ({$},{#},{$},{$});", "01LOG", 0, "Logis", "01")
+        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, Arbeitsdatum, ReservierungsNr, Mwst1, VatName1) VALUES (?,?,?,?,?,?,?);", "01", "01", "Hotel am See", Arbeitsdatum, "1000", 7, "ermäßigt")
+        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES (?,?,?,?);", "01LOG", 0, "Logis", "01")
         For Each k As Object() In {New Object() {"DZ", "Doppelzimmer", 2, 101, 90D}, New Object() {"EZ", "Einzelzimmer", 1, 102, 60D}}
-            Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis, InternetID) VALUES ({$},{$},{$},{$},{#},{€},{#});", "01" & k(0), k(1), "01", "01LOG", 1, k(4), k(3))
-            Schreibe("INSERT INTO Categorys (Categorys_ID, CID, Betten, Sondernutzen, WebresKennung, WebresProzent, WebresAnzahl) VALUES ({$},{$},{#},{!},{$},{!},{#});", "01" & k(0), "01", k(2), False, k(3).ToString, False, 5)
+            Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis, InternetID) VALUES (?,?,?,?,?,?,?);", "01" & k(0), k(1), "01", "01LOG", 1, k(4), k(3))
+            Schreibe("INSERT INTO Categorys (Categorys_ID, CID, Betten, Sondernutzen, WebresKennung, WebresProzent, WebresAnzahl) VALUES (?,?,?,?,?,?,?);", "01" & k(0), "01", k(2), False, k(3).ToString, False, 5)
         Next
         For Each r As Object() In {New Object() {"101", "DZ", 2}, New Object() {"102", "DZ", 2}, New Object() {"201", "EZ", 1}}
-            Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Categorys_ID, Betten, RoomNr, Prioritaet, WarteZimmer) VALUES ({$},{$},{$},{$},{#},{#},{#},{!});", "01" & r(0), "01", r(0), "01" & r(1), r(2), CInt(r(0)), 1, False)
+            Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Categorys_ID, Betten, RoomNr, Prioritaet, WarteZimmer) VALUES (?,?,?,?,?,?,?,?);", "01" & r(0), "01", r(0), "01" & r(1), r(2), CInt(r(0)), 1, False)
         Next
         File.WriteAllText(Ordner & "NordanexConfig.ini", "[Config]" & vbCrLf & "HotelID=4711" & vbCrLf & "HotelURL=127.0.0.1" & vbCrLf &
                           "Monate=1" & vbCrLf & "Intervall=5" & vbCrLf & "ResTrans=1" & vbCrLf & "Autobuchen=1" & vbCrLf)
@@ -142,7 +142,7 @@ Public Class Stand
 
     Friend Sub Schreibe(ByVal Sql As String, ByVal ParamArray Werte As Object())
         Dim c As clsConnectionOleDB = Datenbank()
-        c.ExecuteNQ(c.ImplantSQL(Sql, Werte))
+        c.ExecuteNQ(Sql, Werte)
         c.CloseConnection()
     End Sub
 
@@ -150,7 +150,7 @@ Public Class Stand
     Friend Function Zeilen(ByVal Name As String, ByVal Sql As String, ByVal ParamArray Werte As Object()) As List(Of String())
         Dim c As clsConnectionOleDB = Datenbank(Name)
         Dim Ergebnis As New List(Of String())
-        Dim r As OleDb.OleDbDataReader = c.ReaderRead(c.ImplantSQL(Sql, Werte))
+        Dim r As OleDb.OleDbDataReader = c.ReaderRead(Sql, Werte)
         While r.Read
             Dim z(r.FieldCount - 1) As String
             For i As Integer = 0 To r.FieldCount - 1

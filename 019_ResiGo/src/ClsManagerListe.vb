@@ -49,35 +49,35 @@ Friend Class ClsManagerListe
     Friend Function Lade(ByVal Von As Date, ByVal Bis As Date) As Zeitraum
         Dim z As New Zeitraum
         Dim Tage As Integer = CInt(DateDiff(DateInterval.Day, Von, Bis)) + 1
-        z.Zimmer = Tage * Con.ExecuteSCInt(Fl.ImplantSQL("SELECT COUNT(Rooms_ID) FROM Rooms WHERE CID={$} AND WarteZimmer={!};", Cnf.CID, False))
+        z.Zimmer = Tage * Con.ExecuteSCInt("SELECT COUNT(Rooms_ID) FROM Rooms WHERE CID=? AND WarteZimmer=?;", Cnf.CID, False)
 
-        Const Naechte As String = "FROM Base INNER JOIN Guests ON Base.GastID = Guests.GastID WHERE Base.CID={$} AND Base.Datum BETWEEN {@} AND {@} " &
-                                  "AND Base.BInaktiv={!} AND Base.Wartezimmer={!} AND Guests.GastArt=0;"
-        z.Belegt = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT COUNT(Base.BaseID) " & Naechte, Cnf.CID, Von, Bis, False, False))
-        z.Personen = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT SUM(Base.AnzPers) " & Naechte, Cnf.CID, Von, Bis, False, False))
+        Const Naechte As String = "FROM Base INNER JOIN Guests ON Base.GastID = Guests.GastID WHERE Base.CID=? AND Base.Datum BETWEEN ? AND ? " &
+                                  "AND Base.BInaktiv=? AND Base.Wartezimmer=? AND Guests.GastArt=0;"
+        z.Belegt = Con.ExecuteSCInt("SELECT COUNT(Base.BaseID) " & Naechte, Cnf.CID, Von, Bis, False, False)
+        z.Personen = Con.ExecuteSCInt("SELECT SUM(Base.AnzPers) " & Naechte, Cnf.CID, Von, Bis, False, False)
 
-        Const Gaeste As String = "FROM Guests WHERE CID={$} AND GastArt=0 AND GInaktiv={!} AND AufWarteliste={!} AND "
-        z.AnreiseZimmer = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT COUNT(GastID) " & Gaeste & "Anreise BETWEEN {@} AND {@};", Cnf.CID, False, False, Von, Bis))
-        z.AnreisePers = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT SUM(PersonenZahl) " & Gaeste & "Anreise BETWEEN {@} AND {@};", Cnf.CID, False, False, Von, Bis))
-        z.AbreiseZimmer = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT COUNT(GastID) " & Gaeste & "Abreise BETWEEN {@} AND {@};", Cnf.CID, False, False, Von, Bis))
-        z.AbreisePers = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT SUM(PersonenZahl) " & Gaeste & "Abreise BETWEEN {@} AND {@};", Cnf.CID, False, False, Von, Bis))
+        Const Gaeste As String = "FROM Guests WHERE CID=? AND GastArt=0 AND GInaktiv=? AND AufWarteliste=? AND "
+        z.AnreiseZimmer = Con.ExecuteSCInt("SELECT COUNT(GastID) " & Gaeste & "Anreise BETWEEN ? AND ?;", Cnf.CID, False, False, Von, Bis)
+        z.AnreisePers = Con.ExecuteSCInt("SELECT SUM(PersonenZahl) " & Gaeste & "Anreise BETWEEN ? AND ?;", Cnf.CID, False, False, Von, Bis)
+        z.AbreiseZimmer = Con.ExecuteSCInt("SELECT COUNT(GastID) " & Gaeste & "Abreise BETWEEN ? AND ?;", Cnf.CID, False, False, Von, Bis)
+        z.AbreisePers = Con.ExecuteSCInt("SELECT SUM(PersonenZahl) " & Gaeste & "Abreise BETWEEN ? AND ?;", Cnf.CID, False, False, Von, Bis)
 
-        Const Gebucht As String = "SELECT SUM(GPreis) FROM Buchungen WHERE CID={$} AND BuchArt=0 AND Storno={!} AND BuchDatum BETWEEN {@} AND {@} AND HauptgruppenArt"
-        z.GebuchtLogis = Con.ExecuteSCDec(Fl.ImplantSQL(Gebucht & "=0;", Cnf.CID, False, Von, Bis))
-        z.GebuchtSonst = Con.ExecuteSCDec(Fl.ImplantSQL(Gebucht & "<>0;", Cnf.CID, False, Von, Bis))
+        Const Gebucht As String = "SELECT SUM(GPreis) FROM Buchungen WHERE CID=? AND BuchArt=0 AND Storno=? AND BuchDatum BETWEEN ? AND ? AND HauptgruppenArt"
+        z.GebuchtLogis = Con.ExecuteSCDec(Gebucht & "=0;", Cnf.CID, False, Von, Bis)
+        z.GebuchtSonst = Con.ExecuteSCDec(Gebucht & "<>0;", Cnf.CID, False, Von, Bis)
 
-        Const Berechnet As String = "SELECT SUM(BillItems.GPreis) FROM BillItems INNER JOIN Bills ON BillItems.BillNr = Bills.BillNr WHERE Bills.CID={$} " &
-                                    "AND BillItems.BuchArt=0 AND Bills.Storno={!} AND Bills.Billdate BETWEEN {@} AND {@} AND BillItems.HauptgruppenArt"
-        z.BerechnetLogis = Con.ExecuteSCDec(Fl.ImplantSQL(Berechnet & "=0;", Cnf.CID, False, Von, Bis))
-        z.BerechnetSonst = Con.ExecuteSCDec(Fl.ImplantSQL(Berechnet & "<>0;", Cnf.CID, False, Von, Bis))
+        Const Berechnet As String = "SELECT SUM(BillItems.GPreis) FROM BillItems INNER JOIN Bills ON BillItems.BillNr = Bills.BillNr WHERE Bills.CID=? " &
+                                    "AND BillItems.BuchArt=0 AND Bills.Storno=? AND Bills.Billdate BETWEEN ? AND ? AND BillItems.HauptgruppenArt"
+        z.BerechnetLogis = Con.ExecuteSCDec(Berechnet & "=0;", Cnf.CID, False, Von, Bis)
+        z.BerechnetSonst = Con.ExecuteSCDec(Berechnet & "<>0;", Cnf.CID, False, Von, Bis)
         Return z
     End Function
 
     ''' <summary>Nights per stay of the guests arriving from Von to Bis, e.g. stays of 2 and 5 nights give 3.5.</summary>
     Friend Function Aufenthaltsdauer(ByVal Von As Date, ByVal Bis As Date) As Decimal
         Dim Naechte, Anzahl As Integer
-        Dim rd As OleDbDataReader = Con.ReaderRead(Fl.ImplantSQL("SELECT Anreise, Abreise FROM Guests WHERE CID={$} AND GastArt=0 AND GInaktiv={!} AND AufWarteliste={!} AND Anreise BETWEEN {@} AND {@};",
-                                                                 Cnf.CID, False, False, Von, Bis))
+        Dim rd As OleDbDataReader = Con.ReaderRead("SELECT Anreise, Abreise FROM Guests WHERE CID=? AND GastArt=0 AND GInaktiv=? AND AufWarteliste=? AND Anreise BETWEEN ? AND ?;",
+                                                                 Cnf.CID, False, False, Von, Bis)
         While rd.Read
             Naechte += CInt(DateDiff(DateInterval.Day, Fl.GetDate(0, rd), Fl.GetDate(1, rd)))
             Anzahl += 1
@@ -90,10 +90,10 @@ Friend Class ClsManagerListe
     ''' <summary>The accounts not billed yet of guests who have checked out, with a balance.</summary>
     Friend Function NichtBerechneteKonten() As cNichtBerechneteKonten
         Dim l As New cNichtBerechneteKonten
-        Dim rd As OleDbDataReader = Con.ReaderRead(Fl.ImplantSQL("SELECT Konten.KontoID, Konten.Saldo, Guests.Kurzname, Guests.Anreise, Guests.Abreise, Guests.ReservNr, Guests.GastID " &
+        Dim rd As OleDbDataReader = Con.ReaderRead("SELECT Konten.KontoID, Konten.Saldo, Guests.Kurzname, Guests.Anreise, Guests.Abreise, Guests.ReservNr, Guests.GastID " &
                                                                  "FROM Konten INNER JOIN Guests ON Konten.GastID = Guests.GastID " &
-                                                                 "WHERE Guests.CID={$} AND Guests.CheckOut={!} AND Konten.Berechnet={!} AND Konten.Saldo<>0 ORDER BY Guests.Abreise;",
-                                                                 Cnf.CID, True, False))
+                                                                 "WHERE Guests.CID=? AND Guests.CheckOut=? AND Konten.Berechnet=? AND Konten.Saldo<>0 ORDER BY Guests.Abreise;",
+                                                                 Cnf.CID, True, False)
         While rd.Read
             l.Add(New cNichtBerechnetesKonto With {.KontoNr = Fl.GetInt(0, rd), .Saldo = Fl.GetDec(1, rd), .Kurzname = Fl.GetString(2, rd), .Anreise = Fl.GetDate(3, rd),
                                                    .Abreise = Fl.GetDate(4, rd), .ResNr = Fl.GetString(5, rd), .GastID = Fl.GetInt(6, rd)})
@@ -104,6 +104,6 @@ Friend Class ClsManagerListe
 
     ''' <summary>The balance of all accounts not billed yet.</summary>
     Friend Function OffeneKonten() As Decimal
-        Return Con.ExecuteSCDec(Fl.ImplantSQL("SELECT SUM(Saldo) FROM Konten WHERE CID={$} AND Berechnet={!};", Cnf.CID, False))
+        Return Con.ExecuteSCDec("SELECT SUM(Saldo) FROM Konten WHERE CID=? AND Berechnet=?;", Cnf.CID, False)
     End Function
 End Class

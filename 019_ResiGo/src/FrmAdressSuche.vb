@@ -38,18 +38,18 @@ Friend Class FrmAdressSuche
         For Each Spalte As String In New String() {"Kurzname", "Vorname", "Name", "Name 2", "Straße", "PLZ", "Ort"}
             lvTreffer.Columns.Add(Mu.TransText(Spalte), 94)
         Next
-        Dim Bedingung As New System.Text.StringBuilder("WHERE Kurzname<>{$}")
+        Dim Bedingung As New System.Text.StringBuilder("WHERE Kurzname<>?")
         Dim Werte As New List(Of Object) From {""}
         Dim Feld = Sub(Spalte As String, Wert As String)
                        If Not Fl.IsLeerStr(Wert) Then
-                           Bedingung.Append(" AND " & Spalte & " LIKE {$}")
+                           Bedingung.Append(" AND " & Spalte & " LIKE ?")
                            Werte.Add(Wert.Trim & "%")
                        End If
                    End Sub
         Feld("Kurzname", Kurzname) : Feld("Vorname", Vorname) : Feld("Name1", Name1) : Feld("Name2", Name2)
         Feld("Strasse", Strasse) : Feld("PLZ", PLZ) : Feld("Ort", Ort)
-        Dim sql As String = Fl.ImplantSQL("SELECT Kurzname, Vorname, Name1, Name2, Strasse, PLZ, Ort FROM Kunden " & Bedingung.ToString & " ORDER BY Kurzname;", Werte.ToArray())
-        Dim rd As OleDbDataReader = Con.ReaderRead(sql)
+        Dim sql As String = "SELECT Kurzname, Vorname, Name1, Name2, Strasse, PLZ, Ort FROM Kunden " & Bedingung.ToString & " ORDER BY Kurzname;"
+        Dim rd As OleDbDataReader = Con.ReaderRead(sql, Werte.ToArray())
         While rd.Read
             lvTreffer.Items.Add(New ListViewItem(New String() {Fl.GetString(0, rd), Fl.GetString(1, rd), Fl.GetString(2, rd), Fl.GetString(3, rd),
                                 Fl.GetString(4, rd), Fl.GetString(5, rd), Fl.GetString(6, rd)}))

@@ -61,7 +61,7 @@ Friend Class FrmAnmeldung
             Return
         End If
         If cbFirma.SelectedIndex < 0 Or cbUser.SelectedIndex < 0 Then Return
-        Dim Gespeichert As String = Con.ExecuteSCString(Fl.ImplantSQL("SELECT Passwort FROM Users WHERE Users_ID={$};", cbUser.Text))
+        Dim Gespeichert As String = Con.ExecuteSCString("SELECT Passwort FROM Users WHERE Users_ID=?;", cbUser.Text)
         If Not String.Equals(Gespeichert, tbPasswort.Text, StringComparison.Ordinal) Then
             ErrorProvider1.SetError(tbPasswort, Mu.TransText("Falsches Passwort"))
             tbPasswort.SelectAll()

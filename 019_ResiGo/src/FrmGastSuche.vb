@@ -45,11 +45,12 @@ Friend Class FrmGastSuche
             Return False
         End If
         Dim Muster As String = "%" & Text.Trim & "%"
-        Dim sql As String = Fl.ImplantSQL("SELECT GastID, Name1, Vorname, Rooms_ID, Anreise, Abreise FROM Guests WHERE CID={$} AND GastArt={#} " &
-                                          "AND (Name1 LIKE {$} OR Vorname LIKE {$} OR Kurzname LIKE {$})" &
-                                          If(mNurAktive, " AND GInaktiv={!}", "") & " ORDER BY Anreise DESC;",
-                                          Cnf.CID, CInt(Gastarten.Gast), Muster, Muster, Muster, False)
-        Dim rd As OleDbDataReader = Con.ReaderRead(sql)
+        Dim sql As String = "SELECT GastID, Name1, Vorname, Rooms_ID, Anreise, Abreise FROM Guests WHERE CID=? AND GastArt=? " &
+                            "AND (Name1 LIKE ? OR Vorname LIKE ? OR Kurzname LIKE ?)" &
+                            If(mNurAktive, " AND GInaktiv=?", "") & " ORDER BY Anreise DESC;"
+        Dim Werte As New List(Of Object) From {Cnf.CID, CInt(Gastarten.Gast), Muster, Muster, Muster}
+        If mNurAktive Then Werte.Add(False)
+        Dim rd As OleDbDataReader = Con.ReaderRead(sql, Werte.ToArray())
         While rd.Read
             Dim Zimmer As String = Fl.GetString(3, rd)
             If Zimmer.Length > 2 Then Zimmer = Zimmer.Substring(2)

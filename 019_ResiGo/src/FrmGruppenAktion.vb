@@ -84,7 +84,7 @@ Friend Class FrmGruppenAktionChin
         btnOK.Text = Mu.TransText("OK")
         btnAbbruch.Text = Mu.TransText("Abbruch")
         Dim Gaeste As New List(Of Integer)
-        Dim rd As OleDb.OleDbDataReader = Con.ReaderRead(Fl.ImplantSQL("SELECT GastID, Vorname, Name1, Rooms_ID FROM Guests WHERE ReservNr={$} AND GastArt={#} AND GInaktiv={!};", Cnf.CID & ResNr, CInt(Gastarten.Gast), False))
+        Dim rd As OleDb.OleDbDataReader = Con.ReaderRead("SELECT GastID, Vorname, Name1, Rooms_ID FROM Guests WHERE ReservNr=? AND GastArt=? AND GInaktiv=?;", Cnf.CID & ResNr, CInt(Gastarten.Gast), False)
         While rd.Read
             Gaeste.Add(Fl.GetInt(0, rd))
             cbZahler.Items.Add((Fl.GetString(1, rd) & " " & Fl.GetString(2, rd)).Trim & " (" & Mid(Fl.GetString(3, rd), 3) & ")")

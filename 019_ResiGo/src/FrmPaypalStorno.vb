@@ -27,15 +27,15 @@ Friend Class FrmPaypalStorno
     Friend Sub StartePaypalStorno(ByVal PayPalID As String, ByVal BillNr As String)
         Text = "PayPal"
         lblText.Text = Mu.TransText("PayPal Rückzahlung") & " " & BillNr
-        Dim KontoNr As Integer = Con.ExecuteSCInt(Fl.ImplantSQL("SELECT KontoNr FROM Bills WHERE BillNr={$};", Cnf.CID & BillNr))
-        Dim ID As Integer = Con.ExecuteQKey(Fl.ImplantSQL("INSERT INTO PayPalList (KontoNr, TabID, Typ, SaveDate, Erledigt, Error, OK) VALUES ({#},{$},{#},{§},{!},{!},{!});",
-                                                          KontoNr, PayPalID, 2, Now, False, False, True))
+        Dim KontoNr As Integer = Con.ExecuteSCInt("SELECT KontoNr FROM Bills WHERE BillNr=?;", Cnf.CID & BillNr)
+        Dim ID As Integer = Con.ExecuteQKey("INSERT INTO PayPalList (KontoNr, TabID, Typ, SaveDate, Erledigt, Error, OK) VALUES (?,?,?,?,?,?,?);",
+                                                          KontoNr, PayPalID, 2, Now, False, False, True)
         Show()
         Refresh()
         Dim Ende As Date = Now.AddSeconds(WarteSekunden)
         mResponse = "***ERROR***|" & Mu.TransText("Keine Antwort vom PayPal-Programm")
         Do While Now < Ende
-            Dim rd As OleDb.OleDbDataReader = Con.ReaderRead(Fl.ImplantSQL("SELECT Erledigt, Error, Response FROM PayPalList WHERE ID={#};", ID))
+            Dim rd As OleDb.OleDbDataReader = Con.ReaderRead("SELECT Erledigt, Error, Response FROM PayPalList WHERE ID=?;", ID)
             Dim Fertig As Boolean = False
             If rd.Read Then
                 If Fl.GetBool(0, rd) Then

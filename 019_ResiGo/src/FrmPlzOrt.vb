@@ -75,9 +75,9 @@ Friend Class FrmPlzOrt
 
         Dim Treffer As New List(Of String())
         For Each Tabelle As String In New String() {"Kunden", "Guests"}
-            Dim sql As String = Fl.ImplantSQL("SELECT DISTINCT Plz, Ort, Nation, NationKurz, Land, LandKurz FROM " & Tabelle &
-                                              " WHERE " & Feld & "={$} AND Ort<>{$};", Wert, "")
-            Dim rd As OleDbDataReader = Con.ReaderRead(sql)
+            Dim sql As String = "SELECT DISTINCT Plz, Ort, Nation, NationKurz, Land, LandKurz FROM " & Tabelle &
+                                " WHERE " & Feld & "=? AND Ort<>?;"
+            Dim rd As OleDbDataReader = Con.ReaderRead(sql, Wert, "")
             While rd.Read
                 Dim z As String() = {Fl.GetString(0, rd), Fl.GetString(1, rd), Fl.GetString(2, rd), Fl.GetString(3, rd), Fl.GetString(4, rd), Fl.GetString(5, rd)}
                 If Not Treffer.Exists(Function(t) t(0) = z(0) AndAlso t(1) = z(1) AndAlso t(3) = z(3)) Then Treffer.Add(z)

@@ -25,15 +25,18 @@ Friend Class FrmTelefonate
             lvCalls.Columns.Add(Mu.TransText(Spalte), 76)
         Next
         Dim sql As String
+        Dim Wert As Object
         If GastID > 0 Then
             Dim g As New ClsGast(GastID, False)
             Text &= " - " & g.Vorname & " " & g.Name1
-            sql = Fl.ImplantSQL("SELECT Datum, BeginZeit, DauerZeit, Room, Nebenstelle, Amtsnummer, Einheiten, Betrag FROM Telefonate WHERE CID={$} AND GastID={#} ORDER BY Datum, BeginZeit;", Cnf.CID, GastID)
+            sql = "SELECT Datum, BeginZeit, DauerZeit, Room, Nebenstelle, Amtsnummer, Einheiten, Betrag FROM Telefonate WHERE CID=? AND GastID=? ORDER BY Datum, BeginZeit;"
+            Wert = GastID
         Else
-            sql = Fl.ImplantSQL("SELECT Datum, BeginZeit, DauerZeit, Room, Nebenstelle, Amtsnummer, Einheiten, Betrag FROM Telefonate WHERE CID={$} AND Datum>={@} ORDER BY Room, Datum, BeginZeit;", Cnf.CID, Cnf.Arbeitsdatum)
+            sql = "SELECT Datum, BeginZeit, DauerZeit, Room, Nebenstelle, Amtsnummer, Einheiten, Betrag FROM Telefonate WHERE CID=? AND Datum>=? ORDER BY Room, Datum, BeginZeit;"
+            Wert = Cnf.Arbeitsdatum.Date
         End If
         Dim Summe As Decimal = 0
-        Dim rd As OleDbDataReader = Con.ReaderRead(sql)
+        Dim rd As OleDbDataReader = Con.ReaderRead(sql, Cnf.CID, Wert)
         While rd.Read
             Dim Betrag As Decimal = Fl.GetDec(7, rd)
             Summe += Betrag

@@ -40,7 +40,7 @@ Friend Class FrmZimmerSuche
         Next
         Dim Kategorien As New List(Of String)
         If Fl.IsLeerStr(Kat) Then
-            Dim rd As OleDb.OleDbDataReader = Con.ReaderRead(Fl.ImplantSQL("SELECT Categorys_ID FROM Categorys WHERE CID={$} ORDER BY Categorys_ID;", Cnf.CID))
+            Dim rd As OleDb.OleDbDataReader = Con.ReaderRead("SELECT Categorys_ID FROM Categorys WHERE CID=? ORDER BY Categorys_ID;", Cnf.CID)
             While rd.Read
                 Kategorien.Add(Fl.GetString(0, rd).Substring(2))
             End While

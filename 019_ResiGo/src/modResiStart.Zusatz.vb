@@ -5,9 +5,9 @@ Partial Module modResiStart
     ''' or inactive, as long as the account was never billed and holds no booking.
     ''' </summary>
     Private Sub BereinigeKonten()
-        Dim strSQL As String = Fl.ImplantSQL("DELETE FROM Konten WHERE Berechnet={!} AND KontoID NOT IN (SELECT KontenID FROM Buchungen) " &
-                                             "AND GastID NOT IN (SELECT GastID FROM Guests WHERE GInaktiv={!});", False, False)
-        Dim lngResult As Integer = Con.ExecuteNQ(strSQL)
+        Dim strSQL As String = "DELETE FROM Konten WHERE Berechnet=? AND KontoID NOT IN (SELECT KontenID FROM Buchungen) " &
+                               "AND GastID NOT IN (SELECT GastID FROM Guests WHERE GInaktiv=?);"
+        Dim lngResult As Integer = Con.ExecuteNQ(strSQL, False, False)
         If lngResult > 0 Then
             Fl.SchreibProblemLog(lngResult.ToString & " Konten ohne Gäste gelöscht")
         End If

@@ -101,8 +101,8 @@ Public Class ReservierungTests
         Dim Nr As String = ResNr()
         Antworte(1)
         Klick(f, "storno")
-        Assert.True(Con.ExecuteSCBool(Fl.ImplantSQL("SELECT RInaktiv FROM Reservations WHERE ReservNr={$};", Cnf.CID & Nr)))
-        Assert.Equal(0, Con.ExecuteSCInt(Fl.ImplantSQL("SELECT Count(*) FROM Guests WHERE ReservNr={$} AND GInaktiv={!};", Cnf.CID & Nr, False)))
+        Assert.True(Con.ExecuteSCBool("SELECT RInaktiv FROM Reservations WHERE ReservNr=?;", Cnf.CID & Nr))
+        Assert.Equal(0, Con.ExecuteSCInt("SELECT Count(*) FROM Guests WHERE ReservNr=? AND GInaktiv=?;", Cnf.CID & Nr, False))
         Assert.Equal(0, f.LvReszeile.Items.Count)
         f.Close()
     End Sub

@@ -216,7 +216,7 @@ Public Class ScreenTests
         Assert.Equal("""110"";""H"";"""";"""";"""";"""";""8300"";""1360"";"""";""" & Tag & """;"""";"""";"""";""Umsatzerlöse7%""", Felder(Zeilen(4)))
         Assert.Equal("""130,00"";""S"";"""";"""";"""";"""";""1000"";""1360"";"""";""" & Tag & """;"""";"""";"""";""bar""", Felder(Zeilen(5)))
         ' The bill is marked as passed on.
-        Assert.Equal(1, Con.ExecuteSCInt(Fl.ImplantSQL("SELECT Count(*) FROM Bills WHERE FiBuTrans={!};", True)))
+        Assert.Equal(1, Con.ExecuteSCInt("SELECT Count(*) FROM Bills WHERE FiBuTrans=?;", True))
     End Sub
 
     <Fact>

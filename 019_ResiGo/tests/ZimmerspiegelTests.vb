@@ -188,8 +188,8 @@ Public Class ZimmerspiegelTests
         b.btnRechnung.PerformClick()
         Dim BillNr As String = Cnf.CID & New ClsKonto(KontoNr).BillNr
         Assert.True(BillNr.Length > Cnf.CID.Length)
-        Assert.Equal(24D, Con.ExecuteSCDec(Fl.ImplantSQL("SELECT Brutto FROM Bills WHERE BillNr={$};", BillNr)))
-        Assert.Equal("Frühstück", Con.ExecuteSCString(Fl.ImplantSQL("SELECT Bezeichnung FROM BillItems WHERE BillNr={$} AND Anzahl=2;", BillNr)))
+        Assert.Equal(24D, Con.ExecuteSCDec("SELECT Brutto FROM Bills WHERE BillNr=?;", BillNr))
+        Assert.Equal("Frühstück", Con.ExecuteSCString("SELECT Bezeichnung FROM BillItems WHERE BillNr=? AND Anzahl=2;", BillNr))
         Assert.False(b.btnBuchen.Enabled)
         b.Close()
         f.Close()

@@ -14,11 +14,11 @@ Friend Class Customer
     Property CustomerName As String = ""
 
     Friend Function Exists() As Boolean
-        Return pp.ConDB.ExecuteSCInt(pp.ConDB.ImplantSQL("SELECT COUNT(*) FROM PayPalCustomer WHERE ID={$};", ID)) > 0
+        Return pp.ConDB.ExecuteSCInt("SELECT COUNT(*) FROM PayPalCustomer WHERE ID=?;", ID) > 0
     End Function
 
     Friend Sub Insert()
-        Dim SQL As String = "INSERT INTO PayPalCustomer (ID, Status, CustomerID, UpdateDate, PhotoUrl, PhotoMemo, ExpirationDate, CreateDate, CustomerName) VALUES ({$},{$},{$},{§},{$},{$},{§},{§},{$});"
-        pp.ConDB.ExecuteNQ(pp.ConDB.ImplantSQL(SQL, ID, Status, CustomerID, UpdateDate, PhotoUrl, PhotoMemo, ExpirationDate, CreateDate, CustomerName))
+        Dim SQL As String = "INSERT INTO PayPalCustomer (ID, Status, CustomerID, UpdateDate, PhotoUrl, PhotoMemo, ExpirationDate, CreateDate, CustomerName) VALUES (?,?,?,?,?,?,?,?,?);"
+        pp.ConDB.ExecuteNQ(SQL, ID, Status, CustomerID, UpdateDate, PhotoUrl, PhotoMemo, ExpirationDate, CreateDate, CustomerName)
     End Sub
 End Class

@@ -75,12 +75,11 @@ Friend Class clsConfig
     Friend Sub Speichern()
         Dim SQL As String
         If mVorhanden Then
-            SQL = "UPDATE PaypalConfig SET AppID={$}, RedirectUrl={$}, AppClientID={$}, AppClientSecret={$}, TestAppID={$}, TestRedirectUrl={$}, TestAppClientID={$}, TestAppClientSecret={$}, AppCode={$}, RequestToken={$}, AccessToken={$}, AccessTokenDate={§}, Live={!}, LocationID={$}, MerchantMail={$};"
+            SQL = "UPDATE PaypalConfig SET AppID=?, RedirectUrl=?, AppClientID=?, AppClientSecret=?, TestAppID=?, TestRedirectUrl=?, TestAppClientID=?, TestAppClientSecret=?, AppCode=?, RequestToken=?, AccessToken=?, AccessTokenDate=?, Live=?, LocationID=?, MerchantMail=?;"
         Else
-            SQL = "INSERT INTO PaypalConfig (AppID, RedirectUrl, AppClientID, AppClientSecret, TestAppID, TestRedirectUrl, TestAppClientID, TestAppClientSecret, AppCode, RequestToken, AccessToken, AccessTokenDate, Live, LocationID, MerchantMail) VALUES ({$},{$},{$},{$},{$},{$},{$},{$},{$},{$},{$},{§},{!},{$},{$});"
+            SQL = "INSERT INTO PaypalConfig (AppID, RedirectUrl, AppClientID, AppClientSecret, TestAppID, TestRedirectUrl, TestAppClientID, TestAppClientSecret, AppCode, RequestToken, AccessToken, AccessTokenDate, Live, LocationID, MerchantMail) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?);"
         End If
-        SQL = pp.ConDB.ImplantSQL(SQL, AppID, RedirectUrl, AppClientID, AppClientSecret, TestAppID, TestRedirectUrl, TestAppClientID, TestAppClientSecret, AppCode, RequestToken, AccessToken, AccessTokenDate, Live, LocationID, MerchantMail)
-        pp.ConDB.ExecuteNQ(SQL)
+        pp.ConDB.ExecuteNQ(SQL, AppID, RedirectUrl, AppClientID, AppClientSecret, TestAppID, TestRedirectUrl, TestAppClientID, TestAppClientSecret, AppCode, RequestToken, AccessToken, AccessTokenDate, Live, LocationID, MerchantMail)
         mVorhanden = True
     End Sub
 End Class

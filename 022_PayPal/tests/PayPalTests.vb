@@ -64,12 +64,12 @@ Public Class PayPalTests
 
     <Fact>
     Public Sub OpenTabsAreSyncedIntoPayPalCustomer()
-        S.WarteBis(Function() S.Lies("SELECT CustomerName FROM PayPalCustomer WHERE ID={$};", "T-1") = "Max Gast", "tab T-1")
+        S.WarteBis(Function() S.Lies("SELECT CustomerName FROM PayPalCustomer WHERE ID=?;", "T-1") = "Max Gast", "tab T-1")
 
-        Assert.Equal(Stand.Foto, S.Lies("SELECT PhotoMemo FROM PayPalCustomer WHERE ID={$};", "T-1"))
-        Assert.Equal("C-1", S.Lies("SELECT CustomerID FROM PayPalCustomer WHERE ID={$};", "T-1"))
+        Assert.Equal(Stand.Foto, S.Lies("SELECT PhotoMemo FROM PayPalCustomer WHERE ID=?;", "T-1"))
+        Assert.Equal("C-1", S.Lies("SELECT CustomerID FROM PayPalCustomer WHERE ID=?;", "T-1"))
         ' A tab the service no longer lists is dropped.
-        S.WarteBis(Function() S.Lies("SELECT COUNT(*) FROM PayPalCustomer WHERE ID={$};", "T-0") = "0", "tab T-0 to go")
+        S.WarteBis(Function() S.Lies("SELECT COUNT(*) FROM PayPalCustomer WHERE ID=?;", "T-0") = "0", "tab T-0 to go")
     End Sub
 
     <Fact>

@@ -64,13 +64,13 @@ Public Class Stand
             End Try
         Loop
 
-        Schreibe("INSERT INTO PaypalConfig (TestAppID, TestRedirectUrl, TestAppClientID, TestAppClientSecret, RequestToken, Live, LocationID, MerchantMail, Server) VALUES ({$},{$},{$},{$},{$},{!},{$},{$},{$});",
+        Schreibe("INSERT INTO PaypalConfig (TestAppID, TestRedirectUrl, TestAppClientID, TestAppClientSecret, RequestToken, Live, LocationID, MerchantMail, Server) VALUES (?,?,?,?,?,?,?,?,?);",
                  "APP-1", "http://hotel.example/paypal", "APP-1", "SECRET-1", "R-1", False, "L-1", "kasse@hotel.example", Server)
-        Schreibe("INSERT INTO PayPalCustomer (ID, Status, CustomerName) VALUES ({$},{$},{$});", "T-0", "open", "Erika Vorgestern")
-        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, StrasseNr, Ort, PLZ, NationKurz, Telefon) VALUES ({$},{$},{$},{$},{$},{$},{$},{$});", "01", "01", "Hotel am See", "Seeweg 1", "Seedorf", "6900", "AT", "05574 1234")
-        Schreibe("INSERT INTO Buchungen (KontenID, Bezeichnung, Anzahl, EPreis, Storno) VALUES ({#},{$},{%},{€},{!});", 7, "Zimmer", 2.0F, 80D, False)
-        Schreibe("INSERT INTO Buchungen (KontenID, Bezeichnung, Anzahl, EPreis, Storno) VALUES ({#},{$},{%},{€},{!});", 7, "Fruehstueck", 2.0F, 12.5D, False)
-        Schreibe("INSERT INTO Buchungen (KontenID, Bezeichnung, Anzahl, EPreis, Storno) VALUES ({#},{$},{%},{€},{!});", 7, "Minibar", 1.0F, 4D, True)
+        Schreibe("INSERT INTO PayPalCustomer (ID, Status, CustomerName) VALUES (?,?,?);", "T-0", "open", "Erika Vorgestern")
+        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, StrasseNr, Ort, PLZ, NationKurz, Telefon) VALUES (?,?,?,?,?,?,?,?);", "01", "01", "Hotel am See", "Seeweg 1", "Seedorf", "6900", "AT", "05574 1234")
+        Schreibe("INSERT INTO Buchungen (KontenID, Bezeichnung, Anzahl, EPreis, Storno) VALUES (?,?,?,?,?);", 7, "Zimmer", 2.0F, 80D, False)
+        Schreibe("INSERT INTO Buchungen (KontenID, Bezeichnung, Anzahl, EPreis, Storno) VALUES (?,?,?,?,?);", 7, "Fruehstueck", 2.0F, 12.5D, False)
+        Schreibe("INSERT INTO Buchungen (KontenID, Bezeichnung, Anzahl, EPreis, Storno) VALUES (?,?,?,?,?);", 7, "Minibar", 1.0F, 4D, True)
 
         Dim psi As New ProcessStartInfo("mono", "PayPal.exe") With {.UseShellExecute = False, .WorkingDirectory = Programm}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
@@ -86,13 +86,13 @@ Public Class Stand
 
     Friend Sub Schreibe(ByVal Sql As String, ByVal ParamArray Werte As Object())
         Dim c As clsConnectionOleDB = Datenbank()
-        c.ExecuteNQ(c.ImplantSQL(Sql, Werte))
+        c.ExecuteNQ(Sql, Werte)
         c.CloseConnection()
     End Sub
 
     Friend Function Lies(ByVal Sql As String, ByVal ParamArray Werte As Object()) As String
         Dim c As clsConnectionOleDB = Datenbank()
-        Dim Wert As String = c.ExecuteSCString(c.ImplantSQL(Sql, Werte))
+        Dim Wert As String = c.ExecuteSCString(Sql, Werte)
         c.CloseConnection()
         Return Wert
     End Function
@@ -100,7 +100,7 @@ Public Class Stand
     ''' <summary>Erledigt, Error and Response of a job, as "True", "False" and the text.</summary>
     Friend Function Job(ByVal ID As Integer) As String()
         Dim c As clsConnectionOleDB = Datenbank()
-        Dim r As OleDb.OleDbDataReader = c.ReaderRead(c.ImplantSQL("SELECT Erledigt, Error, Response FROM PayPalList WHERE ID={#};", ID))
+        Dim r As OleDb.OleDbDataReader = c.ReaderRead("SELECT Erledigt, Error, Response FROM PayPalList WHERE ID=?;", ID)
         r.Read()
         Dim Werte() As String = {c.GetBool(0, r).ToString, c.GetBool(1, r).ToString, c.GetString(2, r)}
         c.ReaderClos(r)
@@ -111,7 +111,7 @@ Public Class Stand
     ''' <summary>Queues a job in PayPalList as the main program does and returns its ID.</summary>
     Friend Function Auftrag(ByVal Typ As Integer, ByVal KontoNr As Integer, ByVal TabID As String, Optional ByVal OK As Boolean = True) As Integer
         Dim c As clsConnectionOleDB = Datenbank()
-        Dim ID As Integer = c.ExecuteQKey(c.ImplantSQL("INSERT INTO PayPalList (KontoNr, TabID, Typ, Erledigt, Error, OK) VALUES ({#},{$},{#},{!},{!},{!});", KontoNr, TabID, Typ, False, False, OK))
+        Dim ID As Integer = c.ExecuteQKey("INSERT INTO PayPalList (KontoNr, TabID, Typ, Erledigt, Error, OK) VALUES (?,?,?,?,?,?);", KontoNr, TabID, Typ, False, False, OK)
         c.CloseConnection()
         Return ID
     End Function

@@ -25,8 +25,8 @@ Public Class SignaturTests
     Private Sub Antworte(ByVal sender As Object, ByVal e As EventArgs) Handles Signaturprogramm.Tick
         For Each r As DataRow In ConSig.TableRead("t", "SELECT ID FROM TSESIGNATUR WHERE OK=True AND Erledigt=False").Rows
             Dim ID As Integer = CInt(r(0))
-            ConSig.ExecuteNQ(ConSig.ImplantSQL("UPDATE TSESIGNATUR SET TSEID={$}, SerialNumber={$}, Caption={$}, Status={#}, Information={$}, TSEDATE={$}, TSECOUNTER={$}, Erledigt={!} WHERE ID={#}",
-                                               "17", "TSE-1", "", 0, "Signatur " & ID, "2024-05-17T10:00:00", ID.ToString, True, ID))
+            ConSig.ExecuteNQ("UPDATE TSESIGNATUR SET TSEID=?, SerialNumber=?, Caption=?, Status=?, Information=?, TSEDATE=?, TSECOUNTER=?, Erledigt=? WHERE ID=?",
+                                               "17", "TSE-1", "", 0, "Signatur " & ID, "2024-05-17T10:00:00", ID.ToString, True, ID)
         Next
     End Sub
 
@@ -47,7 +47,7 @@ Public Class SignaturTests
         Dim Start = JsonConvert.DeserializeObject(Of clsTSE_SignaturDE.clsTSEContentClass)(CStr(Anfragen.Rows(0)("Signatur")))
         Assert.Equal(CInt(clsTSE_SignaturDE.eTseTransaction.StartWait), CInt(Anfragen.Rows(0)("BelegType")))
         Assert.Equal("Bestellung-V1", Start.ProcessType)
-        Dim Signatur As DataRow = Lies(ConDB.ImplantSQL("SELECT TSETransID, TSESignatur, TSESerialNumber, TSEBegin FROM KontenSignatur WHERE KontoID={#}", Konto)).Rows(0)
+        Dim Signatur As DataRow = Lies("SELECT TSETransID, TSESignatur, TSESerialNumber, TSEBegin FROM KontenSignatur WHERE KontoID=?", Konto).Rows(0)
         Assert.Equal("17", Signatur("TSETransID"))
         Assert.Equal("Signatur 1", Signatur("TSESignatur"))
         Assert.Equal("2024-05-17T10:00:00", Signatur("TSEBegin"))

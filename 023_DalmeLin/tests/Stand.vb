@@ -32,16 +32,16 @@ Friend Module Stand
         For Each Verbinde As String In {"MakeConectionSys", "MakeConectionDB", "MakeConectionSignatur"}
             GetType(ModStart).GetMethod(Verbinde, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
         Next
-        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, Arbeitsdatum, SignaturUnit) VALUES ({$}, {$}, {$}, {@}, {#})", "01", "01", "Hotel am See", Arbeitsdatum, SignaturUnit)
-        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES ({$}, {#}, {$}, {$})", "01GAS", 1, "Gastronomie", "01")
-        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES ({$}, {#}, {$}, {$})", "01TEL", 2, "Telefon", "01")
-        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES ({$}, {$}, {$}, {$}, {#}, {€})", "01BAR", "Bar", "01", "01GAS", 1, 0D)
-        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES ({$}, {$}, {$}, {$}, {#}, {€})", "01REST", "Restaurant", "01", "01GAS", 2, 0D)
-        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES ({$}, {$}, {$}, {$}, {#}, {€})", "01TEL", "Telefoneinheit", "01", "01TEL", 1, 0.25D)
-        Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Telefon1) VALUES ({$}, {$}, {$}, {$})", "01101", "01", "101", "201")
-        Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Telefon1) VALUES ({$}, {$}, {$}, {$})", "01102", "01", "102", "202")
-        Schreibe("INSERT INTO Guests (CID, Anrede, Vorname, Name1, Ort, Rooms_ID, ReservNr, CheckIN) VALUES ({$}, {$}, {$}, {$}, {$}, {$}, {$}, {!})", "01", "Herr", "Max", "Mustermann", "Berlin", "01101", "R1", True)
-        Schreibe("INSERT INTO Base (CID, Datum, GastID, Rooms_ID, CheckINStatus) VALUES ({$}, {@}, {#}, {$}, {!})", "01", Arbeitsdatum, GastID, "01101", True)
+        Schreibe("INSERT INTO Companys (Companys_ID, CID, Name1, Arbeitsdatum, SignaturUnit) VALUES (?, ?, ?, ?, ?)", "01", "01", "Hotel am See", Arbeitsdatum, SignaturUnit)
+        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES (?, ?, ?, ?)", "01GAS", 1, "Gastronomie", "01")
+        Schreibe("INSERT INTO Hauptgruppen (Hauptgruppen_ID, Bereich, Bezeichnung, CID) VALUES (?, ?, ?, ?)", "01TEL", 2, "Telefon", "01")
+        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES (?, ?, ?, ?, ?, ?)", "01BAR", "Bar", "01", "01GAS", 1, 0D)
+        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES (?, ?, ?, ?, ?, ?)", "01REST", "Restaurant", "01", "01GAS", 2, 0D)
+        Schreibe("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis) VALUES (?, ?, ?, ?, ?, ?)", "01TEL", "Telefoneinheit", "01", "01TEL", 1, 0.25D)
+        Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Telefon1) VALUES (?, ?, ?, ?)", "01101", "01", "101", "201")
+        Schreibe("INSERT INTO Rooms (Rooms_ID, CID, Roomname, Telefon1) VALUES (?, ?, ?, ?)", "01102", "01", "102", "202")
+        Schreibe("INSERT INTO Guests (CID, Anrede, Vorname, Name1, Ort, Rooms_ID, ReservNr, CheckIN) VALUES (?, ?, ?, ?, ?, ?, ?, ?)", "01", "Herr", "Max", "Mustermann", "Berlin", "01101", "R1", True)
+        Schreibe("INSERT INTO Base (CID, Datum, GastID, Rooms_ID, CheckINStatus) VALUES (?, ?, ?, ?, ?)", "01", Arbeitsdatum, GastID, "01101", True)
 
         Cnf = New ClsConfiguration("01")
         Mu = New clsMultiling
@@ -59,16 +59,16 @@ Friend Module Stand
     End Sub
 
     ''' <summary>
-    ''' One statement on the hotel database, its values set in by the program's own ClsConection
-    ''' ({$} text, {#} number, {€} amount, {@} date, {!} yes/no), as the program writes its rows.
+    ''' One statement on the hotel database through the program's own ClsConection, its values
+    ''' bound to the "?" placeholders in order.
     ''' </summary>
     Friend Sub Schreibe(ByVal Sql As String, ByVal ParamArray Werte As Object())
-        ConDB.ExecuteNQ(ConDB.ImplantSQL(Sql, Werte))
+        ConDB.ExecuteNQ(Sql, Werte)
     End Sub
 
     ''' <summary>The rows of a query on the hotel database, read back as the program reads them.</summary>
-    Friend Function Lies(ByVal Sql As String) As DataTable
-        Return ConDB.TableRead("t", Sql)
+    Friend Function Lies(ByVal Sql As String, ByVal ParamArray Werte As Object()) As DataTable
+        Return ConDB.TableRead("t", Sql, Werte)
     End Function
 
     ''' <summary>A file of the data folder in the code page of Windows, as tills and call loggers write it.</summary>

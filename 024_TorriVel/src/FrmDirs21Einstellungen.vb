@@ -111,13 +111,13 @@ Public Class FrmDirs21Einstellungen
     End Sub
 
     Private Sub ZeigeListview()
-        Dim sSQL As String = pp.ConDB.ImplantSQL("SELECT Categorys_ID,WebresKennung FROM Categorys WHERE CID={$} ORDER BY Categorys_ID;", pp.CID)
+        Dim sSQL As String = "SELECT Categorys_ID,WebresKennung FROM Categorys WHERE CID=? ORDER BY Categorys_ID;"
         Dim oReader As OleDb.OleDbDataReader
         Dim item1 As ListViewItem
         With ListView1
             .BeginUpdate()
             .Items.Clear()
-            oReader = pp.ConDB.ReaderRead(sSQL)
+            oReader = pp.ConDB.ReaderRead(sSQL, pp.CID)
             Do While oReader.Read()
                 item1 = .Items.Add(pp.ConDB.GetString(0, oReader).Substring(2))
                 item1.SubItems.Add(pp.ConDB.GetString(1, oReader))
@@ -207,8 +207,8 @@ Public Class FrmDirs21Einstellungen
 
     Private Sub btnZeileSpeichern_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZeileSpeichern.Click
         If tbxKat.Text = "" Then Exit Sub
-        Dim sSQL As String = pp.ConDB.ImplantSQL("UPDATE Categorys SET WebresKennung={$} WHERE Categorys_ID={$};", tbxWebKennung.Text, pp.CID & tbxKat.Text)
-        pp.ConDB.ExecuteNQ(sSQL)
+        Dim sSQL As String = "UPDATE Categorys SET WebresKennung=? WHERE Categorys_ID=?;"
+        pp.ConDB.ExecuteNQ(sSQL, tbxWebKennung.Text, pp.CID & tbxKat.Text)
         tbxKat.Text = ""
         tbxWebKennung.Text = ""
         ZeigeListview()

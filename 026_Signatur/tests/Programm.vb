@@ -10,8 +10,8 @@ Friend Class Programm
     Implements IDisposable
 
     Friend ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), "ResiGoSignatur." & Guid.NewGuid.ToString("N"))
-    Friend ReadOnly DB As clsConnection.clsConnection
-    Friend ReadOnly Sig As clsConnection.clsConnection
+    Friend ReadOnly DB As clsConnection.clsConnectionOleDB
+    Friend ReadOnly Sig As clsConnection.clsConnectionOleDB
     Private mProzess As Process
     Private mDienst As Process
 
@@ -22,8 +22,8 @@ Friend Class Programm
                 File.Copy(f, Path.Combine(Ordner, Path.GetFileName(f)))
             End If
         Next
-        DB = New clsConnection.clsConnection(Ordner & "\", "ResiGo")
-        Sig = New clsConnection.clsConnection(Ordner & "\", "ResiGoSignatur")
+        DB = Datenbank("ResiGo")
+        Sig = Datenbank("ResiGoSignatur")
         Sig.ExecuteSCInt("SELECT COUNT(*) FROM Signatur")
     End Sub
 
@@ -45,19 +45,26 @@ Friend Class Programm
         Return adresse
     End Function
 
-    Friend Sub Schreibe(ByVal con As clsConnection.clsConnection, ByVal sql As String, ByVal ParamArray werte As Object())
-        con.ExecuteNQ(con.ImplantSQL(sql, werte))
+    ''' <summary>A database of the folder, the file that the program's clsConnection opens without a Conn.cfg.</summary>
+    Private Function Datenbank(ByVal name As String) As clsConnection.clsConnectionOleDB
+        Dim con As New clsConnection.clsConnectionOleDB("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Path.Combine(Ordner, name & ".mdb"))
+        con.OpenConnection()
+        Return con
+    End Function
+
+    Friend Sub Schreibe(ByVal con As clsConnection.clsConnectionOleDB, ByVal sql As String, ByVal ParamArray werte As Object())
+        con.ExecuteNQ(sql, werte)
     End Sub
 
-    Friend Function Neu(ByVal con As clsConnection.clsConnection, ByVal sql As String, ByVal ParamArray werte As Object()) As Integer
-        Return con.ExecuteQKey(con.ImplantSQL(sql, werte))
+    Friend Function Neu(ByVal con As clsConnection.clsConnectionOleDB, ByVal sql As String, ByVal ParamArray werte As Object()) As Integer
+        Return con.ExecuteQKey(sql, werte)
     End Function
 
     ''' <summary>The row once the program has marked it done (within a minute).</summary>
     Friend Function Erledigt(ByVal tabelle As String, ByVal id As Integer) As DataRow
         Dim bis As Date = Now.AddMinutes(1)
         Do
-            Dim t As DataTable = Sig.TableRead(tabelle, Sig.ImplantSQL("SELECT * FROM " & tabelle & " WHERE ID={#} AND Erledigt={!}", id, True))
+            Dim t As DataTable = Sig.TableRead(tabelle, "SELECT * FROM " & tabelle & " WHERE ID=? AND Erledigt=?", id, True)
             If t.Rows.Count > 0 Then Return t.Rows(0)
             If mProzess.HasExited Then Throw New InvalidOperationException("ResiGoSignatur.exe has ended (" & mProzess.ExitCode & ")")
             If Now > bis Then Throw New TimeoutException(tabelle & " " & id & " not done")
@@ -82,8 +89,8 @@ Friend Class Programm
             mDienst.Kill()
             mDienst.WaitForExit()
         End If
-        DB.CloseConection()
-        Sig.CloseConection()
+        DB.CloseConnection()
+        Sig.CloseConnection()
         Directory.Delete(Ordner, True)
     End Sub
 End Class

@@ -13,22 +13,22 @@ Public Class SignaturTests
     Private Const RksvBeleg As String = "KASSE-1_17_2026-12-14T10:15:00_25,50_0,00_0,00_0,00_0,00_AbCd=_|*|ZertifikatID|*|_XyZ="
 
     Private Shared Sub Oesterreich(p As Programm, fiskaltyp As eSignierTyp, Optional adresse As String = "")
-        p.Schreibe(p.DB, "INSERT INTO Companys (Companys_ID, SignaturUnit) VALUES ({$},{#})", "1", eSignaturUnit.SignaturAT)
-        p.Schreibe(p.DB, "UPDATE Fiskal SET CASHBOXID={$}, Fiskaltyp={#}, Ipadresse={$}", "KASSE-1", fiskaltyp, adresse)
+        p.Schreibe(p.DB, "INSERT INTO Companys (Companys_ID, SignaturUnit) VALUES (?,?)", "1", eSignaturUnit.SignaturAT)
+        p.Schreibe(p.DB, "UPDATE Fiskal SET CASHBOXID=?, Fiskaltyp=?, Ipadresse=?", "KASSE-1", fiskaltyp, adresse)
     End Sub
 
     Private Shared Function Beleg(p As Programm, text As String) As Integer
-        Return p.Neu(p.Sig, "INSERT INTO Signatur (Txt, Erledigt) VALUES ({$},{!})", text, False)
+        Return p.Neu(p.Sig, "INSERT INTO Signatur (Txt, Erledigt) VALUES (?,?)", text, False)
     End Function
 
     Private Shared Function TSEAnfrage(p As Programm, art As eTseTransaction, inhalt As clsTSEContentClass) As Integer
-        Return p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, BelegType, DBType, ClientID, Erledigt) VALUES ({$},{#},{#},{$},{!})",
+        Return p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, BelegType, DBType, ClientID, Erledigt) VALUES (?,?,?,?,?)",
                      JsonConvert.SerializeObject(inhalt), art, eTseDBType.Bills, "KASSE-1", False)
     End Function
 
     Private Shared Sub Deutschland(p As Programm, tse As String)
-        p.Schreibe(p.DB, "INSERT INTO Companys (Companys_ID, SignaturUnit) VALUES ({$},{#})", "1", eSignaturUnit.SignaturDE)
-        p.Schreibe(p.DB, "UPDATE TSEINFOS SET TSE_PROVIDER={#}, TSE_PATH={$}, TSE_ADMINPIN={$}, TSE_ADMINPUK={$}, TSE_TIMEADMINPIN={$}, TSE_TIMEADMINPUK={$}, TSE_STATE={#}, FEHLERZAEHLER={#}",
+        p.Schreibe(p.DB, "INSERT INTO Companys (Companys_ID, SignaturUnit) VALUES (?,?)", "1", eSignaturUnit.SignaturDE)
+        p.Schreibe(p.DB, "UPDATE TSEINFOS SET TSE_PROVIDER=?, TSE_PATH=?, TSE_ADMINPIN=?, TSE_ADMINPUK=?, TSE_TIMEADMINPIN=?, TSE_TIMEADMINPUK=?, TSE_STATE=?, FEHLERZAEHLER=?",
                    eTSEprovider.cryptovision, tse, "12345", "123456", "22222", "654321", eStatus.KeinFehler, 0)
     End Sub
 
@@ -76,7 +76,7 @@ Public Class SignaturTests
             Assert.Equal(CInt(eStatus.TempAusfall), p.DB.ExecuteSCInt("SELECT Status FROM Status"))
 
             ' Failing for more than two days: permanent, and counted.
-            p.Schreibe(p.DB, "UPDATE Status SET Ausfalldatum={§}", Now.AddDays(-3))
+            p.Schreibe(p.DB, "UPDATE Status SET Ausfalldatum=?", Now.AddDays(-3))
             z = p.Erledigt("Signatur", Beleg(p, RksvBeleg))
             Assert.Equal(CInt(eStatus.PerAusfall), CInt(z("Status")))
             Assert.Equal(CInt(eStatus.PerAusfall), p.DB.ExecuteSCInt("SELECT Status FROM Status"))
@@ -96,9 +96,9 @@ Public Class SignaturTests
         Using p As New Programm
             Dim adresse As String = p.Dienst()
             Oesterreich(p, eSignierTyp.Fiskaltrust, adresse)
-            p.Schreibe(p.DB, "INSERT INTO Bills (BillNr, Workstations_ID, Saldo, Billdate, Billowner, Storno, Nullbeleg) VALUES ({$},{$},{€},{§},{$},{!},{!})", "4711", "WS1", 12.5D, Now, "Anna", False, False)
-            p.Schreibe(p.DB, "INSERT INTO Billitems (BillNr, Bondate, Billtext, Anzahl, GPreis, MwStProzent, Buchart) VALUES ({$},{§},{$},{#},{€},{€},{#})", "4711", Now, "Kaffee", 2, 12.5D, 10D, 0)
-            p.Schreibe(p.DB, "INSERT INTO Billzahlarten (BillNr, Betrag, Zahlart, Zahlartgruppe, Zahlarttext) VALUES ({$},{€},{$},{#},{$})", "4711", 12.5D, "BAR", 0, "Bar")
+            p.Schreibe(p.DB, "INSERT INTO Bills (BillNr, Workstations_ID, Saldo, Billdate, Billowner, Storno, Nullbeleg) VALUES (?,?,?,?,?,?,?)", "4711", "WS1", 12.5D, Now, "Anna", False, False)
+            p.Schreibe(p.DB, "INSERT INTO Billitems (BillNr, Bondate, Billtext, Anzahl, GPreis, MwStProzent, Buchart) VALUES (?,?,?,?,?,?,?)", "4711", Now, "Kaffee", 2, 12.5D, 10D, 0)
+            p.Schreibe(p.DB, "INSERT INTO Billzahlarten (BillNr, Betrag, Zahlart, Zahlartgruppe, Zahlarttext) VALUES (?,?,?,?,?)", "4711", 12.5D, "BAR", 0, "Bar")
             p.Starten()
             Dim z As DataRow = p.Erledigt("Signatur", Beleg(p, "4711"))
 
@@ -121,7 +121,7 @@ Public Class SignaturTests
             Deutschland(p, tse)
             p.Starten()
             ' The till asks first whether the program runs.
-            Assert.Equal("OK", CStr(p.Erledigt("TSESignatur", p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, Erledigt) VALUES ({$},{!})", "**EXEPRUEFUNG**", False))("Signatur")))
+            Assert.Equal("OK", CStr(p.Erledigt("TSESignatur", p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, Erledigt) VALUES (?,?)", "**EXEPRUEFUNG**", False))("Signatur")))
             Dim vorgang As String = "Beleg^0.00_12.50_0.00_0.00_0.00^12.50:Bar"
             Dim s As DataRow = p.Erledigt("TSESignatur", TSEAnfrage(p, eTseTransaction.Start, New clsTSEContentClass With {.Content = vorgang, .ProcessType = "Kassenbeleg-V1"}))
             Dim e As DataRow = p.Erledigt("TSESignatur", TSEAnfrage(p, eTseTransaction.Finish, New clsTSEContentClass With {.Content = vorgang, .ProcessType = "Kassenbeleg-V1", .TransactionNumber = CStr(s("TSEID"))}))
@@ -142,7 +142,7 @@ Public Class SignaturTests
 
             ' The export of the TSE's data: both steps in the archive, which ends in two empty blocks.
             Dim tar As String = Path.Combine(p.Ordner, "export.tar")
-            Dim x As DataRow = p.Erledigt("TSESignatur", p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, Information, Erledigt) VALUES ({$},{$},{!})",
+            Dim x As DataRow = p.Erledigt("TSESignatur", p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, Information, Erledigt) VALUES (?,?,?)",
                                                                 "**EXPORT**", JsonConvert.SerializeObject(New clsTSEExportContentClass With {.ExportPath = tar}), False))
             Assert.Equal("OK", CStr(x("Caption")))
             Assert.Equal(2 * 1024 + 1024, New FileInfo(tar).Length)
