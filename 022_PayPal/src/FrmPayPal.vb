@@ -286,6 +286,7 @@ Public Class FrmPayPal
                 If Auftrag.Typ = 3 Then
                     pp.ConDB.CloseConnection()
                     pp.ConSys.CloseConnection()
+                    BinAmArbeiten = False
                     Me.Close()
                     Exit Sub
                 End If
@@ -744,6 +745,8 @@ Public Class FrmPayPal
                 thePage = sr.ReadToEnd()
             End While
             ResponseJson = thePage
+            sr.Close()
+            HSresponse.Close()
         Catch ex As WebException
             ' On any web error the method returns without changing or saving Config.
             If Not ex.Response Is Nothing Then

@@ -2,6 +2,7 @@ Imports System.Globalization
 Imports Xunit
 
 ''' <summary>PayPal's jobs, queued in PayPalList as the main program does, against the stand-in.</summary>
+<Collection("PayPal")>
 Public Class PayPalTests
     Implements IClassFixture(Of Stand)
 
@@ -75,5 +76,36 @@ Public Class PayPalTests
     <Fact>
     Public Sub StartReportsTheLocationOpen()
         S.WarteBis(Function() CStr(Teil(CType(S.Dienst()("locations"), ArrayList)(0), "availability")) = "open", "location L-1 open")
+    End Sub
+
+    <Fact>
+    Public Sub StillPollsAfterSeveralTokenRefreshes()
+        S.WarteBis(Function() S.Anfragen().Where(Function(a) CStr(a("path")).EndsWith("/tokenservice")).Count >= 4, "four token refreshes")
+
+        Dim ID As Integer = S.Auftrag(4, 7, "")
+        S.WarteAufAuftrag(ID)
+        Assert.Equal({"True", "False", "OK"}, S.Job(ID))
+    End Sub
+End Class
+
+''' <summary>The job that ends PayPal, with a program of its own (one PayPal runs at a time).</summary>
+<Collection("PayPal")>
+Public Class PayPalEndeTests
+    Implements IClassFixture(Of Stand)
+
+    Private ReadOnly S As Stand
+
+    Public Sub New(ByVal s As Stand)
+        Me.S = s
+    End Sub
+
+    <Fact>
+    Public Sub CloseJobReportsTheLocationClosedAndQuits()
+        S.WarteBis(Function() CStr(CType(S.Dienst()("locations"), ArrayList)(0)("availability")) = "open", "location L-1 open")
+        Dim ID As Integer = S.Auftrag(3, 0, "")
+
+        Assert.True(S.WarteAufEnde(), "PayPal did not end")
+        Assert.Equal({"True", "False"}, S.Job(ID).Take(2))
+        Assert.Equal("closed", CType(S.Dienst()("locations"), ArrayList)(0)("availability"))
     End Sub
 End Class

@@ -10,7 +10,8 @@ Imports Xunit
 ''' scripts, and the payment-service stand-in (stubs/PaymentService) on a free port, which
 ''' PaypalConfig.Server points the program at. The service knows the sandbox app APP-1, the account
 ''' connected earlier (refresh token R-1), the location L-1 with the open tab T-1 of Max Gast and
-''' the payment TX-1. The hotel has account 7 with two bookings and a cancelled one; PayPalCustomer
+''' the payment TX-1; its access tokens last one second, so PayPal refreshes its token on almost
+''' every tick. The hotel has account 7 with two bookings and a cancelled one; PayPalCustomer
 ''' still holds tab T-0, which the service no longer lists.
 ''' </summary>
 Public Class Stand
@@ -50,6 +51,7 @@ Public Class Stand
             {"locations", {Ort}},
             {"tabs", New Dictionary(Of String, Object) From {{"L-1", {Tab}}}},
             {"photos", New Dictionary(Of String, Object) From {{"max.png", Foto}}},
+            {"expires_in", 1},
             {"sales", New Dictionary(Of String, Object) From {{"TX-1", New Dictionary(Of String, Object) From {{"state", "completed"}, {"amount", New Dictionary(Of String, Object) From {{"total", "95.00"}, {"currency", "EUR"}}}}}}}}))
         mDienst = Process.Start(New ProcessStartInfo("/usr/bin/python3", String.Format("""{0}"" --state ""{1}"" --port {2} --log ""{3}""", Path.Combine(repo.FullName, "stubs", "PaymentService", "paymentservice.py"), Zustand, Port, Protokoll)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         mDienst.BeginOutputReadLine()
@@ -121,6 +123,11 @@ Public Class Stand
         WarteBis(Function() Job(ID).Contains("True"), "job " & ID)
     End Sub
 
+    ''' <summary>Waits up to a minute for PayPal to end; True when it has.</summary>
+    Friend Function WarteAufEnde() As Boolean
+        Return mPayPal.WaitForExit(60000)
+    End Function
+
     Friend Sub WarteBis(ByVal Bedingung As Func(Of Boolean), ByVal Was As String)
         Dim bis As Date = Now.AddSeconds(60)
         Do Until Bedingung() OrElse Now > bis OrElse mPayPal.HasExited
@@ -133,6 +140,7 @@ Public Class Stand
     ''' <summary>The requests the stand-in received, oldest first.</summary>
     Friend Function Anfragen() As List(Of Dictionary(Of String, Object))
         Dim s As New JavaScriptSerializer
+        If Not File.Exists(Protokoll) Then Return New List(Of Dictionary(Of String, Object))
         Return File.ReadAllLines(Protokoll).Select(Function(z) s.Deserialize(Of Dictionary(Of String, Object))(z)).ToList
     End Function
 

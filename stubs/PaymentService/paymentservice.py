@@ -13,6 +13,7 @@ back after every change the calls make):
   photos          {name: base64}                served at /photos/<name>
   sales           {sale_id: sale}               payments made; a refund sets "state" "refunded"
   geocode         {"street,zip,city": [lat, lng]}
+  expires_in      seconds                       the access tokens' lifetime (default 28800)
 and keeps there what it hands out: codes, access_tokens, invoices, refunds.
 
 Sign-in (/v1/authorize) is a plain stand-in: it asks nothing and sends the browser straight back
@@ -135,7 +136,7 @@ def main():
             if client not in state.get("clients", {}) or state["clients"][client] != query.get("client_secret"):
                 return self.answer(401, {"error": "invalid_client", "error_description": "Client authentication failed"})
             grant = query.get("grant_type")
-            answer = {"token_type": "Bearer", "expires_in": "28800"}
+            answer = {"token_type": "Bearer", "expires_in": str(state.get("expires_in", 28800))}
             if grant == "authorization_code" and query.get("code") in state.get("codes", []):
                 state["codes"].remove(query["code"])
                 answer["refresh_token"] = new_id("R")
