@@ -454,7 +454,7 @@ Class ClsConection
   Friend Sub CompactDatabase(ByVal MitMeldung As Boolean)
     TestNetzWerk()
     Dim TmpDataBase As String = gbl_AppPfad & "tmp.mdb"
-    Dim SourceDatabase As String = gbl_AppPfad & "ResiGO.mdb"
+    Dim SourceDatabase As String = gbl_AppPfad & "ResiGo.mdb"
     Try
       Cursor.Current = Cursors.WaitCursor
       Con.CloseConection()

@@ -3,7 +3,7 @@
 ''' (clsRechte, ClsModule.MachModule) names them, each entry opening the screen the code has for it,
 ''' shown only when the user has the right (Lz.ModulRechte / AufgabenRechte); below it the company,
 ''' the working date and the user. FrmBackLeiste offers the same entries beside the room plan. When
-''' the licence has finally expired only the licence entry is left. A change of the data by another
+''' the licence has finally expired no entry is left. A change of the data by another
 ''' program (NewRes.txt, ClsChangeWatcher) redraws the plans.
 ''' </summary>
 Friend Class FrmHauptmenu
@@ -37,7 +37,6 @@ Friend Class FrmHauptmenu
         Dim l As New List(Of MenuEintrag)
         Neu(l, "Backoffice", "", Sub() Call New FrmStmCompany().Initialisierung(), "Firmendaten")
         Neu(l, "Backoffice", "", Sub() Call New FrmManagerReport().StarteManagerReport(), "Managerreport")
-        Neu(l, "Lizenz", "", Sub() Call New FrmErststart().StarteAssistent())
         Neu(l, "Tools", "Reparieren", Sub() Con.CompactDatabase(True))
         Neu(l, "Tools", "BackUp", Sub()
                                       Using d As New OpenFileDialog
@@ -67,7 +66,7 @@ Friend Class FrmHauptmenu
 
     ''' <summary>Adds the entry when the user has the right; its text is the catalogue's description unless Txt names the screen.</summary>
     Private Shared Sub Neu(ByVal l As List(Of MenuEintrag), ByVal Modul As String, ByVal Aufgabe As String, ByVal a As Action, Optional ByVal Txt As String = "")
-        If gbl_LizenzEndgültigAbgelaufen And Modul <> "Lizenz" Then Return
+        If gbl_LizenzEndgültigAbgelaufen Then Return
         Dim erlaubt As Boolean = If(Aufgabe = "", Lz.ModulRechte(Modul), Lz.AufgabenRechte(Modul, Aufgabe))
         If erlaubt Then l.Add(New MenuEintrag With {.Modul = Modul, .Aufgabe = Aufgabe, .Text = If(Txt = "", Beschreibung(Modul, Aufgabe), Mu.TransText(Txt)), .Aktion = a})
     End Sub

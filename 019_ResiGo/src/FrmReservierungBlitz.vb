@@ -45,9 +45,13 @@ Friend Class FrmReservierungBlitz
         tbBesteller.Visible = (Art = 1)
         btnOK.Text = Mu.TransText("OK")
         btnAbbruch.Text = Mu.TransText("Abbruch")
+        Dim Kat As New ClsReservKategorieTest
         Dim sb As New System.Text.StringBuilder
         For Each r As FrmBLP.MarkierungsMerker In Rahmen
             sb.Append(Mu.TransText("Zimmer") & " " & r.Zimmer & ": " & r.Von.ToShortDateString & " - " & r.Bis.ToShortDateString & "  ")
+            ' The persons start at the rooms' occupancy, as the booking dialog fills them in for a room.
+            Kat.GetKategorieZumZimmer(r.Zimmer)
+            nudPersonen.Value = Math.Max(nudPersonen.Value, Math.Min(Kat.Belegung, nudPersonen.Maximum))
         Next
         lblZimmer.Text = sb.ToString
 
@@ -86,7 +90,17 @@ Friend Class FrmReservierungBlitz
                 .AktuellesZimmer = r.Zimmer
                 .Anreise = r.Von
                 .Abreise = r.Bis
-                .PersonenZahl = CInt(nudPersonen.Value)
+                ' The category's daily services for at most its occupancy, as the booking dialog takes
+                ' them (Plausibilitaet); SaveGast prices them night by night (TransFixInKlasse).
+                .AktuelleKategorie = Kat.GetKategorieZumZimmer(r.Zimmer)
+                .PersonenZahl = CInt(Math.Min(nudPersonen.Value, Math.Max(1, Kat.Belegung)))
+                Kat.GetKategorieLeistungen(.AktuelleKategorie, .PersonenZahl)
+                .FixArtikel1 = Kat.Leistung1
+                .FixArtikel2 = Kat.Leistung2
+                .FixArtikel3 = Kat.Leistung3
+                .FixAnzahl1 = 1
+                .FixAnzahl2 = 1
+                .FixAnzahl3 = 1
                 .SaveGast(False)
             End With
         Next

@@ -25,7 +25,7 @@ Partial Module modResiStart
     ''' </summary>
     Friend Function StarteDaten(ByVal ExePfad As String) As Boolean
         gbl_LokalerExeStartPfad = ExePfad
-        If Not gbl_LokalerExeStartPfad.EndsWith("\") Then gbl_LokalerExeStartPfad &= "\"
+        If Not gbl_LokalerExeStartPfad.EndsWith(Path.DirectorySeparatorChar) Then gbl_LokalerExeStartPfad &= Path.DirectorySeparatorChar
         gbl_AppPfad = gbl_LokalerExeStartPfad
         If File.Exists(gbl_LokalerExeStartPfad & "NetDrive.Dat") Then
             iNetDriveDatVorhanden = True

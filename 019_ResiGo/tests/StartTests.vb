@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
@@ -54,6 +55,38 @@ Public Class StartTests
         Finally
             Neu.OfType(Of FrmHauptmenu)().Single().Close()
         End Try
+    End Sub
+
+    ' Issue 23: the programs beside the main program start from its folder; Reparieren compacts.
+    <Fact>
+    Public Sub Startordner_ProgrammeDanebenStartenAusDemExeOrdner()
+        Hotel.NeueDatenbank()
+        Con.CloseConection()
+        ConSys.CloseConection()
+        ConSig.CloseConection()
+        ' The exe folder as Application.StartupPath gives it, without a separator at its end.
+        Dim Ordner As String = Hotel.Datenordner.TrimEnd(Path.DirectorySeparatorChar)
+        Assert.True(StarteDaten(Ordner))
+        ' A program beside it is started as gbl_LokalerExeStartPfad & "<name>.exe": the path of a
+        ' file in that folder (Mono takes its folder as the started program's base folder).
+        Assert.Contains(gbl_LokalerExeStartPfad & "ResiGo.sql", Directory.GetFiles(Ordner))
+    End Sub
+
+    <Fact>
+    Public Sub Reparieren_KomprimiertResiGoMdb()
+        Hotel.NeuesHotel()
+        Dim Datei As String = Hotel.Datenordner & "ResiGo.mdb"
+        ' Free pages: text blocks written and deleted again.
+        For i As Integer = 1 To 50
+            Con.ExecuteNQ("INSERT INTO TextBlock (TextName, Textblock) VALUES (?, ?);", "T" & i, New String("x"c, 4000))
+        Next
+        Con.ExecuteNQ("DELETE FROM TextBlock;")
+        Dim Vorher As Long = New FileInfo(Datei).Length
+        Hotel.Bediene(Of FrmMessage)(Sub(m) m.Button1.PerformClick())
+        FrmHauptmenu.Eintraege().Single(Function(m) m.Aufgabe = "Reparieren").Aktion()
+        Assert.True(New FileInfo(Datei).Length < Vorher)
+        Assert.False(File.Exists(Hotel.Datenordner & "tmp.mdb"))
+        Assert.Equal(1, Con.ExecuteSCInt("SELECT Count(*) FROM Companys;"))
     End Sub
 
 End Class
