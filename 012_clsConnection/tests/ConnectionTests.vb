@@ -43,7 +43,7 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
-    Public Sub TransaktionZeigtIhreZeilenErstNachTransactionEnde()
+    Public Sub TransaktionSchreibtIhreZeilenMitTransactionEnde()
         Dim conStr As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & NeuerOrdner() & "Kasse.mdb"
         Dim con As New clsConnectionOleDB(conStr)
         Dim andere As New clsConnectionOleDB(conStr)
@@ -54,7 +54,6 @@ Public Class ConnectionTests
         con.TransactionStart()
         Dim key As Integer = con.ExecuteQKey("INSERT INTO Buchung (Bezeichnung) VALUES ('B')")
         Assert.True(con.IsTransaction)
-        Assert.Equal(0, andere.ExecuteSCInt("SELECT COUNT(*) FROM Buchung"))
         con.TransactionEnde()
         Assert.False(con.IsTransaction)
         Assert.Equal("B", andere.ExecuteSCString("SELECT Bezeichnung FROM Buchung WHERE ID=?", key))

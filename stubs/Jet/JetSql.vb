@@ -461,6 +461,81 @@ Friend Module JetSql
 
 #End Region
 
+#Region "Transactions"
+
+    ''' <summary>
+    ''' The undo log of a transaction: the temporary table jet_undo and, for every table of the
+    ''' file, temporary triggers (seen by this connection only) that add the statement undoing each
+    ''' row inserted, updated or deleted.
+    ''' </summary>
+    Friend Sub UndoLogStart(ByVal con As SqliteConnection)
+        Dim tables As New List(Of String)
+        Using c As New SqliteCommand("SELECT name FROM main.sqlite_master WHERE type='table' AND name NOT LIKE 'sqlite%'", con), r As SqliteDataReader = c.ExecuteReader()
+            While r.Read()
+                tables.Add(r.GetString(0))
+            End While
+        End Using
+        Dim sb As New StringBuilder("CREATE TEMP TABLE IF NOT EXISTS jet_undo (sql TEXT);")
+        For Each tb As String In tables
+            Dim cols As New List(Of String)
+            Using c As New SqliteCommand("PRAGMA main.table_info(" & Quote(tb) & ")", con), r As SqliteDataReader = c.ExecuteReader()
+                While r.Read()
+                    cols.Add(Quote(r.GetString(1)))
+                End While
+            End Using
+            Dim t As String = "main." & Quote(tb)
+            Dim oldValues As String = String.Join("", cols.Select(Function(n) "||','||quote(OLD." & n & ")"))
+            Dim oldSets As String = String.Join("", cols.Select(Function(n) "||" & Lit("," & n & "=") & "||quote(OLD." & n & ")"))
+            sb.Append(Trigger("i", tb, "INSERT", Lit("DELETE FROM " & t & " WHERE rowid=") & "||NEW.rowid"))
+            sb.Append(Trigger("d", tb, "DELETE", Lit("INSERT INTO " & t & " (rowid," & String.Join(",", cols) & ") VALUES (") & "||quote(OLD.rowid)" & oldValues & "||')'"))
+            sb.Append(Trigger("u", tb, "UPDATE", Lit("UPDATE " & t & " SET rowid=") & "||quote(OLD.rowid)" & oldSets & "||' WHERE rowid='||NEW.rowid"))
+        Next
+        Using c As New SqliteCommand(sb.ToString(), con)
+            c.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Private Function Trigger(ByVal kind As String, ByVal table As String, ByVal ev As String, ByVal undo As String) As String
+        Return "CREATE TEMP TRIGGER " & Quote("jet_undo_" & kind & "_" & table) & " AFTER " & ev & " ON main." & Quote(table) &
+               " BEGIN INSERT INTO jet_undo (sql) VALUES (" & undo & "); END;"
+    End Function
+
+    Private Function Quote(ByVal name As String) As String
+        Return """" & name.Replace("""", """""") & """"
+    End Function
+
+    Private Function Lit(ByVal text As String) As String
+        Return "'" & text.Replace("'", "''") & "'"
+    End Function
+
+    ''' <summary>Ends the undo log; undo runs its statements backwards first, in one short SQLite transaction.</summary>
+    Friend Sub UndoLogEnd(ByVal con As SqliteConnection, ByVal undo As Boolean)
+        Dim steps As New StringBuilder
+        ' The log is emptied, not dropped: SQLite drops no table while a reader of the connection is open.
+        Dim drop As New StringBuilder("DELETE FROM temp.jet_undo;")
+        Using c As New SqliteCommand("SELECT sql FROM temp.jet_undo ORDER BY rowid DESC", con), r As SqliteDataReader = c.ExecuteReader()
+            While undo AndAlso r.Read()
+                steps.Append(r.GetString(0)).Append(";"c)
+            End While
+        End Using
+        Using c As New SqliteCommand("SELECT name FROM temp.sqlite_master WHERE type='trigger' AND name LIKE 'jet_undo_%'", con), r As SqliteDataReader = c.ExecuteReader()
+            While r.Read()
+                drop.Append("DROP TRIGGER temp.").Append(Quote(r.GetString(0))).Append(";"c)
+            End While
+        End Using
+        Using c As New SqliteCommand(drop.ToString(), con)
+            c.ExecuteNonQuery()
+        End Using
+        If steps.Length = 0 Then Return
+        ' A row deleted with the rows that refer to it comes back before them: the check waits for the end.
+        Using tr As SqliteTransaction = con.BeginTransaction(IsolationLevel.Serializable), c As New SqliteCommand("PRAGMA defer_foreign_keys=ON;" & steps.ToString(), con)
+            c.ExecuteNonQuery()
+            tr.Commit()
+        End Using
+    End Sub
+
+#End Region
+
 #Region "Files"
 
     ''' <summary>

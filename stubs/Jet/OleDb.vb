@@ -33,6 +33,7 @@ Public Module OleDb
         Private mProvider As String = ""
         Private mFile As String = ""
         Friend Inner As SqliteConnection
+        Friend Trans As OleDbTransaction
 
         Public Sub New(ByVal connectionString As String)
             Me.ConnectionString = connectionString
@@ -92,8 +93,10 @@ Public Module OleDb
             End Try
         End Sub
 
+        ''' <summary>A transaction still open is rolled back, as the engine does.</summary>
         Public Overrides Sub Close()
             If Inner Is Nothing Then Return
+            If Trans IsNot Nothing Then Trans.Rollback()
             Inner.Dispose()
             Inner = Nothing
         End Sub
@@ -112,13 +115,13 @@ Public Module OleDb
         End Function
 
         Protected Overrides Function BeginDbTransaction(ByVal isolationLevel As IsolationLevel) As DbTransaction
-            ' SQLite knows ReadCommitted (deferred) and Serializable (immediate) only.
-            If isolationLevel <> IsolationLevel.Serializable Then isolationLevel = IsolationLevel.ReadCommitted
+            If Trans IsNot Nothing Then Throw New InvalidOperationException("OleDbConnection does not support parallel transactions.")
             Try
-                Return New OleDbTransaction(Me, Live().BeginTransaction(isolationLevel))
+                Trans = New OleDbTransaction(Me, isolationLevel)
             Catch ex As Exception
                 Throw Fail(ex)
             End Try
+            Return Trans
         End Function
 
         Protected Overrides Function CreateDbCommand() As DbCommand
@@ -153,14 +156,22 @@ Public Module OleDb
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Jet lets other connections and processes write while a transaction is open; SQLite lets one
+    ''' writer hold the file at a time. So the statements of a transaction run each on its own, and
+    ''' temporary triggers of the connection log the statement that undoes each row they change
+    ''' (SQLite's undo/redo technique): Rollback runs the log backwards, Commit drops it. Other
+    ''' connections see the rows before the commit; a process that ends inside one keeps them.
+    ''' </summary>
     Public NotInheritable Class OleDbTransaction
         Inherits DbTransaction
         Private ReadOnly mCon As OleDbConnection
-        Private ReadOnly mInner As SqliteTransaction
+        Private ReadOnly mLevel As IsolationLevel
 
-        Friend Sub New(ByVal con As OleDbConnection, ByVal inner As SqliteTransaction)
+        Friend Sub New(ByVal con As OleDbConnection, ByVal level As IsolationLevel)
             mCon = con
-            mInner = inner
+            mLevel = level
+            JetSql.UndoLogStart(con.Live())
         End Sub
 
         Public Shadows ReadOnly Property Connection As OleDbConnection
@@ -177,21 +188,23 @@ Public Module OleDb
 
         Public Overrides ReadOnly Property IsolationLevel As IsolationLevel
             Get
-                Return mInner.IsolationLevel
+                Return mLevel
             End Get
         End Property
 
         Public Overrides Sub Commit()
-            Try
-                mInner.Commit()
-            Catch ex As Exception
-                Throw Fail(ex)
-            End Try
+            Finish(False)
         End Sub
 
         Public Overrides Sub Rollback()
+            Finish(True)
+        End Sub
+
+        Private Sub Finish(ByVal undo As Boolean)
+            If mCon.Trans IsNot Me Then Throw New InvalidOperationException("This OleDbTransaction has completed; it is no longer usable.")
+            mCon.Trans = Nothing
             Try
-                mInner.Rollback()
+                JetSql.UndoLogEnd(mCon.Live(), undo)
             Catch ex As Exception
                 Throw Fail(ex)
             End Try
@@ -225,7 +238,7 @@ Public Module OleDb
 
     ''' <summary>
     ''' Each run translates the Jet text and runs it as a new SQLite command on the connection, so a
-    ''' reader still open from an earlier run stays readable. SQLite's transaction is the connection's,
+    ''' reader still open from an earlier run stays readable. The transaction is the connection's,
     ''' so Transaction needs no passing on.
     ''' </summary>
     Public NotInheritable Class OleDbCommand
