@@ -404,7 +404,7 @@ dazwischen:
                                         Dim ActWebArtikel As New ClsWebArtikel(AktZimmer.UID)
 
                                         If Not ActWebArtikel.Geladen Then
-                                            Artikelcode = GetKatArtikel(iNeueKategorie, iPersonen)
+                                            Artikelcode = GetKatArtikel(iKategorie, iPersonen)
                                             ActWebArtikel = New ClsWebArtikel(Artikelcode)
                                             If cConfig.Log = 1 Then
                                                 Dim Logfilename As String = pp.Path + "Dirs21Send.LOG"

@@ -359,6 +359,10 @@ Public Class clsWebRessourcen
         For Each Trans As clsWebTransDay In mTrans
             If Trans.Changed Then
                 Timespans.Eintragen(CInt(Val(Trans.WebResKat)), Trans.Datum, Trans.FreigegebeneZimmer, Trans.Preis1, 1)
+            Else
+                ' An unchanged day closes the running span, so a span holds consecutive days only.
+                Timespans.Abschluss()
+                Timespans.Init()
             End If
         Next
         Timespans.Abschluss()

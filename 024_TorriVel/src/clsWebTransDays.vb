@@ -125,18 +125,19 @@ End Class
         Return Obj
     End Function
     ''' <summary>
-    ''' Returns True only when an entry with the same date, category and web category exists and its
-    ''' released rooms or price differ. A combination missing from the list returns False.
+    ''' Returns False only when an entry with the same date, category and web category exists and its
+    ''' released rooms and price are equal. A combination missing from the list returns True.
     ''' </summary>
     Public Function IsChanged(ByVal Datum As Date, ByVal Kategorie As String, ByVal FreieZimmer As Integer,
                               ByVal Preis As Decimal, ByVal KatID As String) As Boolean
-        IsChanged = False
+        IsChanged = True
         ' Obj is a class field, so after the loop it still points at the last visited entry.
         For Each Obj In List
             If Obj.Datum = Datum And Obj.Kategorie = Kategorie And Obj.WebResKat = KatID Then
                 If Obj.FreigegebeneZimmer <> FreieZimmer Or Obj.Preis1 <> Preis Then
                     Return True
                 End If
+                Return False
             End If
         Next
     End Function

@@ -60,6 +60,16 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub ARoomWithoutItsOwnWebArticleIsBookedWithTheCategoryArticle()
+        ' No article carries Lanlavik room 101: the DZ category's article for two persons is taken.
+        Ausfuehren(Ordner, "UPDATE Artikel SET InternetID=0 WHERE Artikel_ID='01DZ'")
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Dim GastID As Integer = Wert(Ordner, "ResiGo.mdb", "SELECT GastID FROM Guests WHERE ReservNr='011001' AND GastArt=0 AND FixArtikel1='01DZ' AND FixEpreis1=120")
+        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Fixleistungen WHERE GastID=? AND Artikel_ID='01DZ' AND EPreis=120", GastID)))
+    End Sub
+
+    <Fact>
     Public Sub ACancellationMarksTheBookedReservationAndKeepsItsNights()
         Lauf(Ordner, Port, "Timer1_Tick")
         GibBuchung(Port, "{""UID"": 9001, ""Status"": ""Cancelled"", ""Type"": ""Normal"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
@@ -103,6 +113,29 @@ Public Class ConnectorTests
         Lauf(Ordner, Port, "Timer1_Tick")
         Assert.Equal(3, Gesendet.Length)
         Assert.Contains("""roomID"": ""101"", ""dateSpanRateDetails"": [{""From"": ""2026-12-14T00:00:00"", ""Until"": ""2026-12-14T00:00:00"", ""Available"": ""1""", Gesendet.Last)
+    End Sub
+
+    <Fact>
+    Public Sub TwoBookingsWithAFreeDayBetweenAreSentAsTheirOwnDays()
+        Lauf(Ordner, Port, "Timer1_Tick")
+        ' The EZ room is booked on 15 and on 17 December; the 16th stays free.
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/15/2026#, '0111', 700, 1, False, False)")
+        Ausfuehren(Ordner, "INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer, BInaktiv) VALUES ('01', #12/17/2026#, '0111', 701, 1, False, False)")
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.Equal({"1", "0", "1", "0", "1"}, {"14", "15", "16", "17", "18"}.Select(Function(d) CStr(Tag("102", "2026-12-" & d)("Available"))))
+    End Sub
+
+    <Fact>
+    Public Sub ACategoryGivenItsLanlavikRoomAfterTheFirstRunIsSentWhole()
+        Ausfuehren(Ordner, "UPDATE Categorys SET WebresKennung=NULL WHERE Categorys_ID='01EZ'")
+        Lauf(Ordner, Port, "Timer1_Tick")
+        ' Later the same day EZ gets its Lanlavik room: all its days are new to the saved state.
+        Ausfuehren(Ordner, "UPDATE Categorys SET WebresKennung='102' WHERE Categorys_ID='01EZ'")
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.Equal("1", Tag("102", "2026-12-14")("Available"))
+        Assert.Equal("1", Tag("102", "2027-01-14")("Available"))
     End Sub
 
     <Fact>

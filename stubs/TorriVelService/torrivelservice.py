@@ -37,6 +37,8 @@ from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 SOAP = "http://schemas.xmlsoap.org/soap/envelope/"
 XSI = "http://www.w3.org/2001/XMLSchema-instance"
 NS = "http://www.lanlavik.de/"
+# The envelope is written with the prefix soap:, the one the fault code "soap:Client" names.
+ET.register_namespace("soap", SOAP)
 
 ADDRESS = ["Street", "ZipCode", "City", "State", "Country", "CountryAsIso3662", "Phone", "Phone2",
            "Mobile", "Mobile2", "Fax", "Fax2", "Email", "Email2", "Url", "Url2"]
