@@ -81,7 +81,9 @@ Friend Class FrmMessage
 
     Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs)
         mReturnButton = CInt(CType(sender, Button).Tag)
-        Hide()
+        ' Closing a modal window only hides it, so ReturnButton stays readable; after Hide Mono
+        ' leaves the other windows disabled.
+        Close()
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)

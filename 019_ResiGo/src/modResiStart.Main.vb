@@ -47,6 +47,13 @@ Partial Module modResiStart
         Mu = New clsMultiling
         Cnf.Sprachen.MakeNameDisplay()
         Mel = New CMessage
+        ' What an Austrian signature's status 1 (TempAusfall) and 2 (PerAusfall) mean, shown by ClsBill.
+        tmptexte(1) = Mu.TransText("Sicherheitseinrichtung ausgefallen: Die Rechnung wurde ohne Signatur erstellt.")
+        tmptexte(2) = Mu.TransText("Sicherheitseinrichtung seit mehr als 2 Tagen ausgefallen: Die Rechnung wurde ohne Signatur erstellt.")
+        ' The workstation the German TSE requests name, as DalmeLin's start reads it.
+        If File.Exists(gbl_LokalerExeStartPfad & "LocalWorkstationID.INI") Then
+            iWorkstationID = ini.INIGetValue(gbl_LokalerExeStartPfad & "LocalWorkstationID.INI", "Workstation", "WorkstationID")
+        End If
         ' Test.sta proves the data folder can be written before anything is changed in it.
         Try
             File.WriteAllText(gbl_AppPfad & "Test.sta", " ")
@@ -101,7 +108,7 @@ Partial Module modResiStart
     Private mDialogOffen As Boolean
 
     ''' <summary>
-    ''' Many dialogs end with Hide (FrmMessage, FrmErststart ...). Mono gives the windows ShowDialog
+    ''' Many dialogs end with Hide (FrmErststart ...). Mono gives the windows ShowDialog
     ''' disabled back only when the dialog is closed, so they are enabled here once the dialogs are
     ''' gone; while one is open, the top one stays usable.
     ''' </summary>

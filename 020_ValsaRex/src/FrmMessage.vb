@@ -2,7 +2,8 @@ Imports System.Drawing.Drawing2D
 
 ''' <summary>
 ''' The message window that CMessage fills and shows: heading, text, icon and up to four buttons.
-''' A button hides the window and leaves its number (Tag) in ReturnButton. Laid out as the same
+''' A button closes the window and leaves its number (Tag) in ReturnButton (Hide would end the
+''' dialog too, but Mono then leaves the other windows disabled). Laid out as the same
 ''' window in 011_Signatur (clsFrmMessage); the eight icons are blank placeholders.
 ''' </summary>
 Friend Class FrmMessage
@@ -51,6 +52,6 @@ Friend Class FrmMessage
 
     Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click, Button2.Click, Button3.Click, Button4.Click
         ReturnButton = CInt(CType(sender, Button).Tag)
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

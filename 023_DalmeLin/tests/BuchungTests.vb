@@ -86,6 +86,27 @@ Public Class BuchungTests
     End Sub
 
     <Fact>
+    Public Sub InAustriaTheWindowsTimerPostsTheSalesFile()
+        Schreibe("UPDATE Companys SET SignaturUnit=?", ClsFuncLib.eSignaturUnit.SignaturAT)
+        KasseEinrichten()
+        INISetValue(mIniDateinameKasse, "INParms", "DataPath", AppPfad)
+        INISetValue(mIniDateinameKasse, "INParms", "DataName", "OSUMSATZ.DAT")
+        INISetValue(mIniDateinameKasse, "INParms", "IntervalSec", "1")
+        Dim Datei As String = SchreibeDatei("OSUMSATZ.DAT", Umsatzzeile("101", GastID, "12.50"))
+        ' FrmDialog as Main runs it: its timer checks the signature unit, then reads the file.
+        Using f As New FrmDialog
+            f.Show()
+            Dim Ende As Date = Now.AddSeconds(10)
+            Do While File.Exists(Datei) AndAlso Now < Ende
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+        End Using
+        Assert.False(File.Exists(Datei))
+        Assert.Equal(12.5D, Lies("SELECT EPreis FROM Buchungen").Rows(0)(0))
+    End Sub
+
+    <Fact>
     Public Sub CallRecordPostsATelephoneChargeOnTheGuestInTheRoom()
         TelefonStandard()
         Dim Datei As String = SchreibeDatei("TELEFON.DAT", "201 089123456789 0004 17.05.2024 10:15:00 00:03:40")

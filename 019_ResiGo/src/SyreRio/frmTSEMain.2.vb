@@ -50,6 +50,7 @@ Partial Public Class frmTSEMain
 
     Private Sub LoadTSE()
         mTSEDBInformations = New clsTSEUnit
+        dd = New clsCryptovisionVB
 
         If mTSEDBInformations Is Nothing Then
 

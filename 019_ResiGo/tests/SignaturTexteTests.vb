@@ -1,0 +1,74 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Issue 25: the start fills the failure texts of an Austrian signature and reads the workstation
+''' that German TSE requests name.
+''' </summary>
+Public Class SignaturTexteTests
+
+    ''' <summary>
+    ''' Answers the handed-over request in Signatur as 026's clsAtrust answers a card that fails:
+    ''' the failure text as signature and information, status 1 (TempAusfall).
+    ''' </summary>
+    Private Shared Sub KarteFaellt(ByVal sender As Object, ByVal e As EventArgs)
+        Dim ID As Integer = ConSig.ExecuteSCInt("SELECT Max(ID) FROM Signatur WHERE OK=? AND Erledigt=?", True, False)
+        If ID = 0 Then Return
+        ConSig.ExecuteNQ("UPDATE Signatur SET Signatur=?, Header=?, Payload=?, Information=?, Status=?, Erledigt=? WHERE ID=?",
+                         "U2ljaGVyaGVpdHNlaW5yaWNodHVuZyBhdXNnZWZhbGxlbg", "eyJhbGciOiJFUzI1NiJ9", "",
+                         clsAT_Signatur.cAusfallSicherheitseinrichtung, 1, True, ID)
+    End Sub
+
+    <Fact>
+    Public Sub Kartenausfall_MeldetDenAusfallUndSpeichertDieRechnung()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ("UPDATE Companys SET SignaturUnit=?", 1)
+        Con.ExecuteNQ("UPDATE Fiskal SET Cashboxid=?", "KASSE-1")
+        Dim r As New ClsReservierung With {.Kurzname = "Adler", .Name1 = "Adler"}
+        r.SaveReservierung()
+        Dim g As ClsGast = r.Guests.AddNew
+        g.ReservierungsNr = r.ReservierungsNr
+        g.Kurzname = "Adler"
+        g.GastArt = Gastarten.Gast
+        g.Anreise = Cnf.Arbeitsdatum
+        g.Abreise = Cnf.Arbeitsdatum.AddDays(1)
+        g.AktuellesZimmer = "101"
+        g.SaveGast(False)
+        Dim KontoNr As Integer = New ClsKonten(g.GastID).Cast(Of ClsKonto)().First().KontoNr
+        Dim b As New ClsBill(KontoNr)
+        Dim zi As ClsBillZahlartItem = b.ZahlartItems.AddNew()
+        zi.Zahlweg = Bbl_Stm.Zahlart.Cast(Of clsZahlart)().First(Function(z) z.Zahlartgruppe = ZahlArten.Bar).Zahlart
+        zi.ZahlWegGruppe = ZahlArten.Bar
+        Dim Signaturprogramm As New Timer With {.Interval = 50}
+        AddHandler Signaturprogramm.Tick, AddressOf KarteFaellt
+        Signaturprogramm.Start()
+        Dim Meldung As String = Nothing
+        Hotel.Bediene(Of FrmMessage)(Sub(m)
+                                         Meldung = m.Meldung.Text
+                                         m.Button1.PerformClick()
+                                     End Sub)
+        Try
+            b.SaveRechnung(False)
+        Finally
+            Signaturprogramm.Dispose()
+        End Try
+        Assert.Equal(tmptexte(1), Meldung)
+        Assert.StartsWith("Sicherheitseinrichtung ausgefallen", Meldung)
+        ' The program goes on: the bill is saved with the failure as its fiscal status.
+        Assert.Equal(1, Con.ExecuteSCInt("SELECT Fiskalstatus FROM Bills WHERE BillNr=?;", Cnf.CID & b.BillNr))
+    End Sub
+
+    <Fact>
+    Public Sub Start_LiestDenArbeitsplatzDerTSE()
+        Hotel.NeueDatenbank()
+        ' The workstation as frmTSEMain registers it, beside the program; then the program starts.
+        File.WriteAllText(Hotel.Datenordner & "LocalWorkstationID.INI", "[Workstation]" & vbCrLf & "WorkstationID=KASSE-2" & vbCrLf)
+        Con.CloseConection()
+        ConSys.CloseConection()
+        ConSig.CloseConection()
+        Assert.True(StarteDaten(Hotel.Datenordner))
+        Assert.Equal("KASSE-2", iWorkstationID)
+    End Sub
+
+End Class
