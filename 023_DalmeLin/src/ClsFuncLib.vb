@@ -447,16 +447,8 @@ Public Class ClsFuncLib
 
         Select Case SigUnit
             Case eSignaturUnit.SignaturAT
-                ' The till's check (pOnlyDECheck) asks only the German TSE; otherwise the signature
-                ' program must answer, as in 019's copy.
+                ' The till's check (pOnlyDECheck, its only call) asks only the German TSE, as in 019's copy.
                 If pOnlyDECheck Then Return True
-                ConSig.ExecuteNQ("INSERT INTO Signatur (Txt) VALUES (?);", "**EXEPRUEFUNG**")
-                Dim SigID As Integer = ConSig.ExecuteSCInt("SELECT @@IDENTITY;")
-                For i As Integer = 0 To 74
-                    If ConSig.TableRead("t", "SELECT Signatur FROM Signatur WHERE ID=? AND Erledigt=? AND Signatur<>''", SigID, True).Rows.Count > 0 Then Return True
-                    Me.waitSeconds(0.2)
-                Next
-                Return False
 
             Case eSignaturUnit.SignaturDE
                 'Test ob SignaturService läuft
