@@ -47,16 +47,6 @@ Friend Class FrmBLPCursor
         SetStyle(ControlStyles.ResizeRedraw, True)
     End Sub
 
-    ''' <summary>
-    ''' Close (WM_CLOSE) takes effect also while a message that ended with Hide has left the frame
-    ''' disabled (DialogEnde enables the windows only at idle): Mono ignores WM_CLOSE for a disabled
-    ''' form, Windows does not.
-    ''' </summary>
-    Protected Overrides Sub WndProc(ByRef m As Message)
-        If m.Msg = &H10 Then Enabled = True
-        MyBase.WndProc(m)
-    End Sub
-
     Friend Property InfoText() As String
         Get
             Return mInfoText
