@@ -36,8 +36,8 @@ Partial Friend Class CFrmBLPGastinfo
             Texte(3) = .GetText(1123, Sprache)  'Reservierung Nr. 
             Texte(4) = .GetText(1124, Sprache)  'Bitte neue Reservierung wählen.
             Texte(5) = .GetText(1138, Sprache)  'Neue Reservierung?
-            Texte(6) = .GetText(1125, Sprache)  'Falscher Zahlungswert in Zimmer Nr.
-            Texte(7) = .GetText(1126, Sprache)  'Bitte korrigieren Sie die Zahlungsweise oder das Apartment.
+            Texte(6) = .GetText(1125, Sprache)  'Gast (Fenstertitel)
+            Texte(7) = .GetText(1126, Sprache)  'bearbeiten (Fenstertitel)
             Texte(8) = .GetText(249, Sprache)   'Datum außerhalb des Reservierungszeitraums
             Texte(9) = .GetText(1127, Sprache)  'Warnung vor dem Check-in
             Texte(10) = .GetText(782, Sprache)  'Noch kein Bild vorhanden.

@@ -203,6 +203,11 @@ Partial Friend Class CFrmBLPGastinfo
                 End If
 
                 lblSaldoTotal.Text = FormatCurrency(cGs.Konten.SaldoTotal)
+                ' The tab "Konten": the guest's accounts, each opened by a double click (TreeView1_DoubleClick).
+                TreeView1.Nodes.Clear()
+                For Each k As ClsKonto In cGs.Konten
+                    TreeView1.Nodes.Add(New TreeNode(Mu.TransText("Konto") & " " & k.KontoNr & "   " & FormatCurrency(k.Saldo) & "   " & k.BillNr) With {.Tag = k.GastID})
+                Next
 
 
                 ' Sperren

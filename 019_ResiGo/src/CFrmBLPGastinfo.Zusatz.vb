@@ -124,9 +124,9 @@ Partial Friend Class CFrmBLPGastinfo
         End Select
     End Sub
 
-    ''' <summary>The tab "Konten": a double click opens the guest's accounts.</summary>
+    ''' <summary>The tab "Konten": a double click opens the account (the node's Tag is its GastID, as LadeGastdatenAusKlasse fills the tree).</summary>
     Private Sub TreeView1_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles TreeView1.DoubleClick
-        KontenBearbeiten(cGs.GastID)
+        If TreeView1.SelectedNode IsNot Nothing Then KontenBearbeiten(CInt(TreeView1.SelectedNode.Tag))
     End Sub
 
     ''' <summary>"Adresse in Stammdaten speichern".</summary>

@@ -204,7 +204,7 @@ Partial Friend Class FrmReservKomplex
             Texte(6) = Mu_Resi.GetText(611, iSprache)  'Kreditkarte fehlt
             Texte(7) = Mu_Resi.GetText(612, iSprache)  'Kreditkarte GültisBis
             Texte(8) = Mu_Resi.GetText(613, iSprache)  'Firma nicht vorhanden
-            Texte(9) = Mu_Resi.GetText(614, iSprache)  'Name ungültig
+            Texte(9) = Mu_Resi.GetText(614, iSprache)  'Neuer Gast
             Texte(10) = Mu_Resi.GetText(1368, iSprache) 'bitten u.a. etz zu bearbeiten!
             Texte(11) = Mu_Resi.GetText(2514, iSprache)  'Falscher Status
             Texte(12) = Mu_Resi.GetText(3063, iSprache) '!!! Reservierungsart

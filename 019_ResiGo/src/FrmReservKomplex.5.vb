@@ -23,7 +23,7 @@ Partial Friend Class FrmReservKomplex
         ' reloading state lists or short labels while the lookup writes the fields. It must be
         ' reset at the end.
         PlzBearbeitung = True
-        If Plz IsNot Nothing Then
+        If Plz IsNot Nothing AndAlso Not Vorbereitung Then
             With Plz
                 If .StartPlzOrt(tbPLZGast.Text) Then
                     tbOrtGast.Text = .Ort
@@ -52,7 +52,7 @@ Partial Friend Class FrmReservKomplex
 
     Private Sub tbOrtGast_Validating(sender As Object, e As CancelEventArgs) Handles tbOrtGast.Validating
         PlzBearbeitung = True
-        If Plz IsNot Nothing Then
+        If Plz IsNot Nothing AndAlso Not Vorbereitung Then
             ' The town lookup runs only when the postal code is empty; otherwise the postal-code
             ' lookup owns these fields.
             If Fl.IsLeerStr(tbPLZGast.Text) Then

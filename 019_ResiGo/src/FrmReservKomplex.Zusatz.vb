@@ -88,6 +88,8 @@ Partial Friend Class FrmReservKomplex
     Private Sub LvReszeile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LvReszeile.Click
         If IsNothing(cRS) OrElse LvReszeile.SelectedItems.Count = 0 Then Exit Sub
         Dim GastID As Integer = CInt(LvReszeile.SelectedItems(0).SubItems(10).Text)
+        ' No price of the guest shown before is kept for this one.
+        TagesleistungenLeeren()
         Vorbereitung = True
         cGS = cRS.Guests.GetGast(GastID)
         LadeGastdatenAusKlasse()
@@ -102,6 +104,16 @@ Partial Friend Class FrmReservKomplex
         tbZimmerNr.Visible = rbZimRes.Checked
         unAnzZimmer.Visible = Not rbZimRes.Checked
         lblZimmerNr.Text = If(rbZimRes.Checked, Texte(15), Mu.TransText("Anzahl Zimmer"))
+    End Sub
+
+    ''' <summary>The booker's nation: its states and short forms, as cbNationGast_SelectedIndexChanged does for the guest.</summary>
+    Private Sub cbNationFirma_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbNationFirma.SelectedIndexChanged
+        If Not PlzBearbeitung Then
+            Plz.SetComboBundesland(cbNationFirma.Text, cbLandFirma)
+            lblNationKurzFirma.Text = Plz.NationKurz
+            cbLandFirma.Text = Plz.Bundesland
+            lblLandKurzFirma.Text = Plz.BundeslandKurz
+        End If
     End Sub
 
     ''' <summary>The booker's state: its short form, as cbLandGast_SelectedIndexChanged does for the guest.</summary>
@@ -339,6 +351,9 @@ Partial Friend Class FrmReservKomplex
                 cbVermittler.Text = .Vermittler
             End With
             Call SetzeWochentagname()
+            ' The guest's own prices and totals, which the save takes, as the guest window works them out after loading (FuelleMaske).
+            ptest.Preise = True
+            If Not mPlausiInArbeit Then Plausibilitaet()
 
         End If
 
@@ -1397,7 +1412,7 @@ Partial Friend Class FrmReservKomplex
         LvReszeile.EndUpdate()
     End Sub
 
-    ''' <summary>Empties the guest fields for the next guest; MitZimmer also empties room and category.</summary>
+    ''' <summary>Empties the guest fields for the next guest (nation and state stay, with their short forms); MitZimmer also empties room and category.</summary>
     Private Sub FelderLeerGast(ByVal MitZimmer As Boolean)
         Vorbereitung = True
         NotBriefanredeTest = True
@@ -1410,17 +1425,18 @@ Partial Friend Class FrmReservKomplex
         udGebdatGastX.Value = MinDatum
         udGebDatPartnerGastX.Value = MinDatum
         unRabattGast.Value = 0
-        lblNationKurz.Text = ""
-        lblLandKurz.Text = ""
         If MitZimmer Then
             tbZimmerNr.Text = ""
             cbKategorie.Text = ""
+            ' The next guest's room and category are checked as new (Plausi_All, cbKategorie_SelectedIndexChanged).
+            Ftest.Zimmer = ""
+            Ftest.Kategorie = ""
         End If
         NotBriefanredeTest = False
         Vorbereitung = False
     End Sub
 
-    ''' <summary>Empties the booker (company) fields.</summary>
+    ''' <summary>Empties the booker (company) fields; nation and state stay, with their short forms.</summary>
     Private Sub FelderLeerFirma(ByVal MitZimmer As Boolean)
         Vorbereitung = True
         NotBriefanredeTest = True
@@ -1432,8 +1448,6 @@ Partial Friend Class FrmReservKomplex
         udGebDatFirmaX.Value = MinDatum
         udGebDatPartnerFirmaX.Value = MinDatum
         unRabattFirma.Value = 0
-        lblNationKurzFirma.Text = ""
-        lblLandKurzFirma.Text = ""
         NotBriefanredeTest = False
         Vorbereitung = False
     End Sub

@@ -28,6 +28,11 @@ Public Class ReservierungTests
         Return f
     End Function
 
+    ''' <summary>Raises a control's mouse event (OnClick, OnDoubleClick) as the user's click does.</summary>
+    Private Shared Sub Ereignis(ByVal c As Control, ByVal Methode As String)
+        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     Private Shared Function EinzigerGast(ByVal ResNr As String) As ClsGast
         Return New ClsReservierung(ResNr).Guests.Cast(Of ClsGast)().Single(Function(g) g.GastID > 0 AndAlso g.GastArt = Gastarten.Gast)
     End Function
@@ -92,6 +97,52 @@ Public Class ReservierungTests
         Assert.Equal("Musterfirma", g.Name2)
         Assert.Equal("102", g.AktuellesZimmer)
         p.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Issue 24: a second guest of the first one's category gets its price; a click on a guest line shows
+    ''' that guest's totals and the save keeps them; an Austrian booker gets its states and its short
+    ''' forms are saved, the guest's nation short form too; the guest window lists the account, and a
+    ''' double click opens it.
+    ''' </summary>
+    <Fact>
+    Public Sub ZweiGaeste_Summen_Kurzformen_Kontenbaum()
+        Hotel.NeuesHotel()
+        Dim f As New FrmReservKomplex
+        f.StarteReservierung(Cnf.Arbeitsdatum.AddDays(1), Cnf.Arbeitsdatum.AddDays(3), "101")
+        f.tbName1Gast.Text = "Muster"
+        f.tbName1Firma.Text = "Alpenhof"
+        f.cbNationFirma.SelectedItem = f.cbNationFirma.Items.Cast(Of clsNation)().Single(Function(n) n.ShortName = "AT")
+        f.cbLandFirma.Text = "Tirol"
+        Klick(f, "save")
+        Dim Gesamt1 As String = f.lblGesamtTotal.Text
+        Klick(f, "neugast")
+        f.tbName1Gast.Text = "Zweit"
+        Antworte(1) ' the only DZ is taken (message 36)
+        f.cbKategorie.SelectedItem = "DZ"
+        Assert.Equal(Gesamt1, f.lblGesamtTotal.Text)
+        f.cbKategorie.SelectedItem = "EZ"
+        Klick(f, "save")
+        f.LvReszeile.Items(0).Selected = True
+        Ereignis(f.LvReszeile, "OnClick")
+        Assert.Equal(Gesamt1, f.lblGesamtTotal.Text)
+        Klick(f, "save")
+        Dim r As New ClsReservierung(ResNr())
+        Dim g1 As ClsGast = r.Guests.Cast(Of ClsGast)().Single(Function(g) g.Name1 = "Muster")
+        Assert.Equal(CDec(Gesamt1), g1.Gesamtpreis)
+        Assert.Equal(Cnf.NationKurzzeichen, g1.NationKurz)
+        Assert.Equal({"AT", "T"}, {r.NationKurz, r.LandKurz})
+        f.Close()
+
+        Dim p As New CFrmBLPGastinfo
+        p.ZeigGastInfo(g1.GastID)
+        Dim k As TreeNode = p.TreeView1.Nodes.Cast(Of TreeNode)().Single()
+        Assert.Equal(g1.GastID, CInt(k.Tag))
+        p.TreeView1.SelectedNode = k
+        Ereignis(p.TreeView1, "OnDoubleClick")
+        Dim b As FrmBuchen = Application.OpenForms.OfType(Of FrmBuchen)().Single()
+        Assert.StartsWith(Mu.TransText("Konto") & " " & b.lvKonten.SelectedItems(0).Text & " ", k.Text)
+        b.Close()
     End Sub
 
     <Fact>
