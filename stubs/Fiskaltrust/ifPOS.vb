@@ -82,10 +82,12 @@ Namespace fiskaltrust.ifPOS.v0
         Private ReadOnly mDatei As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "fiskaltrust-Kasse.txt")
 
         Public Function Echo(ByVal message As String) As String Implements IPOS.Echo
+            VerbindungSchliessen()
             Return message
         End Function
 
         Public Function Sign(ByVal data As ReceiptRequest) As ReceiptResponse Implements IPOS.Sign
+            VerbindungSchliessen()
             Dim zustand As New Dictionary(Of String, String)
             If File.Exists(mDatei) Then
                 For Each zeile As String In File.ReadAllLines(mDatei)
@@ -116,6 +118,17 @@ Namespace fiskaltrust.ifPOS.v0
                 .ftSignatures = {New SignaturItem With {.ftSignatureType = land Or SignaturTypBeleg, .ftSignatureFormat = SignaturFormatQR,
                                                         .Caption = "Beleg " & zaehler, .Data = beleg & "_" & signatur}}}
         End Function
+
+        ''' <summary>
+        ''' Each answer closes its connection (Connection: close), so every request comes on a new
+        ''' one: Mono's HTTP listener under the service at times stops reading the next request on
+        ''' a kept-alive connection, and the caller then waits for its answer.
+        ''' </summary>
+        Private Shared Sub VerbindungSchliessen()
+            Dim antwort As New Channels.HttpResponseMessageProperty
+            antwort.Headers.Add("Connection", "close")
+            OperationContext.Current.OutgoingMessageProperties(Channels.HttpResponseMessageProperty.Name) = antwort
+        End Sub
     End Class
 
     Module Dienst
