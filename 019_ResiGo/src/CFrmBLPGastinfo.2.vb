@@ -708,7 +708,7 @@ Partial Friend Class CFrmBLPGastinfo
     Private Sub tbPlzGast_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbPLZGast.Validating
         'Ort suchen
         PlzBearbeitung = True
-        If Plz Is Nothing = False Then
+        If Plz Is Nothing = False AndAlso Not Vorbereitung Then
             With Plz
                 If .StartPlzOrt(tbPLZGast.Text, "") Then
 

@@ -19,7 +19,7 @@ Partial Friend Class CFrmBLPGastinfo
 
         PlzBearbeitung = True
 
-        If Not Plz Is Nothing Then
+        If Not Plz Is Nothing AndAlso Not Vorbereitung Then
             If Fl.IsLeerStr(tbPLZGast.Text) Then
                 With Plz
                     If .StartPlzOrt("", tbOrtGast.Text) Then
