@@ -380,12 +380,11 @@ Public Class frmEditor
                     lblDocutyp.Text = Mu.TransText(iDocumentenTyp.ToString)
                     txtBeschreibung.Text = iBeschreibung
 
+                    ' The new page size must be set before the template is laid out on it.
+                    SetzeSeitenGroesse()
+                    LadeTemplate()
                 End If
                 fNeuDokument.Close()
-
-                ' The new page size must be set before the template is laid out on it.
-                SetzeSeitenGroesse()
-                LadeTemplate()
 
             Case "close"
                 If Mel.Message(MeldungsNummern.Dokument_schließen) = 1 Then

@@ -170,4 +170,25 @@ Public Class EditorTests
         Assert.Empty(Directory.GetFiles(Path.Combine(Ordner, "Layouts")))
     End Sub
 
+    <Fact>
+    Public Sub NeuAbgebrochenLaesstDasOffeneDokument()
+        Dim ed As frmEditor = NeuerEditor(True)
+        Beantworte(Of FrmDocuNeu)(Sub(d)
+                                      d.txtBeschreibung.Text = "Standard"
+                                      d.Button1.PerformClick()
+                                  End Sub)
+        Klicke(ed, "neu")
+        Rufe(Bereiche(ed)(0), "CreateZonenObjekt")
+        Dim Zone As Object = Bereiche(ed)(0).DruckZonen(0)
+
+        ' "Neu" for another type, then "Abbrechen": the open layout stays as it was.
+        Beantworte(Of FrmDocuNeu)(Sub(d)
+                                      d.cbbDocuTyp.SelectedIndex = drDocumentenTypen.Bestätigung
+                                      d.Button2.PerformClick()
+                                  End Sub)
+        Klicke(ed, "neu")
+        Assert.Same(Zone, Bereiche(ed)(0).DruckZonen(0))
+        Assert.Equal("Standard", ed.txtBeschreibung.Text)
+    End Sub
+
 End Class
