@@ -62,6 +62,9 @@ Public Class cTimespans
         If Not IsNothing(ActivObject) Then
             ActivObject.Until = LastDate
             list.Add(ActivObject)
+            ' The next Eintragen opens a new span.
+            ActivObject = Nothing
+            LastObjekt = New cTimespan
         End If
 
     End Sub

@@ -397,6 +397,9 @@ Public Class clsWebRessourcen
         For Each Trans In mTrans
             If Trans.Changed Then
                 Timespans.Eintragen(Trans.WebResKat, Trans.Datum, Trans.FreigegebeneZimmer, Trans.Preis1, -1)
+            Else
+                ' An unchanged day closes the running span, so a span holds consecutive days only.
+                Timespans.Abschluss()
             End If
         Next
         ' Called after the last Eintragen and before Count is read.

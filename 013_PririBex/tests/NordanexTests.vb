@@ -75,6 +75,24 @@ Public Class NordanexTests
     End Sub
 
     <Fact>
+    Public Sub GeaenderteTageMitLueckeWerdenGetrenntGesendet()
+        For Each Zimmer As String In {"01101", "01102"}
+            S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", 1, New Date(2024, 6, 15), Zimmer, 2, "01", False)
+        Next
+        Dim f As FrmNordanex = S.Hauptfenster()
+        S.Takt(f)
+        For Each Tag As Integer In {14, 16}
+            S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", 2, New Date(2024, 6, Tag), "01101", 2, "01", False)
+        Next
+
+        S.Takt(f)
+
+        Dim Spannen = CType(S.Anfragen("OTA_HotelInvCountNotifRQ")(1)("inventories"), ArrayList).Cast(Of Dictionary(Of String, Object)) _
+            .Select(Function(i) String.Join(" ", i("InvCode"), i("Start"), i("End"), i("Count")))
+        Assert.Equal({"101 2024-06-14 2024-06-15 1", "101 2024-06-16 2024-06-17 1"}, Spannen)
+    End Sub
+
+    <Fact>
     Public Sub AntwortOhneErfolgWirdGemeldetUndNichtsGespeichert()
         S.Reservierungen(S.Buchung(14))
         StartModulNordanex.cConfig.HotelID = "4712"
