@@ -830,8 +830,10 @@ Public Class FrmLocation
 
         ' Expects text of the form "Name | ID"; the ID is the trimmed second part. Every cached
         ' location with that ID is applied, and CheckBox1 shows whether it is the stored till
-        ' location.
+        ' location. A text without an ID (Mono raises the event with "" when the selected entry is
+        ' removed) is left alone.
         Dim arr() As String = toCBx.Split(CType("|", Char()))
+        If arr.Length < 2 Then Exit Sub
 
         For Each Location As clsLocation In iListOfLocation
             If arr(1).Trim = Location.ID Then
