@@ -70,16 +70,6 @@ Friend Class FrmReservierungBlitz
             .SaveReservierung()
         End With
 
-        If Art = 1 Then
-            Dim Besteller As New ClsGast
-            With Besteller
-                .ReservierungsNr = Res.ReservierungsNr
-                .GastArt = Gastarten.Besteller
-                .Name1 = tbBesteller.Text.Trim
-                .Kurzname = Res.Kurzname
-                .SaveGast(False)
-            End With
-        End If
         For Each r As FrmBLP.MarkierungsMerker In Rahmen
             Dim g As New ClsGast
             With g
@@ -101,6 +91,18 @@ Friend Class FrmReservierungBlitz
                 .FixAnzahl1 = 1
                 .FixAnzahl2 = 1
                 .FixAnzahl3 = 1
+                ' Their day prices and day sum as the booking dialog stores them (Plausibilitaet):
+                ' clsPreisFindung's average with its package part, times the persons where per person.
+                Dim Epreis(2) As Decimal
+                For i As Integer = 0 To 2
+                    Dim cPL As New clsPreisFindung(.Anreise, .Abreise, {.FixArtikel1, .FixArtikel2, .FixArtikel3}(i), .Preisliste, .AktuelleKategorie, .PersonenZahl)
+                    If cPL.Status <> 0 Then Continue For
+                    Epreis(i) = cPL.Schnittpreis + cPL.SchnittpreisArrangement
+                    .Schnittpreis += Epreis(i) * If(cPL.ProPerson, .PersonenZahl, 1)
+                Next
+                .FixEpreis1 = Epreis(0)
+                .FixEpreis2 = Epreis(1)
+                .FixEpreis3 = Epreis(2)
                 .SaveGast(False)
             End With
         Next

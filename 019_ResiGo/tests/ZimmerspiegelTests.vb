@@ -273,16 +273,17 @@ Public Class ZimmerspiegelTests
         s.Dispose()
     End Sub
 
-    ''' <summary>The guest's total and daily charges (day, article, count, price) as saved.</summary>
+    ''' <summary>The guest's total, day prices, day sum and daily charges (day, article, count, price) as saved.</summary>
     Private Shared Function Preise(ByVal GastID As Integer) As String()
-        Dim l As New List(Of String) From {New ClsGast(GastID, False).Gesamtpreis.ToString}
+        Dim g As New ClsGast(GastID, False)
+        Dim l As New List(Of String) From {String.Join(" ", g.Gesamtpreis, g.FixEpreis1, g.FixEpreis2, g.FixEpreis3, g.Schnittpreis)}
         For Each x As ClsFixLeistung In New ClsFixLeistungen(GastID)
             l.Add(String.Join(" ", x.Datum.ToShortDateString, x.Artikel, x.Anzahl, x.EPreis))
         Next
         Return l.ToArray
     End Function
 
-    ' Issue 23: the quick booking prices as the booking dialog does, and its frames go.
+    ' Issues 23, 29: the quick booking prices as the booking dialog does, writes its booker once, and its frames go.
     <Fact>
     Public Sub Blitzreservierung_PreisWieImBuchungsdialog_UndKeinRahmenBleibt()
         ' The booking dialog on room 101 (DZ) for two nights ...
@@ -294,21 +295,23 @@ Public Class ZimmerspiegelTests
         d.Controls.OfType(Of ToolStrip)().First().Items.OfType(Of ToolStripButton)().First(Function(b) CStr(b.Tag) = "save").PerformClick()
         d.Close()
         Dim Dialog As String() = Preise(Con.ExecuteSCInt("SELECT GastID FROM Guests WHERE Rooms_ID=?;", Cnf.CID & "101"))
-        ' ... and the quick booking of the same days in a new hotel (rooms 101 and 102), first
-        ' without a name (a message), then with one.
+        ' ... and the quick booking with booker of the same days in a new hotel (rooms 101 and
+        ' 102), first without a name (a message), then with one.
         Dim f As FrmBLP = NeuerPlan()
         Ziehe(f, "101", "102", heute, heute.AddDays(1))
         Hotel.Bediene(Of FrmReservierungBlitz)(Sub(b)
                                                    Antworte(1)
                                                    Hotel.Bediene(Of FrmReservierungBlitz)(Sub(b2)
                                                                                               b2.tbName1.Text = "Muster"
+                                                                                              b2.tbBesteller.Text = "Firma"
                                                                                               b2.btnOK.PerformClick()
                                                                                           End Sub)
                                                    b.btnOK.PerformClick()
                                                End Sub)
-        Knopf(f, "bestellerohne")
+        Knopf(f, "bestellermit")
         f.NeuzeichnenZimmerspiegel()
         Assert.True(Dialog.Length > 1)
+        Assert.Equal(1, Con.ExecuteSCInt("SELECT COUNT(*) FROM Guests WHERE GastArt=1;"))
         Assert.Equal(Dialog, Preise(GastAufPlan(f, "101", heute)))
         Assert.Empty(Application.OpenForms.OfType(Of FrmBLPCursor)())
         f.Close()
