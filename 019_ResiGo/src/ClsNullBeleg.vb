@@ -311,6 +311,48 @@ Class ClsNullBeleg
             Case "[NT100]"
                 NewValue = cGast.AdressZeile
 
+                'Meldeschein Gastdaten
+            Case "[MT060]"
+                If cGast.Anreise > MinDatum Then NewValue = cGast.Anreise.ToShortDateString
+            Case "[MT065]"
+                If cGast.Anreise > MinDatum Then NewValue = cGast.Abreise.ToShortDateString
+            Case "[MT075]"
+                NewValue = cGast.AktuellesZimmer
+            Case "[MT080]"
+                NewValue = cGast.AktuelleKategorie
+            Case "[MT085]"
+                NewValue = cGast.AnkunftZeit
+            Case "[MT090]"
+                If cGast.GeburtsDatum > MinDatum Then NewValue = cGast.GeburtsDatum.ToShortDateString
+            Case "[MT095]"
+                NewValue = cGast.GeburtsOrt
+            Case "[MS010]"
+                NewValue = cGast.BeglPersName
+            Case "[MS015]"
+                NewValue = cGast.BeglPersVorName
+            Case "[MS020]"
+                If cGast.BeglPersGebDat > MinDatum Then NewValue = cGast.BeglPersGebDat.ToShortDateString
+            Case "[MS025]"
+                NewValue = cGast.BeglPersNation
+            Case "[MS026]"
+                NewValue = cGast.GeburtsOrtPartner
+            Case "[MS030]"
+                NewValue = cGast.MeldescheinNr
+            Case "[MS035]"
+                NewValue = cGast.PassNummer
+            Case "[MS040]"
+                NewValue = cGast.NextLocation
+            Case "[MS045]"
+                NewValue = cGast.PassTyp
+            Case "[MS050]"
+                If cGast.AusgestelltAm > MinDatum Then NewValue = cGast.AusgestelltAm.ToShortDateString
+            Case "[MS060]"
+                NewValue = cGast.AusgestelltVon
+            Case "[MS070]"
+                NewValue = cGast.KFZKennzeichen
+            Case "[MS071]"
+                NewValue = cGast.Fahrzeugtyp
+
                 'bestader
             Case "[NB010]"
                 NewValue = cBest.Anrede

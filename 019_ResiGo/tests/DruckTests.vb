@@ -4,9 +4,9 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Printing a bill from the guest account and a reservation's confirmation, with the layouts that
-''' ship with the program (made in DocuEdit), to CUPS' default printer: cups-pdf writes each job
-''' as a PDF to $HOME/PDF, read back with pdftotext.
+''' Printing a bill from the guest account, a reservation's confirmation and a guest's registration
+''' form (Meldeschein), with the layouts that ship with the program (made in DocuEdit), to CUPS'
+''' default printer: cups-pdf writes each job as a PDF to $HOME/PDF, read back with pdftotext.
 ''' </summary>
 Public Class DruckTests
 
@@ -108,6 +108,22 @@ Public Class DruckTests
         Dim Text As String = GedruckterText(Sub() Call New FrmBestaetigung().StarteBestaetigung(g.ReservierungsNr))
         Assert.Contains("Reservierungsbestätigung Nr. " & g.ReservierungsNr, Text)
         Assert.Matches("Berger\s+" & Regex.Escape(Cnf.Arbeitsdatum.ToShortDateString & " - " & Cnf.Arbeitsdatum.AddDays(2).ToShortDateString), Text)
+    End Sub
+
+    <Fact>
+    Public Sub Meldeschein_DruecktDieMeldescheinGastdaten()
+        HotelMitLayouts()
+        Dim g As ClsGast = Gast("Cramer")
+        g.GeburtsOrt = "Graz"
+        g.PassNummer = "P1234567"
+        ' "Drucken" in the registration-form window (the guest window's Meldeschein button opens it).
+        Hotel.Bediene(Of FrmMeldeschein)(Sub(f) f.DialogResult = DialogResult.OK)
+        Dim Text As String = GedruckterText(Sub() Call New FrmMeldeschein().StarteMeldeschein(g))
+        Assert.Matches("Meldeschein Nr\. " & Regex.Escape(g.MeldescheinNr) & "\s", Text)
+        Assert.Matches("Abreise\s+" & Regex.Escape(Cnf.Arbeitsdatum.AddDays(2).ToShortDateString), Text)
+        Assert.Matches("Zimmer\s+101\s", Text)
+        Assert.Matches("Geburtsort\s+Graz", Text)
+        Assert.Matches("Ausweis Nr\.\s+P1234567", Text)
     End Sub
 
     <Fact>
