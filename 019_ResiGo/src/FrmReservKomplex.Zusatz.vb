@@ -1418,8 +1418,7 @@ Partial Friend Class FrmReservKomplex
         NotBriefanredeTest = True
         For Each c As Control In New Control() {tbKurznameGast, cbAnredeGast, cbTitelGast, tbVornameGast, tbName1Gast, tbName2Gast, tbStrasseGast,
                                                 tbPLZGast, tbOrtGast, tbBemerkungGast, tbTelefonGast, tbTelefaxGast, TbMobileGast, tbEmailGast, tbUrlGast,
-                                                tbBriefanredeGast, tbPartnerVornameGast, tbPartnernameGast, tbSteuerNrGast, tbSteuerIDGast,
-                                                tbTagesleistung1, tbTagesleistung2, tbTagesleistung3, tbTagesleistung4}
+                                                tbBriefanredeGast, tbPartnerVornameGast, tbPartnernameGast, tbSteuerNrGast, tbSteuerIDGast}
             c.Text = ""
         Next
         udGebdatGastX.Value = MinDatum

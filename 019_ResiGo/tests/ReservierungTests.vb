@@ -28,9 +28,9 @@ Public Class ReservierungTests
         Return f
     End Function
 
-    ''' <summary>Raises a control's mouse event (OnClick, OnDoubleClick) as the user's click does.</summary>
-    Private Shared Sub Ereignis(ByVal c As Control, ByVal Methode As String)
-        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    ''' <summary>Raises a control's event (OnClick, OnDoubleClick, OnValidating) as the user's click or leaving the field does.</summary>
+    Private Shared Sub Ereignis(ByVal c As Control, ByVal Methode As String, Optional ByVal e As EventArgs = Nothing)
+        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {If(e, EventArgs.Empty)})
     End Sub
 
     Private Shared Function EinzigerGast(ByVal ResNr As String) As ClsGast
@@ -143,6 +143,24 @@ Public Class ReservierungTests
         Dim b As FrmBuchen = Application.OpenForms.OfType(Of FrmBuchen)().Single()
         Assert.StartsWith(Mu.TransText("Konto") & " " & b.lvKonten.SelectedItems(0).Text & " ", k.Text)
         b.Close()
+    End Sub
+
+    ' Issue 32: "Neue Reservierung" keeps room and category, and with them their daily services.
+    <Fact>
+    Public Sub NeueReservierung_BuchtDieTagesleistungenDerKategorie()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        Dim Erster As ClsGast = EinzigerGast(ResNr())
+        Klick(f, "neu")
+        f.tbName1Gast.Text = "Brandl"
+        f.dtpAnreise.Value = Cnf.Arbeitsdatum.AddDays(5)
+        f.dtpAbreise.Value = Cnf.Arbeitsdatum.AddDays(7)
+        Ereignis(f.dtpAbreise, "OnValidating", New System.ComponentModel.CancelEventArgs)
+        Klick(f, "save")
+        Dim GastID As Integer = Con.ExecuteSCInt("SELECT GastID FROM Guests WHERE Name1=? AND GastArt=?;", "Brandl", CInt(Gastarten.Gast))
+        Assert.Equal(Erster.Gesamtpreis, New ClsGast(GastID).Gesamtpreis)
+        Assert.Equal(New ClsFixLeistungen(Erster.GastID).Count, New ClsFixLeistungen(GastID).Count)
+        f.Close()
     End Sub
 
     <Fact>
