@@ -1322,14 +1322,13 @@ Partial Friend Class FrmReservKomplex
     End Function
 
 
-    ''' <summary>Shows the reservation's own fields (booker data are loaded by LadeAdresseFirmaAusKlasse).</summary>
+    ''' <summary>Shows the reservation's own fields (booker data are loaded by LadeAdresseFirmaAusKlasse); the callers hold Vorbereitung until the guest is loaded too.</summary>
     Private Sub LadeReservierungAusKlasse()
         If IsNothing(cRS) Then Exit Sub
-        Vorbereitung = True
         LadeAdresseFirmaAusKlasse()
         With cRS
-            rbKatRes.Checked = (.ReservArt = ResArten.Gruppe)
-            rbZimRes.Checked = Not rbKatRes.Checked
+            ' An opened reservation is edited guest by guest; the UPDATE keeps its stored ReservArt.
+            rbZimRes.Checked = True
             tbReservDurch.Text = .ReservDurch
             cbReservWie.Text = .ReservWie
             udWiederVorlageX.Value = .Wiedervorlage
@@ -1340,7 +1339,6 @@ Partial Friend Class FrmReservKomplex
             udDepositDatumX.Value = .DepositDatum
             cbVermittler.Text = .Vermittler
         End With
-        Vorbereitung = False
     End Sub
 
     ''' <summary>Takes the reservation's own fields and the booker (company tab) into cRS before it is saved.</summary>

@@ -283,6 +283,23 @@ Public Class ZimmerspiegelTests
         Return l.ToArray
     End Function
 
+    ' Issue 32: a guest of a quick booking over two rooms, opened from the plan, is saved as edited; no guest is added.
+    <Fact>
+    Public Sub Gruppenreservierung_VomPlanGeoeffnet_SpeichertDenGast()
+        Dim f As FrmBLP = NeuerPlan()
+        Dim GastID As Integer = BlitzReservierung(f, "Koch")
+        Dim Gaeste As Integer = Con.ExecuteSCInt("SELECT COUNT(*) FROM Guests;")
+        KlickeGast(f, "101", Cnf.Arbeitsdatum)
+        Knopf(f, "res")
+        Dim r As FrmReservKomplex = Application.OpenForms.OfType(Of FrmReservKomplex)().Single()
+        r.tbVornameGast.Text = "Anne"
+        r.Controls.OfType(Of ToolStrip)().First().Items.OfType(Of ToolStripButton)().First(Function(b) CStr(b.Tag) = "save").PerformClick()
+        r.Close()
+        Assert.Equal("Anne", New ClsGast(GastID, False).Vorname)
+        Assert.Equal(Gaeste, Con.ExecuteSCInt("SELECT COUNT(*) FROM Guests;"))
+        f.Close()
+    End Sub
+
     ' Issues 23, 29: the quick booking prices as the booking dialog does, writes its booker once, and its frames go.
     <Fact>
     Public Sub Blitzreservierung_PreisWieImBuchungsdialog_UndKeinRahmenBleibt()
