@@ -498,8 +498,8 @@ Partial Friend Class CFrmBLPGastinfo
     Private Sub SetzeWochentagname()
         ' Abbreviated weekday names for both dates. These must be refreshed whenever either date
         ' is loaded.
-        lblWotagAb.Text = WeekdayName(Weekday(dtpAbreise.Value), True)
-        lblWoTagAn.Text = WeekdayName(Weekday(dtpAnreise.Value), True)
+        lblWotagAb.Text = WeekdayName(Weekday(dtpAbreise.Value, FirstDayOfWeek.Sunday), True, FirstDayOfWeek.Sunday)
+        lblWoTagAn.Text = WeekdayName(Weekday(dtpAnreise.Value, FirstDayOfWeek.Sunday), True, FirstDayOfWeek.Sunday)
     End Sub
     Private Sub Suchen()
         Dim Ergebnis As String
