@@ -8,7 +8,7 @@ Imports Xunit
 Public Class ReservierungTests
 
     ''' <summary>Clicks the toolbar button with this Tag, as the user does.</summary>
-    Private Shared Sub Klick(ByVal f As Form, ByVal Tag As String)
+    Friend Shared Sub Klick(ByVal f As Form, ByVal Tag As String)
         Dim ts As ToolStrip = f.Controls.OfType(Of ToolStrip)().First()
         ts.Items.OfType(Of ToolStripButton)().First(Function(b) CStr(b.Tag) = Tag).PerformClick()
     End Sub

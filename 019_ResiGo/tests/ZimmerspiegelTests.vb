@@ -293,7 +293,7 @@ Public Class ZimmerspiegelTests
         Knopf(f, "res")
         Dim r As FrmReservKomplex = Application.OpenForms.OfType(Of FrmReservKomplex)().Single()
         r.tbVornameGast.Text = "Anne"
-        r.Controls.OfType(Of ToolStrip)().First().Items.OfType(Of ToolStripButton)().First(Function(b) CStr(b.Tag) = "save").PerformClick()
+        ReservierungTests.Klick(r, "save")
         r.Close()
         Assert.Equal("Anne", New ClsGast(GastID, False).Vorname)
         Assert.Equal(Gaeste, Con.ExecuteSCInt("SELECT COUNT(*) FROM Guests;"))
@@ -309,7 +309,7 @@ Public Class ZimmerspiegelTests
         Dim d As New FrmReservKomplex
         d.StarteReservierung(heute, heute.AddDays(2), "101")
         d.tbName1Gast.Text = "Muster"
-        d.Controls.OfType(Of ToolStrip)().First().Items.OfType(Of ToolStripButton)().First(Function(b) CStr(b.Tag) = "save").PerformClick()
+        ReservierungTests.Klick(d, "save")
         d.Close()
         Dim Dialog As String() = Preise(Con.ExecuteSCInt("SELECT GastID FROM Guests WHERE Rooms_ID=?;", Cnf.CID & "101"))
         ' ... and the quick booking with booker of the same days in a new hotel (rooms 101 and
