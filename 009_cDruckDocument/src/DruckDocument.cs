@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters;
 using System.Runtime.Serialization.Formatters.Binary;
 
@@ -755,6 +756,7 @@ namespace cDruckDocument
 		{
 			DruckDocument tDokument;
 			BinaryFormatter bf = new BinaryFormatter();
+			bf.Binder = new DruckBinder();
 			tDokument = new DruckDocument();
 			FileStream fs = new FileStream(Dateiname,FileMode.Open,FileAccess.Read); 
 			tDokument =(DruckDocument)bf.Deserialize(fs);
@@ -762,6 +764,33 @@ namespace cDruckDocument
 			return tDokument;
 		}
 		#endregion
+
+		private sealed class DruckBinder : SerializationBinder
+		{
+			public override Type BindToType(string assemblyName, string typeName)
+			{
+				Type t = Type.GetType(typeName + ", " + assemblyName);
+				if (t == null || !Erlaubt(t))
+					throw new SerializationException("Typ nicht erlaubt: " + typeName);
+				return t;
+			}
+
+			private static bool Erlaubt(Type t)
+			{
+				if (t.IsArray)
+					return Erlaubt(t.GetElementType());
+				if (t.Assembly == typeof(DruckDocument).Assembly || t.IsPrimitive || t.IsEnum
+					|| t == typeof(string) || t == typeof(decimal) || t == typeof(DateTime) || t == typeof(Color))
+					return true;
+				if (t.Assembly != typeof(object).Assembly
+					|| (t.Namespace != "System.Collections" && t.Namespace != "System.Collections.Generic"))
+					return false;
+				foreach (Type a in t.GetGenericArguments())
+					if (!Erlaubt(a))
+						return false;
+				return true;
+			}
+		}
 
 
 		//Dokumentenart

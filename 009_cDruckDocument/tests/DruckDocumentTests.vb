@@ -32,4 +32,16 @@ Public Class DruckDocumentTests
         IO.File.Delete(Datei)
     End Sub
 
+    <Fact>
+    Public Sub FileHoldingAnotherTypeIsRefused()
+        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".DAT")
+        Using fs As New IO.FileStream(Datei, IO.FileMode.Create)
+            Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            bf.Serialize(fs, New Version(1, 2))
+        End Using
+
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() DruckDocument.LoadState(Datei))
+        IO.File.Delete(Datei)
+    End Sub
+
 End Class
