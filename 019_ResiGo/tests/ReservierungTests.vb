@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Issue 10: the booking window FrmReservKomplex and the guest pop-up CFrmBLPGastinfo, driven through
+''' The booking window FrmReservKomplex and the guest pop-up CFrmBLPGastinfo, driven through
 ''' their own toolbars as a user does, on the test hotel (Hotel.NeuesHotel: rooms 101 DZ, 102 EZ).
 ''' </summary>
 Public Class ReservierungTests
@@ -100,7 +100,7 @@ Public Class ReservierungTests
     End Sub
 
     ''' <summary>
-    ''' Issue 24: a second guest of the first one's category gets its price; a click on a guest line shows
+    ''' A second guest of the first one's category gets its price; a click on a guest line shows
     ''' that guest's totals and the save keeps them; an Austrian booker gets its states and its short
     ''' forms are saved, the guest's nation short form too; the guest window lists the account, and a
     ''' double click opens it.
@@ -145,7 +145,7 @@ Public Class ReservierungTests
         b.Close()
     End Sub
 
-    ' Issue 32: "Neue Reservierung" keeps room and category, and with them their daily services.
+    ' "Neue Reservierung" keeps room and category, and with them their daily services.
     <Fact>
     Public Sub NeueReservierung_BuchtDieTagesleistungenDerKategorie()
         Dim f As FrmReservKomplex = NeueBuchung()

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>Issue 11: company data, messages, manager report, credit note, card payment, exports.</summary>
+''' <summary>Company data, messages, manager report, credit note, card payment, exports.</summary>
 Public Class ScreenTests
 
     ''' <summary>The toolbar button with Tag of the mask control (ClsMaskCtrl) on Fenster, clicked as a user does.</summary>

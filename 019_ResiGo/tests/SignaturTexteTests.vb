@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Issue 25: the start fills the failure texts of an Austrian signature and reads the workstation
+''' The start fills the failure texts of an Austrian signature and reads the workstation
 ''' that German TSE requests name.
 ''' </summary>
 Public Class SignaturTexteTests

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>Issue 8: the start on a new database, the first-start wizard, the login and the room plan.</summary>
+''' <summary>The start on a new database, the first-start wizard, the login and the room plan.</summary>
 Public Class StartTests
 
     <Fact>
@@ -57,7 +57,7 @@ Public Class StartTests
         End Try
     End Sub
 
-    ' Issue 23: the programs beside the main program start from its folder; Reparieren compacts.
+    ' The programs beside the main program start from its folder; Reparieren compacts.
     <Fact>
     Public Sub Startordner_ProgrammeDanebenStartenAusDemExeOrdner()
         Hotel.NeueDatenbank()

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Issue 9: the room plan FrmBLP and the windows it opens, driven through the plan's own mouse and
+''' The room plan FrmBLP and the windows it opens, driven through the plan's own mouse and
 ''' toolbox handlers on the test hotel (Hotel.NeuesHotel: rooms 101 DZ, 102 EZ).
 ''' </summary>
 Public Class ZimmerspiegelTests
@@ -283,7 +283,7 @@ Public Class ZimmerspiegelTests
         Return l.ToArray
     End Function
 
-    ' Issue 32: a guest of a quick booking over two rooms, opened from the plan, is saved as edited; no guest is added.
+    ' A guest of a quick booking over two rooms, opened from the plan, is saved as edited; no guest is added.
     <Fact>
     Public Sub Gruppenreservierung_VomPlanGeoeffnet_SpeichertDenGast()
         Dim f As FrmBLP = NeuerPlan()
@@ -300,7 +300,7 @@ Public Class ZimmerspiegelTests
         f.Close()
     End Sub
 
-    ' Issues 23, 29: the quick booking prices as the booking dialog does, writes its booker once, and its frames go.
+    ' The quick booking prices as the booking dialog does, writes its booker once, and its frames go.
     <Fact>
     Public Sub Blitzreservierung_PreisWieImBuchungsdialog_UndKeinRahmenBleibt()
         ' The booking dialog on room 101 (DZ) for two nights ...
