@@ -667,7 +667,7 @@ Friend Class ClsBill
 	Private Sub GetKonto(KontoNr As Integer)
 		' Rebuilds the bill from the uncancelled bookings of one account: items, VAT slots, group
 		' and guest sums, and totals.
-		Dim MWNaotig As Boolean = False
+		Dim MWNoetig As Boolean = False
 		Dim vatAnderungen As New ArrayList
 		Dim i As Integer
 		Dim BruttoBillItem As Decimal
@@ -676,7 +676,7 @@ Friend Class ClsBill
 		' rate. The exit at the end of the loop ends it after at most two passes.
 		Do
 			' Alle Variablen leeren 
-			If MWNaotig Then
+			If MWNoetig Then
 				mBrutto = 0
 				mNetto = 0
 				mZahlbetrag = 0
@@ -714,7 +714,7 @@ Friend Class ClsBill
 				Me.Mwst(i).Zusatz = mwstBasis.Zusatz
 				Me.Mwst(i).SummeBrutto = 0
 				Me.Mwst(i).SummeMwst = 0
-				If MWNaotig Then
+				If MWNoetig Then
 					For Each vati As HelpMwSt In vatAnderungen
 						If i = vati.ID Then
 							Me.Mwst(i).Prozent = vati.Vat
@@ -972,7 +972,7 @@ Friend Class ClsBill
 
 			' New bills and second passes stop here, so the stored-rate check runs once per
 			' existing bill.
-			If mBillNr = "" OrElse MWNaotig Then Exit Do
+			If mBillNr = "" OrElse MWNoetig Then Exit Do
 			Dim vatASql As String
 			Dim i_Kopievat As Single
 			For Each vatData As clsBillVat In BillVats
@@ -991,11 +991,11 @@ Friend Class ClsBill
 						newvat.ID = vatData.MwstKey
 						newvat.Vat = i_Kopievat
 						vatAnderungen.Add(newvat)
-						MWNaotig = True
+						MWNoetig = True
 					End If
 				End If
 			Next
-		Loop While MWNaotig
+		Loop While MWNoetig
 		' The account signature row is read first and the Bills row second. Both fill the TSEFinal
 		' fields, so the values stored on the bill win when both rows exist.
 		LoadTSEInformation(eTabelle.ProcessUndBuchungen)
@@ -2953,8 +2953,8 @@ Friend Class ClsBill
 		End If
 	End Sub
 
-	Private Sub LoadTSEInformation(ByVal pPorcessID As Integer)
-		LoadTSEInformation(pPorcessID.ToString, eTabelle.ProcessUndBuchungen)
+	Private Sub LoadTSEInformation(ByVal pProcessID As Integer)
+		LoadTSEInformation(pProcessID.ToString, eTabelle.ProcessUndBuchungen)
 	End Sub
 
 	Private Sub LoadTSEInformation(ByVal pBillNr As String)
@@ -3025,7 +3025,7 @@ Friend Class ClsBill
 		Dim lReturnstring As String = ""
 		Try
 			Dim lTseUnit As New clsTSEUnit()
-			Dim lcceparator1 As String = ";" 'mit Semicolomn trennen 
+			Dim lcSeparator1 As String = ";" 'mit Semicolomn trennen 
 			Dim lcseparator2 As String = "_" 'Kann auch für CSV verwendet werden 
 			Dim ltTseProcessType As String = "Beleg" 'TSE Information zusammenbasteln 
 			If Not pProTransType = "" Then
@@ -3083,17 +3083,17 @@ Friend Class ClsBill
 				TSE_SignatureData = pProcess2.TSEFinalSignatur
 			End If
 
-			lReturnstring = TSE_Version & lcceparator1 _
-		  & TSE_Clientid & lcceparator1 _
-		  & TSE_processType & lcceparator1 _
-		  & TSE_processdata & lcceparator1 _
-		  & TSE_transactionNumber & lcceparator1 _
-		  & TSE_signaturcounter & lcceparator1 _
-		  & TSE_Begin & lcceparator1 _
-		  & TSE_Finish & lcceparator1 _
-		  & TSE_Signaturalgorithm & lcceparator1 _
-		  & TSE_LogtimeFormatCode & lcceparator1 _
-		  & TSE_SignatureData & lcceparator1 _
+			lReturnstring = TSE_Version & lcSeparator1 _
+		  & TSE_Clientid & lcSeparator1 _
+		  & TSE_processType & lcSeparator1 _
+		  & TSE_processdata & lcSeparator1 _
+		  & TSE_transactionNumber & lcSeparator1 _
+		  & TSE_signaturcounter & lcSeparator1 _
+		  & TSE_Begin & lcSeparator1 _
+		  & TSE_Finish & lcSeparator1 _
+		  & TSE_Signaturalgorithm & lcSeparator1 _
+		  & TSE_LogtimeFormatCode & lcSeparator1 _
+		  & TSE_SignatureData & lcSeparator1 _
 		  & TSE_publicKey
 
 		Catch ex As Exception

@@ -203,12 +203,12 @@ Friend Class ClsBuchung
       End If
       If mBuchID <> 0 Then
          ' The cancel date is the configured working date, not the system clock.
-         Dim jedzt As Date = Cnf.Arbeitsdatum
+         Dim StornoDatum As Date = Cnf.Arbeitsdatum
          Dim uname As String = Cnf.Users_ID
          Dim StrSql As String = "UPDATE Buchungen SET Storno={!}, StorniertAm={@}, StorniertVon={$},TSEState={#} WHERE BuchID={#};"
          ' Storno and TSEState 0 are written in one statement, so a cancelled row is always stored
          ' with TSE state 0.
-         StrSql = Fl.ImplantSQL(StrSql, True, jedzt, uname, 0, mBuchID)
+         StrSql = Fl.ImplantSQL(StrSql, True, StornoDatum, uname, 0, mBuchID)
          Con.ExecuteNQ(StrSql)
 			KontoInnhaber()
 			'Saldo des Kunden errechnen

@@ -110,7 +110,7 @@ Friend Class ClsBusinesBuchung
         Buchkonto = Konto
         Dim FixKontoNummer As Integer = 0
         Dim Gast As New ClsGast(GastID)
-        Dim ExtraseSelbst As Boolean = False
+        Dim IstExtrasSelbst As Boolean = False
 
         Dim OriginalKonto As String = ""
         ' For these two statuses the payer account is the lowest open account of the reservation's
@@ -134,7 +134,7 @@ Friend Class ClsBusinesBuchung
                 If Buchkonto = 0 Then Buchkonto = Gast.Konten(0).KontoNr
             Case Zahlerstatus.ExtrasSelbst
                 If Buchkonto = 0 Then Buchkonto = Gast.Konten(0).KontoNr
-                ExtraseSelbst = True
+                IstExtrasSelbst = True
             Case Zahlerstatus.GastZahlt
                 If Buchkonto = 0 Then Buchkonto = Gast.Konten(0).KontoNr
         End Select
@@ -144,7 +144,7 @@ Friend Class ClsBusinesBuchung
         For Each Fix As ClsFixLeistung In Gast.Fix
             If Not Fix.Gebucht Then
                 Dim Buchung As New ClsBuchung
-                If ExtraseSelbst Then
+                If IstExtrasSelbst Then
                     ' With ExtrasSelbst, only services with HauptgruppenArt 0 go to the payer
                     ' account; all others go to Buchkonto.
                     If Fix.HauptgruppenArt = 0 Then

@@ -222,8 +222,8 @@ Public Class ClsForeCastNeu
                         Else
                             ' Without fixed days the package runs through to departure. iFixDatum
                             ' is advanced here and stays changed for the rest of this row.
-                            Dim mi12345 As Double = iFixDatum.ToOADate
-                            For z = mi12345 To iAbreise.ToOADate
+                            Dim FixDatumOA As Double = iFixDatum.ToOADate
+                            For z = FixDatumOA To iAbreise.ToOADate
                                 iFixDatum = iFixDatum.AddDays(1)
                                 If iFixDatum < iAbreise Then
                                     BildeGastZeile()

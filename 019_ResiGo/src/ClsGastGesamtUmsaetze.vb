@@ -223,8 +223,8 @@ Class ClsGastGesamtUmsaetze
                 ' Add-on price times quantity, rounded to 2 places. Example: 15 × 2 gives 30.
                 uml = Fl.CommercialRound(CType(Fl.GetDec(0, Rdr) * Fl.GetSng(1, Rdr), Decimal), 2)
                 Dim z As Integer = Fl.GetInt(2, Rdr)
-                Dim bereiaArt As Integer = Fl.GetInt(3, Rdr)
-                If bereiaArt <> 0 And z = 0 Then
+                Dim bereichArt As Integer = Fl.GetInt(3, Rdr)
+                If bereichArt <> 0 And z = 0 Then
                     gv.UmsatzSonst += uml
                     gv.UmsatzLogis -= uml
                     ' mSchnittRM and the shares were computed earlier, so they still use the

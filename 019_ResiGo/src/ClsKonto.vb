@@ -304,8 +304,8 @@ Class ClsKonto
     ''' </summary>
     Private Sub LoadKonto()
 
-        Dim sFlields As String = "GastID,KontoID,Saldo,BillNr,BillDate,Anrede,Titel,Vorname,Name1,Name2,Nation,Plz,Ort,StrasseNr,Land,KontenTyp,Berechnet,NationKurz,LandKurz,BillType,SteuerNr,UmsatzsteuerID,GutschriftNr,IsGutschrift "
-        Dim SQL As String = "Select " & sFlields & " From Konten WHERE KontoID = " & mKontoNr.ToString & ";"
+        Dim sFields As String = "GastID,KontoID,Saldo,BillNr,BillDate,Anrede,Titel,Vorname,Name1,Name2,Nation,Plz,Ort,StrasseNr,Land,KontenTyp,Berechnet,NationKurz,LandKurz,BillType,SteuerNr,UmsatzsteuerID,GutschriftNr,IsGutschrift "
+        Dim SQL As String = "Select " & sFields & " From Konten WHERE KontoID = " & mKontoNr.ToString & ";"
 
         Rdr = Con.ReaderRead(SQL)
         If Rdr.Read Then

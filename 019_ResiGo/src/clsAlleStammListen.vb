@@ -15,7 +15,7 @@ Friend Class ClsAlleStammListen
     Private mNationen As New ClsNationen
     Private mReservierungsart As ArrayList
     Private mVermittler As ArrayList
-    Private mGastSataus As ArrayList
+    Private mGastStatus As ArrayList
     Private mKategorie As ArrayList
     Private mEreignise As ArrayList
     Private mPreisliste As ArrayList
@@ -173,11 +173,11 @@ Friend Class ClsAlleStammListen
 
     Friend ReadOnly Property GastStatus() As ArrayList
         Get
-            mGastSataus = New ArrayList
-            LeseDaten(mGastSataus, _
+            mGastStatus = New ArrayList
+            LeseDaten(mGastStatus, _
                      "SELECT Status FROM Status  ORDER BY Status;", _
                       False, True)
-            Return mGastSataus
+            Return mGastStatus
         End Get
     End Property
 

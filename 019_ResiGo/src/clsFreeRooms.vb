@@ -16,7 +16,7 @@ Friend Class ClsFreeRoom
 	Private mBelegteBetten As Integer
 	Private mFreieZimmer As Integer
 	Private mFreieBetten As Integer
-    Private mOptioen As Integer
+    Private mOptionen As Integer
     Private mWarteliste As Integer
 	Private mAuslastungZimmer As Single
 	Private mAuslastungBetten As Single
@@ -29,7 +29,7 @@ Friend Class ClsFreeRoom
 		mBelegteBetten = 0
 		mFreieZimmer = 0
 		mFreieBetten = 0
-        mOptioen = 0
+        mOptionen = 0
         mWarteliste = 0
 		mAuslastungZimmer = 0
 		mAuslastungBetten = 0
@@ -44,12 +44,12 @@ Friend Class ClsFreeRoom
 		End Set
 	End Property
 	
-	Friend Property Optioen() As Integer
+	Friend Property Optionen() As Integer
 		Get
-			Optioen = mOptioen
+			Optionen = mOptionen
 		End Get
 		Set(ByVal Wert As Integer)
-			mOptioen = Wert
+			mOptionen = Wert
 		End Set
 	End Property
 	
@@ -269,7 +269,7 @@ Friend Class ClsFreeRooms
                 For Each fr As ClsFreeRoom In List
                     With fr
                         If .Datum = dc Then
-                            .Optioen = ia
+                            .Optionen = ia
                         End If
                     End With
 

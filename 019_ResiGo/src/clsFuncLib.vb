@@ -458,22 +458,22 @@ Friend Class ClsFuncLib
                             gefunden = True
                         Case "€", "%", "#" 'zahlen
                             If values(count) Is CStr(values(count)) Then
-                                Dim bimC As String = CStr(values(count))
+                                Dim ZahlText As String = CStr(values(count))
 
-                                bimC = ClearNumericStringToFload(bimC)
-                                If IsNumeric(bimC) = True Then
+                                ZahlText = ClearNumericStringToFload(ZahlText)
+                                If IsNumeric(ZahlText) = True Then
 
                                     If nextChar = "€" Then
-                                        complete.Append(CDec(bimC))
+                                        complete.Append(CDec(ZahlText))
                                     ElseIf nextChar = "%" Then
-                                        complete.Append(CSng(bimC))
+                                        complete.Append(CSng(ZahlText))
                                     ElseIf nextChar = "#" Then
-                                        bimC = ClearNumericStringToInt(bimC)
-                                        complete.Append(CInt(bimC))
+                                        ZahlText = ClearNumericStringToInt(ZahlText)
+                                        complete.Append(CInt(ZahlText))
                                     End If
                                     complete.Replace(",", ".")
                                 Else
-                                    If bimC.Length = 0 Then
+                                    If ZahlText.Length = 0 Then
                                         complete.Append("0")
                                     Else
                                         complete.Append("ERROR")
@@ -607,22 +607,22 @@ Friend Class ClsFuncLib
                             gefunden = True
                         Case "€", "%", "#" 'zahlen
                             If values(count) Is CStr(values(count)) Then
-                                Dim bimC As String = CStr(values(count))
+                                Dim ZahlText As String = CStr(values(count))
 
-                                bimC = ClearNumericStringToFload(bimC)
-                                If IsNumeric(bimC) = True Then
+                                ZahlText = ClearNumericStringToFload(ZahlText)
+                                If IsNumeric(ZahlText) = True Then
 
                                     If nextChar = "€" Then
-                                        complete.Append(CDec(bimC))
+                                        complete.Append(CDec(ZahlText))
                                     ElseIf nextChar = "%" Then
-                                        complete.Append(CSng(bimC))
+                                        complete.Append(CSng(ZahlText))
                                     ElseIf nextChar = "#" Then
-                                        bimC = ClearNumericStringToInt(bimC)
-                                        complete.Append(CInt(bimC))
+                                        ZahlText = ClearNumericStringToInt(ZahlText)
+                                        complete.Append(CInt(ZahlText))
                                     End If
                                     complete.Replace(",", ".")
                                 Else
-                                    If bimC.Length = 0 Then
+                                    If ZahlText.Length = 0 Then
                                         complete.Append("0")
                                     Else
                                         complete.Append("ERROR")
