@@ -38,7 +38,7 @@ Partial Friend Class CFrmBLPGastinfo
                     ' Availability is checked night by night, so the range ends the day before
                     ' departure. Arrival on the 10th and departure on the 13th checks the 10th,
                     ' 11th and 12th.
-                    ff.GetFreieResorsen(dtpAnreise.Value, DateAdd(DateInterval.Day, -1, dtpAbreise.Value), cbKategorie.Text)
+                    ff.GetFreieRessourcen(dtpAnreise.Value, DateAdd(DateInterval.Day, -1, dtpAbreise.Value), cbKategorie.Text)
                     If ff.FreieZimmer < 1 Then Call Mel.Message(36)
                 End If
                 ' A category check always empties all four service rows and every price and total

@@ -839,7 +839,7 @@ End Class
 
 Friend Class ClsArbeitsProtokoll
 
-    Friend Sub LoescheAlteEintrgaege()
+    Friend Sub LoescheAlteEintraege()
 
     End Sub
 

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Finds a room free for the whole stay: the rooms of the category (or of all categories) with
-''' their beds and features that are free from arrival to departure (clsKatRessourcen.GetZimResorsen).
+''' their beds and features that are free from arrival to departure (clsKatRessourcen.GetZimRessourcen).
 ''' StarteZimmersuche returns the room chosen ("" when none) and leaves the stay in Zimmer,
 ''' Kategorie, Anreise, Abreise and Naechte.
 ''' </summary>
@@ -50,7 +50,7 @@ Friend Class FrmZimmerSuche
         End If
         Dim Res As New clsKatRessourcen
         For Each k As String In Kategorien
-            For Each r As DataRow In Res.GetZimResorsen(Von, Bis, k).Rows
+            For Each r As DataRow In Res.GetZimRessourcen(Von, Bis, k).Rows
                 lvZimmer.Items.Add(New ListViewItem(New String() {r("Zimmer").ToString, k, r("ZimmerName").ToString, r("Betten").ToString, r("Merkmal").ToString}))
             Next
         Next

@@ -2876,7 +2876,7 @@ Friend Class ClsFuncLib
     Friend Function GenerateSerialNumberWorkstation() As String
         Dim retval As String = ""
         Dim myResult As String = GenerateRandomSerialNumber()
-        If CheckSerialAviable(myResult, "") Then
+        If CheckSerialAvailable(myResult, "") Then
             Return myResult
         Else
             retval = GenerateSerialNumberWorkstation()
@@ -2892,7 +2892,7 @@ Friend Class ClsFuncLib
         Return "PB-" & myResult(0) & "-" & myResult(1) & "-" & myResult(2)
     End Function
 
-    Friend Function CheckSerialAviable(ByVal pNewSerialnumber As String, Optional ByVal pWorkstationID As String = "") As Boolean
+    Friend Function CheckSerialAvailable(ByVal pNewSerialnumber As String, Optional ByVal pWorkstationID As String = "") As Boolean
         Dim retval As Boolean = False
         Dim sql As String
         sql = Fl.ImplantSQL("SELECT COUNT(ID) FROM WORKSTATIONS WHERE CRSERIALNUMBER={$}", pNewSerialnumber)

@@ -69,21 +69,21 @@ Friend Class ClsHausstatus
         End Get
         Set(ByVal Value As Date)
             mDatum = Value
-            GetAllRessorces()
+            GetAllRessourcen()
         End Set
     End Property
 #End Region
     ''' <summary>
     ''' Loads nothing: the counts stay 0 and Belegung stays Nothing until Datum is set or
-    ''' GetAllRessorces is called.
+    ''' GetAllRessourcen is called.
     ''' </summary>
     Friend Sub New()
     End Sub
     Friend Sub New(ByVal Datum As Date)
         mDatum = Datum
-        GetAllRessorces()
+        GetAllRessourcen()
     End Sub
-    Friend Sub GetAllRessorces()
+    Friend Sub GetAllRessourcen()
         ' A Static local keeps its value between calls on the same instance. A nested call while
         ' loading returns without reloading.
         Static IsActive As Boolean

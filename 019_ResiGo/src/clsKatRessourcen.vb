@@ -23,17 +23,17 @@ Friend Class clsKatRessourcen
 	''' <summary>
 	''' Uses whatever mVon, mBis and mKategorie already hold.
 	''' </summary>
-	Friend Sub GetFreieResorsen()
+	Friend Sub GetFreieRessourcen()
 		FreieZimmerZurKategorie()
 	End Sub
 	
-	Friend Sub GetFreieResorsen(ByVal Von As Date, ByVal Bis As Date)
+	Friend Sub GetFreieRessourcen(ByVal Von As Date, ByVal Bis As Date)
 		mVon = Von
 		mBis = Bis
 		FreieZimmerZurKategorie()
 	End Sub
 	
-	Friend Sub GetFreieResorsen(ByVal Von As Date, ByVal Bis As Date, ByVal Kategorie As String)
+	Friend Sub GetFreieRessourcen(ByVal Von As Date, ByVal Bis As Date, ByVal Kategorie As String)
 		mVon = Von
 		mBis = Bis
 		mKategorie = Kategorie
@@ -234,7 +234,7 @@ Friend Class clsKatRessourcen
     ''' Lists the rooms that have no active Base entry on any day in the range. Waiting rooms and
     ''' Sondernutzen rooms are left out.
     ''' </summary>
-    Friend Function GetZimResorsen(ByVal Von As Date, ByVal Bis As Date, ByVal Kategorie As String) As DataTable
+    Friend Function GetZimRessourcen(ByVal Von As Date, ByVal Bis As Date, ByVal Kategorie As String) As DataTable
 		Dim dt As DataTable
 		Dim SQLString As String
 		Dim dr As OleDbDataReader
@@ -293,7 +293,7 @@ Friend Class clsKatRessourcen
 	
 	''' <summary>
 	''' A room counts as free only if it has no active Base entry on any day of the range. Unlike
-	''' GetZimResorsen, rooms with Sondernutzen are counted here.
+	''' GetZimRessourcen, rooms with Sondernutzen are counted here.
 	''' </summary>
 	Private Sub FreieZimmerZurKategorie()
 		Dim SQLString As String

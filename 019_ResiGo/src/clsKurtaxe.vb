@@ -71,7 +71,7 @@ Friend Class ClsKurtaxe
 
 				KTT = New clsKurtaxeTagesPreis
 				Dim D As Date = Date.FromOADate(CD)
-				LeseSaionPreis(D, KTT)
+				LeseSaisonPreis(D, KTT)
 				KTAB.cTagesprise.Add(KTT)
 			Next
 
@@ -142,7 +142,7 @@ Friend Class ClsKurtaxe
 
 		Return Kurtaxebetrag
 	End Function
-	Private Sub LeseSaionPreis(ByVal D As Date, ByVal pt As clsKurtaxeTagesPreis)
+	Private Sub LeseSaisonPreis(ByVal D As Date, ByVal pt As clsKurtaxeTagesPreis)
 		'@param D Datum
 		'@param pt Kurtaxetagespreis
 		For Each pks As ClsKurtaxeSaison In KurtaxeSaisonZeiten
