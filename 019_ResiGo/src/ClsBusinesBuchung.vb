@@ -147,7 +147,7 @@ Friend Class ClsBusinesBuchung
                 If IstExtrasSelbst Then
                     ' With ExtrasSelbst, only services with HauptgruppenArt 0 go to the payer
                     ' account; all others go to Buchkonto.
-                    If Fix.HauptgruppenArt = 0 Then
+                    If Fix.HauptgruppenArt = HauptgruppenArten.Logis Then
                         Kontonummer = FixKontoNummer
                     Else
                         Kontonummer = Buchkonto
