@@ -870,13 +870,13 @@ Public Class ClsDatevExport
                     If lGutscheinWert <> 0 Then
                         Dim lErloesText As String = Mu.TransText("Auslage")
                         Dim lText As String = ""
-                        ' BEGIN #23929
+                        ' BEGIN expense sum booked with its sign
                         If lGutscheinWert <> 0 Then
                             ' Expenses and tips are not made absolute. A negative sum is written
                             ' with its minus sign on the credit (H) side.
                             Erstelle_Buchung(Format(lGutscheinWert, "F"), False, "", "", "", "", mGastauslagen.ToString, mVerrechnung.ToString, lText, lTagMonat, "", "", "", lErloesText)
                         End If
-                        ' END #23929
+                        ' END expense sum booked with its sign
                     End If
                 End While
                 Con.ReaderClos(lGutschein)
