@@ -174,7 +174,7 @@ Friend Class ClsPrint
             clipH = clipH - CInt(pdoc.DefaultPageSettings.Margins.Bottom - ClipTop)
         End If
 
-        Dim bEaseLeft As Integer = 0
+        Dim NextTopBereich As Integer = 0
         Dim VariableSeite As Integer = 0
         Dim VariableSeiten As Integer = 0
         Dim tmpBer As ClsDruckBereich
@@ -298,7 +298,7 @@ Friend Class ClsPrint
             mSeite = 1
             VariableSeite = 1
             VariableSeiten = 1
-            bEaseLeft = 0
+            NextTopBereich = 0
 
             ' Precedence: preview text only without copy, then cancellation or copy-cancellation,
             ' then copy. A cancelled document in preview therefore shows the preview text.
@@ -312,19 +312,19 @@ Friend Class ClsPrint
                 Wasserzeichen(e.Graphics, mKopieText)
             End If
 
-            bEaseLeft = BereichDrucken(drBereichsTypen.Kopf1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
-            bEaseLeft = BereichDrucken(drBereichsTypen.MitteKopf1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+            NextTopBereich = BereichDrucken(drBereichsTypen.Kopf1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
+            NextTopBereich = BereichDrucken(drBereichsTypen.MitteKopf1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
 
             tmpBer = mDoc.Bereiche(drBereichsTypen.Mitte1)
             If Not (tmpBer Is Nothing) Then
                 ' BereichDrucken enlarges Mitte1.Height to the printed zones, so the stored height
                 ' is put back.
                 tmpHoehe = tmpBer.Height
-                bEaseLeft = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                NextTopBereich = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
                 tmpBer.Height = tmpHoehe
             End If
-            bEaseLeft = BereichDrucken(drBereichsTypen.MitteFuss1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
-            bEaseLeft = BereichDrucken(drBereichsTypen.Fuss1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+            NextTopBereich = BereichDrucken(drBereichsTypen.MitteFuss1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
+            NextTopBereich = BereichDrucken(drBereichsTypen.Fuss1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
         Else
 
             VariableSeite = mSeite + 1
@@ -342,53 +342,53 @@ Friend Class ClsPrint
 
             ' The first page closes with Fuss2. Only the last page prints MitteFuss1 and Fuss1.
             If mSeite = 0 Then  'Erste Seite
-                bEaseLeft = 0
-                bEaseLeft = BereichDrucken(drBereichsTypen.Kopf1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
-                bEaseLeft = BereichDrucken(drBereichsTypen.MitteKopf1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                NextTopBereich = 0
+                NextTopBereich = BereichDrucken(drBereichsTypen.Kopf1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
+                NextTopBereich = BereichDrucken(drBereichsTypen.MitteKopf1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
 
                 tmpBer = mDoc.Bereiche(drBereichsTypen.Mitte1)
                 If Not (tmpBer Is Nothing) Then
                     ' Setting Top places the body right under the headers, because BereichDrucken
                     ' uses a non-zero Top as the position.
-                    tmpBer.Top = bEaseLeft
+                    tmpBer.Top = NextTopBereich
                     Mittehoehe = tmpBer.Height
-                    bEaseLeft = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
                     tmpBer.Height = Mittehoehe
                 End If
-                bEaseLeft = BereichDrucken(drBereichsTypen.Fuss2, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                NextTopBereich = BereichDrucken(drBereichsTypen.Fuss2, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
 
             Else
                 If mSeite = mSeiten Then  'Letzte Seite
-                    bEaseLeft = 0
+                    NextTopBereich = 0
 
-                    bEaseLeft = BereichDrucken(drBereichsTypen.Kopf2, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
-                    bEaseLeft = BereichDrucken(drBereichsTypen.MitteKopf2, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.Kopf2, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.MitteKopf2, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
 
                     tmpBer = mDoc.Bereiche(drBereichsTypen.Mitte1)
                     If Not (tmpBer Is Nothing) Then
                         tmpBer.Height = tmpHoehe
-                        tmpBer.Top = bEaseLeft
-                        bEaseLeft = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                        tmpBer.Top = NextTopBereich
+                        NextTopBereich = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
                     End If
 
-                    bEaseLeft = BereichDrucken(drBereichsTypen.MitteFuss1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
-                    bEaseLeft = BereichDrucken(drBereichsTypen.Fuss1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.MitteFuss1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.Fuss1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
 
                 Else   'Mittleren Seiten
-                    bEaseLeft = 0
-                    bEaseLeft = BereichDrucken(drBereichsTypen.Kopf2, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
-                    bEaseLeft = BereichDrucken(drBereichsTypen.MitteKopf2, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                    NextTopBereich = 0
+                    NextTopBereich = BereichDrucken(drBereichsTypen.Kopf2, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.MitteKopf2, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
 
                     mZurücksetzen = False
                     tmpBer = mDoc.Bereiche(drBereichsTypen.Mitte1)
                     If Not (tmpBer Is Nothing) Then
-                        tmpBer.Top = bEaseLeft
+                        tmpBer.Top = NextTopBereich
                         tmpBer.Height = Mittehoehe
-                        bEaseLeft = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                        NextTopBereich = BereichDrucken(drBereichsTypen.Mitte1, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
                         tmpBer.Height = Mittehoehe
                     End If
 
-                    bEaseLeft = BereichDrucken(drBereichsTypen.Fuss2, e.Graphics, clipX, clipY, clipW, clipH, bEaseLeft, VariableSeite, VariableSeiten)
+                    NextTopBereich = BereichDrucken(drBereichsTypen.Fuss2, e.Graphics, clipX, clipY, clipW, clipH, NextTopBereich, VariableSeite, VariableSeiten)
                     mZurücksetzen = False
                 End If
             End If
@@ -585,22 +585,22 @@ LoopPos:
             Return NextTopBereich
         End If
 
-        Dim LeftZoneOffSet As Integer = 0
+        Dim TopZoneOffSet As Integer = 0
         Dim IndexBereich As Integer
 
         ' A section with Top 0 is stacked under the previous one. Fuss1 and Fuss2 are anchored to
         ' the bottom of the printable area. Example: 270 mm printable height, a 30 mm footer and a
         ' 5 mm top edge give 245 mm.
         If tmpBer.Top = 0 Then
-            LeftZoneOffSet = ertop + NextTopBereich
+            TopZoneOffSet = ertop + NextTopBereich
         Else
             If tmpBer.BereichsTyp = drBereichsTypen.Fuss1 Or tmpBer.BereichsTyp = drBereichsTypen.Fuss2 Then
-                LeftZoneOffSet = ahh - tmpBer.Height + ertop
+                TopZoneOffSet = ahh - tmpBer.Height + ertop
             Else
-                LeftZoneOffSet = tmpBer.Top + ertop
+                TopZoneOffSet = tmpBer.Top + ertop
             End If
         End If
-        If LeftZoneOffSet < 0 Then LeftZoneOffSet = 0
+        If TopZoneOffSet < 0 Then TopZoneOffSet = 0
         Dim mZone As ClsDruckZone
         Dim IsZusatzzone As Boolean
         Dim tmpInnerOffSet As Integer = 0
@@ -634,9 +634,9 @@ LoopPos:
             ' A follow-up zone is stacked directly under the zones printed before it, while other
             ' zones use their own Top within the section.
             If IsZusatzzone Then
-                ah = LeftZoneOffSet + tmpInnerOffSet
+                ah = TopZoneOffSet + tmpInnerOffSet
             Else
-                ah = mZone.Top + LeftZoneOffSet
+                ah = mZone.Top + TopZoneOffSet
             End If
             If ah < 0 Then ah = 0
             aww = mZone.Width
@@ -777,7 +777,7 @@ LoopPos:
 
         ' The return value is the bottom of this section in mm, measured from the printable top.
         ' It is passed on as NextTopBereich to the next section.
-        NextTopBereich = LeftZoneOffSet + tmpBer.Height - ertop
+        NextTopBereich = TopZoneOffSet + tmpBer.Height - ertop
         Return NextTopBereich
     End Function
     Private Sub LadeBildInZone(ByVal Rect As Rectangle, ByVal z As ClsDruckZone, ByVal e As Graphics)
