@@ -122,8 +122,8 @@ Friend Class ClsMaskCtrl
     ''' With ShowDialog True the window is modal, and Init returns only after it closes.
     ''' </summary>
     Friend Sub Init(ByVal Tabelle As String, Optional ByVal Key As String = "", Optional ByVal ShowDialog As Boolean = False)
-        Dim SelectDecide As String
-        Dim InsertDecide As String
+        Dim SelectFelder As String
+        Dim InsertFelder As String
 
         Call FormInit()
 
@@ -141,8 +141,8 @@ Friend Class ClsMaskCtrl
         SQS.Length -= 2
         SQX.Length -= 2
 
-        SelectDecide = SQS.ToString
-        InsertDecide = SQX.ToString
+        SelectFelder = SQS.ToString
+        InsertFelder = SQX.ToString
 
         If mMaskenklasse = 2 Then
             Dim tmp As New Text.StringBuilder(128)
@@ -210,11 +210,11 @@ Friend Class ClsMaskCtrl
         End If
 
         If mMaskenklasse = 1 Then
-            InsertSQL = cII & mTabelle & " (" & InsertDecide & ", CID) VALUES(" & SQI.ToString & ",{$});"
+            InsertSQL = cII & mTabelle & " (" & InsertFelder & ", CID) VALUES(" & SQI.ToString & ",{$});"
             UpdateSQL = "UPDATE " & mTabelle & " SET " & SQU.ToString & cWHE & mKeyFeld & "={" & mFldDataTyp & "} AND CID = '" & mCID & "';"
             DeleteSQL = "DELETE FROM " & mTabelle & cWHE & mKeyFeld & "= {" & mFldDataTyp & "} AND CID = '" & mCID & "';"
         Else
-            InsertSQL = cII & mTabelle & " (" & InsertDecide & ") VALUES(" & SQI.ToString & ");"
+            InsertSQL = cII & mTabelle & " (" & InsertFelder & ") VALUES(" & SQI.ToString & ");"
             UpdateSQL = "UPDATE " & mTabelle & " SET " & SQU.ToString & cWHE & mKeyFeld & "={" & mFldDataTyp & "};"
             DeleteSQL = "DELETE FROM " & mTabelle & cWHE & mKeyFeld & "= {" & mFldDataTyp & "};"
         End If
@@ -224,7 +224,7 @@ Friend Class ClsMaskCtrl
 
         ' The builders are released here, so Init can run only once per instance; a second call
         ' fails at the length cut above.
-        SQS = Nothing : SQU = Nothing : SQI = Nothing : SQX = Nothing : SelectDecide = Nothing : InsertDecide = Nothing
+        SQS = Nothing : SQU = Nothing : SQI = Nothing : SQX = Nothing : SelectFelder = Nothing : InsertFelder = Nothing
 
         ' Without a key the first record is shown, and an empty table opens a blank new entry. A
         ' key that is not found also opens a new entry.
@@ -727,20 +727,20 @@ Friend Class ClsMaskCtrl
 #Region "MaskOperations"
 
     ''' <summary>
-    ''' Sinnlos is cleared before Close, so the Beenden call from the Closing handler runs through.
-    ''' mBeendenGetestet, set first, makes that pass skip the unsaved-data question.
+    ''' BeendenLaeuft is cleared before Close, so the Beenden call from the Closing handler runs
+    ''' through. mBeendenGetestet, set first, makes that pass skip the unsaved-data question.
     ''' </summary>
     Private Function Beenden() As Boolean
 
-        Static Sinnlos As Boolean
+        Static BeendenLaeuft As Boolean
 
         Dim Ret As Boolean = False
-        If Sinnlos Then Return Ret
+        If BeendenLaeuft Then Return Ret
 
-        Sinnlos = True
+        BeendenLaeuft = True
         If Not Fl.IsLeerStr(mKeyObj.Text) Then
             If IsDatenGeaendert() Then
-                Sinnlos = False
+                BeendenLaeuft = False
                 SatzFreigeben()
                 mBeendenGetestet = True
                 mFenster.Close()
@@ -748,7 +748,7 @@ Friend Class ClsMaskCtrl
                 Ret = True
             End If
         Else
-            Sinnlos = False
+            BeendenLaeuft = False
             mKeyObj.Text = "" 'wegen "Anforderungen" löschen!
             SatzFreigeben()
             mFenster.Close()
@@ -766,10 +766,10 @@ Friend Class ClsMaskCtrl
     ''' </summary>
     Private Function IsDatenGeaendert() As Boolean
         'Testen ob Daten sich verändert haben bzw. gespeichert werden sollen. 
-        Static Sinsnlos As Boolean
-        If Sinsnlos Then Exit Function
+        Static PruefungLaeuft As Boolean
+        If PruefungLaeuft Then Exit Function
 
-        Sinsnlos = True : Dim edit As Boolean = True
+        PruefungLaeuft = True : Dim edit As Boolean = True
 
         If mKeyObj.Text <> "" Then
             Dim Ergebnis As Integer
@@ -793,7 +793,7 @@ Friend Class ClsMaskCtrl
                 edit = True
             End If
         End If
-        Sinsnlos = False : Return edit
+        PruefungLaeuft = False : Return edit
 
     End Function
 
