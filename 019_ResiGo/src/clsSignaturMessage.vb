@@ -117,11 +117,11 @@ Public Class clsSignaturMessage
     ''' </summary>
     Friend Sub FuelleListview(ByRef lv As ListView, Von As DateTime, Bis As DateTime)
 
-        Dim SQLWitTip As String = Fl.ImplantSQL("SELECT Datum, UsersId, WorkText, MessageTyp, PVersion, CashboxID, SignaturTyp, AesKey,HASHCODE, ID FROM Fiskalmessage ")
+        Dim SQLSelect As String = Fl.ImplantSQL("SELECT Datum, UsersId, WorkText, MessageTyp, PVersion, CashboxID, SignaturTyp, AesKey,HASHCODE, ID FROM Fiskalmessage ")
         Dim SQLSammelbeleg As String = ""
         Dim SQLSort As String = " ORDER BY Datum "
 
-        Dim sql As String = SQLWitTip & SQLSammelbeleg & SQLSort & ";"
+        Dim sql As String = SQLSelect & SQLSammelbeleg & SQLSort & ";"
 
         lv.Items.Clear()
         lv.BeginUpdate()

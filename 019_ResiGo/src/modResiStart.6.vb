@@ -154,9 +154,9 @@ Partial Module modResiStart
                 ret &= param_list.Substring(2)
             End If
 
-            Dim relt_type = mi.ReturnType
+            Dim return_type = mi.ReturnType
 
-            ret &= ") As " & relt_type.ToString
+            ret &= ") As " & return_type.ToString
 
             ' File, line and column are added only when the frame has file information, which
             ' needs debug symbols.
