@@ -159,7 +159,7 @@ Class ClsKassenbuch
                         mBuchPeriode.Periode = newPerID
                         mBuchPeriode.Insert()
                         Dim alteID As Integer = GetPeriodeMinus(newPerID)
-                        mBuchPeriode.BildePeriodenSummen(CInt(alteID))
+                        mBuchPeriode.BildePeriodenSummen(alteID)
                         mBuchPeriode.MachÜbertrag(alteID, newPerID)
                     Next
                 End If
