@@ -97,14 +97,14 @@ Partial Public Class frmTSEMain
             baseConPath = txtbConPath.Text
             mTSEDBInformations.TSEDrive = baseConPath
         End If
-        Dim cryptevisl As New clsCryptovisionVB
+        Dim cryptovisionTSE As New clsCryptovisionVB
         Try
-            If cryptevisl.OpenDirect(baseConPath) = SeReturnCode.ok Then
+            If cryptovisionTSE.OpenDirect(baseConPath) = SeReturnCode.ok Then
                 retBoolean = True
-                Dim fifi As clsCryptovisionVB.cvReturnPinState
-                fifi = cryptevisl.GetPinStates()
-                If fifi.ReturnCode = SeReturnCode.ok Then
-                    If fifi.PinState = cvAuthentificationState.Initialized Then
+                Dim tmpRetPinState As clsCryptovisionVB.cvReturnPinState
+                tmpRetPinState = cryptovisionTSE.GetPinStates()
+                If tmpRetPinState.ReturnCode = SeReturnCode.ok Then
+                    If tmpRetPinState.PinState = cvAuthentificationState.Initialized Then
                         txtbTSEState.Text = "Initializiert"
                     Else
                         txtbTSEState.Text = "Uninitializiert"
@@ -118,7 +118,7 @@ Partial Public Class frmTSEMain
         Catch ex As Exception
             Mel.Message(ex.Message)
         Finally
-            cryptevisl.Close()
+            cryptovisionTSE.Close()
             Fl.waitSeconds(1.5F)
         End Try
 
@@ -312,13 +312,13 @@ Partial Public Class frmTSEMain
             baseConPath = txtbConPath.Text
             mTSEDBInformations.TSEDrive = baseConPath
         End If
-        Dim cryptevisl As New clsCryptovisionVB
+        Dim cryptovisionTSE As New clsCryptovisionVB
         Try
-            If cryptevisl.OpenDirect(baseConPath) = SeReturnCode.ok Then
-                Dim fifi As clsCryptovisionVB.cvReturnPinState
-                fifi = cryptevisl.GetPinStates()
-                If fifi.ReturnCode = SeReturnCode.ok Then
-                    If fifi.PinState = cvAuthentificationState.Initialized Then
+            If cryptovisionTSE.OpenDirect(baseConPath) = SeReturnCode.ok Then
+                Dim tmpRetPinState As clsCryptovisionVB.cvReturnPinState
+                tmpRetPinState = cryptovisionTSE.GetPinStates()
+                If tmpRetPinState.ReturnCode = SeReturnCode.ok Then
+                    If tmpRetPinState.PinState = cvAuthentificationState.Initialized Then
                         txtbTSEState.Text = "Initializiert"
                         If pWithMessage Then
                             Mel.Message("TSE wurde schon eingerichtet")
@@ -339,7 +339,7 @@ Partial Public Class frmTSEMain
         Catch ex As Exception
             Mel.Message(ex.Message)
         Finally
-            cryptevisl.Close()
+            cryptovisionTSE.Close()
             Fl.waitSeconds(pWaitoutTime)
         End Try
 
@@ -371,12 +371,12 @@ Partial Public Class frmTSEMain
 
         If pWithSave Then
             mTSEDBInformations.Save()
-            Dim cryptevisl As New clsCryptovisionVB
+            Dim cryptovisionTSE As New clsCryptovisionVB
 
-            cryptevisl.Close()
+            cryptovisionTSE.Close()
             Fl.waitSeconds(0.5F)
 
-            If cryptevisl.InitializeTSE(mTSEDBInformations.TSEDrive, mTSEDBInformations.adminPin, mTSEDBInformations.adminPuk, _
+            If cryptovisionTSE.InitializeTSE(mTSEDBInformations.TSEDrive, mTSEDBInformations.adminPin, mTSEDBInformations.adminPuk, _
                                             mTSEDBInformations.timeAdminPin, mTSEDBInformations.timeAdminPuk, _
                                             clientId, "Admin", "TimeAdmin") = SeReturnCode.ok Then
                 SchreibTSEEintrag(proTexte(0))
@@ -384,33 +384,33 @@ Partial Public Class frmTSEMain
                 Fl.waitSeconds(2)
                 Try
                     dd.OpenDirect(mTSEDBInformations.TSEDrive)
-                    Dim fritz As clsCryptovisionVB.cvReturnSerialnumber = dd.GetSerialNumbers
-                    If fritz.ReturnCode = SeReturnCode.ok Then
-                        mTSEDBInformations.serialNumber = fritz.serialNumber
+                    Dim tmpRetSerialNumber As clsCryptovisionVB.cvReturnSerialnumber = dd.GetSerialNumbers
+                    If tmpRetSerialNumber.ReturnCode = SeReturnCode.ok Then
+                        mTSEDBInformations.serialNumber = tmpRetSerialNumber.serialNumber
                     End If
 
-                    Dim fritzAlgo As clsCryptovisionVB.cvReturnSignatureAlgorithm
-                    fritzAlgo = dd.GetSignatureAlgorithm()
-                    If fritzAlgo.ReturnCode = SeReturnCode.ok Then
-                        mTSEDBInformations.signatureAlgorithm = fritzAlgo.SignatureAlgorithm
+                    Dim tmpRetSignatureAlgorithm As clsCryptovisionVB.cvReturnSignatureAlgorithm
+                    tmpRetSignatureAlgorithm = dd.GetSignatureAlgorithm()
+                    If tmpRetSignatureAlgorithm.ReturnCode = SeReturnCode.ok Then
+                        mTSEDBInformations.signatureAlgorithm = tmpRetSignatureAlgorithm.SignatureAlgorithm
                     End If
-                    Dim fritzSyncV As clsCryptovisionVB.cvReturnGetGetTimeSyncVariant
+                    Dim tmpRetGetTimeSync As clsCryptovisionVB.cvReturnGetGetTimeSyncVariant
 
-                    fritzSyncV = dd.GetTimeSyncVariant()
-                    If fritzSyncV.ReturnCode = SeReturnCode.ok Then
-                        mTSEDBInformations.tseDateformat = fritzSyncV.getSupportedTransactionUpdateVariants.ToString
-                    End If
-
-                    Dim fritzExportPubkey As clsCryptovisionVB.cvReturnExportPublicKey = dd.ExportPublicKey(fritz.serialNumbersHex)
-                    If fritzExportPubkey.ReturnCode = SeReturnCode.ok Then
-                        mTSEDBInformations.tsePublicKey = fritzExportPubkey.PublicKey
+                    tmpRetGetTimeSync = dd.GetTimeSyncVariant()
+                    If tmpRetGetTimeSync.ReturnCode = SeReturnCode.ok Then
+                        mTSEDBInformations.tseDateformat = tmpRetGetTimeSync.getSupportedTransactionUpdateVariants.ToString
                     End If
 
-                    Dim fritzGetUniqueID As clsCryptovisionVB.cvReturnUniqueId
+                    Dim tmpRetExportPublicKey As clsCryptovisionVB.cvReturnExportPublicKey = dd.ExportPublicKey(tmpRetSerialNumber.serialNumbersHex)
+                    If tmpRetExportPublicKey.ReturnCode = SeReturnCode.ok Then
+                        mTSEDBInformations.tsePublicKey = tmpRetExportPublicKey.PublicKey
+                    End If
 
-                    fritzGetUniqueID = dd.GetUniqueId()
-                    If fritzGetUniqueID.ReturnCode = SeReturnCode.ok Then
-                        mTSEDBInformations.TSEUniqID = fritzGetUniqueID.TSEUniqueID
+                    Dim tmpRetGetUniqueID As clsCryptovisionVB.cvReturnUniqueId
+
+                    tmpRetGetUniqueID = dd.GetUniqueId()
+                    If tmpRetGetUniqueID.ReturnCode = SeReturnCode.ok Then
+                        mTSEDBInformations.TSEUniqID = tmpRetGetUniqueID.TSEUniqueID
                     Else
                         If mTSEDBInformations.TSEUniqID <> "" Then
                             mTSEDBInformations.TSEUniqID = ""
@@ -441,8 +441,8 @@ Partial Public Class frmTSEMain
 
             Else
                 retBoolean = False
-                If cryptevisl.Exception_ <> "" Then
-                    Mel.Message(cryptevisl.Exception_)
+                If cryptovisionTSE.Exception_ <> "" Then
+                    Mel.Message(cryptovisionTSE.Exception_)
                 End If
             End If
 
@@ -600,7 +600,7 @@ Partial Public Class frmTSEMain
             baseConPath = txtbConPath.Text
             mTSEDBInformations.TSEDrive = baseConPath
         End If
-        Dim cryptevisl As New clsCryptovisionVB
+        Dim cryptovisionTSE As New clsCryptovisionVB
 
         Dim numTry As Integer = 0
         Dim maxTry As Integer = 2
@@ -608,12 +608,12 @@ Partial Public Class frmTSEMain
             Dim ReturnValue As SeReturnCode
 
             Do
-                ReturnValue = cryptevisl.OpenDirect(baseConPath)
+                ReturnValue = cryptovisionTSE.OpenDirect(baseConPath)
                 If ReturnValue = SeReturnCode.ok Then
-                    retHW = cryptevisl.GetHardwareVersion()
+                    retHW = cryptovisionTSE.GetHardwareVersion()
                     Exit Do
                 ElseIf ReturnValue = SeReturnCode.ErrorIO Then
-                    cryptevisl.Close()
+                    cryptovisionTSE.Close()
                     numTry += 1
                 Else
                     Exit Do
@@ -624,7 +624,7 @@ Partial Public Class frmTSEMain
             gbl_ErrorBehandelt = True
             Mel.Message(ex.Message)
         Finally
-            cryptevisl.Close()
+            cryptovisionTSE.Close()
             Fl.waitSeconds(0.2)
         End Try
 
