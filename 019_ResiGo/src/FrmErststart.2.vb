@@ -596,7 +596,7 @@ Partial Class FrmErststart
 
     Private Sub ZeigListview()
         Dim dr As DataRow
-        Dim aman As ListView
+        Dim ZimmerListe As ListView
         Dim Merker As Integer
 
         ' Re-entry guard, because Focus and selection changes during the rebuild can raise events
@@ -604,9 +604,9 @@ Partial Class FrmErststart
         If ic Then Return
         ic = True
 
-        aman = ListView1
-        aman.BeginUpdate()
-        aman.Items.Clear()
+        ZimmerListe = ListView1
+        ZimmerListe.BeginUpdate()
+        ZimmerListe.Items.Clear()
 
         For Merker = 0 To (dtZim.Rows.Count - 1)
             dr = dtZim.Rows(Merker)
@@ -617,7 +617,7 @@ Partial Class FrmErststart
             ' Room numbers are padded to 8 characters because the list sorts its first column as
             ' text. For example, 9 and 10 become "       9" and "      10", and since a space
             ' sorts before a digit, 9 comes first as it would numerically.
-            lvItem = aman.Items.Add(Fl.GetInt(0, dr).ToString.PadLeft(8))
+            lvItem = ZimmerListe.Items.Add(Fl.GetInt(0, dr).ToString.PadLeft(8))
             lvItem.SubItems.Add(Fl.GetString(1, dr))
             lvItem.SubItems.Add(Fl.GetString(2, dr))
             lvItem.SubItems.Add(Fl.GetString(3, dr))
@@ -630,14 +630,14 @@ Partial Class FrmErststart
 
 
         Next
-        aman.Sorting = Windows.Forms.SortOrder.Ascending
-        aman.EndUpdate()
+        ZimmerListe.Sorting = Windows.Forms.SortOrder.Ascending
+        ZimmerListe.EndUpdate()
 
-        If aman.Items.Count > 0 Then
-            aman.EnsureVisible(aman.Items.Count - 1)
+        If ZimmerListe.Items.Count > 0 Then
+            ZimmerListe.EnsureVisible(ZimmerListe.Items.Count - 1)
             ' After sorting, the last item is the highest room number, and it is selected and
             ' scrolled into view.
-            aman.Items(aman.Items.Count - 1).Selected = True
+            ZimmerListe.Items(ZimmerListe.Items.Count - 1).Selected = True
         End If
         ListView1.Refresh()
         tbZimmer.Focus()

@@ -22,8 +22,8 @@ Partial Friend Class FrmErststart
         Dim Anrede_alt As String
         Dim sprach As Integer
         Dim Umbuchung As Boolean
-        Dim RounddEarned As Boolean
-        Dim damit As Decimal
+        Dim Rappenrundung As Boolean
+        Dim FruehstueckPreis As Decimal
         Dim MWstKey As Integer
 
 
@@ -342,15 +342,15 @@ Partial Friend Class FrmErststart
                 If Fl.IsLeerStr(txtMeldeNr.Text) Then
                     txtMeldeNr.Text = "1"
                 End If
-                RounddEarned = False
-                If Cnf.NationKurzzeichen = "CH" Then RounddEarned = True
+                Rappenrundung = False
+                If Cnf.NationKurzzeichen = "CH" Then Rappenrundung = True
 
                 '--------------------------------------------------------------------------------------------------------
                 sSql = "Insert into Companys (companys_ID, CID, Arbeitsdatum, Name1, Name2, StrasseNr, Plz, Ort, Mwst1, MwSt2, MwSt3, MwSt4, MwSt5, VatName1, VatName2, VatName3, VatName4, VatName5, Zusatz1, Zusatz2, Zusatz3, Zusatz4, Zusatz5, Telefon, Telefax, SteuerNr, UmsatzSteuerID, RechnungsNr1, RechnungsNr, ReservierungsNr, MeldescheinNr, Nation, Land, Email, LandKurz, NationKurz, Proxy, Netto, DoppelterNummernKreis,StartNr1,StartNr2,DoppelterSteuersatz,Rappenrundung,Kassenbuch) VALUES({$},{$},{@},{$},{$},{$},{$},{$}, {%},{%},{%},{%},{%},{$},{$},{$},{$},{$}, {!},{!},{!},{!},{!}, {$},{$},{$},{$}, {$},{$},{$},{$},{$},{$},{$},{$},{$},{!},{!},{!},{$},{$},{!},{!},{!});"
                 sSql = Fl.ImplantSQL(sSql, Cnf.Companys_ID, Cnf.CID, Cnf.Arbeitsdatum, tbFirmenname.Text, tbZusatz.Text, tbStrasse.Text, tbPlz.Text, tbOrt.Text, unMwSt1.Value, unMwst2.Value, unMwst3.Value, unMwst4.Value, unMwst5.Value, tbVatName1.Text, tbVatName2.Text, tbVatName3.Text, tbVatName4.Text, tbVatName5.Text _
                     , Zusatz1.Checked, Zusatz2.Checked, Zusatz3.Checked, Zusatz4.Checked, Zusatz5.Checked _
                     , tbTelefonFirma.Text, tbFaxFirma.Text, tbSteuerNr.Text, tbSteuerID.Text, txtRechNr1.Text, txtRechNr.Text, txtBestNr.Text, txtMeldeNr.Text, combNation.Text, combLand.Text, tbEmailFirma.Text, lblLandKurz.Text, lblNationKurz.Text, True _
-                    , mNetto, cbNummernkeis.Checked, "1", "1", cbDoppelterSteuersatz.Checked, RounddEarned, True)
+                    , mNetto, cbNummernkeis.Checked, "1", "1", cbDoppelterSteuersatz.Checked, Rappenrundung, True)
                 Con.ExecuteNQ(sSql)
                 sSql = Fl.ImplantSQL("UPDATE Companys SET WebFTPUser={$}, WebFTPPasswort={$}, WebFTPServer={$}", "FTP-User", "<FTP_PASSWORD>", "ftp://office.example/")
                 Con.ExecuteNQ(sSql)
@@ -467,7 +467,7 @@ Partial Friend Class FrmErststart
                     Umbuchung = False
                 End If
                 If Application.CurrentCulture.Name = "fr-Fr" Then Umbuchung = False
-                damit = 10
+                FruehstueckPreis = 10
                 If Cnf.SystemSpracheWindows = "DE" Then
                     sCode = "FRÜ"
                     cText = "Frühstück"
@@ -488,7 +488,7 @@ Partial Friend Class FrmErststart
                     cText = "Breakfast"
                 End If
                 sSql = "Insert INTO Artikel (Artikel_ID, CID ,Bezeichnung, MwStKey,MwStKeyZusatz, Hauptgruppen_ID, BasisPreis,FS,ProPerson) VALUES ({$},{$},{$},{#},{#},{$},{€},{!},{!})"
-                sSql = Fl.ImplantSQL(sSql, Cnf.CID & sCode, Cnf.CID, cText, 1, i, Cnf.CID & key, damit, True, False)
+                sSql = Fl.ImplantSQL(sSql, Cnf.CID & sCode, Cnf.CID, cText, 1, i, Cnf.CID & key, FruehstueckPreis, True, False)
                 Con.ExecuteNQ(sSql)
                 '-----------------------------------------------------------------------
                 If Cnf.SystemSpracheWindows = "DE" Then
@@ -511,7 +511,7 @@ Partial Friend Class FrmErststart
                     cText = "Breakfast"
                 End If
                 sSql = "Insert INTO Artikel (Artikel_ID, CID ,Bezeichnung, MwStKey,MwStKeyZusatz, Hauptgruppen_ID, BasisPreis,FS,ProPerson) VALUES ({$},{$},{$},{#},{#},{$},{€},{!},{!})"
-                sSql = Fl.ImplantSQL(sSql, Cnf.CID & sCode, Cnf.CID, cText, 1, i, Cnf.CID & key, damit, True, True)
+                sSql = Fl.ImplantSQL(sSql, Cnf.CID & sCode, Cnf.CID, cText, 1, i, Cnf.CID & key, FruehstueckPreis, True, True)
                 Con.ExecuteNQ(sSql)
                 '-----------------------------------------------------------------------
 
