@@ -10,7 +10,7 @@ Partial Public Class FrmBLP
 
     Private NavigationenVonDraussen As Boolean
     Private ToolboxAktiv As ToolBoxArten = ToolBoxArten.Keine
-    Private MarierteResNr As String = ""
+    Private MarkierteResNr As String = ""
     Private cKAT As New ClsReservKategorieTest
     Private prf As clsPreisFindung
     Private MelTxt(76) As String
@@ -601,7 +601,7 @@ Partial Public Class FrmBLP
         Me.lblInfo.Text = ""
         Me.ToolboxAktiv = ToolBoxArten.Keine
         picZimmer.Cursor = Cursors.Hand
-        MarierteResNr = ""
+        MarkierteResNr = ""
     End Sub
 
 

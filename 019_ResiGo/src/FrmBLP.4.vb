@@ -175,14 +175,14 @@ Partial Public Class FrmBLP
 							resnr = FoundGuestRow.ReservierungsNr
 							' Several reservations under one number take precedence over several
 							' check-ins. AllChin later decides which group dialog opens, and
-							' MarierteResNr is what the click handler reads.
+							' MarkierteResNr is what the click handler reads.
 							If DQ.AnzReservierungenZurNummer(resnr) > 1 Then
 								ErstelleButtons(MelTxt(30), "gruppenaktion", lastpos, "Änderungen die sich auf alle Gäste der Reservierung auswirken.")
-								MarierteResNr = resnr
+								MarkierteResNr = resnr
 								AllChin = False
 							ElseIf DQ.AnzCHINZurNummer(resnr) > 1 Then
 								ErstelleButtons(MelTxt(30), "gruppenaktion", lastpos, "Änderungen die sich auf alle Gäste der Reservierung auswirken.")
-								MarierteResNr = resnr
+								MarkierteResNr = resnr
 								AllChin = True
 							End If
 						End If
@@ -199,7 +199,7 @@ Partial Public Class FrmBLP
 					End If
 
 					ErstelleButtons(MelTxt(15), "allstorno", lastpos, MelTxt(56))
-					' AlleGleicheResNr also sets or clears MarierteResNr, which "gruppenchin"
+					' AlleGleicheResNr also sets or clears MarkierteResNr, which "gruppenchin"
 					' depends on.
 					Dim blResEqu As Boolean = AlleGleicheResNr()
 					If blResEqu Then
@@ -722,9 +722,9 @@ Partial Public Class FrmBLP
 
 		ElseIf mybtn.Tag.ToString = "gruppenchin" Then
 			Dim str_ResNr As String
-			str_ResNr = MarierteResNr
+			str_ResNr = MarkierteResNr
 
-			' MarierteResNr is set only while the toolbox is built. An empty value means no group
+			' MarkierteResNr is set only while the toolbox is built. An empty value means no group
 			' action applies.
 			If str_ResNr.Length > 0 Then
 				KillToolBox()
@@ -735,7 +735,7 @@ Partial Public Class FrmBLP
 		ElseIf mybtn.Tag.ToString = "gruppenaktion" Then
 			Dim str_ResNr As String
 
-			str_ResNr = MarierteResNr
+			str_ResNr = MarkierteResNr
 
 			If str_ResNr.Length > 0 Then
 				KillToolBox()
@@ -813,7 +813,7 @@ Partial Public Class FrmBLP
 
 	''' <summary>
 	''' Counts how often the reservation number changes between consecutive distinct guests. Returns
-	''' True only for exactly one number, and then stores it in MarierteResNr. An empty selection or
+	''' True only for exactly one number, and then stores it in MarkierteResNr. An empty selection or
 	''' unknown guests give False. Numbers A,B,A count 3, so the result is False. FoundGuestRow is
 	''' overwritten.
 	''' </summary>
@@ -856,12 +856,12 @@ Partial Public Class FrmBLP
 		Next objrahmen
 
 		If IntChin <> 1 Then
-			MarierteResNr = ""
+			MarkierteResNr = ""
 			Return False
 
 		Else
 
-			MarierteResNr = str_resnr_alt
+			MarkierteResNr = str_resnr_alt
 			Return True
 		End If
 

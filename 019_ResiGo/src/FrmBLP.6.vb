@@ -330,7 +330,7 @@ Partial Public Class FrmBLP
         Dim Gast As Integer
         Gast = thr.StarteGastSuche(True)
         thr.Close()
-        Dim GastNaviUSAFull As Boolean = False
+        Dim GastGeladen As Boolean = False
 
 
         ' A result of 0 or less leaves the chart unchanged.
@@ -367,10 +367,10 @@ Partial Public Class FrmBLP
                     ' reports whether it found a match.
                     FoundGuestRow = DQ.GetGast(Gast)
 
-                    If DQ.GastGefunden Then GastNaviUSAFull = True
+                    If DQ.GastGefunden Then GastGeladen = True
 
 
-                    If GastNaviUSAFull Then
+                    If GastGeladen Then
                         'Markiern
                         'exit on Gastmarkierung False
                         If KeineGastmarkierung Then

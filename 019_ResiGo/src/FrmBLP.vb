@@ -692,13 +692,13 @@ Partial Public Class FrmBLP
         ' The box may only start when every existing marking is a room marking. Any other marking
         ' cancels the drag.
         If Not IsNothing(MRahmen) And ContinueCheck Then
-            Dim MerkMarkengisVorhanden As FrmBLP.MarkierungsMerker
-            For Each MerkMarkengisVorhanden In MRahmen
-                If MerkMarkengisVorhanden.Typ <> FrmBLP.MarkierungsTyp.ZimmerMark Then
+            Dim VorhandeneMarkierung As FrmBLP.MarkierungsMerker
+            For Each VorhandeneMarkierung In MRahmen
+                If VorhandeneMarkierung.Typ <> FrmBLP.MarkierungsTyp.ZimmerMark Then
                     ContinueCheck = False
                     Exit For
                 End If
-            Next MerkMarkengisVorhanden
+            Next VorhandeneMarkierung
         End If
 
         '--- Sonst wird nach dem Wochenwechsel die Rubberbox gezeichnet und nicht gelöscht

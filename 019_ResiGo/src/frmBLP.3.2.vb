@@ -74,7 +74,7 @@ Partial Public Class FrmBLP
         Dim tmpUnsauber As Boolean
         Dim ftop As MarkierungsMerker
         Dim br1 As SolidBrush
-        Dim encantoFont As Font
+        Dim KategorieFont As Font
         Dim tmpZim As clsZimmer
         Dim mmk As clsMerkmal
         Dim ImageBreite As Integer
@@ -380,12 +380,12 @@ Partial Public Class FrmBLP
             ' The category uses the same width as the room number column. If that is narrower than
             ' 50 pixels, a fixed 6-point font is used.
             If rd1.Width < 50 Then
-                encantoFont = New Font(cfgZimmerFont.FontFamily, 6, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                KategorieFont = New Font(cfgZimmerFont.FontFamily, 6, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
             Else
-                encantoFont = New Font(cfgZimmerFont.FontFamily, cfgZimmerFont.Size, cfgDatumFont.Style, GraphicsUnit.Point, CType(0, Byte))
+                KategorieFont = New Font(cfgZimmerFont.FontFamily, cfgZimmerFont.Size, cfgDatumFont.Style, GraphicsUnit.Point, CType(0, Byte))
             End If
-            grZimmer.DrawString(tmpKategorie, encantoFont, br1, rd1, baseFormat)
-            encantoFont.Dispose()
+            grZimmer.DrawString(tmpKategorie, KategorieFont, br1, rd1, baseFormat)
+            KategorieFont.Dispose()
 
 
             'Zimmerzustand und Vermerk

@@ -339,7 +339,7 @@ Partial Friend Class frmBLP
         ' LadeAlleDaten.
         If Ib = True Then Exit Sub
         Ib = True
-        Dim Refrechen As Boolean = True
+        Dim NeuZeichnen As Boolean = True
 
         Select Case Art
             Case Nav.Monat
@@ -409,7 +409,7 @@ Partial Friend Class frmBLP
                         If FirstRoomInRaster <= 0 Then FirstRoomInRaster = 0
 
                         ' When the first visible room did not change, no redraw is done.
-                        If tmpAnz = FirstRoomInRaster Then Refrechen = False
+                        If tmpAnz = FirstRoomInRaster Then NeuZeichnen = False
                     End If
 
                 End If
@@ -427,7 +427,7 @@ Partial Friend Class frmBLP
                     If FirstRoomInRaster <= 0 Then FirstRoomInRaster = 0
                 End If
 
-                If tmpAnz = FirstRoomInRaster Then Refrechen = False
+                If tmpAnz = FirstRoomInRaster Then NeuZeichnen = False
 
             Case Nav.TageZahl
                 mAnzTageImRaster = Anzahl
@@ -438,8 +438,8 @@ Partial Friend Class frmBLP
                 LadeAlleDaten()
 
         End Select
-        ' Only the room cases clear Refrechen; every date case always redraws.
-        If Refrechen Then
+        ' Only the room cases clear NeuZeichnen; every date case always redraws.
+        If NeuZeichnen Then
             Me.SuspendLayout()
 
             ZeichneRasterUndDatum()

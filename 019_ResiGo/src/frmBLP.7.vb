@@ -87,7 +87,7 @@ Partial Friend Class frmBLP
 	''' This starts as an empty string, while the two fields above start as Nothing. VB's = treats
 	''' Nothing and "" as equal, but calling a String member on the two Nothing fields throws.
 	''' </summary>
-	Dim MarierteResNr As String = ""
+	Dim MarkierteResNr As String = ""
 
 	Dim AllChin As Boolean = False
 	Dim KeineGastmarkierung As Boolean = False

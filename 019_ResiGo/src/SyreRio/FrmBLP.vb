@@ -317,15 +317,15 @@ Partial Public Class FrmBLP
             counter = 21
             For i As Integer = 0 To zx
                 counter = 22
-                Dim wized As Date = GetDatumZurZelle(i)
+                Dim ZellenDatum As Date = GetDatumZurZelle(i)
                 counter = 23
                 ' With Sunday as the first day, 1 is Sunday and 7 is Saturday.
-                tag = DatePart(DateInterval.Weekday, wized, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                tag = DatePart(DateInterval.Weekday, ZellenDatum, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
 
                 If tag = 7 Or tag = 1 Then
                     ' The shading starts 1 px right of the day line and is RW - 1 wide. For day
                     ' cell 3 with RW = 50, xStart is 152 and the fill covers x 151 to 199.
-                    xStart = (GetZelleZumDatum(wized) * RW) + 2
+                    xStart = (GetZelleZumDatum(ZellenDatum) * RW) + 2
 
                     If cfgHalbtag Then
                         Dim xy As New RectangleF(xStart - (RW \ 2) - 1, 0, RW - 1, PicZimTag.Height)
