@@ -122,10 +122,10 @@ Partial Public Class FrmBLP
             translatedPos = PicZimTag.PointToClient(translatedPos)
 
             '  Position im  Raster und übergabe an die Variablen "mRasterPosX" und "mRasterPosY"
-            translatedX = CInt(translatedPos.X \ RW)
+            translatedX = translatedPos.X \ RW
             ' For example, client x 95 with RW 20 gives column 4. \ truncates toward zero, so x
             ' from -19 to -1 also gives 0.
-            translatedY = CInt(translatedPos.Y \ RH)   ' \ == Ganzzahlige Division
+            translatedY = translatedPos.Y \ RH   ' \ == Ganzzahlige Division
 
             translatedPos.X = translatedX
             translatedPos.Y = translatedY
