@@ -327,16 +327,16 @@ Partial Class FrmStmCompany
         End If
         ew = True
 
-        Dim Intendex As Integer
+        Dim MwstSchluessel As Integer
         If IsNumeric(TxbMwstTip.Text) Then
             ' IsNumeric also accepts decimals, and CInt rounds them: "2.6" becomes key 3, and
             ' "2.5" becomes 2 because ties round to the even number.
-            Intendex = CInt(TxbMwstTip.Text)
+            MwstSchluessel = CInt(TxbMwstTip.Text)
             ' Valid VAT keys are 0 to 5 inclusive, and each one indexes Cnf.Mwst. Text that is not
             ' numeric changes neither the label nor the error.
-            If Intendex > -1 And Intendex < 6 Then
+            If MwstSchluessel > -1 And MwstSchluessel < 6 Then
                 ErrorProvider1.SetError(TxbMwstTip, "")
-                LblMwstTip.Text = Cnf.Mwst(Intendex).Prozent.ToString
+                LblMwstTip.Text = Cnf.Mwst(MwstSchluessel).Prozent.ToString
             Else
                 ErrorProvider1.SetError(TxbMwstTip, Mu.TransText("Der MwSt-Schlüssel muß zwischen 0 und 5 liegen."))
                 LblMwstTip.Text = "ERR"
@@ -356,12 +356,12 @@ Partial Class FrmStmCompany
         End If
         ex = True
 
-        Dim Intendex As Integer
+        Dim MwstSchluessel As Integer
         If IsNumeric(TxbMwstVorauszahlung.Text) Then
-            Intendex = CInt(TxbMwstVorauszahlung.Text)
-            If Intendex > -1 And Intendex < 6 Then
+            MwstSchluessel = CInt(TxbMwstVorauszahlung.Text)
+            If MwstSchluessel > -1 And MwstSchluessel < 6 Then
                 ErrorProvider1.SetError(TxbMwstVorauszahlung, "")
-                LblMwstVorauszahlung.Text = Cnf.Mwst(Intendex).Prozent.ToString
+                LblMwstVorauszahlung.Text = Cnf.Mwst(MwstSchluessel).Prozent.ToString
             Else
                 ErrorProvider1.SetError(TxbMwstVorauszahlung, Mu.TransText("Der MwSt-Schlüssel muß zwischen 0 und 5 liegen."))
                 LblMwstVorauszahlung.Text = "ERR"
