@@ -490,7 +490,7 @@ Partial Friend Class frmBLP
         Dim AkF As Font
         Dim VRG As Drawing2D.LinearGradientBrush
         Dim RectF As Rectangle
-        Dim Strng_first As String
+        Dim Besteller As String
         Dim StringContent As String
         Dim StringContent2 As String
         Dim i As Integer
@@ -609,7 +609,7 @@ Partial Friend Class frmBLP
         xRes = arMxHelp(0).AnzPersonen
         StringContent2 = ""
         strDruckCPText = ""
-        Strng_first = ""
+        Besteller = ""
         sb = New StringBuilder(128)
         sb1 = New StringBuilder(128)
 
@@ -679,11 +679,11 @@ Partial Friend Class frmBLP
                 ' space.
                 If cgfMitBesteller Then
 
-                    Strng_first = G.KurznameBesteller
+                    Besteller = G.KurznameBesteller
 
                     ' If the booker equals the guest, the booker is shown as "* ".
-                    If Strng_first <> strDruckCPText Then
-                        sb.Append(Strng_first)
+                    If Besteller <> strDruckCPText Then
+                        sb.Append(Besteller)
                         sb.Append(" / ")
                         sb.Append(StringContent2)
                     Else
