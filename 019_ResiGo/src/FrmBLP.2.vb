@@ -215,7 +215,7 @@ Partial Public Class FrmBLP
             If Ga.Bemerkung <> "" Then GInfo.Bemerkung = True
 
             ' For blocking records the label is short name plus info line, without a head count.
-            If Ga.GastArt = 9 Then 'Sperrungssätze natürlich bevorzugt
+            If Ga.GastArt = Gastarten.Sperre Then 'Sperrungssätze natürlich bevorzugt
                 GInfo.Gesperrt = True
                 TextF1.Append(Ga.Kurzname & " ")
                 TextF1.Append(Ga.Infozeile)

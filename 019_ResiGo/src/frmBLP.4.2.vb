@@ -656,7 +656,7 @@ Partial Friend Class frmBLP
 
             ' GastArt 9 marks the stay as blocked. Its label is short name plus info line, without
             ' the person count.
-            If G.GastArt = 9 Then
+            If G.GastArt = Gastarten.Sperre Then
                 GInfo.Gesperrt = True
                 sb.Append(G.Kurzname & " ")
                 sb.Append(G.Infozeile)
