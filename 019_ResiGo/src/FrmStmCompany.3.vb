@@ -111,12 +111,12 @@ Partial Class FrmStmCompany
             unSatz4.Value = KT.Satz4Betrag
             cbxSaison.Checked = KT.Saison
             If KT.Saison Then
-                ZeigeListvie()
+                ZeigeListview()
             End If
         End If
     End Sub
 
-    Private Sub ZeigeListvie()
+    Private Sub ZeigeListview()
         With lvSaison
             .Items.Clear()
             .BeginUpdate()
@@ -219,7 +219,7 @@ Partial Class FrmStmCompany
         ' season is not added twice.
         AktivKS = Nothing
 
-        ZeigeListvie()
+        ZeigeListview()
         btnNeu.Visible = True
 
     End Sub
@@ -266,7 +266,7 @@ Partial Class FrmStmCompany
         ' puts it back and Delete just drops it. If SaveKurtaxe runs in between, the season is
         ' lost.
         KT.KurtaxeSaisonZeiten.Remove(AktivKS)
-        ZeigeListvie()
+        ZeigeListview()
         btnDelete.Visible = True
         btnNeu.Visible = False
     End Sub
