@@ -26,7 +26,7 @@ Public Class ClsBucheInResiGo
     End Property
 
     ''' <summary>
-    ''' Books every loaded reservation of status new, change or ImNumeroUnoAber, and handles
+    ''' Books every loaded reservation of status new, change or no-show, and handles
     ''' cancellations. A uid above 0 limits the work to that one channel UID, and all other rows are
     ''' passed over. Returns True if at least one booking was written or cancelled.
     ''' </summary>
@@ -86,9 +86,9 @@ Public Class ClsBucheInResiGo
 
             Try
                 If NurUID Then
-                    ' New, changed and ImNumeroUnoAber reservations all go through the same
+                    ' New, changed and no-show reservations all go through the same
                     ' booking path. A change first removes the earlier booking.
-                    If Zimy.Status = D21ResStates.NewEvent Or Zimy.Status = D21ResStates.ChangeEvent Or Zimy.Status = D21ResStates.ImNumeroUnoAber Then
+                    If Zimy.Status = D21ResStates.NewEvent Or Zimy.Status = D21ResStates.ChangeEvent Or Zimy.Status = D21ResStates.NoShowEvent Then
 
                         nSyreRioResnr = Zimy.RefUID
                         If Zimy.Status = D21ResStates.ChangeEvent Then

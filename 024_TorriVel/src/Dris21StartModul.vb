@@ -260,7 +260,7 @@ Module Dris21StartModul
     Friend Enum D21ResStates
         NewEvent = 0
         CancelledEvent = 1
-        ImNumeroUnoAber = 2
+        NoShowEvent = 2
         ChangeEvent = 3
     End Enum
     Friend Enum HauptgruppenArten
