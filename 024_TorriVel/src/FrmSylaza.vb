@@ -153,7 +153,7 @@ Public Class FrmSylaza
             pp.ConSys.CloseConnection()
             pp.ConD21DB.CloseConnection()
 
-            Datenbankanassen()
+            DatenbankAnpassen()
             ' Without a loaded config the timer stays off. StarteEinstellungen restarts it only if
             ' the window is minimized.
             If cConfig.Geladen Then
@@ -170,7 +170,7 @@ Public Class FrmSylaza
             Me.Close()
         End If
     End Sub
-    Private Sub Datenbankanassen()
+    Private Sub DatenbankAnpassen()
         Dim D21N As String = pp.Path & "Lanlavik.mdb"
         If IO.File.Exists(D21N) Then
             Dim FI As New IO.FileInfo(D21N)
