@@ -804,7 +804,7 @@ Friend Class clsBuchung
             mEPreis = Value
             ' Changing EPreis does not recompute GPreis from the new price. While Anzahl is
             ' not 0, it only reapplies the minimum-cent rule and 2-place rounding to the
-            ' current GPreis. The full recalculation happens in SaveBucshung.
+            ' current GPreis. The full recalculation happens in SaveBuchung.
             If mAnzahl <> 0 Then
                 If mGPreis < 0.01 And mGPreis > 0 Then
                     mGPreis = 0.01D
@@ -990,7 +990,7 @@ Friend Class clsBuchung
     Friend Sub New(ByVal myBuchID As Integer)
         If myBuchID <> 0 Then
             mBuchID = myBuchID
-            ' A BuchID of 0 leaves an empty item with Geladen False. The next SaveBucshung
+            ' A BuchID of 0 leaves an empty item with Geladen False. The next SaveBuchung
             ' then inserts it as a new row.
             LadeBuchung()
         End If
@@ -1116,8 +1116,8 @@ Friend Class clsBuchung
         End If
     End Sub
 
-    Friend Sub SaveBucshung()
-        ' Static local flag that blocks a nested call to SaveBucshung on the same instance
+    Friend Sub SaveBuchung()
+        ' Static local flag that blocks a nested call to SaveBuchung on the same instance
         ' while a save is running. It is cleared only at the end of the block, after the
         ' update or insert has returned.
         Static bBuchung As Boolean
@@ -1212,7 +1212,7 @@ Friend Class clsBuchung
     End Sub
 
     Friend Sub InsertBuchung(ByVal Tabelle As eTabelle)
-        ' BIDO takes whatever key the item holds before this insert. From SaveBucshung that is
+        ' BIDO takes whatever key the item holds before this insert. From SaveBuchung that is
         ' 0, because inserts only happen there when BuchID is 0. When the item is copied into
         ' BillItems, it is the ProcessItems BuchID.
         mBido = mBuchID
