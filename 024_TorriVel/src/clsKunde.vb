@@ -450,14 +450,14 @@ Kontrolle:
         ' The first character is kept as a letter and each later letter becomes a digit. Letters
         ' not listed (vowels, H, W, Y, umlauts) are dropped before runs are merged. Example:
         ' "Müller" gives M, 4, 4, 6 = "M446", merged to "M46".
-        Const BuZiffer As Integer = 1
-        Const GkJqKxZsZiffer As Integer = 2
+        Const BfpvZiffer As Integer = 1
+        Const CgjkqsxzZiffer As Integer = 2
         Const DtZiffer As Integer = 3
         Const LZiffer As Integer = 4
         Const MnZiffer As Integer = 5
         Const RZiffer As Integer = 6
         ' ß appends "22", which the merge step reduces to a single 2, so ß codes the same as S.
-        Const SchaufelSZiffer As Integer = 22
+        Const ScharfesSZiffer As Integer = 22
 
 
         Dim Akt As String
@@ -479,9 +479,9 @@ Kontrolle:
             Akt = strName.Substring(Pos, 1)
             Select Case Akt
                 Case "b", "B", "f", "F", "p", "P", "v", "V"
-                    Soundex1 = Soundex1 & BuZiffer
+                    Soundex1 = Soundex1 & BfpvZiffer
                 Case "c", "C", "g", "G", "j", "J", "k", "K", "q", "Q", "s", "S", "x", "X", "z", "Z"
-                    Soundex1 = Soundex1 & GkJqKxZsZiffer
+                    Soundex1 = Soundex1 & CgjkqsxzZiffer
                 Case "d", "D", "t", "T"
                     Soundex1 = Soundex1 & DtZiffer
                 Case "l", "L"
@@ -491,7 +491,7 @@ Kontrolle:
                 Case "r", "R"
                     Soundex1 = Soundex1 & RZiffer
                 Case "ß"
-                    Soundex1 = Soundex1 & SchaufelSZiffer
+                    Soundex1 = Soundex1 & ScharfesSZiffer
             End Select
         Next
 
