@@ -214,7 +214,7 @@ Public Class clsWebPreisfindung
     Private Function PauschalPreiseSetzen(ByVal tp As ClsEinzelTagespreis) As Integer
         ' A Static local is kept per instance between calls. It is reset only when the package is
         ' first loaded, so it counts the nights already priced for this stay.
-        Static barf As Integer
+        Static AktTag As Integer
         If IsNothing(obPauschale) Then
             obPauschale = New ClsPauschale(mArtikel)
             ' Status -2 means no package data.
@@ -223,7 +223,7 @@ Public Class clsWebPreisfindung
                 Return mStatus
             End If
             With obPauschale
-                barf = 0
+                AktTag = 0
                 ZwangsPreisliste = False
                 mFixPreisliste = ""
                 mEinmalBuchen = .Einmalbuchen
@@ -279,7 +279,7 @@ Public Class clsWebPreisfindung
         End If
         tp.Verlaengerung = False
         With obPauschale
-            ' Package nights run on a per-night counter (barf). With Einmalbuchen, the first night
+            ' Package nights run on a per-night counter (AktTag). With Einmalbuchen, the first night
             ' carries the whole package price and later nights inside the fixed days cost 0 with
             ' no surcharge. Nights beyond AnzFixtage are extensions. Example: base 300, AnzFixtage
             ' 3, no extension price, 5 nights gives 300, 0, 0, 100, 100, with the surcharge on
@@ -287,8 +287,8 @@ Public Class clsWebPreisfindung
             ' the surcharge.
             If mEinmalBuchen Then
                 If .AnzFixtage > 0 Then
-                    If barf < .AnzFixtage Then
-                        If barf > 0 Then
+                    If AktTag < .AnzFixtage Then
+                        If AktTag > 0 Then
                             ' These zeroed values stay in the fields for the following nights
                             ' until the extension branch sets them again.
                             BasisPreis = 0
@@ -309,14 +309,14 @@ Public Class clsWebPreisfindung
                             BasisPreisAb = mRettBasispreisAb / .AnzFixtage
                         End If
                     End If
-                    barf = barf + 1
+                    AktTag = AktTag + 1
                 Else
-                    If barf > 0 Then
+                    If AktTag > 0 Then
                         BasisPreis = 0
                         BasisPreisAb = 0
                         mZuschlag = 0
                     End If
-                    barf = barf + 1
+                    AktTag = AktTag + 1
                 End If
             End If
         End With
