@@ -455,8 +455,8 @@ Public Class FrmSylaza
             ' date. If GO throws, the list is not cleared and is applied on the next run.
             If Not IsNothing(iBuchList) Then
                 For Each nTr As clsWebTransDay In cWR.Trans
-                    For Each twerd As iBuchSave In iBuchList
-                        If nTr.Kategorie = twerd.Kat And nTr.Datum = twerd.Datum Then
+                    For Each BuchSave As iBuchSave In iBuchList
+                        If nTr.Kategorie = BuchSave.Kat And nTr.Datum = BuchSave.Datum Then
                             nTr.Changed = True
                             Exit For
                         End If
