@@ -123,7 +123,7 @@ Module PBSignaturStartModul
     Private Function AppPrevInstance() As Boolean
         Dim result As Boolean
 
-        Dim ThisProcession As String = Process.GetCurrentProcess.ProcessName
+        Dim ThisProcessName As String = Process.GetCurrentProcess.ProcessName
         Dim ProcessesByName As Process() = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
         ' The current process is in the list itself, so more than one entry means another process
         ' with the same name is running.
