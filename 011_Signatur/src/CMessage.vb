@@ -411,11 +411,11 @@ Friend Class CMessage
 					' buttons are skipped, not with the button column. A value of 0 means no
 					' default or cancel button. TabIndex 0 gives the default button the first
 					' focus.
-					If CInt(Me.mMsgDefault) > 0 And CInt(Me.mMsgDefault) = j Then
+					If Me.mMsgDefault > 0 And Me.mMsgDefault = j Then
 						vFrmMsg.AcceptButton = vFrmMsg.Button1
 						vFrmMsg.Button1.TabIndex = 0
 					End If
-					If CInt(Me.mMsgCancel) > 0 And CInt(Me.mMsgCancel) = j Then
+					If Me.mMsgCancel > 0 And Me.mMsgCancel = j Then
 						vFrmMsg.CancelButton = vFrmMsg.Button1
 					End If
 				Case 2
@@ -426,11 +426,11 @@ Friend Class CMessage
 						.Visible = True
 						.Tag = j.ToString
 					End With
-					If CInt(Me.mMsgDefault) > 0 And CInt(Me.mMsgDefault) = j Then
+					If Me.mMsgDefault > 0 And Me.mMsgDefault = j Then
 						vFrmMsg.AcceptButton = vFrmMsg.Button2
 						vFrmMsg.Button2.TabIndex = 0
 					End If
-					If CInt(Me.mMsgCancel) > 0 And CInt(Me.mMsgCancel) = j Then
+					If Me.mMsgCancel > 0 And Me.mMsgCancel = j Then
 						vFrmMsg.CancelButton = vFrmMsg.Button2
 					End If
 				Case 3
@@ -441,11 +441,11 @@ Friend Class CMessage
 						.Visible = True
 						.Tag = j.ToString
 					End With
-					If CInt(Me.mMsgDefault) > 0 And CInt(Me.mMsgDefault) = j Then
+					If Me.mMsgDefault > 0 And Me.mMsgDefault = j Then
 						vFrmMsg.AcceptButton = vFrmMsg.Button3
 						vFrmMsg.Button3.TabIndex = 0
 					End If
-					If CInt(Me.mMsgCancel) > 0 And CInt(Me.mMsgCancel) = j Then
+					If Me.mMsgCancel > 0 And Me.mMsgCancel = j Then
 						vFrmMsg.CancelButton = vFrmMsg.Button3
 					End If
 				Case 4
@@ -456,11 +456,11 @@ Friend Class CMessage
 						.Visible = True
 						.Tag = j.ToString
 					End With
-					If CInt(Me.mMsgDefault) > 0 And CInt(Me.mMsgDefault) = j Then
+					If Me.mMsgDefault > 0 And Me.mMsgDefault = j Then
 						vFrmMsg.AcceptButton = vFrmMsg.Button4
 						vFrmMsg.Button4.TabIndex = 0
 					End If
-					If CInt(Me.mMsgCancel) > 0 And CInt(Me.mMsgCancel) = j Then
+					If Me.mMsgCancel > 0 And Me.mMsgCancel = j Then
 						vFrmMsg.CancelButton = vFrmMsg.Button4
 					End If
 			End Select
@@ -589,10 +589,10 @@ Friend Class CMessage
                 ' The stored value -2830136 leaves the current colour unchanged. Any other value
                 ' is read as an ARGB colour.
                 If Not cSTART = -2830136 Then
-                    Me.mMsgColorStart = Color.FromArgb(CInt(cSTART))
+                    Me.mMsgColorStart = Color.FromArgb(cSTART)
                 End If
                 If Not cEndE = -2830136 Then
-                    Me.mMsgColorEnd = Color.FromArgb(CInt(cEndE))
+                    Me.mMsgColorEnd = Color.FromArgb(cEndE)
                 End If
                 ' The stored number is cast directly to Verlauf (0 = NurFarbe1 to 4 =
                 ' RechtsNachLinks).

@@ -186,10 +186,10 @@ Public Class clsAtrust
         ' The placeholder is filled and the text saved before signing, so the stored text matches
         ' the signed payload.
         If item.Text.Contains("|*|ZertifikatID|*|") Then
-            item.Text = item.Text.Replace("|*|ZertifikatID|*|", CStr(sigCertSerial))
+            item.Text = item.Text.Replace("|*|ZertifikatID|*|", sigCertSerial)
             ' "AT1" is used when neither the argument nor FISKAL gives an id.
             If zdaId = "" Then zdaId = "AT1"
-            item.Text = "_R1-" & CStr(zdaId) & "_" & item.Text
+            item.Text = "_R1-" & zdaId & "_" & item.Text
 
             Script = pp.ConSig.ImplantSQL("UPDATE Signatur SET Txt={$} WHERE ID={#}", item.Text, item.ID)
             pp.ConSig.ExecuteNQ(Script)

@@ -1239,7 +1239,7 @@ lWeiter1:
 
         Sql = pp.ConD21DB.ImplantSQL("SELECT ResiGoResNr FROM Reservations WHERE UID={#};", UID)
 
-        SyreRioResnr = CType(pp.ConD21DB.ExecuteSCInt(Sql), Integer)
+        SyreRioResnr = pp.ConD21DB.ExecuteSCInt(Sql)
 
         If SyreRioResnr > 0 Then
             Sql = pp.ConD21DB.ImplantSQL("SELECT GastID FROM Guests WHERE ReservNr={$} AND Gastart=0  And GInaktiv={!} ;", pp.CID & SyreRioResnr.ToString, False)

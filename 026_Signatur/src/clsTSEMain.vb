@@ -241,7 +241,7 @@ REP:
     ''' The serial comes from the database cache, not from the device.
     ''' </summary>
     Private Function GetTSESerialNumber() As String
-        Return CType(mTSEDBStatus.SerialNumber, String)
+        Return mTSEDBStatus.SerialNumber
     End Function
 
     ''' <summary>
