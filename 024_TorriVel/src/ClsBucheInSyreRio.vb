@@ -195,7 +195,7 @@ Public Class ClsBucheInResiGo
                             .CID = pp.CID
                             .ReservNr = pp.CID & SyreRioResnr
                             .Kurzname = Autoname
-                            .GastArt = 1
+                            .GastArt = Gastarten.Buchung
                             .Anrede = aktd21Guest.Salutation
                             .Titel = ""
                             .Name1 = aktd21Guest.FamilyName
@@ -375,7 +375,7 @@ dazwischen:
                                         .PersonenZahl = iPersonen
                                         .Kurzname = Autoname
                                         .Rahmenfarbe = cConfig.FrameColor
-                                        .GastArt = 0
+                                        .GastArt = Gastarten.Gast
 
                                         .Anrede = aktd21Guest.Salutation
                                         .Titel = aktd21Guest.Title
