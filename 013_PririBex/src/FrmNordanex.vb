@@ -670,7 +670,7 @@ Public Class FrmNordanex
                     SaveTextToFile(Antwort, XmlTempFile)
 
                     'Erstelle Datensätze
-                    Anz = CreadteCuktuzzDB(XmlTempFile)
+                    Anz = ErstelleReservierungenAusXml(XmlTempFile)
 
                 Else
                     LeseReservierungen = "Fehler beim übertragen der Reservierungen" & vbCrLf & Antwort
@@ -744,7 +744,7 @@ Public Class FrmNordanex
         ZeigResListe()
     End Sub
 
-    Private Function CreadteCuktuzzDB(ByVal FileName As String) As Integer
+    Private Function ErstelleReservierungenAusXml(ByVal FileName As String) As Integer
         Dim mReader As XmlTextReader
         Dim mXmlReader As XmlReader
         Dim mMaxSatz As Integer = 0
