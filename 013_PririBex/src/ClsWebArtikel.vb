@@ -44,8 +44,8 @@ Public Class ClsWebArtikel
 		Dim ObRechnung As Boolean
 		Dim ObBestaetigung As Boolean
         Dim ZusatzText As String
-        Dim Wasliesichzusatzkinder = "Artikel.Artikel_ID, Artikel.HauptGruppen_ID, Artikel.Bezeichnung, Artikel.MwStKey, Artikel.MwStKeyZusatz, Artikel.BasisPreis, Artikel.AbDatum, Artikel.BasisPreisAb, Artikel.Rabatt, Artikel.FixPreis, Artikel.FS,  Artikel.MEan, Artikel.MEab, Artikel.AE, Artikel.SO, Artikel.ProPerson, Artikel.Zusatztext, Artikel.ztBestaetigung, Artikel.ztRechnung, Artikel.Pauschale,Artikel.InternetID, Hauptgruppen.Bereich, Hauptgruppen.Bezeichnung AS HGRechtext"
-        Dim strSQL As String = "SELECT " & Wasliesichzusatzkinder & " FROM Hauptgruppen INNER JOIN Artikel ON Hauptgruppen.Hauptgruppen_ID = Artikel.HauptGruppen_ID WHERE Artikel.CID={$} AND Artikel.InternetID={#};"
+        Dim Spaltenliste = "Artikel.Artikel_ID, Artikel.HauptGruppen_ID, Artikel.Bezeichnung, Artikel.MwStKey, Artikel.MwStKeyZusatz, Artikel.BasisPreis, Artikel.AbDatum, Artikel.BasisPreisAb, Artikel.Rabatt, Artikel.FixPreis, Artikel.FS,  Artikel.MEan, Artikel.MEab, Artikel.AE, Artikel.SO, Artikel.ProPerson, Artikel.Zusatztext, Artikel.ztBestaetigung, Artikel.ztRechnung, Artikel.Pauschale,Artikel.InternetID, Hauptgruppen.Bereich, Hauptgruppen.Bezeichnung AS HGRechtext"
+        Dim strSQL As String = "SELECT " & Spaltenliste & " FROM Hauptgruppen INNER JOIN Artikel ON Hauptgruppen.Hauptgruppen_ID = Artikel.HauptGruppen_ID WHERE Artikel.CID={$} AND Artikel.InternetID={#};"
 		strSQL = StartModulNordanex.pp.ConDB.ImplantSQL(strSQL, StartModulNordanex.pp.CID, mInternetID)
 		OWReader = StartModulNordanex.pp.ConDB.ReaderRead(strSQL)
 		Do While OWReader.Read
