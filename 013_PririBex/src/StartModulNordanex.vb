@@ -183,9 +183,9 @@ Friend Module StartModulNordanex
             End If
         End If
 
-        Dim Fererro As New FrmErrorPartner
-        ErrorObj = Fererro.ErrorPartner(t, ErrorText)
-        Fererro.Close()
+        Dim FrmError As New FrmErrorPartner
+        ErrorObj = FrmError.ErrorPartner(t, ErrorText)
+        FrmError.Close()
         Try
             If ErrorObj = True Then
                 StartModulNordanex.NichtFragen = True
