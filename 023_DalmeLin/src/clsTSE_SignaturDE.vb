@@ -115,13 +115,13 @@ Public Class clsTSE_SignaturDE
     ''' VatsList must exist. SetVatsListTaxonomie creates it.
     ''' </summary>
     Private Sub AddVas(ByVal pID As Integer, ByVal pPercent As Decimal, Optional ByVal pDescription As String = "")
-        Dim FuGuGa As New jt_vat_definitions
-        With FuGuGa
+        Dim VatDefinition As New jt_vat_definitions
+        With VatDefinition
             .id = pID
             .percentage = pPercent
             .description = pDescription
         End With
-        VatsList.Add(FuGuGa)
+        VatsList.Add(VatDefinition)
     End Sub
     ''' <summary>
     ''' Rebuilds VatsList from the seven standard rates with fixed IDs 1 to 7, then adds each
