@@ -437,7 +437,7 @@ EndProg:
         'Konto des Gastes
         SQL = "SELECT Guests.ZahlerStatus, Guests.ReservNr, Konten.KontoID FROM Guests INNER JOIN Konten ON Guests.GastID = Konten.GastID " &
               "WHERE Guests.GastID={#} AND Konten.Berechnet={!} AND Guests.CID={$} AND Guests.GInaktiv={!};"
-        SQL = ConDB.ImplantSQL(SQL, GastID, CBool(False), Cnf.CID, CBool(False))
+        SQL = ConDB.ImplantSQL(SQL, GastID, False, Cnf.CID, False)
         Drd = ConDB.ReaderRead(SQL)
         ' If a guest has several open accounts, the last row read wins.
         While Drd.Read
@@ -451,7 +451,7 @@ EndProg:
         ' guest or one of another CID keeps ZahlerStatus 0 and gets a new account below.
         If KontoNr = 0 Then
             SQL = "SELECT Guests.ZahlerStatus, Guests.ReservNr FROM Guests WHERE Guests.GastID={#} AND Guests.CID={$} AND Guests.GInaktiv={!};"
-            SQL = ConDB.ImplantSQL(SQL, GastID, Cnf.CID, CBool(False))
+            SQL = ConDB.ImplantSQL(SQL, GastID, Cnf.CID, False)
             Drd = ConDB.ReaderRead(SQL)
             While Drd.Read
                 ZahlerStatus = ClsFuncLib.GetInt(0, Drd)
@@ -464,7 +464,7 @@ EndProg:
         If ZahlerStatus = 1 Then
             SQL = "SELECT Konten.KontoID, Guests.GastID FROM Guests INNER JOIN Konten ON Guests.GastID = Konten.GastID " &
                   "WHERE Guests.CID={$} AND Guests.ReservNr={$} AND Guests.GastArt=1 AND Konten.Berechnet={!} AND Guests.GInaktiv={!};"
-            SQL = ConDB.ImplantSQL(SQL, Cnf.CID, Reservnr, CBool(False), CBool(False))
+            SQL = ConDB.ImplantSQL(SQL, Cnf.CID, Reservnr, False, False)
             Drd = ConDB.ReaderRead(SQL)
             If Drd.Read Then
                 KontoNr = ClsFuncLib.GetInt(0, Drd)
@@ -475,7 +475,7 @@ EndProg:
             'GastID der Gruppe ermitteln
             If GastIDGruppe = 0 Or KontoNr = 0 Then
                 SQL = "SELECT Guests.GastID FROM Guests WHERE Guests.CID={$} AND Guests.ReservNr={$} AND Guests.GastArt=1 AND Guests.GInaktiv={!};"
-                SQL = ConDB.ImplantSQL(SQL, Cnf.CID, Reservnr, CBool(False))
+                SQL = ConDB.ImplantSQL(SQL, Cnf.CID, Reservnr, False)
                 Drd = ConDB.ReaderRead(SQL)
                 If Drd.Read Then
                     GastIDGruppe = ClsFuncLib.GetInt(0, Drd)
