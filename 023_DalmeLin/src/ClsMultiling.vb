@@ -161,9 +161,9 @@ Public Class clsMultiling
 	Private Function getSprache() As Integer
 		' The user language wins over the system language.
 		If Not IsNothing(Cnf.UserSprache) Then
-			Return CInt(Cnf.UserSprache)
+			Return Cnf.UserSprache
 		Else
-			Return CInt(Cnf.SystemSpracheNummer)
+			Return Cnf.SystemSpracheNummer
 		End If
 	End Function
 
