@@ -94,18 +94,18 @@ Public Class clsResigoPOSUniversal
                     strTeil = strNachricht.Substring(15, 10)
                     ' Val reads "." as the decimal point regardless of culture, so "     12.50"
                     ' gives 12.5. A field that fails IsNumeric leaves the amount at 0.
-                    If IsNumeric(strTeil) Then Betrag1 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag1 = CDec(Val(strTeil))
 
                     strTeil = strNachricht.Substring(25, 10)
-                    If IsNumeric(strTeil) Then Betrag2 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag2 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(35, 10)
-                    If IsNumeric(strTeil) Then Betrag3 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag3 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(45, 10)
-                    If IsNumeric(strTeil) Then Betrag4 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag4 = CDec(Val(strTeil))
 
                     mDatumZeit = Now
                     mKassenNr = 0
@@ -134,18 +134,18 @@ Public Class clsResigoPOSUniversal
                     End If
 
                     strTeil = strNachricht.Substring(16, 10)
-                    If IsNumeric(strTeil) Then Betrag1 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag1 = CDec(Val(strTeil))
 
                     strTeil = strNachricht.Substring(26, 10)
-                    If IsNumeric(strTeil) Then Betrag2 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag2 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(36, 10)
-                    If IsNumeric(strTeil) Then Betrag3 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag3 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(46, 10)
-                    If IsNumeric(strTeil) Then Betrag4 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag4 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(56, 8)
@@ -174,18 +174,18 @@ Public Class clsResigoPOSUniversal
                     End If
 
                     strTeil = strNachricht.Substring(16, 10)
-                    If IsNumeric(strTeil) Then Betrag1 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag1 = CDec(Val(strTeil))
 
                     strTeil = strNachricht.Substring(26, 10)
-                    If IsNumeric(strTeil) Then Betrag2 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag2 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(36, 10)
-                    If IsNumeric(strTeil) Then Betrag3 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag3 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(46, 10)
-                    If IsNumeric(strTeil) Then Betrag4 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag4 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(56, 8)
@@ -221,18 +221,18 @@ Public Class clsResigoPOSUniversal
                     End If
                     Dim Pricetable As Integer = CInt((strNachricht.Substring(15, 1)))
                     strTeil = strNachricht.Substring(16, 10)
-                    If IsNumeric(strTeil) Then Betrag1 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag1 = CDec(Val(strTeil))
 
                     strTeil = strNachricht.Substring(26, 10)
-                    If IsNumeric(strTeil) Then Betrag2 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag2 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(36, 10)
-                    If IsNumeric(strTeil) Then Betrag3 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag3 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(46, 10)
-                    If IsNumeric(strTeil) Then Betrag4 = CDec(CDbl(Val(strTeil)))
+                    If IsNumeric(strTeil) Then Betrag4 = CDec(Val(strTeil))
 
 
                     strTeil = strNachricht.Substring(56, 8)
