@@ -74,8 +74,7 @@ Friend Class ClsConection
     Friend Function ReaderRead(SQL As String) As OleDbDataReader
 
         mCommand.CommandText = SQL
-        Dim Reader As OleDbDataReader = mCommand.ExecuteReader
-        Return Reader
+        Return mCommand.ExecuteReader
 
     End Function
 
