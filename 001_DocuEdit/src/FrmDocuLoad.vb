@@ -72,7 +72,7 @@ Public Class FrmDocuLoad
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        BestimmeCokument()
+        BestimmeDokument()
         ' Hiding the modal form ends ShowDialog. If no row is selected, the last chosen path is
         ' kept.
         Me.Visible = False
@@ -86,9 +86,9 @@ Public Class FrmDocuLoad
 
     Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
         ' A double-click only stores the choice and leaves the dialog open.
-        BestimmeCokument()
+        BestimmeDokument()
     End Sub
-    Private Sub BestimmeCokument()
+    Private Sub BestimmeDokument()
         If Me.ListView1.SelectedItems.Count > 0 Then
             mDateiName = ListView1.SelectedItems(0).Tag
             mBeschreibung = ListView1.SelectedItems(0).Text
