@@ -392,11 +392,11 @@ Module StartWEB
     ' The first line of NetDrive.Dat redirects the data folder. An empty first line keeps the
     ' startup folder.
     If File.Exists(NetDriveFile) Then
-      Dim Laseread As String = ""
+      Dim ErsteZeile As String = ""
       Dim SR As StreamReader = New StreamReader(NetDriveFile)
-      Laseread = SR.ReadLine
-      If Laseread <> "" Then
-        LW = Laseread
+      ErsteZeile = SR.ReadLine
+      If ErsteZeile <> "" Then
+        LW = ErsteZeile
         If LW.EndsWith("\") = False Then
           LW = LW & "\"
         End If
