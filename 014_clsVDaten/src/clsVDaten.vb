@@ -265,8 +265,8 @@ Public Class clsVDaten
     End Function
 
 
-    Public Shared Function DateiLadenUndEntschluesseln(ByVal PfadUndDateineme As String) As String
-        Dim _KryptoText As String = My.Computer.FileSystem.ReadAllText(PfadUndDateineme)
+    Public Shared Function DateiLadenUndEntschluesseln(ByVal PfadUndDateiname As String) As String
+        Dim _KryptoText As String = My.Computer.FileSystem.ReadAllText(PfadUndDateiname)
         Dim _Passwort As String = _KryptoText.Substring(0, 32)
         _KryptoText = _KryptoText.Substring(32)
 
@@ -295,7 +295,7 @@ _AnzBytes)
     End Function
 
     Public Shared Sub DateiVerschluesseltSpeichern(ByVal KlarText As String,
-ByVal PfadUndDateineme As String)
+ByVal PfadUndDateiname As String)
         Dim _Passwort As String = Guid.NewGuid.ToString("N")
         Dim _Kryptotext As String = ""
         Dim Rijndael As New RijndaelManaged
@@ -317,7 +317,7 @@ Rijndael.CreateEncryptor, CryptoStreamMode.Write)
         _Kryptotext = _Passwort & Convert.ToBase64String(_VerschlüsselteDatei)
         _CryptoStream.Close()
         Rijndael.Clear()
-        My.Computer.FileSystem.WriteAllText(PfadUndDateineme, _Kryptotext, False)
+        My.Computer.FileSystem.WriteAllText(PfadUndDateiname, _Kryptotext, False)
     End Sub
 
 End Class
