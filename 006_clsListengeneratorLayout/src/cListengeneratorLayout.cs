@@ -60,7 +60,7 @@ namespace clsListengeneratorLayout
         }
 
         /// Löscht Berichte (rekursive Methode)
-        public void BeleteBericht( int BlockID)
+        public void DeleteBericht( int BlockID)
         {
             Löschobjekte(BlockID, mBlocks);
         }
