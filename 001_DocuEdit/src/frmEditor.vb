@@ -439,8 +439,8 @@ Public Class frmEditor
 
             ' This measures the tab strip and borders of TabControl1 before resizing. Adding it
             ' back below makes the tab page client area exactly one page in pixels.
-            randDifferenzWeite = TabControl1.Width - CInt(.SelectedTab.ClientSize.Width)
-            randDifferenzHoehe = TabControl1.Height - CInt(.SelectedTab.ClientSize.Height)
+            randDifferenzWeite = TabControl1.Width - .SelectedTab.ClientSize.Width
+            randDifferenzHoehe = TabControl1.Height - .SelectedTab.ClientSize.Height
         End With
 
         ' A running Anfasser drag is ended, because all positions are about to change.
