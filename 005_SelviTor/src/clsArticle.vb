@@ -159,7 +159,7 @@ Friend Class clsArticle
             MwstBetrag = mBasisPreisAktuell / (100 + mMwstProzent) * mMwstProzent
         End If
         ' Decimal.Round rounds a midpoint to even, so 0.125 becomes 0.12, not 0.13.
-        mMwstBetrag = CDec(Decimal.Round(MwstBetrag, 2))
+        mMwstBetrag = Decimal.Round(MwstBetrag, 2)
 
         ' The additional rate is applied to the full current price on its own, not to a share of
         ' it. Both pairs describe the same price.
@@ -169,7 +169,7 @@ Friend Class clsArticle
         Else
             MwstBetragZusatz = mBasisPreisAktuell / (100 + mMwstProzentZusatz) * mMwstProzentZusatz
         End If
-        mMwstBetragZusatz = CDec(Decimal.Round(MwstBetragZusatz, 2))
+        mMwstBetragZusatz = Decimal.Round(MwstBetragZusatz, 2)
 
         If StartWEB.pp.Netto Then
             mNettoBetrag = mBasisPreisAktuell
