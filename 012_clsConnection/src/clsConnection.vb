@@ -153,9 +153,7 @@ Friend Class ClsConnectionSQL
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
 
-        Dim daReader As SqlDataReader = Nothing
-        daReader = Cmd.ExecuteReader
-        Return daReader
+        Return Cmd.ExecuteReader
     End Function
     Friend Sub ReaderClos(ByVal Reader As SqlDataReader)
         If Not Reader Is Nothing Then Reader.Close()
@@ -188,8 +186,7 @@ Friend Class ClsConnectionSQL
     Friend Function ExecuteNQ(ByVal SQL As String) As Integer
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
-        Dim RC As Integer = Cmd.ExecuteNonQuery()
-        Return RC
+        Return Cmd.ExecuteNonQuery()
     End Function
     Friend Function ExecuteQKey(ByVal SQL As String) As Integer
         Dim ReturnCode As Integer
@@ -401,9 +398,7 @@ Partial Public Class clsConnectionOleDB
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
 
-        Dim daReader As OleDbDataReader = Nothing
-        daReader = Cmd.ExecuteReader
-        Return daReader
+        Return Cmd.ExecuteReader
     End Function
     Public Sub ReaderClos(ByVal Reader As OleDbDataReader)
         If Not Reader Is Nothing Then Reader.Close()
@@ -430,8 +425,7 @@ Partial Public Class clsConnectionOleDB
     Public Function ExecuteNQ(ByVal SQL As String) As Integer
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
-        Dim RC As Integer = Cmd.ExecuteNonQuery()
-        Return RC
+        Return Cmd.ExecuteNonQuery()
     End Function
     Public Function ExecuteQKey(ByVal SQL As String) As Integer
         Dim ReturnCode As Integer = 0
