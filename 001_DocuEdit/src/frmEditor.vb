@@ -1074,7 +1074,7 @@ Public Class frmEditor
                                     ' DruckObjectTyp 0 is text, 1 is picture and 2 is line.
                                     ' LadeObjekte reads the same numbers, so both places must
                                     ' change together.
-                                    mDrObjekt.DruckObjectTyp = 0
+                                    mDrObjekt.DruckObjectTyp = DruckObjectTypen.Text
                                     mDrObjekt.FontName = .Font.Name
                                     mDrObjekt.FontSize = .Font.Size
                                     mDrObjekt.FontStyle = CInt(.Font.Style)
@@ -1099,7 +1099,7 @@ Public Class frmEditor
 
                                 mDrObjekt = mDrZone.MyDruckobjekte.AddNew
                                 With DText
-                                    mDrObjekt.DruckObjectTyp = 1
+                                    mDrObjekt.DruckObjectTyp = DruckObjectTypen.Bild
                                     mDrObjekt.Proportion = .Proportion
                                     mDrObjekt.ProportionBehalten = .ProportionBehalten
                                     mDrObjekt.PictureName = .Picture
@@ -1115,7 +1115,7 @@ Public Class frmEditor
 
                                 mDrObjekt = mDrZone.MyDruckobjekte.AddNew
                                 With DText
-                                    mDrObjekt.DruckObjectTyp = 2
+                                    mDrObjekt.DruckObjectTyp = DruckObjectTypen.Linie
                                     mDrObjekt.LinienBreite = .LinienBreite
                                     ' A line is a filled control, so its colour is its BackColor
                                     ' and its thickness is its height. LadeObjekte sets Height
@@ -1354,7 +1354,7 @@ Public Class frmEditor
 
                 For Each drObject In drZone.MyDruckobjekte
 
-                    If drObject.DruckObjectTyp = 0 Then
+                    If drObject.DruckObjectTyp = DruckObjectTypen.Text Then
                         'Label
 
 
@@ -1386,7 +1386,7 @@ Public Class frmEditor
                             .ForeColor = drObject.ForeColor
                             .Visible = True
                         End With
-                    ElseIf drObject.DruckObjectTyp = 1 Then
+                    ElseIf drObject.DruckObjectTyp = DruckObjectTypen.Bild Then
                         'Graphik Objekt
 
                         mPictureBox = mZone.AddNewBild()
@@ -1415,7 +1415,7 @@ Public Class frmEditor
 
                         mPictureBox.Visible = True
 
-                    ElseIf drObject.DruckObjectTyp = 2 Then
+                    ElseIf drObject.DruckObjectTyp = DruckObjectTypen.Linie Then
                         'Linie
 
                         mLinie = mZone.AddNewLine()
