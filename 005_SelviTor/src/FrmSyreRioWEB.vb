@@ -345,7 +345,7 @@ Public Class FrmSyreRioWEB
                 DateiLoeschen(iFirma.FTPServer & "SYRERIO/" & iFirma.SalesForce & "/Auftrag.OK")
                 DateiLoeschen(iFirma.FTPServer & "SYRERIO/" & iFirma.SalesForce & "/Auftrag.txt")
 
-                WasWeißIch()
+                BearbeiteAuftrag()
 
             End If
         Next
@@ -382,7 +382,7 @@ Public Class FrmSyreRioWEB
 
         End Try
     End Sub
-    Private Sub WasWeißIch()
+    Private Sub BearbeiteAuftrag()
 
         WEBPfad = Application.StartupPath & "\"
 
