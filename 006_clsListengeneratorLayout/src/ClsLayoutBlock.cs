@@ -353,7 +353,7 @@ namespace clsListengeneratorLayout
             Berichtsfuss,
             Seitenfuss,
             // die Namen, unter denen ResiGo dieselben Werte liest
-            BodyPage = Seitenbericht, Header = Seitenkopf, TableHeader = Berichtskopf, Table = Bericht, SummeIrgendwo = Berichtsfuss, Footer = Seitenfuss
+            BodyPage = Seitenbericht, Header = Seitenkopf, TableHeader = Berichtskopf, Table = Bericht, TableFooter = Berichtsfuss, Footer = Seitenfuss
         }
         #endregion
     }

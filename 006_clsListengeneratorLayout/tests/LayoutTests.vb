@@ -11,7 +11,7 @@ Public Class LayoutTests
         Layout.AddNewBlock().Blocktyp = ClsLayoutBlock.eBlocktypen.Header
         Dim Mitte As ClsLayoutBlock = Layout.AddNewBlock()
         Mitte.Blocktyp = ClsLayoutBlock.eBlocktypen.BodyPage
-        For Each Typ In {ClsLayoutBlock.eBlocktypen.TableHeader, ClsLayoutBlock.eBlocktypen.Table, ClsLayoutBlock.eBlocktypen.SummeIrgendwo}
+        For Each Typ In {ClsLayoutBlock.eBlocktypen.TableHeader, ClsLayoutBlock.eBlocktypen.Table, ClsLayoutBlock.eBlocktypen.TableFooter}
             Dim Block As New ClsLayoutBlock
             Block.Blocktyp = Typ
             Mitte.Blocks.Add(Block)

@@ -358,7 +358,7 @@ Public Class ClsListPrint
             If Block.Bereitsgedruckt = False Then
                 ' The sum block is looked up on every pass because its height is reserved when
                 ' testing whether another row fits.
-                Dim BlockFooter As ClsLayoutBlock = SeitenMitte.GetItem(ClsLayoutBlock.eBlocktypen.SummeIrgendwo)
+                Dim BlockFooter As ClsLayoutBlock = SeitenMitte.GetItem(ClsLayoutBlock.eBlocktypen.TableFooter)
                 Select Case Block.Blocktyp
                     ' TableHeader is only marked printed once its table has finished, so it is
                     ' printed again at the top of every continuation page.
@@ -508,7 +508,7 @@ Public Class ClsListPrint
 						GruppierungsFeld = ""
                         GruppierungsWert = ""
 
-                    Case ClsLayoutBlock.eBlocktypen.SummeIrgendwo
+                    Case ClsLayoutBlock.eBlocktypen.TableFooter
                         ' The sum covers rows 0 to the last row handled in this call. The grouping
                         ' left by the last printed row still applies while the sum block prints
                         ' and is cleared only afterwards.
