@@ -124,6 +124,7 @@ Public Class FrmDocuLoad
     Private Sub cbNation_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbNation.SelectedIndexChanged
         mNationKurz = CType(cbNation.SelectedItem, clsNation).ShortName
         Me.lblNationKurz.Text = mNationKurz
+        MachListView()
     End Sub
 
     Private Sub cbAlleSprachen_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbAlleSprachen.CheckedChanged
@@ -135,12 +136,12 @@ Public Class FrmDocuLoad
         Dim infodir As New IO.DirectoryInfo(iAppPfad)
         Dim ifi As IO.FileInfo
         For Each ifi In infodir.GetFiles("PrD00*.DAT")
-            ssplit = ifi.Name.Split(CChar("-"))
+            ssplit = ifi.Name.Split(New Char() {CChar("-")}, 5)
             ' Names are split on "-": part 1 is the document type number, 2 the nation, 3 the
             ' language, 4 the description plus ".DAT". Example: "PrD00-2-DE-FR-Offer.DAT" gives
             ' type 2, nation DE, language FR, description "Offer".
             If ssplit(1) = CInt(mDocumentenTyp).ToString Then
-                If ssplit(2) = mNationKurz And ssplit(3) = mSpracheKurz Then
+                If ssplit(2) = mNationKurz And (cbAlleSprachen.Checked OrElse ssplit(3) = mSpracheKurz) Then
                     ' More than 4 characters means the description is not empty once ".DAT" is cut
                     ' off.
                     If ssplit(4).Length > 4 Then
@@ -153,7 +154,7 @@ Public Class FrmDocuLoad
         ' If there is no exact match, take any nation with the same language, then US English.
         If ListView1.Items.Count < 1 Then
             For Each ifi In infodir.GetFiles("PrD00*.DAT")
-                ssplit = ifi.Name.Split(CChar("-"))
+                ssplit = ifi.Name.Split(New Char() {CChar("-")}, 5)
                 If ssplit(1) = CInt(mDocumentenTyp).ToString Then
                     If ssplit(3) = mSpracheKurz Then
                         If ssplit(4).Length > 4 Then
@@ -166,7 +167,7 @@ Public Class FrmDocuLoad
         End If
         If ListView1.Items.Count < 1 Then
             For Each ifi In infodir.GetFiles("PrD00*.DAT")
-                ssplit = ifi.Name.Split(CChar("-"))
+                ssplit = ifi.Name.Split(New Char() {CChar("-")}, 5)
                 If ssplit(1) = CInt(mDocumentenTyp).ToString Then
                     If ssplit(2) = "US" And ssplit(3) = "EN" Then
                         If ssplit(4).Length > 4 Then
@@ -181,6 +182,8 @@ Public Class FrmDocuLoad
     End Sub
 
     Private Sub tbSprache_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbSprache.Validating
+        If mSpracheKurz = tbSprache.Text Then Exit Sub
         mSpracheKurz = tbSprache.Text
+        MachListView()
     End Sub
 End Class

@@ -148,6 +148,26 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub LadenZeigtBeschreibungenMitStrichUndAlleSprachen()
+        ' Invoice layouts: one in the own language whose description holds a dash, one in English.
+        File.WriteAllText(Path.Combine(Ordner, "Layouts", "PrD00-1-DE-DE-Rechnung-A4.DAT"), "")
+        File.WriteAllText(Path.Combine(Ordner, "Layouts", "PrD00-1-DE-EN-Invoice.DAT"), "")
+        Dim ed As frmEditor = NeuerEditor(True)
+        Dim Eigene As New List(Of String)
+        Dim Alle As New List(Of String)
+        Beantworte(Of FrmDocuLoad)(Sub(d)
+                                       d.cbbDocuTyp.SelectedIndex = drDocumentenTypen.Rechnung
+                                       Eigene.AddRange(d.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                       d.cbAlleSprachen.Checked = True
+                                       Alle.AddRange(d.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(x) x))
+                                       d.Button2.PerformClick()
+                                   End Sub)
+        Klicke(ed, "load")
+        Assert.Equal({"Rechnung-A4"}, Eigene)
+        Assert.Equal({"Invoice", "Rechnung-A4"}, Alle)
+    End Sub
+
+    <Fact>
     Public Sub SpeichernOhneBeschreibungWirdAbgelehnt()
         Dim ed As frmEditor = NeuerEditor(True)
         Beantworte(Of FrmDocuNeu)(Sub(d) d.Button1.PerformClick())
