@@ -81,7 +81,7 @@ Public Class FrmErrorPartner
     End Sub
 
     Private Function GetStackFrameInfo(ByVal sf As StackFrame) As String
-        Dim mi As MethodInfo
+        Dim mi As MethodBase
         Dim pi As ParameterInfo
         Dim t As Type
         Dim params() As ParameterInfo
@@ -89,9 +89,9 @@ Public Class FrmErrorPartner
         Dim ParamText, FileName As String
 
         Try
-            ' Constructors give a ConstructorInfo and a frame may have no method, so this cast or
-            ' the next line can throw; the catch then returns whatever MethodName holds so far.
-            mi = CType(sf.GetMethod, MethodInfo)
+            ' Constructors give a ConstructorInfo and a frame may have no method, so the next
+            ' line can throw; the catch then returns whatever MethodName holds so far.
+            mi = sf.GetMethod
             'Get the scope of the method
             If mi.IsPrivate Then
                 MethodName &= "Private "
@@ -131,7 +131,8 @@ Public Class FrmErrorPartner
                 MethodName &= ParamText.Substring(2)
             End If
             'add the return type
-            t = mi.ReturnType
+            t = GetType(System.Void)
+            If TypeOf mi Is MethodInfo Then t = DirectCast(mi, MethodInfo).ReturnType
             MethodName &= ") As " & t.ToString
             'see if we have a filename in the stack frame info
             FileName = sf.GetFileName & ""
@@ -184,9 +185,10 @@ Public Class FrmErrorPartner
             AddHandler smtp.SendCompleted, AddressOf smtp_send
             smtp.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.Network
             smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER_PLACEHOLDER", "SMTP_PASSWORD_PLACEHOLDER")
+            smtp.EnableSsl = True
             ' Returns at once, so the catch only covers errors raised before sending starts; later
             ' outcomes arrive in smtp_send.
-            smtp.SendAsync(msg, "gesendet")
+            smtp.SendAsync(msg, msg)
         Catch
             gbl_ErrorBehandelt = True
             Try
@@ -202,6 +204,12 @@ Public Class FrmErrorPartner
     End Sub
 
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        Mel.Message(110)
+        DirectCast(e.UserState, System.Net.Mail.MailMessage).Dispose()
+        DirectCast(Sender, System.Net.Mail.SmtpClient).Dispose()
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Mel.Message(109)
+        Else
+            Mel.Message(110)
+        End If
     End Sub
 End Class
