@@ -1,6 +1,6 @@
 Public Class FrmSeite
     ''' <summary>
-    ''' Only the two buttons set this, so closing through the title bar leaves it as it was.
+    ''' The two buttons set this; it is reset before each showing, so closing through the title bar reports cancel.
     ''' </summary>
     Dim OK As Boolean = False
 
@@ -36,6 +36,7 @@ Public Class FrmSeite
 
         ' Hide in the button handlers ends this modal call but keeps the controls, so the
         ' properties stay readable afterwards.
+        OK = False
         Me.ShowDialog()
 
         Return OK
