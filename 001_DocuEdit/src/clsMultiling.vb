@@ -179,6 +179,7 @@ Public Class clsMultiling
             sqlString = "INSERT INTO MultilingElemente(FormName, ControlName, TextID) VALUES({$},{$},{#});"
             sqlString = ConSys.ImplantSQL(sqlString, mFormName, ControlName, LastTextID)
             ConSys.ExecuteNQ(sqlString)
+            dtForm.Rows.Add(RetString, ControlName)
         End If
         Return RetString
     End Function
@@ -269,9 +270,9 @@ Public Class clsMultiling
             sqlString = "SELECT T0, T" & Sprache.ToString() & " FROM Multiling WHERE Text_ID =" & Index.ToString() & ";"
             rdr = ConSys.ReaderRead(sqlString)
             While rdr.Read
-                Dim DText As String = rdr.GetString(0)
-                Dim Ltext As String = rdr.GetString(0)
-                ReturnString = rdr.GetString(1)
+                Dim DText As String = ClsFuncLib.GetString(0, rdr)
+                Dim Ltext As String = ClsFuncLib.GetString(0, rdr)
+                ReturnString = ClsFuncLib.GetString(1, rdr)
                 If ReturnString = "" Then
                     ReturnString = DText
                 End If
