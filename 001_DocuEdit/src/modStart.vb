@@ -59,6 +59,7 @@ Friend Module modStart
 
                    T = New System.IO.StreamReader(str_NetDrive) ' Datei öffnen
                    str_GetString = T.ReadLine() ' Einlesen
+                   T.Close()
 
                    If str_GetString <> "" Then
                        AppPfad = str_GetString ' Einlesen des Laufwerks und setzen des Pfades
@@ -82,7 +83,7 @@ Friend Module modStart
                    W.Write(" ")
                    W.Close()
                    If System.IO.File.Exists(sTest) Then System.IO.File.Delete(sTest)
-               Catch ex As System.IO.IOException
+               Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
                    MsgBox("Zugriffsprobleme auf Laufwerk " & AppPfad & ". Das Programm kann nicht gestartet werden. Bitte wenden Sie sich an Ihren Systemadministrator!" & ex.Message, MsgBoxStyle.Information, "Fehlermeldung")
                    Exit Function
                End Try
