@@ -5,6 +5,9 @@ Partial Class GifCtl
 	'Komponentenliste zu bereinigen.
 	Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
 		If disposing Then
+			If Not (TimerCtl Is Nothing) Then
+				TimerCtl.Dispose()
+			End If
 			If Not (components Is Nothing) Then
 				components.Dispose()
 			End If
