@@ -42,10 +42,14 @@ Public Overloads Property Picture() As Image
 		Set(ByVal Value As Image)
 			' Frames are counted along the image's first frame dimension. Showing a frame later
 			' always uses this dimension.
-			fd = New Drawing.Imaging.FrameDimension(Value.FrameDimensionsList(0))
-			' This holds the last index, not the count. For a 5-frame GIF it is 4, so valid frames
-			' are 0 to 4.
-			m_FrameCount = Value.GetFrameCount(fd) - 1
+			If Not Value Is Nothing Then
+				fd = New Drawing.Imaging.FrameDimension(Value.FrameDimensionsList(0))
+				' This holds the last index, not the count. For a 5-frame GIF it is 4, so valid frames
+				' are 0 to 4.
+				m_FrameCount = Value.GetFrameCount(fd) - 1
+			Else
+				m_FrameCount = 0
+			End If
 			m_ActivePicture = 0
 			MyBase.Picture = Value
 		End Set
@@ -66,7 +70,7 @@ Public ReadOnly Property PictureCount() As Integer
 			' no event.
 			If Value >= 0 And Value <= PictureCount Then
 				m_ActivePicture = Value
-				If PictureCount > 1 Then
+				If PictureCount > 0 Then
 					MyBase.Picture.SelectActiveFrame(fd, ActivePicture)
 					Me.Invalidate()
 					RaiseEvent PictureChanged(ActivePicture, PictureCount)
