@@ -26,7 +26,7 @@ Option Explicit On
 			Dim cp As CreateParams = MyBase.CreateParams
 			' This window is marked transparent, so controls beneath it paint first and show
 			' through the transparent pixels.
-			cp.ExStyle = &H20 ' WS_EX_TRANSPARENT
+			cp.ExStyle = cp.ExStyle Or &H20 ' WS_EX_TRANSPARENT
 			Return cp
 		End Get
 	End Property
@@ -94,6 +94,7 @@ Option Explicit On
 		' replaces it.
 		Dim g As Graphics = Me.CreateGraphics
 		DoPaint(g)
+		g.Dispose()
 	End Sub
 	Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
 		On Error Resume Next
@@ -163,6 +164,7 @@ Option Explicit On
 				e.DrawImage(bmp, 0.0!, 0.0!, Me.Width, bmp.Height * f)
 				Height = bmp.Height * f
 		End Select
+		bmp.Dispose()
 	End Sub
 
 	''' <summary>
