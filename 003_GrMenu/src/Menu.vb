@@ -602,12 +602,14 @@ Public Class Menu
                     GrItem.Expand = False
                 Else
                     Dim GI As grMenuItem
-                    ' Every top-level item is collapsed before this one opens, so at most one
-                    ' top-level branch is open at a time. Expanded states below the top level are
-                    ' not touched here.
-                    For Each GI In cItems
-                        GI.Expand = False
-                    Next
+                    ' When a top-level item opens, every top-level item is collapsed first, so at
+                    ' most one top-level branch is open at a time. Expanded states below the top
+                    ' level are not touched here.
+                    If CType(cItems, System.Collections.IList).Contains(GrItem) Then
+                        For Each GI In cItems
+                            GI.Expand = False
+                        Next
+                    End If
                     GrItem.Expand = True
                 End If
             Else
@@ -712,10 +714,13 @@ Public Class Menu
             grP = CreateGraphicsPath(iBasRec, mBackRadius)
             ' Clipping the control to the rounded outline hides the corners and also stops them
             ' from receiving mouse input. The region is only set in this branch.
+            Dim alteRegion As Region = Me.Region
             Me.Region = New Region(grP)
+            If Not IsNothing(alteRegion) Then alteRegion.Dispose()
             bgr.FillPath(logBrush, grP)
             If mBackFrameWidth > 0 Then
                 Dim pe As Pen
+                grP.Dispose()
                 grP = CreateGraphicsPathFrame(iBasRec, mBackRadius, mBackFrameWidth)
                 Dim logBrushR As New Drawing2D.LinearGradientBrush( _
                                                      iBasRec, mBackFrameColor1, mBackFrameColor2, mBackFrameVerlauf)
@@ -801,6 +806,7 @@ Public Class Menu
             Dim grItem As grMenuItem = itm.Itm
 
             If mRound Then
+                If Not IsNothing(grP) Then grP.Dispose()
                 If mRadius > 0 Then
                     grP = CreateGraphicsPath(ItmRec, mRadius)
                 Else
@@ -822,6 +828,7 @@ Public Class Menu
                 ' frame.
                 If mItemFrameWidth > 0 Then
                     Dim pe As Pen
+                    grP.Dispose()
                     If mRadius > 0 Then
                         grP = CreateGraphicsPathFrame(ItmRec, mRadius, mItemFrameWidth)
                     Else
@@ -911,6 +918,7 @@ Public Class Menu
                 schrift = New SolidBrush(iFontColor)
             End If
             bgr.DrawString(grItem.Text, Me.Font, schrift, sfRec, mfont)
+            schrift.Dispose()
         Next
 
         If Not IsNothing(schrift) Then schrift.Dispose()
@@ -919,6 +927,7 @@ Public Class Menu
 
         e.Graphics.DrawImageUnscaled(buff, 0, 0)
         If Not IsNothing(bgr) Then bgr.Dispose()
+        buff.Dispose()
 
         ZeichneNeu = False
     End Sub
