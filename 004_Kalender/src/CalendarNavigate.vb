@@ -257,7 +257,7 @@ Partial Public Class CalendarNavigate
             .Left = pnlButtons.Width
             .Height = Me.Height - picMonate.Height
             .Width = picMonate.Width
-            .Top = Me.Height - picMonate.Height
+            .Top = picMonate.Height
 
         End With
 
@@ -363,17 +363,18 @@ Partial Public Class CalendarNavigate
                     mLgaktiv.Dispose()
                     mLgb.Dispose()
                     mStift.Dispose()
-                    ' The month only moves forward inside this block, that is, for zones that were
-                    ' drawn.
-                    mNewMonth = mNewMonth + 1
-                    If mNewMonth > 12 Then
-                        mNewMonth = 1
-                        mNewYear = mNewYear + 1
-                    End If
+                End If
+                ' The month moves forward for every zone, drawn or not.
+                mNewMonth = mNewMonth + 1
+                If mNewMonth > 12 Then
+                    mNewMonth = 1
+                    mNewYear = mNewYear + 1
                 End If
             End With
         Next
+        Dim mAltBild As Image = picMonate.Image
         picMonate.Image = mBMP
+        If mAltBild IsNot Nothing Then mAltBild.Dispose()
         mGrafik.Dispose()
     End Sub
 
@@ -425,7 +426,7 @@ Partial Public Class CalendarNavigate
                     mrectfloat.Width = mrect.Width - 1
                     mX1 = mX1 + TagBreite + 1
                 Else
-                    mrect.Width = TagBreite + 1
+                    mrect.Width = TagBreite
                     mrectfloat.Width = mrect.Width - 1
                     mX1 = mX1 + TagBreite
                 End If
@@ -479,7 +480,9 @@ Partial Public Class CalendarNavigate
             End With
         Next
         tFont.Dispose()
+        Dim mAltBild As Image = picTage.Image
         picTage.Image = mBMP
+        If mAltBild IsNot Nothing Then mAltBild.Dispose()
         mGrafik.Dispose()
     End Sub
 #End Region
@@ -596,9 +599,10 @@ Partial Public Class CalendarNavigate
         End Get
         Set(ByVal Value As Integer)
             mButtonAreaWidth = Value
-            ' Only lays out the buttons. The strips redraw through picMonate_Resize when their
-            ' size changes.
+            ' Lays out the buttons and then redraws both strips.
             ButtonsAusrichten()
+            ZeichneMonate()
+            ZeichneTage()
         End Set
     End Property
 
@@ -725,7 +729,13 @@ Partial Public Class CalendarNavigate
         If mAktuellesJahr < mMinDate.Year Then mAktuellesJahr = mMinDate.Year
         ' Der Tag darf nicht über das Monatsende hinausgehen
         If mAktuellerTag > DateTime.DaysInMonth(mAktuellesJahr, mAktuellerMonat) Then mAktuellerTag = DateTime.DaysInMonth(mAktuellesJahr, mAktuellerMonat)
-        dtPicker.Value = DateSerial(mAktuellesJahr, mAktuellerMonat, mAktuellerTag)
+        Dim tDatum As Date = DateSerial(mAktuellesJahr, mAktuellerMonat, mAktuellerTag)
+        If tDatum > mMaxDate Then tDatum = mMaxDate
+        If tDatum < mMinDate Then tDatum = mMinDate
+        mAktuellesJahr = tDatum.Year
+        mAktuellerMonat = tDatum.Month
+        mAktuellerTag = tDatum.Day
+        dtPicker.Value = tDatum
         ' mValue is read back from the picker, so it always matches what the picker shows.
         mValue = dtPicker.Value
         RaiseEvent ValueCanget(mValue)
@@ -754,6 +764,8 @@ Partial Public Class CalendarNavigate
         If mAktuellesJahr > mMaxDate.Year Then mAktuellesJahr = mMaxDate.Year
         If mAktuellesJahr < mMinDate.Year Then mAktuellesJahr = mMinDate.Year
         SetzeDTPicker()
+        ZeichneMonate()
+        ZeichneTage()
         ' The overlay is hidden only after the new year has been applied.
         lblDummy.Visible = False
     End Sub
@@ -777,6 +789,8 @@ Partial Public Class CalendarNavigate
         ' Only the lower bound is checked here. SetzeDTPicker clamps both bounds again.
         If mAktuellesJahr < mMinDate.Year Then mAktuellesJahr = mMinDate.Year
         SetzeDTPicker()
+        ZeichneMonate()
+        ZeichneTage()
         lblDummy.Visible = False
     End Sub
 
