@@ -46,7 +46,7 @@ Friend Class ClsAutoZimmer
     Friend Function GetAutoWartezimmer(ByVal Kategorie As String, ByVal Anreise As Date, ByVal Abreise As Date) As String
         Dim SQL As String
         Dim Abr As Date = Abreise
-        Dim Kat As String = Kategorie
+        Dim Kat As String = StartWEB.pp.CID & Kategorie
         Dim Erg As String = ""
 
         ' Von is the day before arrival. For arrival on the 10th and departure on the 13th, AnzTag
@@ -90,7 +90,7 @@ Friend Class ClsAutoZimmer
         AnzTag = DateDiff(DateInterval.Day, Von, Abr)
 
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast FROM Rooms z " &
-                "WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " &
+                "WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " &
                 "UNION SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast FROM Base B " &
                 "INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " &
                 "WHERE (Z.WarteZimmer = 0) AND (B.Datum BETWEEN {@} AND {@}) AND (Z.Betten >= {#}) AND B.GastID <>{#} AND B.CID = {$}  AND BInaktiv={!}" &
@@ -114,7 +114,7 @@ Friend Class ClsAutoZimmer
         AnzTag = DateDiff(DateInterval.Day, Von, Abr)
 
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast FROM Rooms z " &
-                "WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$} " &
+                "WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$} " &
                 "UNION SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast FROM Base B " &
                 "INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " &
                 "WHERE (Z.WarteZimmer = 0) AND (B.Datum BETWEEN {@} AND {@}) AND (Z.Betten = {#}) AND B.GastID <>{#} AND B.CID = {$} AND BInaktiv={!}" &
@@ -197,6 +197,8 @@ Friend Class ClsAutoZimmer
         Dim ERG As String
         Dim z As ZimmerTage
         ERG = ""
+        mGefundenesZimmer = ""
+        mGefundeneKategorie = ""
         For Each z In ar
             If z.ZimTage(0) > 0 And z.ZimTage(AnzTag) > 0 Then
                 ErgOK = True

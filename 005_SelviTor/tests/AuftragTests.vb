@@ -46,6 +46,18 @@ Public Class AuftragTests
     End Sub
 
     <Fact>
+    Public Sub ResWithNoRoomFreeTakesAFreeWaitingRoom()
+        Reservierung("RES6", New Date(2024, 10, 1), New Date(2024, 10, 5), "Belegt Lang")
+        Reservierung("RES7", New Date(2024, 10, 1), New Date(2024, 10, 2), "Warte Eins")
+        Reservierung("RES8", New Date(2024, 10, 3), New Date(2024, 10, 4), "Warte Zwei")
+
+        ' The waiting room of the first is free from 2 October, so the second goes there too.
+        Dim c As clsConnectionOleDB = S.Datenbank()
+        Assert.Equal(c.ExecuteSCString("SELECT Rooms_ID FROM Guests WHERE Name1='Warte Eins' AND GastArt=0"), c.ExecuteSCString("SELECT Rooms_ID FROM Guests WHERE Name1='Warte Zwei' AND GastArt=0"))
+        c.CloseConnection()
+    End Sub
+
+    <Fact>
     Public Sub BlpAnswersTheOccupancyOfTheWeeksAsked()
         Reservierung("RES4", New Date(2024, 8, 6), New Date(2024, 8, 8), "Belegt")
         Dim zeilen() As String = S.Auftrag("BLP", "BLP1", "20240805", "1").Split({vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
