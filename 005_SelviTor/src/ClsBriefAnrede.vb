@@ -24,6 +24,7 @@ Friend Class ClsBriefAnrede
 
     Friend Sub New(ByVal Anrede As String, ByVal Titel As String, ByVal Vorname As String, _
                 ByVal Familienname As String, ByVal NamensZusatz As String)
+        Me.New()
         mAnrede = Anrede
         mTitel = Titel
         mVorname = Vorname
@@ -66,7 +67,7 @@ Friend Class ClsBriefAnrede
     End Function
 
     Private Sub BildeBriefAnrede()
-        ' With an empty Anrede nothing is rebuilt, and the result from the last call is returned.
+        ' With an empty Anrede nothing is built, and the result is an empty string.
         If mAnrede <> "" Then
             Dim sb As New StringBuilder(100)
             LadeParameter()
@@ -95,6 +96,8 @@ Friend Class ClsBriefAnrede
             ' BriefText is empty. For example, BriefText "Dear", with only the Anrede and Name1
             ' flags set, gives "Dear Mr Smith".
             mBriefAnrede = Trim(sb.ToString)
+        Else
+            mBriefAnrede = ""
         End If
     End Sub
 

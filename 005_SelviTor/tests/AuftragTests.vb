@@ -84,6 +84,19 @@ Public Class AuftragTests
     End Sub
 
     <Fact>
+    Public Sub ResWritesTheLetterSalutationOfTheAnrede()
+        Dim c As clsConnectionOleDB = S.Datenbank()
+        c.ExecuteNQ("INSERT INTO Anrede (Anrede, Brieftext, gvAnrede, gvName1) VALUES (?,?,?,?);", "Frau", "Sehr geehrte", True, True)
+        c.CloseConnection()
+
+        S.Auftrag("RES", "RES10", "02.12.2024", "03.12.2024", "DZ", "", "2", "", "Frau", "Erika", "Briefin", "", "Seeweg 1", "12345", "Seedorf", "Deutschland", "DE", "erika@example.org", "0170 1234", "", "False", "")
+
+        c = S.Datenbank()
+        Assert.Equal("Sehr geehrte Frau Briefin", c.ExecuteSCString("SELECT Briefanrede FROM Guests WHERE Name1='Briefin' AND GastArt=0"))
+        c.CloseConnection()
+    End Sub
+
+    <Fact>
     Public Sub ResWithMissingFieldsIsAnsweredAsFailed()
         Dim c As clsConnectionOleDB = S.Datenbank()
         Dim vorher As Integer = c.ExecuteSCInt("SELECT COUNT(*) FROM Reservations")
