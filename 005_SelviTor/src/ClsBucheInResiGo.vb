@@ -269,6 +269,7 @@ Public Class ClsBucheInResiGo
 
             'Fixleistungen eintragen
             If mLeistung1 <> "" Then FixPreiseErmitteln(iAnreise, iAbreise, mLeistung1, GastID)
+            iFixPreis = 0
             If mLeistung2 <> "" Then FixPreiseErmitteln(iAnreise, iAbreise, mLeistung2, GastID)
             If mLeistung3 <> "" Then FixPreiseErmitteln(iAnreise, iAbreise, mLeistung3, GastID)
 
@@ -311,6 +312,11 @@ Public Class ClsBucheInResiGo
                     .MwstKey = myPr.MwstKey
                     .MwstKeyZusatz = myPr.MwstKeyZusatz
                     .AbweichenderPreis = False
+                    If iFixPreis > 0 AndAlso Not myPr.IsSonderPreis Then
+                        .EPreis = iFixPreis
+                        .GPreis = iFixPreis
+                        .AbweichenderPreis = True
+                    End If
                     .Anzahl = 1
                     .Artikel_ID = StartWEB.pp.CID & Artikel
                     ' The text falls back to the main group, and then to a single space, so it is
@@ -462,8 +468,9 @@ Public Class ClsBucheInResiGo
                     ' The numbered form is kept to 14 characters, leaving room in the 16-character
                     ' limit. The counter runs from 1 to at most 99.
                     Do
-                        KurzName = Name1.ToUpper.Trim & lNr.ToString
-                        If KurzName.Length > 14 Then KurzName = KurzName.Substring(0, 14)
+                        KurzName = Name1.ToUpper.Trim
+                        If KurzName.Length > 14 - lNr.ToString.Length Then KurzName = KurzName.Substring(0, 14 - lNr.ToString.Length)
+                        KurzName = KurzName & lNr.ToString
                         If StartWEB.pp.ConDB.ExecuteSCInt(StartWEB.pp.ConDB.ImplantSQL(sql, _
                                                      New Object() {KurzName})) = 0 Then Exit Do
                         lNr = lNr + 1

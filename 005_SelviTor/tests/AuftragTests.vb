@@ -79,6 +79,16 @@ Public Class AuftragTests
     End Sub
 
     <Fact>
+    Public Sub ResWithFixedPriceBooksTheNightsAtThatPrice()
+        Dim antwort As String = S.Auftrag("RES", "RES9", "04.11.2024", "06.11.2024", "DZ", "", "2", "100", "Herr", "Max", "Festpreis", "", "Seeweg 1", "12345", "Seedorf", "Deutschland", "DE", "max@example.org", "0170 1234", "", "False", "")
+
+        Assert.Equal("Zimmer: 101 Kategorie: DZ Gesamtpreis: " & FormatCurrency(200) & vbNewLine, antwort)
+        Dim c As clsConnectionOleDB = S.Datenbank()
+        Assert.Equal(200D, CDec(c.ExecuteSCString("SELECT SUM(Fixleistungen.EPreis) FROM Fixleistungen INNER JOIN Guests ON Fixleistungen.GastID=Guests.GastID WHERE Guests.Name1='Festpreis' AND Guests.GastArt=0")))
+        c.CloseConnection()
+    End Sub
+
+    <Fact>
     Public Sub BistDuDaAnswersX()
         Assert.Equal("X", S.Auftrag("BISTDUDA", "PING1"))
     End Sub
