@@ -106,7 +106,7 @@ Friend Class FrmErrorPartner
         Dim sfInfo As String = ""
         Try
             'Besitzer der Methode ermitteln.
-            Dim sfClass As MethodInfo = DirectCast(sf.GetMethod(), MethodInfo)
+            Dim sfClass As MethodBase = sf.GetMethod()
             If sfClass.IsPrivate Then
                 sfInfo += "Private "
             ElseIf sfClass.IsPublic Then
@@ -138,8 +138,11 @@ Friend Class FrmErrorPartner
             End If
             sfInfo += ")"
 
-            Dim returnType As Type = sfClass.ReturnType
-            sfInfo += " As " & returnType.ToString()
+            Dim sfMethod As MethodInfo = TryCast(sfClass, MethodInfo)
+            If sfMethod IsNot Nothing Then
+                Dim returnType As Type = sfMethod.ReturnType
+                sfInfo += " As " & returnType.ToString()
+            End If
 
             'Datei-Informationen ermitteln und hinzufügen 
             If (If(sf.GetFileName(), "")).Length Then
@@ -189,7 +192,7 @@ Friend Class FrmErrorPartner
 
             ' SendAsync returns at once. The Catch covers only failures raised before sending
             ' starts, and the result arrives in SendCompleted.
-            smtp.SendAsync(mail, "gesendet")
+            smtp.SendAsync(mail, mail)
 
         Catch
             StartWEB.pp.ErrorBehandelt = True
@@ -208,7 +211,19 @@ Friend Class FrmErrorPartner
     ''' Runs when the asynchronous send completes.
     ''' </summary>
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As AsyncCompletedEventArgs)
-        StartWEB.Mel.Message(110) ' "Danke, wir werden Ihnen eine Antwort senden."
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            StartWEB.Mel.Message(109) '"Die Fehlermeldung konnte nicht per eMail versandt werden."
+        Else
+            StartWEB.Mel.Message(110) ' "Danke, wir werden Ihnen eine Antwort senden."
+        End If
+        Dim sentMail As MailMessage = TryCast(e.UserState, MailMessage)
+        If sentMail IsNot Nothing Then
+            sentMail.Dispose()
+        End If
+        Dim smtpClient As SmtpClient = TryCast(Sender, SmtpClient)
+        If smtpClient IsNot Nothing Then
+            smtpClient.Dispose()
+        End If
 
 
     End Sub
