@@ -337,7 +337,7 @@ Public Class FrmSyreRioWEB
                     WC.DownloadFile(FTPAddress, filName)
                     WC.Dispose()
                 Catch ex As Exception
-
+                    Continue For
                 End Try
 
                 'Nun die beiden Dateien löschen.
@@ -413,8 +413,11 @@ Public Class FrmSyreRioWEB
                     Dim dat2 As String
                     dat2 = StartWEB.pp.Arbeitsdatum.Year.ToString & StartWEB.pp.Arbeitsdatum.Month.ToString.PadLeft(2, "0") & StartWEB.pp.Arbeitsdatum.Day.ToString.PadLeft(2, "0")
                     oFileOutput.Write(dat2 & "|" & StartWEB.pp.SystemSpracheWindows & "|" & StartWEB.pp.NationKurzzeichen & "|" & StartWEB.pp.DecimalSeparator & "|" & StartWEB.pp.CurrencySymbol & "|" & StartWEB.pp.CompanysID & vbNewLine)
-                    LeseNationen(oFileOutput)
-                    oFileOutput.Close()
+                    Try
+                        LeseNationen(oFileOutput)
+                    Finally
+                        oFileOutput.Close()
+                    End Try
 
                     Dim fs As System.IO.FileStream = Nothing
                     Dim requestS As System.Net.WebRequest _
@@ -422,19 +425,22 @@ Public Class FrmSyreRioWEB
                     requestS.Method = System.Net.WebRequestMethods.Ftp.UploadFile
                     requestS.Credentials = New System.Net.NetworkCredential(iFirma.FTPUser, iFirma.FTPPasswort)
                     Dim requestStream As System.IO.Stream = requestS.GetRequestStream()
-                    fs = System.IO.File.Open(WEBPfad & iAntwortDateiName & ".TXT", IO.FileMode.Open)
+                    Try
+                        fs = System.IO.File.Open(WEBPfad & iAntwortDateiName & ".TXT", IO.FileMode.Open)
 
-                    Dim buffer As Byte() = New Byte(1024) {}
-                    Dim bytesRead As Integer
-                    Do
-                        bytesRead = fs.Read(buffer, 0, buffer.Length)
-                        If bytesRead = 0 Then
-                            Exit Do
-                        End If
-                        requestStream.Write(buffer, 0, bytesRead)
-                    Loop
-                    requestStream.Close()
-                    fs.Close()
+                        Dim buffer As Byte() = New Byte(1024) {}
+                        Dim bytesRead As Integer
+                        Do
+                            bytesRead = fs.Read(buffer, 0, buffer.Length)
+                            If bytesRead = 0 Then
+                                Exit Do
+                            End If
+                            requestStream.Write(buffer, 0, bytesRead)
+                        Loop
+                    Finally
+                        requestStream.Close()
+                        If fs IsNot Nothing Then fs.Close()
+                    End Try
                     fs.Dispose()
                     'Zweite Datei hochladen    
                     oFileOutput = New System.IO.StreamWriter(WEBPfad & iAntwortDateiName & ".OK")
@@ -673,7 +679,7 @@ Public Class FrmSyreRioWEB
         requestSok.Method = System.Net.WebRequestMethods.Ftp.UploadFile
         requestSok.Credentials = New System.Net.NetworkCredential(iFirma.FTPUser, iFirma.FTPPasswort)
         requestStream = requestSok.GetRequestStream()
-        fs = System.IO.File.Open(DateiName & ".TXT", IO.FileMode.Open)
+        fs = System.IO.File.Open(DateiName & ".OK", IO.FileMode.Open)
 
         Dim buffer2 As Byte() = New Byte(1024) {}
         Dim bytesRead2 As Integer
@@ -1091,7 +1097,6 @@ Public Class FrmSyreRioWEB
                     cv.ResNr = .GetString(8, rsM)
                     rsZ.Add(cv)
                 Catch
-                    StartWEB.pp.ConDB.ReaderClos(rsM)
                     StartWEB.pp.ErrorBehandelt = True
                 End Try
             Loop
