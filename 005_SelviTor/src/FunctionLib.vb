@@ -330,14 +330,14 @@ Public Class FunctionLib
 
     Private Function Runden(ByVal value As Decimal, ByVal dec As Integer) As Decimal
 
-        ' Rounds half up on the scaled value. For 2.345 with dec 2: 234.5, floor 234, remainder
+        ' Rounds half away from zero on the scaled value. For 2.345 with dec 2: 234.5, floor 234, remainder
         ' 0.5, result 235, giving 2.35.
         Dim Hilfsvariable As Decimal = value * Convert.ToDecimal(Math.Pow(10, dec))
-        Dim erg As Decimal = Math.Floor(Hilfsvariable)
+        Dim erg As Decimal = Math.Floor(Math.Abs(Hilfsvariable))
 
-        If Convert.ToDouble(Hilfsvariable - erg) >= 0.5 Then erg = erg + 1
+        If Convert.ToDouble(Math.Abs(Hilfsvariable) - erg) >= 0.5 Then erg = erg + 1
 
-        Return erg / Convert.ToDecimal(Math.Pow(10, dec))
+        Return Math.Sign(value) * erg / Convert.ToDecimal(Math.Pow(10, dec))
 
     End Function
 
@@ -417,13 +417,14 @@ Public Class FunctionLib
         End If
 
         QR = "INSERT INTO ArbeitsProtokoll (CID, Datum, User_ID, ReservNr, GastID, WorkText) VALUES({$},{§},{$},{$},{#},{$});"
-        QR = StartWEB.pp.ConDB.ImplantSQL(QR, StartWEB.pp.CID, Now, "SelviTor", ReservNr, GastID, WorkText)
+        Dim Datum As Date = Now
+        QR = StartWEB.pp.ConDB.ImplantSQL(QR, StartWEB.pp.CID, Datum, "SelviTor", ReservNr, GastID, WorkText)
         Dim newID As Integer = StartWEB.pp.ConDB.ExecuteQKey(QR)
 
         ' The ID comes from the insert above, so the hash can only be built after the row exists.
         ' The text is cut to 255 before both the insert and the hash, so the hash covers exactly
         ' the stored text.
-        Dim str As String = "PB16" & newID.ToString & Now.ToString & "SelviTor" & ReservNr & GastID.ToString & WorkText
+        Dim str As String = "PB16" & newID.ToString & Datum.ToString & "SelviTor" & ReservNr & GastID.ToString & WorkText
         Dim Hashvalue As String = Me.SHA1StringHash(str)
         QR = StartWEB.pp.ConDB.ImplantSQL("UPDATE ARBEITSPROTOKOLL SET Hashcode={$} WHERE ID={#}", Hashvalue, newID)
         StartWEB.pp.ConDB.ExecuteNQ(QR)
