@@ -293,7 +293,6 @@ Public Class WEBDatenQuelle
 
                     lMatrix.Add(eMatrix)
                 Catch ex As Exception
-                    pp.ConDB.ReaderClos(reader)
                     pp.ErrorBehandelt = True
                 End Try
 
