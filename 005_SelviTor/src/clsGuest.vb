@@ -81,6 +81,7 @@ Public Class ClsReservKategorieTest
         ' CInt rounds halves to the even number, so 2.5 gives 2 and 3.5 gives 4.
         Dim iPersonenzahl As Integer = CInt(Personenzahl)
         Dim iBetten As Integer = 0
+        Dim bGefunden As Boolean = False
         Dim cKategorie As String = pp.CID & Kategorie
         ' The person count is capped at 4 because the column names built below only use the digits
         ' 1 to 4. A count below 1 becomes 0, which further down means "use the bed count".
@@ -93,6 +94,7 @@ Public Class ClsReservKategorieTest
         Dim rdr As OleDbDataReader = pp.ConDB.ReaderRead(strSQL)
         ' When there is no row, the Leistung fields and Belegung keep whatever they held before.
         If rdr.Read Then
+            bGefunden = True
             mBelegung = pp.ConDB.GetInt("Betten", rdr)
             ' Belegung keeps the unclamped bed count from the database. Only the copy used for
             ' column names is clamped to 1..4. For example, Betten 6 gives Belegung 6 but reads
@@ -135,9 +137,11 @@ Public Class ClsReservKategorieTest
         '*****kat aufbereiten fürs web*******
         'CID abtrennen, die Leistungen könne, müssen aber nicht gleich sein in jedem Mandanten
         'deshalb müssen noch sämtliche Leistung 1 2 und 3 aller Mandanten beim buchen geprüft werden
-        If mLeistung1.Length > 2 Then mLeistung1 = mLeistung1.Substring(2)
-        If mLeistung2.Length > 2 Then mLeistung2 = mLeistung2.Substring(2)
-        If mLeistung3.Length > 2 Then mLeistung3 = mLeistung3.Substring(2)
+        If bGefunden Then
+            If mLeistung1.Length > 2 Then mLeistung1 = mLeistung1.Substring(2)
+            If mLeistung2.Length > 2 Then mLeistung2 = mLeistung2.Substring(2)
+            If mLeistung3.Length > 2 Then mLeistung3 = mLeistung3.Substring(2)
+        End If
     End Sub
 
     Friend ReadOnly Property Leistung1() As String
