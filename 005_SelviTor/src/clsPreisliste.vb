@@ -996,6 +996,7 @@ Friend Class clsPreislisten
         dtL = pp.ConDB.TableRead("Preisliste", SQL, False)
 
         AktiverZeiger = -1
+        mCount = 0
 
         If dtL.Rows.Count > 0 Then
             AlleRows = dtL.Select()
