@@ -386,18 +386,20 @@ Public Class clsWEBParameter
 
     ''' <summary>
     ''' Reads language and country from the culture name, and the separators from the culture's
-    ''' formats. For "de-AT", InStr is 1-based and returns 3. Substring(3, 2) then gives "AT", and
-    ''' Substring(0, 2) gives "de", which is stored as "DE" with language number 0.
+    ''' formats. For "de-AT", the last hyphen-separated part gives "AT", and the first part
+    ''' gives "de", which is stored as "DE" with language number 0.
     ''' </summary>
     Private Sub NationSymbole()
 
         Dim mSprache As String
         Dim test As String
+        Dim teile() As String
 
         test = Application.CurrentCulture.Name
         If test <> "" Then
-            mNationKurzZeichen = test.Substring(InStr(test, "-"), 2)
-            mSprache = test.Substring(0, InStr(test, "-") - 1)
+            teile = test.Split("-"c)
+            If teile.Length > 1 Then mNationKurzZeichen = teile(teile.Length - 1)
+            mSprache = teile(0)
             mSystemSpracheWindows = mSprache.ToUpper
             ' Languages outside the list map to 1.
             mSystemSpracheNummer = mSprachen.GetNummerFromKurzForm(mSystemSpracheWindows)
