@@ -106,12 +106,12 @@ Public Class cTextBoxDateTime : Inherits TextBox
     End Sub
 
     Private Sub cTextBoxDate_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
-        ' Shows the short form while editing. Text that is not a date is cleared.
+        ' Shows the short form while editing when it holds the whole value. Text that is not a date is cleared.
         If IsDate(MyBase.Text) Then
             If iTime Then
-                MyBase.Text = FormatDateTime(CDate(MyBase.Text), DateFormat.ShortTime)
+                If CDate(MyBase.Text).Second = 0 Then MyBase.Text = FormatDateTime(CDate(MyBase.Text), DateFormat.ShortTime)
             Else
-                MyBase.Text = FormatDateTime(CDate(MyBase.Text), DateFormat.ShortDate)
+                If CDate(MyBase.Text).TimeOfDay = TimeSpan.Zero Then MyBase.Text = FormatDateTime(CDate(MyBase.Text), DateFormat.ShortDate)
             End If
         Else
             MyBase.Text = ""
