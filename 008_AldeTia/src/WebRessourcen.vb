@@ -271,12 +271,14 @@ Public Class clsWebRessourcen
             If strTrans.Length > 0 Then
                 RaiseEvent ActionNew(mTexte(2), 1)
                 strReturn = TrasWebres(strTrans)
-                bMitDatei = True
+                If strReturn = mTexte(3) Then
+                    bMitDatei = True
+                End If
             End If
 
         End If
 
-        ' The state file and WebresLastAction are written only when a transfer string was built.
+        ' The state file and WebresLastAction are written only when a transfer string was built and sent.
         ' With Cnf.Webres off or no changed day, the old state stays and "Keine Veränderungen" is
         ' returned.
         If bMitDatei Then
@@ -849,6 +851,7 @@ Public Class ClsFreeRooms
             Else
                 If strRoomAkut <> strRoom Then
                     AnzBeleg = AnzBeleg + 1
+                    strRoom = strRoomAkut
                 End If
             End If
         End While

@@ -62,6 +62,40 @@ Public Class UploadTests
     End Sub
 
     <Fact>
+    Public Sub ARoomWithTwoGuestRowsCountsOnce()
+        For Each Gast As Integer In {2, 3}
+            ConDB.ExecuteNQ("INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer) VALUES ('01', #12/15/2026#, '01102', " & Gast & ", 1, False)")
+        Next
+        AppPfad = Ordner
+        Cnf = New ClsConfiguration("01")
+        Dim cWR As New clsWebRessourcen(#12/14/2026#, #12/16/2026#)
+        cWR.HotelID = CStr(Cnf.WebresID)
+        cWR.MitPreise = Cnf.WebresMitPreise
+        cWR.MeldeTexte(New String(10) {})
+        cWR.GO()
+        cWR.SaveWebres()
+
+        ' Room 101 (the reservation) and room 102 (two guests) are taken on the 15th: none free.
+        Assert.Contains("15122026" & "4711" & "1" & "01250" & " DZ" & "0000", File.ReadAllText(FtpWurzel & "<ACCOUNT_ID>_4711.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub FailedUploadKeepsTheDaysForTheNextRun()
+        Beende(Ftp)
+        AppPfad = Ordner
+        Cnf = New ClsConfiguration("01")
+        Dim cWR As New clsWebRessourcen(#12/14/2026#, #12/16/2026#)
+        cWR.HotelID = CStr(Cnf.WebresID)
+        cWR.MitPreise = Cnf.WebresMitPreise
+        cWR.MeldeTexte(New String(10) {})
+        cWR.GO()
+        cWR.SaveWebres()
+
+        ' The FTP server is gone: no state is saved, so the next run sends the same days again.
+        Assert.False(File.Exists(Ordner & "WebTrans.dat"))
+    End Sub
+
+    <Fact>
     Public Sub RunWithoutLicenceDoesNothing()
         ' A program folder as installed, with the databases and the FTP stand-in set, in which a run
         ' with LIZENZ uploads at once (no SERVICE: silent).
