@@ -148,6 +148,7 @@ Public Class clsFTPClient
             ' the progress dialog raise an exception, so a cancel ends up in the catch below.
             My.Computer.Network.UploadFile(mLocalFile, UrlPfad, mUser, mPasswort, Verlaufanzeige, 500, FileIO.UICancelOption.ThrowException)
         Catch ex As System.IO.IOException
+            mErrorText = ex.Message
         Catch ex As Exception
             mErrorText = ex.Message
         End Try
@@ -192,6 +193,7 @@ Public Class clsFTPClient
             DelReq.KeepAlive = True
             DelReq.Method = Net.WebRequestMethods.Ftp.DeleteFile
             DelRes = DirectCast(DelReq.GetResponse, FtpWebResponse)
+            DelRes.Close()
         Catch ex As Exception
             mErrorText = ex.Message
         End Try
@@ -208,13 +210,14 @@ Public Class clsFTPClient
             mFTPFolder = FtpFolderName
             Dim UrlPfad As String
             UrlPfad = CreateHost()
-            UrlPfad &= mFTPFolder
+            UrlPfad = UrlPfad.Substring(0, UrlPfad.Length - mFTPFile.Length) & mFTPFolder
 
             DirReq = DirectCast(WebRequest.Create(UrlPfad), FtpWebRequest)
             DirReq.Credentials = New NetworkCredential(mUser, mPasswort)
             DirReq.KeepAlive = True
             DirReq.Method = Net.WebRequestMethods.Ftp.MakeDirectory
             DirRes = DirectCast(DirReq.GetResponse, FtpWebResponse)
+            DirRes.Close()
         Catch ex As Exception
             mErrorText = ex.Message
         End Try
@@ -244,6 +247,8 @@ Public Class clsFTPClient
 
             Dim myStreamReader As New StreamReader(listResponse.GetResponseStream())
             Dim listing As String = myStreamReader.ReadToEnd
+            myStreamReader.Close()
+            listResponse.Close()
             Dim FdBreak() As String
             Dim mBreak As String = ""
 
