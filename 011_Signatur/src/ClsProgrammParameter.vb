@@ -108,8 +108,9 @@ Friend Class ClsProgrammParameter
     End Sub
 
     ''' <summary>
-    ''' Each connection is tried twice. A second failure stores the error text in mStatusDB and
-    ''' returns False. All three connection methods write to the same mStatusDB.
+    ''' Each connection is tried twice. A second failure stores the error text in mStatusDB
+    ''' (mStatusSysDB for the system database) and returns False. The main and signature
+    ''' connection methods write to the same mStatusDB.
     ''' </summary>
     Private Function MakeConectionSig() As Boolean
         MakeConectionSig = True
@@ -178,7 +179,7 @@ Friend Class ClsProgrammParameter
                         erst = False
                         Continue Do
                     Else
-                        mStatusDB = mConSYS.iError
+                        mStatusSysDB = mConSYS.iError
                         Return False
                     End If
                 End If
@@ -187,7 +188,7 @@ Friend Class ClsProgrammParameter
                     erst = False
                     Continue Do
                 Else
-                    mStatusDB = ex.Message
+                    mStatusSysDB = ex.Message
                     Return False
                 End If
             End Try
