@@ -146,6 +146,7 @@ Module PBSignaturStartModul
             pp.ErrorBehandelt = False
             Exit Sub
         End If
+        MessageBox.Show(t.Exception.Message, "Error message", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Dim BeendeProgramm As Boolean = False
 
         If Not IsNothing(pp) Then
