@@ -206,7 +206,7 @@ Public Class clsAtrust
 
         Dim signatureValueBytes As Byte()
         Dim zp As System.TimeSpan
-        zp = Now.TimeOfDay
+        zp = New TimeSpan(Now.Ticks)
         Dim errCode As Integer = 0
         Try
             ' Any exception from the device is reported as error code 99, so both paths lead to
@@ -218,7 +218,7 @@ Public Class clsAtrust
             pp.ErrorBehandelt = True
         End Try
 
-        Dim zpBis As TimeSpan = Now.TimeOfDay
+        Dim zpBis As TimeSpan = New TimeSpan(Now.Ticks)
         Dim zpTS As Double = zpBis.TotalMilliseconds - zp.TotalMilliseconds
 
         item.Header = jwsHeaderBase64
