@@ -184,6 +184,9 @@ Friend Class clsFrmMessage
         Dim pen3 As New Pen(brush3, PengroesseInPixel)
 
         e.Graphics.DrawPath(pen3, grafPfad)
+        pen3.Dispose()
+        brush3.Dispose()
+        grafPfad.Dispose()
 
 
     End Sub
@@ -253,6 +256,7 @@ Friend Class clsFrmMessage
     End Sub
 
     Private Sub Raster1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Raster1.MouseMove
+        If e.Button <> System.Windows.Forms.MouseButtons.Left Then Exit Sub
         ReleaseCapture()
         ' Windows is told the button went down on the caption (HTCAPTION), so it drags this
         ' borderless form. ReleaseCapture first frees the mouse from Raster1 so Windows can take
