@@ -15,6 +15,8 @@ Friend Class clsMultiling
 	Dim mFormName As String
 	''' <summary>Enthält die ID des Letzten übersetzten Fensters</summary>
 	Dim LodedFormName As String
+	''' <summary>Enthält die Sprache der zuletzt geladenen Fenstertabelle</summary>
+	Dim LodedSprache As Integer
 	''' <summary>Enthält die TextID des letzten gefundenen Textes</summary>
 	Dim LastTextID As Integer
 	''' <summary>Enthält alle Kontrollelemente des Formulars</summary>
@@ -52,7 +54,7 @@ Friend Class clsMultiling
 			Me.TranslateIn = Me.getSprache()
 			Me.mFormName = Formname
 			' mFormName must be set before the walk, because Elemente reloads its cached form
-			' table only when this name changes.
+			' table only when this name or the language changes.
 			Me.AllMenuControls(menu.MenuItems)
 			'Prüfen ob das Menü Datatable gefüllt ist
 			If Not dtForm Is Nothing Then
@@ -290,10 +292,12 @@ Friend Class clsMultiling
 								If d.Text.Length > 0 Then
 									s2 = d.Text
 									d.Text = Me.Elemente(s1 & "/B" & s2, d.Text)
+								Else
+									s2 = d.Name
 								End If
 								If d.ToolTipText IsNot Nothing Then
-									' The tooltip key reuses the button text, which is empty
-									' when the button has no caption, e.g. "tsMain/T".
+									' The tooltip key reuses the button text, or the button's
+									' name when it has no caption, e.g. "tsMain/TtsbSave".
 									If d.ToolTipText.Length > 0 Then d.ToolTipText = Me.Elemente(s1 & "/T" & s2, d.ToolTipText)
 								End If
 							End If
@@ -313,6 +317,8 @@ Friend Class clsMultiling
 							If tbb.Text.Length > 0 Then
 								s2 = tbb.Text
 								tbb.Text = Me.Elemente(s1 & "/B" & s2, tbb.Text)
+							Else
+								s2 = tbb.Name
 							End If
 							If tbb.ToolTipText.Length > 0 Then tbb.ToolTipText = Me.Elemente(s1 & "/T" & s2, tbb.ToolTipText)
 
@@ -381,10 +387,10 @@ Friend Class clsMultiling
 		Dim ValueString As String
 
 		ValueString = ""
-		' One table per form is cached, so repeated calls for the same form cost a single
+		' One table per form and language is cached, so repeated calls for the same form cost a single
 		' query. The RIGHT JOIN keeps elements without a text row, and these arrive with a
 		' DBNull caption.
-		If LodedFormName <> mFormName Then
+		If LodedFormName <> mFormName Or LodedSprache <> TranslateIn Then
 			If Not dtForm Is Nothing Then
 				dtForm.Clear()
 			End If
@@ -392,6 +398,7 @@ Friend Class clsMultiling
 			SqlString = mCon.ImplantSQL(SqlString, mFormName)
 			dtForm = mCon.TableRead("Form", SqlString, True)
 			LodedFormName = mFormName
+			LodedSprache = TranslateIn
 		End If
 		' Single quotes are doubled so that names containing them stay valid inside the Select
 		' filter.
@@ -415,6 +422,7 @@ Friend Class clsMultiling
 			SqlString = mCon.ImplantSQL(SqlString, mFormName, ControlName, LastTextID)
 			'SQL-Absatz ausführen
 			mCon.ExecuteNQ(SqlString)
+			dtForm.Rows.Add(ValueString, ControlName)
 		End If
 		Elemente = ValueString
 	End Function
