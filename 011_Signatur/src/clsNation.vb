@@ -56,10 +56,10 @@ Friend Class ClsNationen
 			If TestName <> "" Then
 				'Namen holen
 				If TestName <> "ca-ES" And TestName <> "eu-ES" And TestName <> "gl-ES" And TestName <> "sq-AL" Then
-					' InStr is 1-based, so used as a 0-based start it points just past the
-					' hyphen: "de-DE" gives InStr 3, and Substring(3, 2) gives "DE". A name
+					' InStrRev is 1-based, so used as a 0-based start it points just past the
+					' last hyphen: "de-DE" gives InStrRev 3, and Substring(3, 2) gives "DE". A name
 					' without a hyphen yields its first two characters.
-					Lkurz = TestName.Substring(InStr(TestName, "-"), 2)
+					Lkurz = TestName.Substring(InStrRev(TestName, "-"), 2)
 					pname = di.DisplayName
 					'Übersetzung übernehmen
 					ti = InStrRev(pname, "(")
