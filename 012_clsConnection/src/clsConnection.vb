@@ -23,7 +23,7 @@ Friend Class ClsConnectionSQL
 
     Friend Function SchemaTable() As DataTable
         Dim Tabelle As New DataTable
-        Tabelle = mConStr.GetSchema("TABLE")
+        Tabelle = mConStr.GetSchema("Tables")
         Return Tabelle
     End Function
 
@@ -292,11 +292,12 @@ Friend Class ClsConnectionSQL
     Friend Function TransactionEnde() As Boolean
         If mIsTransaction = True Then
             Try
-                ' A failed commit is rolled back and not rethrown. The result is False either
-                ' way, so callers cannot tell the outcome from it.
+                ' A failed commit is rolled back and the exception is passed on to the
+                ' caller.
                 myTrans.Commit()
             Catch ex As Exception
                 myTrans.Rollback()
+                Throw
             Finally
                 ' The flag is reset even if Rollback throws, so a new transaction can be
                 ' started.
@@ -317,9 +318,17 @@ Friend Class ClsConnectionSQL
         Dim Result As String = ""
         Dim strSQL As String
         DBCheck = ""
-        strSQL = "DBCC CHECKDB ('ZenlaZo')"
+        strSQL = "DBCC CHECKDB ([" & mConStr.Database.Replace("]", "]]") & "])"
         Cmd.CommandText = strSQL
-        Result = Cmd.ExecuteScalar
+        Dim sbMeldungen As New System.Text.StringBuilder
+        Dim Meldung As SqlInfoMessageEventHandler = Sub(sender As Object, e As SqlInfoMessageEventArgs) sbMeldungen.AppendLine(e.Message)
+        AddHandler mConStr.InfoMessage, Meldung
+        Try
+            Cmd.ExecuteNonQuery()
+        Finally
+            RemoveHandler mConStr.InfoMessage, Meldung
+        End Try
+        Result = sbMeldungen.ToString
         If Result <> "" Then
             DBCheck = Result
         End If
@@ -467,7 +476,7 @@ Partial Public Class clsConnectionOleDB
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
 
-        If Cmd.ExecuteScalar Is DBNull.Value Then Exit Function
+        If Cmd.ExecuteScalar Is DBNull.Value Then Return MinDatum
         Return CDate(Cmd.ExecuteScalar)
 
     End Function
@@ -516,6 +525,7 @@ Partial Public Class clsConnectionOleDB
                 myTrans.Commit()
             Catch ex As Exception
                 myTrans.Rollback()
+                Throw
             Finally
                 mIsTransaction = False
             End Try
@@ -753,7 +763,7 @@ Public Class clsConCFG
 
         ' A new entry takes the last ID in list order plus one, not the highest ID. IDs "1",
         ' "5", "3" give "4". An empty list or a non-numeric last ID gives "1".
-        If Not FoundIt Then
+        If Not FoundIt AndAlso Not Loeschen Then
             Dim getID As String = ""
             For Each Item As clsconCFGItem In mDBListe
                 getID = Item.ID

@@ -90,6 +90,27 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
+    Public Sub LeeresDatumKommtAlsMinDatumZurueck()
+        Dim acc As New clsConnectionOleDB("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & NeuerOrdner() & "Kasse.mdb")
+        acc.OpenConnection()
+        acc.ExecuteNQ("INSERT INTO Buchung (Bezeichnung) VALUES ('A')")
+        Assert.Equal(DateSerial(1900, 1, 1), acc.ExecuteSCDate("SELECT Datum FROM Buchung"))
+        acc.CloseConnection()
+    End Sub
+
+    <Fact>
+    Public Sub LoeschenEinesFehlendenEintragsLegtKeinenAn()
+        Dim dir As String = NeuerOrdner()
+        Dim cfg As New clsConCFG(dir, "Kasse")
+        cfg.DBVerbindungsart = "Access"
+        cfg.DBDatenbank = "Kasse"
+        cfg.SaveEinstellungen()
+        Dim fehlt As New clsConCFG(dir, "Fehlt")
+        fehlt.SaveEinstellungen(True)
+        Assert.Equal(1, New clsConCFG(dir, "Kasse").DBListe.Count)
+    End Sub
+
+    <Fact>
     Public Sub CRC32IstDieUeblichePruefsumme()
         Assert.Equal(&HCBF43926, PBUtilitys.CRC32.CRC32OfString("123456789", True))
     End Sub
