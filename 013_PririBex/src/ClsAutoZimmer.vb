@@ -98,7 +98,7 @@ Friend Class ClsAutoZimmer
         ' Zimmerliste is inserted verbatim into both NOT IN(...) clauses, so it must already be a
         ' valid, non-empty SQL value list.
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
+        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
         "AND (Z.Rooms_ID NOT IN(" & Zimmerliste & ")) " & _
         "UNION SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
         "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
@@ -123,7 +123,7 @@ Friend Class ClsAutoZimmer
         ' B.GastID <> GastID leaves that guest's own bookings out of the counts, so rooms the
         ' guest already holds look free.
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
+        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
         "UNION SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
         "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
         "WHERE (Z.WarteZimmer = 0) AND (B.Datum BETWEEN {@} AND {@}) AND (Z.Betten >= {#}) AND B.GastID <>{#} AND B.CID = {$} " & _
@@ -145,7 +145,7 @@ Friend Class ClsAutoZimmer
         ' Unlike the overload with BelegungGrGleich, this one takes only rooms with exactly
         ' Belegung beds.
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$} " & _
+        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$} " & _
         "UNION SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
         "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
         "WHERE (Z.WarteZimmer = 0) AND (B.Datum BETWEEN {@} AND {@}) AND (Z.Betten = {#}) AND B.GastID <>{#} AND B.CID = {$} " & _
@@ -166,7 +166,7 @@ Friend Class ClsAutoZimmer
         AnzTag = CInt(DateDiff(DateInterval.Day, Von, AbreiseDat))
 
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Categorys_ID = {$} AND CID = {$} " & _
+        "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Categorys_ID = {$} AND CID = {$} " & _
         "UNION SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
         "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
         "WHERE (Z.WarteZimmer = 0) AND (B.Datum BETWEEN {@} AND {@}) AND (Z.Categorys_ID = {$}) AND B.GastID <>{#} AND B.CID = {$} " & _
@@ -231,6 +231,8 @@ Friend Class ClsAutoZimmer
         Dim z As Integer
         Dim Frei As Boolean = False
         Dim ZT As ZimmerTage
+        mGefundenesZimmer = ""
+        mGefundeneKategorie = ""
 
         For Each ZT In ar
             If ZT.ZimTage(0) > 0 And ZT.ZimTage(AnzTag) > 0 Then

@@ -42,6 +42,17 @@ Public Class NordanexTests
     End Sub
 
     <Fact>
+    Public Sub ZimmerVerfuegbarSeitFruehererZeitWirdGebucht()
+        S.Schreibe("UPDATE Rooms SET VerfuegbarAb=? WHERE CID=?;", New Date(2024, 1, 1), "01")
+        S.Reservierungen(S.Buchung(14))
+        Dim f As FrmNordanex = S.Hauptfenster()
+
+        S.Takt(f)
+
+        Assert.Equal({"01101"}, S.Zeilen("ResiGo", "SELECT Rooms_ID FROM Guests WHERE GastArt=0;").Single)
+    End Sub
+
+    <Fact>
     Public Sub StornoLoeschtDieReservierungImHotel()
         S.Reservierungen(S.Buchung(14))
         Dim f As FrmNordanex = S.Hauptfenster()
