@@ -19,10 +19,11 @@ Friend Class ClsBriefAnrede
     Private mpName2 As Boolean = False
 
     ''' <summary>
-    ''' This constructor does not load the Anrede table, so no rules are read and all inclusion
-    ''' flags stay False.
+    ''' This constructor loads the Anrede table through the parameterless constructor before
+    ''' building the salutation.
     ''' </summary>
     Friend Sub New(ByVal Anrede As String, ByVal Titel As String, ByVal Vorname As String, ByVal Familienname As String, ByVal NamensZusatz As String)
+        Me.New()
         mAnrede = Anrede : mTitel = Titel : mVorname = Vorname : mName1 = Familienname : mName2 = NamensZusatz
         BildeBriefAnrede()
     End Sub
@@ -55,8 +56,8 @@ Friend Class ClsBriefAnrede
 
     ''' <summary>
     ''' Example: rule text "Dear" with Anrede, Titel and Name1 enabled turns Mr, Dr, Smith into
-    ''' "Dear Mr Dr Smith", with the trailing space trimmed. With an empty Anrede nothing is
-    ''' rebuilt, and mBriefAnrede keeps its previous value.
+    ''' "Dear Mr Dr Smith", with the trailing space trimmed. With an empty Anrede mBriefAnrede
+    ''' is set to an empty string.
     ''' </summary>
     Private Sub BildeBriefAnrede()
         Dim sb As StringBuilder
@@ -80,6 +81,8 @@ Friend Class ClsBriefAnrede
                 sb.Append(mName2)
             End If
             mBriefAnrede = Trim(sb.ToString)
+        Else
+            mBriefAnrede = ""
         End If
     End Sub
 
