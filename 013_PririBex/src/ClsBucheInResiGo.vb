@@ -38,11 +38,11 @@ Public Class ClsBucheInResiGo
         iNeueKategorie = ""
         iWartezimmer = False
         mAenderungSetzen = False
+        ' Reset once per run so LetztesZimmer shows the last room written in this run; it stays
+        ' empty when no night was written.
+        mLetztesZimmer = ""
 
         For Each R In RCol
-            ' Reset per booking so LetztesZimmer only shows a room of this booking; it stays empty
-            ' when no night was written.
-            mLetztesZimmer = ""
             If BuchePos = True Then
                 If R.ID = uid Then
                     BuchePos1 = True
@@ -128,14 +128,14 @@ Public Class ClsBucheInResiGo
                         An = R.Anreise
                         Ab = R.Abreise
                         ' Counts nights, e.g. arrival on the 10th and departure on the 13th gives
-                        ' 3. A same-day departure gives 0, and the Decimal division below then
-                        ' throws DivideByZeroException.
+                        ' 3. A same-day departure gives 0, and the amount below is then not
+                        ' divided by nights.
                         AnzT = DateDiff(DateInterval.Day, An, Ab)
 
                         Dim tmpPreis As Decimal
                         ' Price per night and unit, e.g. 300.00 over 3 nights and 2 units gives
                         ' 50.00.
-                        tmpPreis = R.AmountAfterTax / New Decimal(AnzT)
+                        tmpPreis = R.AmountAfterTax / New Decimal(Math.Max(AnzT, 1))
                         tmpPreis = tmpPreis / New Decimal(R.NumberOfUnits)
 
                         ' With several units each room guest gets a numbered short name built from
@@ -452,8 +452,9 @@ Public Class ClsBucheInResiGo
                 If tmpstr.Length > 16 Then tmpstr = tmpstr.Substring(0, 16)
                 If StartModulNordanex.pp.ConDB.ExecuteSCInt(StartModulNordanex.pp.ConDB.ImplantSQL(tmpstr2, tmpstr)) > 0 Then
                     For x = 1 To 99
-                        tmpstr = Name1.ToUpper.Trim & x.ToString
-                        If tmpstr.Length > 14 Then tmpstr = tmpstr.Substring(0, 14)
+                        tmpstr = Name1.ToUpper.Trim
+                        If tmpstr.Length > 14 - x.ToString.Length Then tmpstr = tmpstr.Substring(0, 14 - x.ToString.Length)
+                        tmpstr = tmpstr & x.ToString
                         If StartModulNordanex.pp.ConDB.ExecuteSCInt(StartModulNordanex.pp.ConDB.ImplantSQL(tmpstr2, tmpstr)) = 0 Then Exit For
                     Next
                 End If
