@@ -51,6 +51,7 @@ Public Class cIDLeistungen
 
         SQL = "SELECT Artikel_ID, InternetID FROM Artikel WHERE InternetID>0;"
         rdr = pp.ConDB.ReaderRead(SQL)
+        Try
         While rdr.Read()
             cItem = New cIDLeistung
             With cItem
@@ -61,6 +62,8 @@ Public Class cIDLeistungen
             End With
             List.Add(cItem)
         End While
-        pp.ConDB.ReaderClos(rdr)
+        Finally
+            pp.ConDB.ReaderClos(rdr)
+        End Try
     End Sub
 End Class
