@@ -239,7 +239,7 @@ Friend Module StartModulNordanex
             'nun wird ein Ping an die IP Adresse in Variable "ip" unternommen
             ping = My.Computer.Network.Ping(t1)
         Catch pingex As System.Exception
-            pp.ErrorBehandelt = True
+            ping = False
         End Try
     End Function
 
