@@ -141,6 +141,7 @@ Public Class ClsFreeRooms
                 vorigeID = AktuelleID                                       '-- neuen Raum Festlegen
             ElseIf AktuelleID <> vorigeID Then                              '-- noch der selbe Tag aber ein anderes Zimmer
                 NN += 1
+                vorigeID = AktuelleID                                       '-- neuen Raum Festlegen
             End If
 
         Loop

@@ -86,6 +86,21 @@ Public Class NordanexTests
     End Sub
 
     <Fact>
+    Public Sub ZimmerMitZweiGaestenZaehltEinmal()
+        S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", 1, New Date(2024, 6, 5), "01101", 2, "01", False)
+        For Each Gast As Integer In {2, 3}
+            S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", Gast, New Date(2024, 6, 5), "01102", 1, "01", False)
+        Next
+        Dim f As FrmNordanex = S.Hauptfenster()
+
+        S.Takt(f)
+
+        Dim Spannen = CType(S.Anfragen("OTA_HotelInvCountNotifRQ").Single()("inventories"), ArrayList).Cast(Of Dictionary(Of String, Object)) _
+            .Select(Function(i) String.Join(" ", i("InvCode"), i("Start"), i("End"), i("Count")))
+        Assert.Contains("101 2024-06-05 2024-06-06 0", Spannen)
+    End Sub
+
+    <Fact>
     Public Sub GeaenderteTageMitLueckeWerdenGetrenntGesendet()
         For Each Zimmer As String In {"01101", "01102"}
             S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", 1, New Date(2024, 6, 15), Zimmer, 2, "01", False)
