@@ -45,8 +45,8 @@ Public Class clsPreislisten
             ' Single quotes are doubled because the value is embedded as a literal in a
             ' DataTable.Select filter.
             AlleRows = dtL.Select("Artikel_ID= '" & (StartModulNordanex.pp.CID & Artikel).Replace("'", "''") & "'")
-            mCount = AlleRows.GetUpperBound(0)
-            If mCount >= 0 Then
+            mCount = AlleRows.GetUpperBound(0) + 1
+            If mCount > 0 Then
                 AktiverZeiger = 0
                 AktivRow = AlleRows(AktiverZeiger)
                 SetPropertys()
@@ -70,6 +70,7 @@ Public Class clsPreislisten
     Private Sub LeseDaten(ByVal SQL As String)
         dtL = StartModulNordanex.pp.ConDB.TableRead("Preisliste", SQL, False)
         AktiverZeiger = -1
+        mCount = 0
         If dtL.Rows.Count > 0 Then
             AlleRows = dtL.Select()
             mCount = AlleRows.GetUpperBound(0) + 1
