@@ -20,8 +20,8 @@ Public Class clsRessourcen
 
 
         Dim DT As DataTable
-        ' Indices 0 to 50, so at most 51 categories fit.
-        Dim Kategorien(50) As String
+        ' The list grows with the number of categories.
+        Dim Kategorien As New System.Collections.Generic.List(Of String)
         Dim ValueCount As Int32
         Dim DC As DataColumn
         Dim SQL As String
@@ -40,7 +40,7 @@ Public Class clsRessourcen
         Do While RDR.Read
             ' The first two characters are the CID prefix. It is added back as mCid & mKategorie
             ' when querying.
-            Kategorien(ValueCount) = pp.ConDB.GetString(0, RDR).Substring(2)
+            Kategorien.Add(pp.ConDB.GetString(0, RDR).Substring(2))
             ValueCount += 1
         Loop
         pp.ConDB.ReaderClos(RDR)
@@ -158,6 +158,10 @@ Public Class clsRessourcen
     "FROM Categorys WHERE Categorys_ID = {$};"
 
         For I As Int32 = 1 To 4
+            PF = 0
+            ALeistung = ""
+            BLeistung = ""
+            CLeistung = ""
 
             SQL = pp.ConDB.ImplantSQL(SQL, New Object() {mCid & mKategorie})
             RDR = pp.ConDB.ReaderRead(SQL)
@@ -320,9 +324,9 @@ Public Class clsRessourcen
                 ' Single quotes are doubled because the value sits inside a quoted DataTable
                 ' filter literal.
                 AlleRows = dtL.Select("Artikel_ID= '" & (pp.CID & Artikel).Replace("'", "''") & "'")
-                ' GetUpperBound(0) is -1 for an empty result, which the test below relies on.
-                mCount = AlleRows.GetUpperBound(0)
-                If mCount >= 0 Then
+                ' GetUpperBound(0) is -1 for an empty result, so the count tested below is 0.
+                mCount = AlleRows.GetUpperBound(0) + 1
+                If mCount > 0 Then
                     AktiverZeiger = 0
                     AktivRow = AlleRows(AktiverZeiger)
                     SetPropertys()
@@ -1681,13 +1685,14 @@ Public Class clsRessourcen
 
             SQL = "SELECT * FROM Pauschalen WHERE Artikel_ID={$};"
             SQL = pp.ConDB.ImplantSQL(SQL, New Object() {pp.CID & mArtikel})
+            mArtikel = ""
             RDR = pp.ConDB.ReaderRead(SQL)
             With Fl
                 Do While RDR.Read
                     With pp.ConDB
                         ' Columns are read by position, so the Pauschalen column order must stay
                         ' as read here. If several rows match, the last one wins. If none matches,
-                        ' Artikel keeps the passed value.
+                        ' Artikel stays empty.
                         mArtikel = .GetString(1, RDR).Substring(2)
                         mEinmalBuchen = .GetBool(2, RDR)
                         mVon = .GetDate(3, RDR)
