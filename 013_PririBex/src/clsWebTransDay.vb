@@ -164,7 +164,7 @@ Public Class clsWebTransDays
     ''' Writes the whole collection, including each entry's HashCode and Changed values.
     ''' </summary>
     Public Sub SaveState(ByVal Dateiname As String)
-        Dim stream As New FileStream(Dateiname, FileMode.OpenOrCreate)
+        Dim stream As New FileStream(Dateiname, FileMode.Create)
         Dim formatter As New BinaryFormatter
         formatter.Serialize(stream, Me)
         stream.Close()
@@ -182,9 +182,11 @@ Public Class clsWebTransDays
         ' FileMode.Open throws if the file does not exist.
         stream = New FileStream(Dateiname, FileMode.Open, FileAccess.Read)
 
-        appState = CType(formatter.Deserialize(stream), clsWebTransDays)
-
-        stream.Close()
+        Try
+            appState = CType(formatter.Deserialize(stream), clsWebTransDays)
+        Finally
+            stream.Close()
+        End Try
 
         Return appState
     End Function
