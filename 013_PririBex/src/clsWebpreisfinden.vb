@@ -207,6 +207,7 @@ Public Class clsWebPreisfindung
                 ZwangsPreisliste = False
                 mFixPreisliste = ""
                 mEinmalBuchen = .Einmalbuchen
+                mFixTage = .AnzFixtage
                 ' Event Falls Vorh.....
                 If Not Fl.IsLeerStr(.Ereignis) Then
                     Dim S As String = "SELECT Von, Bis FROM(Events) WHERE Events_ID={$};"
@@ -653,6 +654,7 @@ Public Class ClsPauschale
         Dim S As String = "SELECT * FROM Pauschalen WHERE Artikel_ID={$};"
         S = pp.ConDB.ImplantSQL(S, pp.CID & mArtikel)
         Dim Rdr As OleDbDataReader = pp.ConDB.ReaderRead(S)
+        mArtikel = ""
         With Fl
             Dim t1 As String
             ' Fields are read by column position, so the column order of Pauschalen must match
