@@ -259,7 +259,7 @@ Public Class clsVDaten
         pInhalt += "Database=" + pDatabase.Databasename + vbLf
         pInhalt += "Username=" + pDatabase.Username + vbLf
         pInhalt += "Passwort=" + pDatabase.Password + vbLf
-
+        pInhalt += "OldPasswort=" + pDatabase.PasswordOld + vbLf
 
         Return pInhalt
     End Function

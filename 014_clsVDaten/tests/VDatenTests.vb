@@ -22,4 +22,19 @@ Public Class VDatenTests
         Assert.DoesNotContain("ResiGoSystem", IO.File.ReadAllText(IO.Path.Combine(dir, "vdaten.dat")))
     End Sub
 
+    <Fact>
+    Public Sub SavedFileKeepsTheOldDatabasePassword()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(dir)
+        Dim v As New clsVDaten
+        v.DBSystem.Password = "neu"
+        v.DBSystem.PasswordOld = "alt"
+        v.Save(IO.Path.Combine(dir, "vdaten.dat"))
+
+        Dim geladen As New clsVDaten
+        geladen.Load(dir, "vdaten.dat")
+        Assert.Equal("neu", geladen.DBSystem.Password)
+        Assert.Equal("alt", geladen.DBSystem.PasswordOld)
+    End Sub
+
 End Class
