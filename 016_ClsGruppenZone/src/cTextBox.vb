@@ -19,6 +19,7 @@ Public Class cTextBox
             Return mContextMenu
         End Get
         Set(ByVal Value As ContextMenu)
+            mContextMenu = Value
             MyBase.ContextMenu = Value
         End Set
     End Property
