@@ -33,7 +33,7 @@ Public Class cTextBoxVariable
         Set(ByVal Value As String)
             ' Empty text keeps the current background colour, so clearing the field does not reset
             ' it.
-            If Value.Length > 0 Then
+            If Not String.IsNullOrEmpty(Value) Then
                 If Value.Substring(0, 1) = "@" Then
                     BackColor = Color.Yellow
                 Else
@@ -113,7 +113,7 @@ Public Class cTextBoxVariable
 
     Public Overrides Property ContextMenu() As ContextMenu
         Get
-            Return mContextMenu
+            Return MyBase.ContextMenu
         End Get
         Set(ByVal Value As ContextMenu)
             MyBase.ContextMenu = Value
