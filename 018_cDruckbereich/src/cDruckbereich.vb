@@ -352,6 +352,7 @@ Public Class cDruckbereich
         ' shown.
         pnlWorkArea.Controls.Remove(btn)
         mDruckZonen.Remove(btn)
+        btn.Dispose()
     End Sub
 
     Private Sub pnlWorkArea_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlWorkArea.MouseDown
@@ -379,6 +380,7 @@ Public Class cDruckbereich
         ' Ends any move the host may be tracking before a new one starts.
         RaiseEvent BewegenBeenden(Me)
         BewegenObjekt = btm
+        RemoveHandler BewegenObjekt.MouseDown, AddressOf CMouseDown
         AddHandler BewegenObjekt.MouseDown, AddressOf CMouseDown
         PlatziereDieAnfasserUmDasObjekt()
         ' SizeAll shows the zone can be dragged while Bewegen is True.
