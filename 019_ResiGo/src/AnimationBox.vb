@@ -5,12 +5,13 @@ Imports System.Threading
 Public Class AnimationBox
     Private AniPictureBox As PictureBox     'Zu bearbeitende Picturebox
     Private AniImage As Bitmap              'Zu animierende Bild-Datei
+    Private LaufenderThread As Thread       'Zuletzt gestarteter Animations-Thread
 
     ''' <summary>
-    ''' Runs on the worker thread started by Animation and only assigns the image to the box.
+    ''' Runs on the worker thread started by Animation and has the box's UI thread assign the image.
     ''' </summary>
     Private Sub Ani_Starten()
-        PBoxProperty.Image = CType(ImageProperty, Image)
+        PBoxProperty.Invoke(New MethodInvoker(Sub() PBoxProperty.Image = CType(ImageProperty, Image)))
     End Sub
 
     Private Property PBoxProperty() As PictureBox
@@ -45,11 +46,12 @@ Public Class AnimationBox
 
         AnimationsThread = New Thread(AddressOf AniBox.Ani_Starten)
 
-        If Not AnimationsThread.IsAlive Then        'Animation noch nicht gestartet
+        If LaufenderThread Is Nothing OrElse Not LaufenderThread.IsAlive Then        'Animation noch nicht gestartet
+            LaufenderThread = AnimationsThread
             AnimationsThread.Start()
 
         Else        'Animation bereits gestartet
-            AnimationsThread.Abort()
+            LaufenderThread.Abort()
             PBox.Image = CType(AnimationImage, Image)
         End If
 
