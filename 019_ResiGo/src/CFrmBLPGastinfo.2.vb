@@ -342,6 +342,7 @@ Partial Friend Class CFrmBLPGastinfo
     Private Sub ToolStripInit()
 
         With ToolStrip1
+            .Items.Clear()
             .BackColor = lay.BackColor2Tool
             .ForeColor = lay.ForeColorTool
             .ImageScalingSize = New Size(40, 35)
