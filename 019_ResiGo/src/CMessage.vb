@@ -232,7 +232,7 @@ Class CMessage
         If Not IsNothing(Cnf) Then
             Return Cnf.UserSprache
         Else
-            Return Cnf.SystemSpracheNummer
+            Return 0
         End If
     End Function
     ''' <summary>
