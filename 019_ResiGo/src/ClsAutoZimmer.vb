@@ -124,7 +124,7 @@ Class ClsAutoZimmer
     ''' <summary>
     ''' Overloads are told apart by parameter types: a String argument is an exclusion list and an
     ''' Integer one a guest ID. BelegungGrGleich asks for at least that many beds. Only rooms that
-    ''' are not waiting rooms and whose VerfuegbarAB is empty or not before arrival qualify.
+    ''' are not waiting rooms and whose VerfuegbarAB is empty or not after arrival qualify.
     ''' </summary>
     Friend Function GetAutozimmer(ByVal Anreise As Date, ByVal Abreise As Date, ByVal Zimmerliste As String, ByVal BelegungGrGleich As Integer) As String
         Dim SQL As String
@@ -132,7 +132,7 @@ Class ClsAutoZimmer
         Von = DateAdd(DateInterval.Day, -1, Anreise)
         AnzTag = DateDiff(DateInterval.Day, Von, AbreiseDatum)
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
+               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
                "AND (Z.Rooms_ID NOT IN(" & Zimmerliste & ")) " & _
                "UNION " & _
                "SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
@@ -156,7 +156,7 @@ Class ClsAutoZimmer
         Von = DateAdd(DateInterval.Day, -1, Anreise)
         AnzTag = DateDiff(DateInterval.Day, Von, AbreiseDatum)
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
+               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten >= {#} AND CID = {$} " & _
                "UNION " & _
                "SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
                "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
@@ -178,7 +178,7 @@ Class ClsAutoZimmer
         Von = DateAdd(DateInterval.Day, -1, Anreise)
         AnzTag = DateDiff(DateInterval.Day, Von, AbreiseDatum)
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$} " & _
+               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$} " & _
                "UNION " & _
                "SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
                "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
@@ -197,7 +197,7 @@ Class ClsAutoZimmer
         Von = DateAdd(DateInterval.Day, -1, Anreise)
         AnzTag = DateDiff(DateInterval.Day, Von, AbreiseDatum)
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$}  " & _
+               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Betten = {#} AND CID = {$}  " & _
                "AND (Z.Rooms_ID NOT IN(" & Zimmerliste & ")) " & _
                "UNION " & _
                "SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
@@ -221,7 +221,7 @@ Class ClsAutoZimmer
         Von = DateAdd(DateInterval.Day, -1, Anreise)
         AnzTag = DateDiff(DateInterval.Day, Von, AbreiseDatum)
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Categorys_ID = {$} AND CID = {$} " & _
+               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Categorys_ID = {$} AND CID = {$} " & _
                "UNION " & _
                "SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
                "FROM Base B INNER JOIN Rooms Z ON B.Rooms_ID = Z.Rooms_ID " & _
@@ -241,7 +241,7 @@ Class ClsAutoZimmer
         Von = DateAdd(DateInterval.Day, -1, Anreise)
         AnzTag = DateDiff(DateInterval.Day, Von, AbreiseDatum)
         SQL = "SELECT TOP 100 PERCENT Prioritaet, Rooms_ID, Categorys_ID, {@} AS Datum, 0 AS AnzGast " & _
-               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB >= {@} OR VerfuegbarAb IS NULL) AND Categorys_ID = {$} AND CID = {$} " & _
+               "FROM Rooms z WHERE WarteZimmer = 0 AND (VerfuegbarAB <= {@} OR VerfuegbarAb IS NULL) AND Categorys_ID = {$} AND CID = {$} " & _
                "AND (Z.Rooms_ID NOT IN(" & Zimmerliste & ")) " & _
                "UNION " & _
                "SELECT TOP 100 PERCENT Z.Prioritaet, Z.Rooms_ID, Z.Categorys_ID, B.Datum, COUNT(B.BaseID) AS AnzGast " & _
@@ -318,6 +318,8 @@ Class ClsAutoZimmer
     ''' </summary>
     Private Function SucheZimmer() As String
         Dim Ok As Boolean = False
+        mGefundenesZimmer = ""
+        mGefundeneKategorie = ""
         For Each ZT In ar     'erst Zimmer suchen, die den Zeitraum zu At und Ab abdecken
             If ZT.ZimTage(0) > 0 And ZT.ZimTage(AnzTag) > 0 Then
                 Ok = True
