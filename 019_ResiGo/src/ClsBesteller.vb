@@ -326,9 +326,8 @@ Friend Class ClsBesteller
 			KartenNr = mKartenNr
 		End Get
         Set(ByVal Value As String)
-            mKartenNr = Fl.TeststringLen(Value, 50)
             If Value <> mKartenNr Then mChangeBesteller = True
-            mKartenNr = Value
+            mKartenNr = Fl.TeststringLen(Value, 50)
         End Set
 	End Property
 	
@@ -339,7 +338,6 @@ Friend Class ClsBesteller
         Set(ByVal Value As String)
             If Value <> mKartenTyp Then mChangeBesteller = True
             mKartenTyp = Fl.TeststringLen(Value, 4)
-            mKartenTyp = Value
         End Set
     End Property
 
