@@ -358,10 +358,10 @@ Friend Class ClsBill
 								Else
 									.EPreis = zusatz.EPreis
 								End If
-								.Anzahl = zusatz.Anzahl
+								.Anzahl = zusatz.Anzahl * bi.Anzahl
 								' ZusatzPreis is a unit price minus sub totals, e.g. 100.00 − 1 ×
 								' 30.00 − 2 × 10.00 = 50.00.
-								ZusatzPreis = ZusatzPreis - .GPreis
+								ZusatzPreis = ZusatzPreis - Fl.CommercialRound(.EPreis * CDec(zusatz.Anzahl), 2)
 								SQL = "INSERT INTO BillItems (BillNr, CID, BuchDatum, Artikel_ID, Bezeichnung, Anzahl, Epreis, GPreis, MwstProzent, BuchArt, Hauptgruppen_ID, HauptgruppenArt, BuchGastID, MwStBezeichnung, MwstProzentZusatz, MwStBezeichnungZusatz,RabattProzent,RabattBetrag,BasisPreis,isBettensteuer,isKurTaxe ) VALUES({$},{$},{@},{$},{$},{%},{€},{€}, {%},{#},{$},{#},{#},{$}, {%}, {$},{%},{€},{€},{!},{!});"
 								' The sub row takes the discount amount of the parent line bi.
 								SQL = Fl.ImplantSQL(SQL, mCID & mBillNr, mCID, zusatzBill.Buchdatum, mCID & .Artikel, .Bezeichnung, .Anzahl, .EPreis, .GPreis, zusatzArt.MwStProzent, zusatzBill.Buchart, mCID & .Hauptgruppe, .HauptgruppenArt, zusatzBill.BuchGastID, zusatzBill.MwstBezeichnung, zusatzArt.MwStProzentZusatz, zusatzBill.MwstBezeichnungZusatz, zusatzBill.RabattProzent, bi.RabattBetrag, zusatzArt.BasisPreis, zusatzBill.Bettensteuer, zusatzBill.Kurtaxe)
@@ -377,7 +377,7 @@ Friend Class ClsBill
 					' price, e.g. 50.00 × 2 = 100.00.
 					If HatSubItems Then
 						EPReis = ZusatzPreis
-						GPreis = Fl.CommercialRound(EPReis * .Anzahl, 2)
+						GPreis = Fl.CommercialRound(EPReis * CDec(.Anzahl), 2)
 					End If
 					SQL = "INSERT INTO BillItems (BillNr, CID, BuchDatum, Artikel_ID, Bezeichnung, Anzahl, Epreis, GPreis, MwstProzent, BuchArt, Hauptgruppen_ID, HauptgruppenArt, BuchGastID, MwStBezeichnung, MwstProzentZusatz, MwStBezeichnungZusatz,RabattProzent,RabattBetrag,BasisPreis,isBettensteuer,isKurTaxe ) VALUES({$},{$},{@},{$},{$},{%},{€},{€}, {%},{#},{$},{#},{#},{$}, {%}, {$},{%},{€},{€},{!},{!});"
 					SQL = Fl.ImplantSQL(SQL, mCID & mBillNr, mCID, .Buchdatum, mCID & .Artikel, .Bezeichnung, .Anzahl, EPReis, GPreis, .MwStProzent, .Buchart, mCID & .Hauptgruppe, .HauptgruppenArt, .BuchGastID, .MwstBezeichnung, .MwStProzentZusatz, .MwstBezeichnungZusatz, .RabattProzent, .RabattBetrag, .BasisPreis, .Bettensteuer, .Kurtaxe)
@@ -713,6 +713,7 @@ Friend Class ClsBill
 				Me.Mwst(i).Bezeichnung = mwstBasis.Bezeichnung
 				Me.Mwst(i).Zusatz = mwstBasis.Zusatz
 				Me.Mwst(i).SummeBrutto = 0
+				Me.Mwst(i).SummeNetto = 0
 				Me.Mwst(i).SummeMwst = 0
 				If MWNoetig Then
 					For Each vati As HelpMwSt In vatAnderungen
@@ -788,7 +789,7 @@ Friend Class ClsBill
 							.Kurtaxe = b.Kurtaxe
 							' Each line amount is rounded to cents before summing, e.g. 3 × 33.333
 							' gives 100.00.
-							BruttoBillItem = Fl.CommercialRound(.EPreis * .Anzahl, 2)
+							BruttoBillItem = Fl.CommercialRound(.EPreis * CDec(.Anzahl), 2)
 							Dim ZusatzBetrag As Decimal = BruttoBillItem
 							'''''''''''''''''''''''''''''''''''''''''''''''
 							'Billitem zerlegen wegen Mehrwertsteuer
@@ -797,7 +798,7 @@ Friend Class ClsBill
 							If zusatzArt.ArtikelGeladen And zusatzArt.IsArrangemntsEnthalten Then
 								For Each zusatz As clsArrangement In zusatzArt.Arrangements
 									If zusatz.Typ = 0 Then
-										BruttoBillItem = Fl.CommercialRound(zusatz.EPreis * zusatz.Anzahl, 2)
+										BruttoBillItem = Fl.CommercialRound(zusatz.EPreis * CDec(zusatz.Anzahl), 2)
 										' Credit notes carry negative prices, so the sub share is
 										' negated to keep the remainder correct.
 										If mIsGutschrift Then
@@ -859,7 +860,7 @@ Friend Class ClsBill
 							ai.MwstKey = b.MwStKey
 							ai.MwStProzent = Mwst(ai.MwstKey).Prozent
 						End If
-						mAConto += Fl.CommercialRound(ai.EPreis * ai.Anzahl, 2)
+						mAConto += Fl.CommercialRound(ai.EPreis * CDec(ai.Anzahl), 2)
 					ElseIf b.BuchArt = eBuchArten.Auslage Then
 						Dim au As ClsAuslageItem   'Konten- billitems
 						au = AuslageItems.AddNew()
@@ -870,7 +871,7 @@ Friend Class ClsBill
 						au.EPreis = b.EPreis
 						au.BelegNr = b.BelegNr
 						au.BelegDatum = b.BelegDatum
-						mAuslage += Fl.CommercialRound(au.EPreis * au.Anzahl, 2)
+						mAuslage += Fl.CommercialRound(au.EPreis * CDec(au.Anzahl), 2)
 					ElseIf b.BuchArt = eBuchArten.Gutschein Then
 						Dim gu As ClsGutscheinItem
 						gu = GutscheinItems.AddNew
@@ -881,7 +882,7 @@ Friend Class ClsBill
 						gu.BelegNr = b.BelegNr
 						gu.BelegDatum = b.BelegDatum
 						gu.BuchGastID = b.GastID
-						mGutschein += Fl.CommercialRound(gu.EPreis * gu.Anzahl, 2)
+						mGutschein += Fl.CommercialRound(gu.EPreis * CDec(gu.Anzahl), 2)
 					ElseIf b.BuchArt = eBuchArten.Tip Then
 						Dim ti As ClsTipItem
 						ti = TipItems.AddNew
@@ -890,17 +891,17 @@ Friend Class ClsBill
 						ti.Buchdatum = b.Buchdatum
 						ti.BuchGastID = b.GastID
 						ti.EPreis = b.EPreis
-						' With Cnf.SonderTip the tip enters its VAT slot with EPreis added once.
-						' mTip below uses EPreis × Anzahl.
+						' With Cnf.SonderTip the tip enters its VAT slot with EPreis × Anzahl,
+						' like mTip below.
 						If Cnf.SonderTip Then
 							ti.MwStProzent = Mwst(b.MwStKey).Prozent
 							If Cnf.Netto Then
-								Me.Mwst(b.MwStKey).SummeNetto += b.EPreis
+								Me.Mwst(b.MwStKey).SummeNetto += Fl.CommercialRound(b.EPreis * CDec(b.Anzahl), 2)
 							Else
-								Me.Mwst(b.MwStKey).SummeBrutto += b.EPreis
+								Me.Mwst(b.MwStKey).SummeBrutto += Fl.CommercialRound(b.EPreis * CDec(b.Anzahl), 2)
 							End If
 						End If
-						mTip += Fl.CommercialRound(b.EPreis * b.Anzahl, 2)
+						mTip += Fl.CommercialRound(b.EPreis * CDec(b.Anzahl), 2)
 					End If
 				End If
 			Next
@@ -1098,11 +1099,11 @@ Friend Class ClsBill
 			Next
 			If hatDatum Then
 				gruppenBill.Anzahl += buch.Anzahl
-				gruppenBill.GPreis += Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				gruppenBill.GPreis += Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			Else
 				gruppenBill = totalSum.GetGruppensummen.AddNew()
 				gruppenBill.Anzahl = buch.Anzahl
-				gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 				gruppenBill.Bezeichnung = gruppe
 				gruppenBill.EPreis = buch.EPreis
 				gruppenBill.Zusatztext = buch.Zusatztext
@@ -1122,11 +1123,11 @@ Friend Class ClsBill
 			Next
 			If hatDatum Then
 				posBill.Anzahl += buch.Anzahl
-				posBill.GPreis += Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				posBill.GPreis += Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			Else
 				posBill = totalSum.GetPostenSummen.AddNew()
 				posBill.Anzahl = buch.Anzahl
-				posBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				posBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 				posBill.Bezeichnung = buch.Bezeichnung
 				posBill.EPreis = buch.EPreis
 				posBill.Zusatztext = buch.Zusatztext
@@ -1142,22 +1143,26 @@ Friend Class ClsBill
 			gruppe = GetBezeichnugZurGruppe(buch.Hauptgruppe)
 			gruppenBill = tmp_ds.GetGruppensummen.AddNew
 			gruppenBill.Anzahl = buch.Anzahl
-			gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+			gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			gruppenBill.Bezeichnung = gruppe
 			gruppenBill.EPreis = buch.EPreis
 			gruppenBill.Zusatztext = buch.Zusatztext
 			gruppenBill.MwstKy = buch.MwStKey
 			gruppenBill.MwstKyZusatz = buch.MwStKeyZusatz
+			gruppenBill.RabattProzent = buch.RabattProzent
+			gruppenBill.RabattBetrag = buch.RabattBetrag
 			gruppenBill.Buchdatum = mBilldate.ToShortDateString
 			' Posten
 			posBill = tmp_ds.GetPostenSummen.AddNew
 			posBill.Anzahl = buch.Anzahl
 			posBill.Bezeichnung = buch.Bezeichnung
 			posBill.Zusatztext = buch.Zusatztext
-			posBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+			posBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			posBill.EPreis = buch.EPreis
 			posBill.MwstKy = buch.MwStKey
 			posBill.MwstKyZusatz = buch.MwStKeyZusatz
+			posBill.RabattProzent = buch.RabattProzent
+			posBill.RabattBetrag = buch.RabattBetrag
 			posBill.Buchdatum = mBilldate.ToShortDateString
 		End If
 	End Sub
@@ -1189,11 +1194,11 @@ Friend Class ClsBill
 			Next
 			If hatDatum Then
 				gruppenBill.Anzahl += buch.Anzahl
-				gruppenBill.GPreis += Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				gruppenBill.GPreis += Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			Else
 				gruppenBill = tmpDS.GetGruppensummen.AddNew
 				gruppenBill.Anzahl = buch.Anzahl
-				gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 				gruppenBill.Bezeichnung = gruppe
 				gruppenBill.EPreis = buch.EPreis
 				gruppenBill.Zusatztext = buch.Zusatztext
@@ -1211,11 +1216,11 @@ Friend Class ClsBill
 			Next
 			If hatDatum Then
 				posBill.Anzahl += buch.Anzahl
-				posBill.GPreis += Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				posBill.GPreis += Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			Else
 				posBill = tmpDS.GetPostenSummen.AddNew
 				posBill.Anzahl = buch.Anzahl
-				posBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				posBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 				posBill.Bezeichnung = buch.Bezeichnung
 				posBill.EPreis = buch.EPreis
 				posBill.Zusatztext = buch.Zusatztext
@@ -1229,7 +1234,7 @@ Friend Class ClsBill
 			gruppe = GetBezeichnugZurGruppe(buch.Hauptgruppe)
 			gruppenBill = tmp_ds.GetGruppensummen.AddNew
 			gruppenBill.Anzahl = buch.Anzahl
-			gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+			gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			gruppenBill.Bezeichnung = gruppe
 			gruppenBill.EPreis = buch.EPreis
 			gruppenBill.Zusatztext = buch.Zusatztext
@@ -1241,7 +1246,7 @@ Friend Class ClsBill
 			posBill.Anzahl = buch.Anzahl
 			posBill.Bezeichnung = buch.Bezeichnung
 			posBill.Zusatztext = buch.Zusatztext
-			posBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+			posBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			posBill.EPreis = buch.EPreis
 			posBill.MwstKy = buch.MwStKey
 			posBill.MwstKyZusatz = buch.MwStKeyZusatz
@@ -1278,11 +1283,11 @@ Friend Class ClsBill
 			Next
 			If hatDatum Then
 				gruppenBill.Anzahl += buch.Anzahl
-				gruppenBill.GPreis += Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				gruppenBill.GPreis += Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			Else
 				gruppenBill = tmpDS.GetGruppensummen.AddNew
 				gruppenBill.Anzahl = buch.Anzahl
-				gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 				gruppenBill.Bezeichnung = gruppe
 				gruppenBill.EPreis = buch.EPreis
 				gruppenBill.MwstKy = buch.MwStKey
@@ -1299,11 +1304,11 @@ Friend Class ClsBill
 			Next
 			If hatDatum Then
 				posBill.Anzahl += buch.Anzahl
-				posBill.GPreis += Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				posBill.GPreis += Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			Else
 				posBill = tmpDS.GetPostenSummen.AddNew
 				posBill.Anzahl = buch.Anzahl
-				posBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+				posBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 				posBill.Bezeichnung = buch.Bezeichnung
 				posBill.EPreis = buch.EPreis
 				posBill.MwstKy = buch.MwStKey
@@ -1316,7 +1321,7 @@ Friend Class ClsBill
 			gruppe = GetBezeichnugZurGruppe(buch.Hauptgruppe)
 			gruppenBill = tmp_ds.GetGruppensummen.AddNew
 			gruppenBill.Anzahl = buch.Anzahl
-			gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+			gruppenBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			gruppenBill.Bezeichnung = gruppe
 			gruppenBill.EPreis = buch.EPreis
 			gruppenBill.MwstKy = buch.MwStKey
@@ -1326,7 +1331,7 @@ Friend Class ClsBill
 			posBill = tmp_ds.GetPostenSummen.AddNew
 			posBill.Anzahl = buch.Anzahl
 			posBill.Bezeichnung = buch.Bezeichnung
-			posBill.GPreis = Fl.CommercialRound(buch.EPreis * buch.Anzahl, 2)
+			posBill.GPreis = Fl.CommercialRound(buch.EPreis * CDec(buch.Anzahl), 2)
 			posBill.EPreis = buch.EPreis
 			posBill.MwstKy = buch.MwStKey
 			posBill.MwstKyZusatz = buch.MwStKeyZusatz
@@ -1843,6 +1848,8 @@ Friend Class ClsBill
 					Else
 						Start = Start + Laenge
 					End If
+				Else
+					Start = Start + 1
 				End If
 			End If
 
@@ -2311,12 +2318,17 @@ Friend Class ClsBill
 			.IsZusatzZone = True
 			.ZonenTyp = VorZone.ZonenTyp
 			.Picture = VorZone.Picture
-			' In Mitte1 clones go to the end of the area. Elsewhere they go directly after the
-			' template.
+			' In Mitte1 clones go to the end of the area. Elsewhere they go after the template
+			' and its earlier clones.
 			If BereichsTyp = drBereichsTypen.Mitte1 Then
 				NeueIndex = doc.Bereiche(BereichsTyp).Zonen.Count
 			Else
 				NeueIndex = doc.Bereiche(BereichsTyp).Zonen.IndexOf(VorZone) + 1
+				Dim zPos As Integer = 0
+				For Each zz As ClsDruckZone In doc.Bereiche(BereichsTyp).Zonen
+					If zPos = NeueIndex AndAlso zz.ZonenTyp = VorZone.ZonenTyp Then NeueIndex += 1
+					zPos += 1
+				Next
 			End If
 			.Index = NeueIndex
 			doc.Bereiche(BereichsTyp).Zonen.Insert(NeueIndex, TempZone)
@@ -2872,10 +2884,9 @@ Friend Class ClsBill
 
 		For Each za As ClsBillZahlartItem In pProcess2.ZahlartItems
 			Dim Zb As Decimal = Decimal.Zero
-			' In net mode every payment line adds the whole bill mZahlbetrag. Otherwise each line
-			' adds its own amount.
+			' Each payment line adds its own amount, in net mode as well.
 			If Cnf.Netto Then
-				Zb = Me.mZahlbetrag
+				Zb = za.ZahlWegBetrag
 			Else
 				Zb = za.ZahlWegBetrag
 			End If

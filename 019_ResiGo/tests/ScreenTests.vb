@@ -177,6 +177,24 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub Gutschrift_DrehtDieAnzahlungUm()
+        Hotel.NeuesHotel()
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(2), 2)
+        Buche(g, "DZ2", 2)
+        Dim KontoNr As Integer = Konto(g)
+        ' A down payment of 50 on the account, as the account window posts it.
+        Dim a As New ClsBuchung With {.GastID = g, .KontoNr = KontoNr, .Anzahl = 1, .EPreis = 50D, .GPreis = 50D, .Bezeichnung = "Anzahlung",
+                                      .BuchArt = eBuchArten.aConto, .Buchdatum = Cnf.Arbeitsdatum, .BelegDatum = Cnf.Arbeitsdatum, .UserID = Cnf.Users_ID}
+        a.SaveBuchung()
+        Dim r As ClsBill = Rechnung(g, ZahlArten.Bar)
+        Assert.Equal(50D, r.aConto)
+        Dim Gut As New ClsRechnungsGutschrift(KontoNr, False)
+        ' The stored credit bill carries every amount of the bill with the opposite sign.
+        Dim Nr As String = New ClsKonto(KontoNr).GutschriftNr
+        Assert.Equal({-r.Brutto, -50D}, {Con.ExecuteSCDec(Fl.ImplantSQL("SELECT Brutto FROM Bills WHERE BillNr={$};", Nr)), Con.ExecuteSCDec(Fl.ImplantSQL("SELECT aConto FROM Bills WHERE BillNr={$};", Nr))})
+    End Sub
+
+    <Fact>
     Public Sub Kartenzahlung_AmTerminal()
         Hotel.NeuesHotel()
         Terminal.BSCard.Annehmen = True
@@ -193,6 +211,26 @@ Public Class ScreenTests
                                                                                  End Sub)
         Assert.False(New FrmCardService().StarteCardService(0D))
         Assert.Equal("Betrag ungültig", Antwort)
+    End Sub
+
+    <Fact>
+    Public Sub Kassenbuch_NeuerMonatUebernimmtDenBestand()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ("DELETE FROM KassenbuchPerioden;")
+        Dim Januar As New ClsKassenbuch(1, 2024)
+        For Each Betrag As Decimal In {100D, 20D}
+            Januar.SaveBuchung(New cKassenbuchung With {.CID = Cnf.CID, .Datum = New Date(2024, 1, 15), .BetragEinnahmen = Betrag, .BuchText = "Einlage"}, False)
+        Next
+        Assert.Equal(2, Januar.BuchPeriode.Buchungen.Count)
+        ' February opened for the first time: its start and end are January's 120.
+        Dim Februar As New ClsKassenbuch(2, 2024)
+        Assert.Equal({120D, 120D}, {Februar.BuchPeriode.SummeStart, Februar.BuchPeriode.SummeEnde})
+    End Sub
+
+    <Fact>
+    Public Sub KaufmaennischRunden_NegativeHaelfteVonNullWeg()
+        Hotel.NeueDatenbank()
+        Assert.Equal({0.13D, -0.13D}, {Fl.CommercialRound(0.125D, 2), Fl.CommercialRound(-0.125D, 2)})
     End Sub
 
     <Fact>
@@ -217,6 +255,51 @@ Public Class ScreenTests
         Assert.Equal("""130,00"";""S"";"""";"""";"""";"""";""1000"";""1360"";"""";""" & Tag & """;"""";"""";"""";""bar""", Felder(Zeilen(5)))
         ' The bill is marked as passed on.
         Assert.Equal(1, Con.ExecuteSCInt("SELECT Count(*) FROM Bills WHERE FiBuTrans=?;", True))
+    End Sub
+
+    ' Two of an arrangement (a night with a breakfast of 10 in it): the stored items add up to the bill.
+    <Fact>
+    Public Sub Rechnung_ArrangementZweimal()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ("INSERT INTO Arrangement (Artikel_ID, ZusatzArtikel_ID, EPreis, Anzahl, Typ) VALUES (?,?,?,?,?)", Cnf.CID & "DZ2", Cnf.CID & "FRÜ", 10D, 1.0F, 0)
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(2), 2)
+        Buche(g, "DZ2", 2)
+        Dim r As ClsBill = Rechnung(g, ZahlArten.Bar)
+        Assert.Equal(r.Brutto, Con.ExecuteSCDec("SELECT Sum(GPreis) FROM BillItems WHERE BillNr=?;", Cnf.CID & r.BillNr))
+    End Sub
+
+    ' Nine nights at 12345.67: the bill comes to 111111.03; taken as a Single the cents were lost.
+    <Fact>
+    Public Sub Rechnung_GrosserBetragCentgenau()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ("UPDATE Artikel SET BasisPreis=? WHERE Artikel_ID=?;", 12345.67D, Cnf.CID & "DZ2")
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(9), 2)
+        Buche(g, "DZ2", 9)
+        Assert.Equal(111111.03D, Rechnung(g, ZahlArten.Bar).Brutto)
+    End Sub
+
+    ' A cash-book income on account 1590 is a credit on that account against the till, passed on once.
+    <Fact>
+    Public Sub DatevExport_KassenbuchEinnahme()
+        Hotel.NeuesHotel()
+        Dim kb As New ClsKassenbuch(Cnf.Arbeitsdatum)
+        Dim b As cKassenbuchung = kb.BuchPeriode.Buchungen.AddNew
+        b.CID = Cnf.CID
+        b.Datum = Cnf.Arbeitsdatum
+        b.BetragEinnahmen = 50D
+        b.Konto = 1590
+        b.BuchText = "Einlage"
+        kb.SaveBuchung(b, False)
+        Dim e As New ClsDatevExport With {.KassenBuchUebertrag = True, .Kasse = 1000, .Verrechnung = 1360, .Pfad = Hotel.Datenordner}
+        e.SpeicherEinstellungen()
+        For Each Datei As String In {"a.csv", "b.csv"}
+            Assert.Equal("", New ClsDatevExport().StartExport(Datei, Cnf.Arbeitsdatum, Cnf.Arbeitsdatum))
+        Next
+        Dim Zeilen() As String = IO.File.ReadAllLines(Hotel.Datenordner & "a.csv", Text.Encoding.GetEncoding(1252))
+        Assert.Equal(4, Zeilen.Length)
+        Dim Feld() As String = Zeilen(3).Split(";"c)
+        Assert.Equal({"""H""", """1590""", """1000"""}, {Feld(1), Feld(6), Feld(7)})
+        Assert.Equal(3, IO.File.ReadAllLines(Hotel.Datenordner & "b.csv").Length)
     End Sub
 
     <Fact>
