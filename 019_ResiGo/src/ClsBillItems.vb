@@ -75,10 +75,10 @@ Friend MustInherit Class ClsBasBillItem
     Friend ReadOnly Property GPreis() As Decimal
         Get
             ' Recalculated on every read from EPreis and Anzahl, so a quantity set after the price
-            ' still counts. The price is converted with CSng before multiplying, so the product
-            ' has Single precision when it goes to Fl.CommercialRound with 2. Example: EPreis
+            ' still counts. The quantity is converted with CDec before multiplying, so the product
+            ' keeps Decimal precision when it goes to Fl.CommercialRound with 2. Example: EPreis
             ' 12.50 and Anzahl 3 give 37.50.
-            Return Fl.CommercialRound(CSng(mEpreis) * mAnzahl, 2)
+            Return Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Get
     End Property
     Friend Property BuchGastID() As Integer
