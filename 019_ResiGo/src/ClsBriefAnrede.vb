@@ -21,6 +21,7 @@ Friend Class ClsBriefAnrede
     Private mpName1 As Boolean = False
     Private mpName2 As Boolean = False
     Friend Sub New(ByVal Anrede As String, ByVal Titel As String, ByVal Vorname As String, ByVal Familienname As String, ByVal NamensZusatz As String)
+        Me.New()
         mAnrede = Anrede
         mTitel = Titel
         mVorname = Vorname
@@ -58,7 +59,7 @@ Friend Class ClsBriefAnrede
         Return mBriefAnrede
     End Function
     ''' <summary>
-    ''' An empty Anrede leaves the previous salutation unchanged. With BriefText "Sehr geehrter",
+    ''' An empty Anrede gives an empty salutation. With BriefText "Sehr geehrter",
     ''' the Anrede and Name1 flags set, Anrede "Herr" and Name1 "Beispiel", the result is "Sehr
     ''' geehrter Herr Beispiel".
     ''' </summary>
@@ -89,6 +90,8 @@ Friend Class ClsBriefAnrede
             End If
             ' Trim drops the trailing separator, and the leading one when BriefText is empty.
             mBriefAnrede = Trim(DasErgebnis.ToString)
+        Else
+            mBriefAnrede = ""
         End If
     End Sub
     Private Sub LadeParameter()
