@@ -166,9 +166,9 @@ Friend MustInherit Class ClsBuchItem
 
             mAnzahl = Value
             ' GPreis is recomputed as EPreis times Anzahl rounded to 2 decimals, e.g. 2.5 × 10.00
-            ' = 25.00. In VB, Decimal times Single is evaluated as Single, so the product has
-            ' Single precision before rounding.
-            mGpreis = Fl.CommercialRound(mEPreis * mAnzahl, 2)
+            ' = 25.00. Anzahl is converted to Decimal first, so the product keeps Decimal
+            ' precision before rounding.
+            mGpreis = Fl.CommercialRound(mEPreis * CDec(mAnzahl), 2)
         End Set
     End Property
     Friend Property EPreis() As Decimal
@@ -178,7 +178,7 @@ Friend MustInherit Class ClsBuchItem
         Set(ByVal Value As Decimal)
             mEPreis = Value
             ' Same recomputation as in Anzahl, so EPreis and Anzahl can be set in either order.
-            mGpreis = Fl.CommercialRound(mEPreis * mAnzahl, 2)
+            mGpreis = Fl.CommercialRound(mEPreis * CDec(mAnzahl), 2)
         End Set
     End Property
     Friend Property GPreis() As Decimal
