@@ -170,6 +170,10 @@ Friend Class ClsBuchung
    Friend Sub UmbuchenAufAnderesKonto(ByVal NeuesKonto As Integer)
       'Buchung wird auf ein anderes Konto umgebucht, aber nicht auf der anderen Guestbilling umgebucht. Der Vorgang kann bzgl. einer möglichen Reservierung nur hier erfolgen
       If Not Me.mStorno Then
+         If Not Fl.SignaturBistDuDa(True) Then
+            Mel.Message("Sigantur.exe ist nich am laufen. Starten Sie diese um Arbeiten zu können.")
+            Return
+         End If
          ' Stornieren only updates the stored row and never sets mStorno, so the copy saved below
          ' still has Storno False and counts on the new account.
          Stornieren()
@@ -400,11 +404,11 @@ Friend Class ClsBuchungen
    Friend Sub LadeAlleOffenenTSEBuchungen(ByVal ProcessID As Integer)
       List.Clear()
       Dim feld, HGrup, Artikl As String
-      ' Unlike ClsBuchung(BuchID), this list has no RabattProzent, RabattBetrag or BasisPreis, so
-      ' objects loaded here keep their defaults for those.
+      ' Like ClsBuchung(BuchID), this list also reads RabattProzent, RabattBetrag and BasisPreis,
+      ' appended after TSESTATE.
       Dim BuchItFelder As String = "BuchID,BuchGastID,Buchungen.KontenID,Rooms_ID,Artikel_ID,Hauptgruppen_ID,Bezeichnung,Anzahl,EPreis,Buchdatum," & _
                                     "MwStKey,MwStKeyZusatz,Users_ID,Storno,StorniertAm,StorniertVon,BuchArt,HauptgruppenArt,Event,AbweichenderPreis,Pauschale,Preisliste," & _
-                                    "Verlaengerung,ZahlartAconto,BelegNr,BelegDatum,Zusatztext,FixPreis,GPreis,isBettensteuer,isKurtaxe,TSESTATE "
+                                    "Verlaengerung,ZahlartAconto,BelegNr,BelegDatum,Zusatztext,FixPreis,GPreis,isBettensteuer,isKurtaxe,TSESTATE,RabattProzent,RabattBetrag,BasisPreis "
       Dim StrSql As String = "SELECT  " & BuchItFelder & "FROM Buchungen  WHERE Buchungen.KontenID={#};"
       StrSql = Fl.ImplantSQL(StrSql, ProcessID)
       Rdr = Con.ReaderRead(StrSql)
@@ -461,6 +465,9 @@ Friend Class ClsBuchungen
             Buchung.Bettensteuer = .GetBool(29, Rdr)
             Buchung.Kurtaxe = .GetBool(30, Rdr)
             Buchung.TSESendState = .GetInt(31, Rdr)
+            Buchung.RabattProzent = .GetSng(32, Rdr)
+            Buchung.RabattBetrag = .GetDec(33, Rdr)
+            Buchung.BasisPreis = .GetDec(34, Rdr)
          End With
 			List.Add(Buchung)
 		Loop
@@ -473,7 +480,7 @@ Friend Class ClsBuchungen
       Dim feld, HGrup, Artikl As String
       Dim BuchItFelder As String = "BuchID,BuchGastID,Buchungen.KontenID,Rooms_ID,Artikel_ID,Hauptgruppen_ID,Bezeichnung,Anzahl,EPreis,Buchdatum," & _
                                     "MwStKey,MwStKeyZusatz,Users_ID,Storno,StorniertAm,StorniertVon,BuchArt,HauptgruppenArt,Event,AbweichenderPreis,Pauschale,Preisliste," & _
-                                    "Verlaengerung,ZahlartAconto,BelegNr,BelegDatum,Zusatztext,FixPreis,GPreis,isBettensteuer,isKurtaxe,TSESTATE "
+                                    "Verlaengerung,ZahlartAconto,BelegNr,BelegDatum,Zusatztext,FixPreis,GPreis,isBettensteuer,isKurtaxe,TSESTATE,RabattProzent,RabattBetrag,BasisPreis "
       ' Loads the bookings of all accounts of one guest whose Berechnet flag matches. There is no
       ' ORDER BY, so the row order is not defined.
       Dim StrSql As String = "SELECT  " & BuchItFelder & "FROM Konten INNER JOIN Buchungen ON Konten.KontoID = Buchungen.KontenID " & _
@@ -530,6 +537,9 @@ Friend Class ClsBuchungen
             Buchung.Bettensteuer = .GetBool(29, Rdr)
             Buchung.Kurtaxe = .GetBool(30, Rdr)
             Buchung.TSESendState = .GetInt(31, Rdr)
+            Buchung.RabattProzent = .GetSng(32, Rdr)
+            Buchung.RabattBetrag = .GetDec(33, Rdr)
+            Buchung.BasisPreis = .GetDec(34, Rdr)
          End With
          List.Add(Buchung)
       Loop
@@ -542,7 +552,7 @@ Friend Class ClsBuchungen
       Dim feld, HGrup, Artikl As String
       Dim BuchItFelder As String = "BuchID,BuchGastID,KontenID,Rooms_ID,Artikel_ID,Hauptgruppen_ID,Bezeichnung,Anzahl,EPreis,Buchdatum," & _
                                    "MwStKey,MwStKeyZusatz,Users_ID,Storno,StorniertAm,StorniertVon,BuchArt,HauptgruppenArt,Event,AbweichenderPreis,Pauschale,Preisliste," & _
-                                   "Verlaengerung,ZahlartAconto,BelegNr,BelegDatum,Zusatztext,FixPreis,GPreis,isBettensteuer,isKurtaxe,TSESTATE "
+                                   "Verlaengerung,ZahlartAconto,BelegNr,BelegDatum,Zusatztext,FixPreis,GPreis,isBettensteuer,isKurtaxe,TSESTATE,RabattProzent,RabattBetrag,BasisPreis "
       ' Sorted by date and then by article, unlike the other loaders.
       Dim StrSql As String = "Select " & BuchItFelder & " From Buchungen WHERE KontenID = " & _
                               KontoNr.ToString & " ORDER BY Buchdatum, Artikel_ID;"
@@ -597,6 +607,9 @@ Friend Class ClsBuchungen
             Buchung.Bettensteuer = .GetBool(29, Rdr)
             Buchung.Kurtaxe = .GetBool(30, Rdr)
             Buchung.TSESendState = .GetInt(31, Rdr)
+            Buchung.RabattProzent = .GetSng(32, Rdr)
+            Buchung.RabattBetrag = .GetDec(33, Rdr)
+            Buchung.BasisPreis = .GetDec(34, Rdr)
          End With
          List.Add(Buchung)
       Loop
