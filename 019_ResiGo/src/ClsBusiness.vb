@@ -913,6 +913,7 @@ Friend Class ClsBusinesZimmer
         If IsSch Then Return
 
         IsSch = True
+        Try
 
         ' The room key is the CID followed directly by the room number.
         Dim ZimmerID As String = Cnf.CID & Zimmer
@@ -936,12 +937,14 @@ Friend Class ClsBusinesZimmer
             strSql = "UPDATE Rooms SET Unsauber={!} WHERE Rooms_ID ={$} AND Wartezimmer={!};"
             strSql = Fl.ImplantSQL(strSql, Unsauber, ZimmerID, False)
         Else
-            strSql = "UPDATE Rooms SET Unsauber={!} WHERE  Wartezimmer={!};"
-            strSql = Fl.ImplantSQL(strSql, Unsauber, False)
+            strSql = "UPDATE Rooms SET Unsauber={!} WHERE  Wartezimmer={!} AND CID={$};"
+            strSql = Fl.ImplantSQL(strSql, Unsauber, False, Cnf.CID)
         End If
         Con.ExecuteNQ(strSql)
 
+        Finally
         IsSch = False
+        End Try
 
     End Sub
 
