@@ -194,6 +194,7 @@ Class ClsConection
     SQLStringSave = SQL
     Try
       daAdapter.SelectCommand = New OleDbCommand(SQL, mConStr)
+      If mIsTransaction Then daAdapter.SelectCommand.Transaction = myTrans
       daAdapter.Fill(dts.Tables.Item(TabellenName))
       DatasetFromXML = dts
     Catch lOleDb As OleDbException
@@ -212,6 +213,7 @@ Class ClsConection
     SQLStringSave = SQL
     TableRead = New DataTable(TableName)
     daAdapter.SelectCommand = New OleDbCommand(SQL, mConStr)
+    If mIsTransaction Then daAdapter.SelectCommand.Transaction = myTrans
     mLastFillCount = daAdapter.Fill(TableRead)
     If Schema Then
       daAdapter.FillSchema(TableRead, SchemaType.Source)
@@ -237,8 +239,10 @@ Class ClsConection
     TestNetzWerk()
     SQLStringSave = SQL
     Try
+      Dim lAffected As Object = Nothing
       CmdADO.CommandText = SQL
-      mConStrADO.Execute(SQL)
+      mConStrADO.Execute(SQL, lAffected)
+      ExecuteNQADO = CInt(lAffected)
     Catch ex As Exception
       gbl_ErrorBehandelt = True
       MessageBox.Show(ex.Message)
@@ -266,8 +270,13 @@ Class ClsConection
     SQLStringSave = SQL
     CmdADO.CommandText = SQL
     mConStrADO.BeginTrans()
-    mConStrADO.Execute(SQL)
-    LID = CType(mConStrADO.Execute("SELECT @@IDENTITY;").Fields.Item(0).Value, String)
+    Try
+      mConStrADO.Execute(SQL)
+      LID = CType(mConStrADO.Execute("SELECT @@IDENTITY;").Fields.Item(0).Value, String)
+    Catch
+      mConStrADO.RollbackTrans()
+      Throw
+    End Try
     mConStrADO.CommitTrans()
     Dim lJro As New JRO.JetEngine
     lJro.RefreshCache(mConStrADO)
@@ -289,7 +298,7 @@ Class ClsConection
     lJro.RefreshCache(mConStrADO)
     CmdADO.CommandText = SQL
     ReS = mConStrADO.Execute(SQL)
-    If ReS.EOF = False Then
+    If ReS.EOF = False AndAlso Not IsDBNull(ReS.Fields.Item(0).Value) Then
       lS = CType(ReS.Fields.Item(0).Value, String)
     End If
     Return lS
@@ -336,7 +345,7 @@ Class ClsConection
     lJro.RefreshCache(mConStrADO)
     CmdADO.CommandText = SQL
     ReS = mConStrADO.Execute(SQL)
-    If ReS.EOF = False Then
+    If ReS.EOF = False AndAlso Not IsDBNull(ReS.Fields.Item(0).Value) Then
       ExecuteSCIntADO = CType(ReS.Fields.Item(0).Value, Integer)
     End If
   End Function
@@ -434,6 +443,7 @@ Class ClsConection
       Catch ex As Exception
         gbl_ErrorBehandelt = True
         myTrans.Rollback()
+        Throw
       Finally
         mIsTransaction = False
       End Try

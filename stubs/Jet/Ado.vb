@@ -22,10 +22,11 @@ Namespace ADODB
         End Sub
 
         ''' <summary>Runs one statement; a SELECT's rows come back in the recordset.</summary>
-        Public Function Execute(ByVal CommandText As String) As Recordset
+        Public Function Execute(ByVal CommandText As String, Optional ByRef RecordsAffected As Object = Nothing) As Recordset
             Dim cmd As New OleDb.OleDbCommand(CommandText, mCon)
             Using r As OleDb.OleDbDataReader = cmd.ExecuteReader()
-                Return New Recordset(r)
+                Execute = New Recordset(r)
+                RecordsAffected = r.RecordsAffected
             End Using
         End Function
 
