@@ -586,10 +586,12 @@ Public Class ClsDatevExport
         Erstelle_Header()
         Erstelle_BuchungHeader()
 
-        StartTrans()
-
-        swriter.Close()
-        sfsave.Close()
+        Try
+            StartTrans()
+        Finally
+            swriter.Close()
+            sfsave.Close()
+        End Try
 
         Return lErrorText
 
@@ -942,7 +944,7 @@ Public Class ClsDatevExport
                         If lGutscheinWert < 0 Then
                             lGutscheinWert *= -1
                         End If
-                        Erstelle_Buchung(Format(lGutscheinWert, "F"), False, "", "", "", "", mGutscheinName, mVerrechnung.ToString, lText, lTagMonat, "", "", "", lErloesText)
+                        Erstelle_Buchung(Format(lGutscheinWert, "F"), False, "", "", "", "", mGutschein.ToString, mVerrechnung.ToString, lText, lTagMonat, "", "", "", lErloesText)
                     End If
                 End While
                 Con.ReaderClos(lGutschein)
@@ -1049,13 +1051,13 @@ Public Class ClsDatevExport
             If mKassenbuch Then
                 ' Rows with account 0 are not exported. The counter account for each row is the
                 ' Kasse account.
-                lSQL = "SELECT Betrageinnahmen,BetragAusgaben,Buchtext,Konto,Steuer FROM KassenBuchung WHERE Datum = {@} AND Konto <> {#}"
+                lSQL = "SELECT Betrageinnahmen,BetragAusgaben,Buchtext,Konto,Steuer FROM KassenBuchung WHERE Datum = {@} AND Konto <> {#} AND FiBuTrans={!}"
 
-                lSQL = Fl.ImplantSQL(lSQL, {lDatum, 0})
+                lSQL = Fl.ImplantSQL(lSQL, {lDatum, 0, False})
                 lGutschein = Con.ReaderRead(lSQL)
                 While lGutschein.Read
-                    Dim lBetragAusgaben As Decimal = Fl.GetDec(0, lGutschein)
-                    Dim lBetragEin As Decimal = Fl.GetDec(1, lGutschein)
+                    Dim lBetragAusgaben As Decimal = Fl.GetDec(1, lGutschein)
+                    Dim lBetragEin As Decimal = Fl.GetDec(0, lGutschein)
                     Dim lBuchText As String = Fl.GetString(2, lGutschein)
                     Dim lKonto As Integer = Fl.GetInt(3, lGutschein)
                     Dim lSteuer As Single = Fl.GetSng(4, lGutschein)
@@ -1078,7 +1080,7 @@ Public Class ClsDatevExport
                 Con.ReaderClos(lGutschein)
 
                 lSQL = "UPDATE KassenBuchung SET FiBuTrans={!}, FiBuTransDatum={§} " & _
-                       "WHERE KassenBuchung.Datum ={@} AND BetragEinnahmen=0 AND KassenBuchung.FiBuTrans={!};"
+                       "WHERE KassenBuchung.Datum ={@} AND KassenBuchung.FiBuTrans={!};"
 
                 lSQL = Fl.ImplantSQL(lSQL, {True, lExportZeitPunkt.ToShortDateString, lDatum, False})
                 Con.ExecuteNQ(lSQL)
