@@ -359,14 +359,14 @@ Friend Class ClsGast
 
     ''' <summary>
     ''' Writes the Guests row only when mChangeGastRes is set or the guest has no GastID yet. It
-    ''' returns the GastID, or 0 when nothing was written. A change that sets only mChangeGastBas or
-    ''' mChangeGastFix is not written unless mChangeGastRes is set too.
+    ''' returns the GastID, or 0 when nothing was written. A change that sets mChangeGastBas or
+    ''' mChangeGastFix also sets mChangeGastRes, so it is written too.
     ''' </summary>
     Friend Function SaveGast(Optional ByVal nurAdresse As Boolean = False) As Integer
         Dim neueID As Integer = 0
         Dim config As String = Cnf.CID
-        ' Changes to the inherited customer fields count as reservation changes.
-        If ChangeKunde = True Then mChangeGastRes = True
+        ' Changes to the inherited customer fields, the nightly records or the fixed extras count as reservation changes.
+        If ChangeKunde = True Or mChangeGastBas = True Or mChangeGastFix = True Then mChangeGastRes = True
         If (mChangeGastRes = True) Or (mGastID = 0) Then
 
             ' Both values are recomputed here because they are stored in the row below.
@@ -955,13 +955,14 @@ Friend Class ClsGast
         If mAnreise > MinDatum And mAbreise > MinDatum And Me.GeburtsDatum > MinDatum Then
             Dim A As Date = DateSerial(1900, mAnreise.Month, mAnreise.Day)
             Dim B As Date = DateSerial(1900, mAbreise.Month, mAbreise.Day)
+            Dim Jahreswechsel As Boolean = (A > B)
             If A > B Then
                 Dim X = A
                 A = B
                 B = X
             End If
             Dim C As Date = DateSerial(1900, Me.GeburtsDatum.Month, Me.GeburtsDatum.Day)
-            If (C >= A) And (C <= B) Then
+            If (Not Jahreswechsel And (C >= A) And (C <= B)) Or (Jahreswechsel And ((C <= A) Or (C >= B))) Then
                 mGeburtsTag = True
             Else
                 mGeburtsTag = False
@@ -1278,6 +1279,7 @@ Friend Class ClsGast
                 If Value <> mAnreise Then
                     mChangeGastBas = True
                     mChangeGastFix = True
+                    mAnreise = Value
                     GeburtstagImAufenthalt()
                 End If
                 mAnreise = Value
@@ -1295,6 +1297,7 @@ Friend Class ClsGast
                 If Value <> mAbreise Then
                     mChangeGastBas = True
                     mChangeGastFix = True
+                    mAbreise = Value
                     GeburtstagImAufenthalt()
                 End If
                 mAbreise = Value

@@ -176,4 +176,18 @@ Public Class ReservierungTests
         f.Close()
     End Sub
 
+    ' A stay over New Year: a birthday on 1 January is in it, one in July is not.
+    <Fact>
+    Public Sub Geburtstag_AufenthaltUeberNeujahr()
+        Hotel.NeuesHotel()
+        Dim g As New ClsGast
+        g.GeburtsDatum = #1/1/1980#
+        g.Anreise = #12/28/2026#
+        g.Abreise = #1/3/2027#
+        Assert.True(g.Geburtstag)
+        g.GeburtsDatum = #7/1/1980#
+        g.Abreise = #1/4/2027#
+        Assert.False(g.Geburtstag)
+    End Sub
+
 End Class
