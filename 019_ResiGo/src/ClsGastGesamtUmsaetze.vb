@@ -124,7 +124,7 @@ Class ClsGastGesamtUmsaetze
               "Buchungen ON Konten.KontoID = Buchungen.KontenID) ON Reservations.ReservNr = Guests.ReservNr " & _
               "WHERE (Buchungen.BuchDatum Between {@} And {@}) AND Buchungen.Storno={!} AND Buchungen.BuchArt=0 AND Reservations.CID={$} AND Reservations.RInaktiv={!} AND GInaktiv={!} " & _
               "GROUP BY Reservations.Kurzname, Kunden.Vorname, Kunden.Name1 , Kunden.Name2, Kunden.PLZ, Kunden.Ort, Kunden.Strasse, Kunden.Anrede, Kunden.Titel " & _
-              "ORDER BY Sum(EPreis * Anzahl) DESC;"
+              "ORDER BY Sum(Gpreis) DESC;"
         ' Sorted descending, because the ABC rank below uses a running sum starting from the
         ' biggest guest.
         sql = Fl.ImplantSQL(sql, mVon, mBis, False, Cnf.CID, False, False)
