@@ -96,7 +96,7 @@ Public Class ClsGutschrift
 
         ' The extra account starts unbilled and is not a credit note; its postings are added in
         ' TransBuchungen through KtoZusatz.KontoNr.
-        If iNeuKonto Then
+        If iNeuKonto AndAlso mKontoNrNew <> 0 Then
 
             KtoZusatz = New ClsKonto
 
