@@ -39,6 +39,7 @@ Friend Class ClsKatPLDatenquelle
         dtEvents.Clear()
         mAnzEreinisse = 0
         Dim ordRead As OleDb.OleDbDataReader = Con.ReaderRead(strsql)
+        Try
         With Fl
             While ordRead.Read()
                 Dim row As DataRow = dtEvents.NewRow()
@@ -61,7 +62,9 @@ Friend Class ClsKatPLDatenquelle
                 mAnzEreinisse = mAnzEreinisse + 1
             End While
         End With
+        Finally
         Con.ReaderClos(ordRead)
+        End Try
         getBPLEreignisse = dtEvents
     End Function
 
