@@ -257,6 +257,7 @@ Class ClsKonto
     ''' </summary>
     Dim mCID As String = Cnf.CID
     Dim mBillNr As String = ""
+    Dim mBillNrPrefix As String = ""
     Dim mBillDate As Date = MinDatum
     Dim mSaldo As Decimal = 0.0
     Dim mKontenTyp As KontoTypen
@@ -319,9 +320,11 @@ Class ClsKonto
                 ' the bill date is then left at MinDatum.
                 sBillNr = .GetString(3, Rdr) 'Inklusiv 2-Letter Code für den Land-Präfix
                 If sBillNr.Trim.Length > 2 Then
+                    mBillNrPrefix = sBillNr.Substring(0, 2)
                     mBillNr = sBillNr.Substring(2)
                     mBillDate = .GetDate(4, Rdr)
                 Else
+                    mBillNrPrefix = ""
                     mBillNr = ""
                     mBillDate = MinDatum
                 End If
@@ -370,7 +373,7 @@ Class ClsKonto
                 Throw New Exception("Konto Speichern ohne GastID!")  'Abbruch
             End If
             Dim SQL As String
-            Dim sBillNr As String = mBillNr
+            Dim sBillNr As String = If(mBillNr = "", "", mBillNrPrefix & mBillNr)
             ' With NeuErzingen False and no account number, the guest's unbilled account
             ' (Berechnet False) is looked up and reused, so a save does not open a second open
             ' account; pass NeuErzingen True to force a new one.
@@ -488,6 +491,10 @@ Class ClsKonto
                 End If
 
             Catch ex As Exception
+                Cursor.Current = Cursors.Default
+                gbl_ErrorBehandelt = True
+                Mel.Message("KontoSignatur kann nicht gestartet werden. Konto: " & mKontoNr.ToString)
+                Fl.SchreibProblemLog("KontoSignatur kann nicht gestartet werden. Konto: " & mKontoNr.ToString & " " & ex.Message)
             End Try
         Else
             oKey = True
@@ -643,6 +650,7 @@ Class ClsKonto
         End Get
         Set(ByVal Wert As String)
             mBillNr = Wert
+            mBillNrPrefix = ""
         End Set
     End Property
     Friend Property BillDate() As Date
@@ -769,7 +777,7 @@ Class ClsKonten
     Friend Function AddNew() As Integer
 
         Dim neueKontonr As Integer = Blog.Buchung.KontoNeu(mGastID)
-        Counter += 1
+        Counter = If(arrKontoID Is Nothing, 0, arrKontoID.Length)
         ReDim Preserve arrKontoID(Counter)
         arrKontoID(Counter) = neueKontonr
         KontenVorhanden = True

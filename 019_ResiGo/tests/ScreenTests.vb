@@ -169,6 +169,8 @@ Public Class ScreenTests
         Kontofenster.Dispose()
         Dim Gut As New ClsKonto(KontoNr)
         Assert.NotEqual("", Gut.GutschriftNr)
+        ' The billed account keeps its number, stored once with the CID in front.
+        Assert.Equal(r.BillNr, Gut.BillNr)
         Dim Beleg As New ClsBill(Gut.GutschriftNr.Substring(2))
         Assert.True(Beleg.IsGutschrift)
         Assert.Equal(-r.Brutto, Beleg.Brutto)
