@@ -64,7 +64,7 @@ Friend Class ClsFixLeistung
         ' the next line.
         SQLString = "INSERT INTO Fixleistungen (Datum, GastID, CID, Artikel_ID, Hauptgruppen_ID, HauptgruppenArt, Anzahl, EPreis,GPreis, AbweichenderPreis, Bezeichnung, Event, Gebucht, Preisliste, Pauschale, Verlaengerung, MwstKey, MwstKeyZusatz,RabattProzent,RabattBetrag,BasisPreis) VALUES({@},{#},{$},{$},{$},{#},{#},{€},{€},{!},{$},{$},{!},{$},{!},{!},{#},{#},{%},{€},{€});"
         SQLString = FL.ImplantSQL(SQLString, mDatum, mGastID, mCID, mCID & mArtikel, lHGID, CInt(mHauptgruppenArt), mAnzahl, mEpreis, mGpreis, mAbweichenderPreis, mBezeichnung, mEvent, mGebucht, mPreisliste, mPauschale, mVerlaengerung, mMwstKey, mMwstKeyZusatz, mRabattProzent, mRabattBetrag, mBasisPreis)
-        mFixID = Con.ExecuteNQ(SQLString)
+        mFixID = Con.ExecuteQKey(SQLString)
     End Sub
 
     ''' <summary>
@@ -252,7 +252,7 @@ Friend Class ClsFixLeistung
             ' GPreis is recomputed whenever Anzahl or EPreis is set. For example, EPreis 12.50 and
             ' Anzahl 3 give 37.50.
             mAnzahl = Value
-            mGpreis = FL.CommercialRound(mEpreis * mAnzahl, 2)
+            mGpreis = FL.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -272,7 +272,7 @@ Friend Class ClsFixLeistung
         End Get
         Set(ByVal Value As Decimal)
             mEpreis = Value
-            mGpreis = FL.CommercialRound(mEpreis * mAnzahl, 2)
+            mGpreis = FL.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -387,6 +387,7 @@ Friend Class ClsFixLeistungen
         End If
 
         Rdr = Con.ReaderRead(SQLString)
+        Try
         While Rdr.Read
 
             Base = New ClsFixLeistung
@@ -402,7 +403,7 @@ Friend Class ClsFixLeistungen
                 Base.Anzahl = .GetSng(4, Rdr)
                 Base.EPreis = .GetDec(5, Rdr)
                 Base.Bezeichnung = .GetString(6, Rdr)
-                Base.Hauptgruppe = .GetString(7, Rdr).Substring(2)
+                Base.Hauptgruppe = If(.GetString(7, Rdr).Length > 0, .GetString(7, Rdr).Substring(2), "")
                 Base.HauptgruppenArt = .GetInt(8, Rdr)
                 Base.Gebucht = .GetBool(9, Rdr)
                 Base.AbweichenderPreis = .GetBool(10, Rdr)
@@ -419,8 +420,9 @@ Friend Class ClsFixLeistungen
             End With
             List.Add(Base)
         End While
-
-        Con.ReaderClos(Rdr)
+        Finally
+            Con.ReaderClos(Rdr)
+        End Try
     End Sub
 
 #End Region
