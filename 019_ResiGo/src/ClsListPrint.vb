@@ -45,7 +45,7 @@ Public Class ClsListPrint
 	Private SeiteBereitsAktualisiert As Boolean = False
 	Private NextTopPosSave As Integer = 0
 	''' <summary>
-	''' Set by PrintPreview so that the first PrintPage call counts the pages before anything is
+	''' Set by PrintPreview and PrintDirekt so that the first PrintPage call counts the pages before anything is
 	''' drawn.
 	''' </summary>
 	Private ErsterAufruf As Boolean = False
@@ -136,8 +136,12 @@ Public Class ClsListPrint
                 .Margins.Left = mm2Inch(mDoc.MarginsLeft)
                 .Margins.Right = mm2Inch(mDoc.MarginsRight)
             End With
+            ErsterAufruf = True
             pdoc.Print()
         Catch ex As System.Exception
+            gbl_ErrorBehandelt = True
+
+            Mel.Message(61)
         End Try
     End Sub
 
@@ -298,7 +302,7 @@ Public Class ClsListPrint
 
 			'Kopfdaten
 			Dim KopfNichtNurErsteSeite As Boolean = True
-			If Kopf.NurErsteSeite = True And mSeite > 0 Then
+			If Kopf.NurErsteSeite = True And Seitenanzahl > 0 Then
 				KopfNichtNurErsteSeite = False
 			End If
 			If KopfNichtNurErsteSeite Then
@@ -495,7 +499,7 @@ Public Class ClsListPrint
                                     End If
                                 End If
                             Else
-                                If BlockBericht.Doppelt Then
+                                If BlockBericht.Doppelt And Zeile < BlockBericht.AnzahlZeilen - 1 Then
                                     SaveZeile += 1
                                 End If
                             End If
@@ -503,7 +507,7 @@ Public Class ClsListPrint
                         ' Reached only when every row has been handled. Header and table are
                         ' marked printed so a later page does not repeat them, and the grouping is
                         ' cleared for the next block.
-                        BlockHeader.Bereitsgedruckt = True
+                        If BlockHeader IsNot Nothing Then BlockHeader.Bereitsgedruckt = True
 						BlockBericht.Bereitsgedruckt = True
 						GruppierungsFeld = ""
                         GruppierungsWert = ""
@@ -649,8 +653,13 @@ Public Class ClsListPrint
                                 BildImage = Fl.QRCodeCreate(QRCode)
                             Else
                                 Dim mStreamReader As StreamReader = New StreamReader(strpict)
-								BildImage = Image.FromStream(mStreamReader.BaseStream)
-								mStreamReader.Close()
+								Try
+									Using StreamBild As Image = Image.FromStream(mStreamReader.BaseStream)
+										BildImage = New Bitmap(StreamBild)
+									End Using
+								Finally
+									mStreamReader.Close()
+								End Try
 							End If
 
 							e.DrawImage(BildImage, sp, Kopfzeile, bb, h4)
@@ -667,6 +676,7 @@ Public Class ClsListPrint
                             ' there was none. A font that cannot be created also falls back to
                             ' Arial 10.
                             If Doj.FontName <> "" Then
+                                If Fonty IsNot Nothing Then Fonty.Dispose()
                                 Try
                                     Fonty = New Font(Doj.FontName, Doj.FontSize, Doj.FontStyle, GraphicsUnit.Point, CType(0, Byte))
                                 Catch
@@ -692,6 +702,8 @@ Public Class ClsListPrint
                         Dim drawBrush As New SolidBrush(Doj.ForeColor)
 
 							e.DrawString(BlockInhalt, Fonty, drawBrush, r, sf)
+							drawBrush.Dispose()
+							sf.Dispose()
                         End If
 
                 ElseIf Doj.DruckObjectTyp = ClsLayoutPrintObjekt.DruckObjectTypen.Linie Then 'Linien
@@ -699,6 +711,7 @@ Public Class ClsListPrint
                     ' width.
                     Dim p As New Pen(Doj.Linienfarbe, CType(Doj.LinienBreite, Single))
                         e.DrawLine(p, sp, Kopfzeile, sp + bb, Kopfzeile)
+                        p.Dispose()
 				ElseIf Doj.DruckObjectTyp = ClsLayoutPrintObjekt.DruckObjectTypen.Chart Then 'Charts
                     ' The chart is drawn offscreen, saved as Test.bmp in the current directory,
                     ' read back and deleted; any error leaves the area empty.
@@ -847,12 +860,15 @@ Public Class ClsListPrint
 
                             Dim fromStream As Image = Image.FromStream(mStreamReader.BaseStream)
 
-                            mStreamReader.Close()
-
                             e.DrawImage(fromStream, sp, Kopfzeile, bb, h4)
+
+                            fromStream.Dispose()
+                            mStreamReader.Close()
 
                             IO.File.Delete("Test.bmp")
                     Catch
+                    Finally
+                        Grafik.Dispose()
                     End Try
                 End If
             End If
@@ -862,6 +878,7 @@ Public Class ClsListPrint
                 mZurücksetzen = False
             End If
         Next
+        If Fonty IsNot Nothing Then Fonty.Dispose()
 
     End Sub
 
@@ -1141,11 +1158,11 @@ Public Class ClsListPrint
                     Dim myCI As CultureInfo = New CultureInfo(Application.CurrentCulture.Name)
                     Dim mydfi As DateTimeFormatInfo = myCI.DateTimeFormat
 
-                    ' Day abbreviations have two letters for "de" and "sp" and three for all
+                    ' Day abbreviations have two letters for "de" and "es" and three for all
                     ' others.
                     If Application.CurrentCulture.Name.Substring(0, 2) = "de" Then
                         Ausgabe = mydfi.GetDayName(datTe.DayOfWeek).Substring(0, 2)
-                    ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "sp" Then
+                    ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "es" Then
                         Ausgabe = mydfi.GetDayName(datTe.DayOfWeek).Substring(0, 2)
                     ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "pt" Then
                         Ausgabe = mydfi.GetDayName(datTe.DayOfWeek).Substring(0, 3)
@@ -1207,8 +1224,13 @@ Public Class ClsListPrint
 			If strpict <> "" Then
 				Dim fromStream As Image
 				Dim mStreamReader As StreamReader = New StreamReader(strpict)
-				fromStream = Image.FromStream(mStreamReader.BaseStream)
-				mStreamReader.Close()
+				Try
+					Using StreamBild As Image = Image.FromStream(mStreamReader.BaseStream)
+						fromStream = New Bitmap(StreamBild)
+					End Using
+				Finally
+					mStreamReader.Close()
+				End Try
 
 				e.DrawImage(fromStream, Rect.Left, Rect.Top, Rect.Width, Rect.Height)
 			End If
