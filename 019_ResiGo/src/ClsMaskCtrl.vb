@@ -344,7 +344,7 @@ Friend Class ClsMaskCtrl
 
     Friend Sub GetRecord(ByVal Kennung As String)
         If Not Fl.IsLeerStr(Kennung) Then
-            IsDatenGeaendert()
+            If Not IsDatenGeaendert() Then Exit Sub
             SatzFreigeben()
             mAktuellerKey = Kennung.Trim
             Dim tmpSel As String = SelectSQL & MakeMoveString(MMove.mExact)
@@ -384,6 +384,7 @@ Friend Class ClsMaskCtrl
                             If Mel.Message(7) = 1 Then
                                 If [Delete]() Then
                                     mAktuellerKey = DelKey
+                                    SatzFreigeben(DelKey)
                                     Dim tmp As String = SelectSQL & MakeMoveString(MMove.MNext)
                                     If mMaskenklasse = 2 Then
                                         tmp = Replace(tmp, "FROM " & mTabelle, InsertFrom)
@@ -420,7 +421,7 @@ Friend Class ClsMaskCtrl
                 DatenGerettet = False : mCoppy = False
 
             Case "edit"
-                If mNotNew Then Exit Select
+                If mNotEdit Then Exit Select
                 Edit()
 
             Case "save"
@@ -755,6 +756,7 @@ Friend Class ClsMaskCtrl
             mFenster.Dispose()
             Ret = True
         End If
+        BeendenLaeuft = False
         Return Ret
     End Function
 
@@ -789,8 +791,9 @@ Friend Class ClsMaskCtrl
                         SpeichernMC()
                         edit = True
                     End If
+                Else
+                    edit = True
                 End If
-                edit = True
             End If
         End If
         PruefungLaeuft = False : Return edit
@@ -1267,7 +1270,7 @@ Friend Class ClsMaskCtrl
         Dim SQL As String = SqlStringBuilder.ToString
         EndPos = 0
 
-        pos = InStr(pos, SQL, "{")
+        pos = FindPlaceholder(SQL)
         Dim ReturnTemp As New System.Text.StringBuilder
 
         If pos > 0 Then
@@ -1335,6 +1338,21 @@ Friend Class ClsMaskCtrl
 
 #End Region
 
+    ''' <summary>
+    ''' Returns the 1-based position of the first "{" outside single-quoted text, or 0.
+    ''' </summary>
+    Private Function FindPlaceholder(ByVal SQL As String) As Integer
+        Dim InQuote As Boolean = False
+        For i As Integer = 0 To SQL.Length - 1
+            If SQL.Chars(i) = "'"c Then
+                InQuote = Not InQuote
+            ElseIf SQL.Chars(i) = "{"c And Not InQuote Then
+                Return i + 1
+            End If
+        Next
+        Return 0
+    End Function
+
 #Region "DeleteTest"
 
     ''' <summary>
@@ -1382,6 +1400,8 @@ Friend Class ClsMaskCtrl
         Dim TestArray() As String
         Dim i As Integer = 0
         Dim ChangeString As String = ""
+        Dim KeyPfx As String = ""
+        If mMaskenklasse = 1 Then KeyPfx = mCID
 
         If Not Del Then
             ReDim TestArray(-1)
@@ -1405,7 +1425,7 @@ Friend Class ClsMaskCtrl
                     SQL.Append("};")
 
 
-                    ChangeString = Fl.ImplantSQL(SQL.ToString, mKeyObj.Text, mAktuellerKey)
+                    ChangeString = Fl.ImplantSQL(SQL.ToString, KeyPfx & mKeyObj.Text, KeyPfx & mAktuellerKey)
                     SQL = Nothing
                     Con.ExecuteNQ(ChangeString)
                     i = i + 1
@@ -1434,7 +1454,7 @@ Friend Class ClsMaskCtrl
                     SQL.Append("};")
 
 
-                    ChangeString = Fl.ImplantSQL(SQL.ToString, "", mAktuellerKey)
+                    ChangeString = Fl.ImplantSQL(SQL.ToString, "", KeyPfx & mAktuellerKey)
                     SQL = Nothing
                     Con.ExecuteNQ(ChangeString)
                     i = i + 1
@@ -1456,7 +1476,7 @@ Friend Class ClsMaskCtrl
                     SQL.Append("};")
 
 
-                    ChangeString = Fl.ImplantSQL(SQL.ToString, mAktuellerKey)
+                    ChangeString = Fl.ImplantSQL(SQL.ToString, KeyPfx & mAktuellerKey)
                     SQL = Nothing
                     Con.ExecuteNQ(ChangeString)
                     i = i + 1
