@@ -220,7 +220,7 @@ Friend Class ClsMaskctrlHilfsklasse
             Dim DieLeistung As String = cnf.CID & Leistung
             Dim Leis As String = con.ExecuteSCString(fl.ImplantSQL("SELECT Artikel_ID FROM Artikel WHERE Artikel_ID ={$} AND Pauschale={!};", DieLeistung.ToUpper, False))
 
-            If Leis = DieLeistung Then
+            If String.Equals(Leis, DieLeistung, StringComparison.OrdinalIgnoreCase) Then
                 Return True
             Else
                 Return False
