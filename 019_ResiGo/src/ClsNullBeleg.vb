@@ -45,14 +45,17 @@ Class ClsNullBeleg
         If Document IsNot Nothing Then
             FuelleVariablen(Document)
             Dim dp As New ClsPrint(Document, False, False)
-            If Duckart = 0 Then
-                dp.Print()
-            ElseIf Duckart = 1 Then
-                dp.PrintPreview()
-            ElseIf Duckart = 2 Then
-                dp.PrintDialog(Nothing)
-            End If
-            dp.Dispose()
+            Try
+                If Duckart = 0 Then
+                    dp.Print()
+                ElseIf Duckart = 1 Then
+                    dp.PrintPreview()
+                ElseIf Duckart = 2 Then
+                    dp.PrintDialog(Nothing)
+                End If
+            Finally
+                dp.Dispose()
+            End Try
             Document = Nothing
         End If
     End Sub
@@ -288,9 +291,9 @@ Class ClsNullBeleg
                 End If
 
             Case "[NT070]"
-                ' Departure is tested against the arrival date, so it prints only when the arrival
+                ' Departure is tested against its own date, so it prints only when the departure
                 ' is set.
-                If cGast.Anreise > MinDatum Then
+                If cGast.Abreise > MinDatum Then
                     NewValue = cGast.Abreise.ToShortDateString
                 Else
                     NewValue = ""
