@@ -106,9 +106,12 @@ Friend Class ClsPrint
             gbl_ErrorBehandelt = True
             mIsVorschau = False
             Mel.Message(MessageEnum.DruckError)
+        Finally
+            mfrmVorschau.Dispose()
         End Try
     End Sub
     Friend Sub Dispose() Implements IDisposable.Dispose
+        pdoc.Dispose()
         GC.SuppressFinalize(Me)
     End Sub
 #End Region
@@ -217,7 +220,7 @@ Friend Class ClsPrint
                 ' so the two pages differ in usable body height. Both subtract Fuss2, the footer
                 ' printed on every page but the last.
                 Dim tmpMitteHöhe2 As Integer = Inch2mm(clipH) - (tmpKopf1Höhe + tmpMitteKopf1Höhe + tmpFusses2Höhe)
-                Dim tmpMittehoehe1 As Integer = Inch2mm(clipH) - (tmpKopf2Höhe + tmpMitteKopf1Höhe + tmpFusses2Höhe)
+                Dim tmpMittehoehe1 As Integer = Inch2mm(clipH) - (tmpKopf2Höhe + tmpMitteKopf2Höhe + tmpFusses2Höhe)
 
                 tmpBer = mDoc.Bereiche(drBereichsTypen.Mitte1)
                 Dim GrundPlatzVorhanden As Integer = 0
@@ -234,7 +237,7 @@ Friend Class ClsPrint
                                 mZone.Seite = mSeiten
                                 tmpEnd1 += 1
                             Else
-                                tmpMitteZoneHöhe2 = 0
+                                tmpMitteZoneHöhe2 = mZone.Height
                                 GrundPlatzVorhanden += 1
                                 mSeiten += 1
                                 mZone.Seite = mSeiten
@@ -245,7 +248,7 @@ Friend Class ClsPrint
                                 mZone.Seite = mSeiten
                                 tmpEnd2 += 1
                             Else
-                                tmpMitteZoneHöhe2 = 0
+                                tmpMitteZoneHöhe2 = mZone.Height
                                 mSeiten += 1
                                 mZone.Seite = mSeiten
                             End If
@@ -253,7 +256,7 @@ Friend Class ClsPrint
                     Next
                     ' The last page must also hold MitteFuss1. If the zones left over plus that
                     ' footer exceed a follow-up page, the footer gets a page of its own.
-                    If tmpMitteZoneHöhe2 + tmpMitteFussHöhe > tmpMittehoehe1 Then
+                    If tmpEnd1 < tmpBer.Zonen.Count AndAlso tmpMitteZoneHöhe2 + tmpMitteFussHöhe > tmpMittehoehe1 Then
                         GrundPlatzVorhanden += 1
                         mSeiten += 1
                     End If
@@ -423,7 +426,10 @@ Friend Class ClsPrint
             e.TranslateTransform((pdoc.DefaultPageSettings.Bounds.Width / 4), (pdoc.DefaultPageSettings.Bounds.Height / 2), Drawing2D.MatrixOrder.Append)
         End If
 
-        e.DrawString(Text, New Font("Arial", 70, FontStyle.Bold, GraphicsUnit.Pixel), tmpBrush, 0, 0)
+        Dim tmpFont As New Font("Arial", 70, FontStyle.Bold, GraphicsUnit.Pixel)
+        e.DrawString(Text, tmpFont, tmpBrush, 0, 0)
+        tmpFont.Dispose()
+        tmpBrush.Dispose()
         ' Without this reset, later drawing on the page would stay rotated.
         e.ResetTransform()
 
@@ -689,7 +695,7 @@ LoopPos:
                         Dim tmpPicDatei As String = mDoj.PictureName
                         Try
                             Dim tmpImage As Image
-                            Dim img As System.IO.StreamReader
+                            Dim img As System.IO.StreamReader = Nothing
                             If tmpPicDatei.Length > 0 Then
                                 If Not (IO.File.Exists(tmpPicDatei)) Then
                                     Dim DateiName As String
@@ -717,10 +723,10 @@ LoopPos:
                                 Else
                                     img = New IO.StreamReader(tmpPicDatei)
                                     tmpImage = Image.FromStream(img.BaseStream)
-                                    img.Close()
                                 End If
 
                                 e.DrawImage(tmpImage, _x, _y, _W, _h)
+                                If img IsNot Nothing Then img.Close()
                             End If
 
 
@@ -729,6 +735,7 @@ LoopPos:
                         End Try
                     ElseIf mDoj.ObjectTyp = DruckObjectTypen.Text Then
                         If Not mDoj.TextReal = "" Then
+                            tmpFont = Nothing
                             If Not (mDoj.Font Is Nothing) Then
                                 Try
                                     tmpFont = mDoj.Font
@@ -800,6 +807,7 @@ LoopPos:
             If Not (tmpPicDatei = "") Then
                 Dim tmpImage As Image = Image.FromFile(tmpPicDatei)
                 e.DrawImage(tmpImage, Rect.Left, Rect.Top, Rect.Width, Rect.Height)
+                tmpImage.Dispose()
             End If
         Catch
             gbl_ErrorBehandelt = True
