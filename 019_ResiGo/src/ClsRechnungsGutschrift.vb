@@ -90,7 +90,6 @@ Public Class ClsRechnungsGutschrift
       .Auslage *= -1
       .Gutschrift *= -1
       .Tip *= -1
-      .aConto *= -1
       .Gutschein *= -1
       .KontoNr = mKontoNrNew
       For Each bi As ClsBillItem In .BillItems
@@ -152,7 +151,7 @@ Public Class ClsRechnungsGutschrift
       mKontoNrNew = .SaveKonto(True)
     End With
     ' The extra account is not a credit note and gets the postings with their original signs.
-    If iNeuKonto Then
+    If iNeuKonto AndAlso mKontoNrNew <> 0 Then
       '//ein Konto ohne Gutschrift für die Bewegungen vor dem Change
       KtoZusatz = New ClsKonto()
       With KtoZusatz
