@@ -81,9 +81,10 @@ Friend Class ClsReservierung
         Dim SQL As String
         mResNr = ""
         SQL = "SELECT ReservNr FROM Guests WHERE GastID= " & GastID.ToString & ";"
-        ' The company prefix is stripped here as in LadeReservierung. Substring(2) throws if the
-        ' lookup returns fewer than two characters.
-        mResNr = Con.ExecuteSCString(SQL).Substring(2)
+        ' The company prefix is stripped here as in LadeReservierung. A lookup result without a
+        ' number after the prefix leaves mResNr empty.
+        Dim R As String = Con.ExecuteSCString(SQL)
+        If R IsNot Nothing AndAlso R.Length > 2 Then mResNr = R.Substring(2)
         If mResNr.Length > 0 Then
             LadeReservierung(MitZusat, MitZusatzgruppen)
         Else
