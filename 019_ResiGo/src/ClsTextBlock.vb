@@ -171,6 +171,7 @@ Public Class clsTextbloecke
     Friend Sub Delete(Textname As String)
         Dim Sql As String = Fl.ImplantSQL("DELETE FROM TextBlock WHERE TextName={$};", Textname)
         Con.ExecuteNQ(Sql)
+        List.Clear()
         LadeBloecke()
     End Sub
 End Class
