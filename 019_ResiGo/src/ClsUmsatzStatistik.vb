@@ -182,9 +182,11 @@ Class ClsUmsatzStatistikVermittler
             ' This must come after the package shift, which moves amounts between the two parts
             ' without changing their sum.
             Vermittler.UmsatzTotal = Vermittler.UmsatzLogis + Vermittler.UmsatzSonst
+        Next
 
-            ' At this point mTotalLogis already includes the shifts for this agent and all earlier
-            ' agents in the list, so the denominator depends on list order. A zero or negative
+        For Each Vermittler In List
+            ' At this point mTotalLogis includes the shifts of all agents in the list, so the
+            ' denominator is the same for every agent. A zero or negative
             ' total gives 0 instead of a division error.
             If mTotalLogis > 0D Then
                 Vermittler.AnteilProzentLogis = CSng(Vermittler.UmsatzLogis / mTotalLogis * 100D)
@@ -467,9 +469,9 @@ Class ClsUmsatzTagesbuchungen
 
                         Dim NewUMs As New ClsUmsatzTagesbuchung
                         NewUMs.AbweichenderPreis = False
-                        ' The component quantity comes from the package definition and is not
+                        ' The component quantity comes from the package definition and is
                         ' multiplied by the booking's Anzahl.
-                        NewUMs.Anzahl = Anzahl
+                        NewUMs.Anzahl = Anzahl * UmsTB.Anzahl
                         NewUMs.Artikel_ID = ArtikelIDZus
                         NewUMs.Bezeichnung = Bez
                         NewUMs.BuchDatum = UmsTB.BuchDatum
@@ -549,7 +551,7 @@ Class ClsUmsatzVorschau
         Dim SQL As String = "SELECT Fixleistungen.Anzahl, Guests.PersonenZahl, Artikel.ProPerson," & _
             " Fixleistungen.EPreis FROM Guests INNER JOIN (Fixleistungen INNER JOIN Artikel ON" & _
             " Fixleistungen.Artikel_ID = Artikel.Artikel_ID) ON Guests.GastID = Fixleistungen.GastID" & _
-            " WHERE Fixleistungen.Datum Between {@} And {@} AND GInaktiv={!} ;"
+            " WHERE Fixleistungen.Datum Between {@} And {@} AND GInaktiv={!} AND Guests.CID={$} ;"
         Dim Von, Bis As Date
         Dim SQLx As String
         Dim Rdr As OleDb.OleDbDataReader
@@ -570,7 +572,7 @@ Class ClsUmsatzVorschau
                 Bis = DateAdd(DateInterval.Day, -1, Bis)
                 TageMonat = Bis.Day
                 Bis = DateSerial(J, Monat, TageMonat)
-                SQLx = Fl.ImplantSQL(SQL, Von, Bis, False)
+                SQLx = Fl.ImplantSQL(SQL, Von, Bis, False, Cnf.CID)
                 Rdr = Con.ReaderRead(SQLx)
                 U = New ClsUmsatzVorschauItem
                 U.Jahr = Von.Year
