@@ -99,14 +99,14 @@ Partial Public Class FrmBLP
 
         ' Without double display, a booking that meets any occupied cell in its days moves one
         ' matrix row down and one row height (RH) lower, and the search repeats until a free row
-        ' is found. ClipBereichR counts these moves. Moving stops one row before the matrix's
-        ' upper bound; reaching that point returns -1 and draws nothing.
+        ' is found. ClipBereichR counts these moves. Moving stops at the matrix's upper bound; a
+        ' clash there returns -1 and draws nothing.
         If cfgDoppelAnzeigen = False Then
             Do
                 For r = ac To SpTo ' Until GastIn
                     Akt = True 'darf aktiv weitersuchen
                     If arMatrix(ar, r).GastID > 0 Then
-                        If ar + 1 < arMatrix.GetUpperBound(0) Then
+                        If ar + 1 <= arMatrix.GetUpperBound(0) Then
                             ClipBereichR = ClipBereichR + 1
                             ar = ar + 1
                             StartY = StartY + RH
@@ -490,9 +490,9 @@ Partial Public Class FrmBLP
         If WunschMgr Then
             jy = nX
             nein = CInt(StartX + Anztage * RW - jy)
-            Dim ir As New Bitmap(nX, nX)
-            ir = ImListSymbole.Images(7)
+            Dim ir As Image = ImListSymbole.Images(7)
             grZimTag.DrawImage(ir, nein, nY, nX, nX)
+            ir.Dispose()
         End If
         ' mSymbole lists image-list indices as digits, drawn left to right in this order. VipZ
         ' assigns rather than appends, so it must stay first. Symbols start at StartX only when
@@ -527,9 +527,9 @@ Partial Public Class FrmBLP
         ' Each character is one index, so only images 0 to 9 can be addressed this way.
         For i = 0 To mSymbole.Length - 1
             iSymbol = CInt(mSymbole.Substring(i, 1))
-            Dim ir As New Bitmap(nX, nX)
-            ir = ImListSymbole.Images(iSymbol)
+            Dim ir As Image = ImListSymbole.Images(iSymbol)
             grZimTag.DrawImage(ir, nein, nY, nX, nX)
+            ir.Dispose()
             nein = nein + nX
             ' sx adds up the symbol widths so the text starts after the symbols.
             sx = sx + nX
@@ -551,6 +551,7 @@ Partial Public Class FrmBLP
         End With
         br.Dispose()
         sFormat.Dispose()
+        pen.Dispose()
 
         ' Result is the number of rows the bar moved down, or -1 after an overlap in double
         ' display.
@@ -605,6 +606,9 @@ GoHome:
                 End If
 
 
+            Else
+                MaMe.Rahmen.Visible = False
+                Exit Sub
             End If
             ap.X = 0
             ap.Y = 0
