@@ -519,7 +519,7 @@ Partial Public Class FrmBLP
                             ' the first day or past the last shown day keeps its booked arrival or
                             ' departure, so the move never shortens it.
                             If BuchungsVon < mStartDatum Then xVonDatum = BuchungsVon
-                            If BuchungsBis > DateAdd(DateInterval.Day, mAnzTageImRaster, mStartDatum) Then xBisDatum = BuchungsBis
+                            If BuchungsBis > DateAdd(DateInterval.Day, mAnzTageImRaster, mStartDatum) Then xBisDatum = DateAdd(DateInterval.Day, -1, BuchungsBis)
                             If blog.Reservierung.Umzug(GastID, GebuchtesZimmer, RastervonZimmer, xVonDatum, xBisDatum) = True Then
 
                                 xEr = True
@@ -567,7 +567,6 @@ Partial Public Class FrmBLP
                 gbl_ErrorBehandelt = True
                 Fl.SchreibProblemLog("Fehler beim RahmenAuswerten ")
 
-                xEr = False
             End Try
 
         Next f
