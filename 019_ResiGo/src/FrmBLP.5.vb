@@ -106,7 +106,7 @@ Partial Public Class FrmBLP
 
         ' Nur für Bildschirm-Koordinaten innerhalb des Ziemrbildes
         ' Durch die RW-Korrektur kann auf dem picMatrixPic kann in Matrix x=-1; y=-1 vorkommen
-        If RW <= 9 Or RH <= 0 Then Exit Function
+        If RW <= 0 Or RH <= 0 Then Exit Function
 
         Dim translatedPos As Drawing.Point
         Dim translatedX As Integer
@@ -402,6 +402,7 @@ Partial Public Class FrmBLP
                 FirstRoomInRaster += Anzahl
                 If Anzahl > 0 Then
                     If (FirstRoomInRaster + mAnzZimmerImRaster) > mAnzRooms Then FirstRoomInRaster = mAnzRooms - mAnzZimmerImRaster
+                    If FirstRoomInRaster <= 0 Then FirstRoomInRaster = 0
                 Else
                     If FirstRoomInRaster <= 0 Then FirstRoomInRaster = 0
                 End If
