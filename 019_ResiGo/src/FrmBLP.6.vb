@@ -197,6 +197,8 @@ Partial Public Class FrmBLP
         mf.FormatFlags = StringFormatFlags.DirectionVertical
         ' The year is printed in vertical text at the right edge, above the room images.
         e.Graphics.DrawString(txt, mFont, mBrush, 710, 50, mf)
+        mBrush.Dispose()
+        mf.Dispose()
         Dim mEnde As Integer
         ' Each room takes 30 units to the left of 650. For example, 10 rooms end at 350. From 21
         ' rooms on, the edge is held at 50.
@@ -425,6 +427,12 @@ Partial Public Class FrmBLP
         Static BlinkZaehler As Integer
         Static BlinkAn As Boolean
 
+        If BlinkNeuStart Then
+            BlinkZaehler = 0
+            BlinkAn = False
+            BlinkNeuStart = False
+        End If
+
         BlinkZaehler = BlinkZaehler + 1
         If BlinkAn Then
             BlinkAn = False
@@ -448,8 +456,11 @@ Partial Public Class FrmBLP
         BlinkStop()
     End Sub
 
+    Private BlinkNeuStart As Boolean
+
     Private Sub BlinkStop()
         BlinkTimer.Enabled = False
+        BlinkNeuStart = True
         lblInfo.Text = ""
     End Sub
 
