@@ -204,10 +204,11 @@ Partial Class FrmErststart
         Zusatz3.Checked = False
         Zusatz4.Checked = False
         Zusatz5.Checked = False
-        ' This also clears the tax names set in the nation cases above, so every nation starts
-        ' with empty tax names.
-        tbVatName1.Text = ""
-        tbVatName2.Text = ""
+        ' The first two tax names are cleared only for nations whose case above sets no names.
+        If Cnf.NationKurzzeichen <> "US" AndAlso Cnf.NationKurzzeichen <> "CA" Then
+            tbVatName1.Text = ""
+            tbVatName2.Text = ""
+        End If
         tbVatName3.Text = ""
         tbVatName4.Text = ""
         tbVatName5.Text = ""
