@@ -134,6 +134,24 @@ Partial Class FrmErststart
                     ErrorProvider1.SetError(tb, ErrText(5))
                 End If
             End If
+            If Not tb.Name = "tbKat5" Then
+                If tb.Text.ToUpper = tbKat5.Text.ToUpper Then
+                    dubl = True
+                    ErrorProvider1.SetError(tb, ErrText(5))
+                End If
+            End If
+            If Not tb.Name = "tbKat6" Then
+                If tb.Text.ToUpper = tbKat6.Text.ToUpper Then
+                    dubl = True
+                    ErrorProvider1.SetError(tb, ErrText(5))
+                End If
+            End If
+            If Not tb.Name = "tbKat7" Then
+                If tb.Text.ToUpper = tbKat7.Text.ToUpper Then
+                    dubl = True
+                    ErrorProvider1.SetError(tb, ErrText(5))
+                End If
+            End If
         End If
         ' Cancelling keeps the focus in the box until the name differs from the others.
         If dubl Then
@@ -188,7 +206,7 @@ Partial Class FrmErststart
         Dim BLeistung2 As String = ""
         Dim BLeistung3 As String = ""
         Dim BLeistung4 As String = ""
-        If Not Fl.IsLeerStr(tbKat1.Text) Then
+        If Not Fl.IsLeerStr(KatText) Then
             ' For each person count from 1 to 4 the last matching article wins. Other person
             ' counts are ignored, and a count with no article stays an empty string.
             For Each ar As Artikels In artlist

@@ -89,4 +89,22 @@ Public Class StartTests
         Assert.Equal(1, Con.ExecuteSCInt("SELECT Count(*) FROM Companys;"))
     End Sub
 
+    <Fact>
+    Public Sub Assistent_ErsteKategorieLeer_SpeichertDieAnderen()
+        Hotel.NeueDatenbank()
+        ' The user moves DZ from the first category box to the third.
+        Hotel.Bediene(Of FrmErststart)(Sub(f)
+                                           f.tbKat1.Text = ""
+                                           f.tbKat3.Text = "DZ"
+                                           Hotel.FuelleAssistent(f)
+                                       End Sub)
+        Hotel.Bediene(Of FrmAnmeldung)(Sub(f)
+                                           f.cbUser.SelectedItem = Hotel.Benutzer
+                                           f.tbPasswort.Text = Hotel.Passwort
+                                           f.btnOK.PerformClick()
+                                       End Sub)
+        Assert.True(StarteAnmeldung())
+        Assert.Equal(2, Con.ExecuteSCInt("SELECT Count(*) FROM Categorys WHERE Categorys_ID IN (?, ?);", Cnf.CID & "DZ", Cnf.CID & "EZ"))
+    End Sub
+
 End Class
