@@ -39,6 +39,7 @@ Public Class FrmGutschrift
             rbDelete.Checked = True
         End If
 
+        Me.ToolStripInit()
         'DokumentenListe einlesen und Combo füllen.
         DokumenteArray = PParm.LoadDocuNamen(drDocumentenTypen.Rechnung)
         comDruckLayout.BeginUpdate()
@@ -47,7 +48,7 @@ Public Class FrmGutschrift
         ' tags "druck" and "printer" must match those set in ToolStripInit.
         If DokumenteArray.Count < 1 Then
             comDruckLayout.EndUpdate()
-            Dim ts As System.Windows.Forms.ToolStripButton
+            Dim ts As System.Windows.Forms.ToolStripItem
             For Each ts In ToolStrip1.Items
                 If ts.Tag IsNot Nothing Then
                     Select Case ts.Tag.ToString
@@ -92,7 +93,6 @@ Public Class FrmGutschrift
         If cPara.Vorlage <> "" Then comDruckLayout.Text = cPara.Vorlage
         If cPara.FussText <> "" Then cbFussText.Text = cPara.FussText
 
-        Me.ToolStripInit()
         modResiStart.Mu.TransWindow(Me)
         ' Blocks until a button handler calls Hide, which ends the modal dialog.
         Me.ShowDialog()
@@ -255,6 +255,7 @@ Public Class FrmGutschrift
                 Catch ex As Exception
                     modResiStart.gbl_ErrorBehandelt = True
                     modResiStart.Mel.Message(61)
+                    pDialog = Nothing
                 End Try
 
                 If Not IsNothing(pDialog) Then
@@ -270,6 +271,7 @@ Public Class FrmGutschrift
                     End If
                 End If
             Case "ende" 'Beenden
+                OK = cBill IsNot Nothing
                 Me.SchreibeParameter()
                 Me.Hide()
         End Select
@@ -303,6 +305,7 @@ Public Class FrmGutschrift
         ' The bill number is stored with the CID prefix, so the lookup combines both values.
         Dim Sql$ = modResiStart.Fl.ImplantSQL("SELECT PaypalID From Bills WHERE BillNr={$};", New Object() {modResiStart.Cnf.CID & cBill_Query.BillNr})
         cBill_Query.PaypalID = modResiStart.Con.ExecuteSCString(Sql)
+        If cBill Is Nothing Then
         If Not IsNothing(cBill_Query.ZahlartItems) Then
             ' Only the first payment entry decides whether the bill was paid through PayPal.
             If cBill_Query.ZahlartItems(0).ZahlWegGruppe = ZahlArten.Paypal Then
@@ -316,6 +319,7 @@ Public Class FrmGutschrift
             End If
         Else
             modResiStart.Fl.SchreibProblemLog("SpeicherBeleg - ZahlartItems = Nothing - KontoNr: " & mKontoNr)
+        End If
         End If
 
         ' cBill is kept after the first success, so a repeated click reuses the same credit note

@@ -197,6 +197,35 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub Gutschrift_PaypalRechnung_NurEineRueckzahlung()
+        Hotel.NeuesHotel()
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(2), 2)
+        Buche(g, "DZ2", 2)
+        Dim KontoNr As Integer = Konto(g)
+        Dim r As ClsBill = Rechnung(g, ZahlArten.Bar)
+        ' Paid through PayPal: the payment's group and the sale's tab.
+        Con.ExecuteNQ(Fl.ImplantSQL("UPDATE BillZahlarten SET ZahlartGruppe={#} WHERE BillNr={$};", CInt(ZahlArten.Paypal), Cnf.CID & r.BillNr))
+        Con.ExecuteNQ(Fl.ImplantSQL("UPDATE Bills SET PaypalID={$} WHERE BillNr={$};", "TAB-1", Cnf.CID & r.BillNr))
+        ' The PayPal program answers each refund job.
+        Dim PayPal As New Timer With {.Interval = 100}
+        AddHandler PayPal.Tick, Sub() Con.ExecuteNQ(Fl.ImplantSQL("UPDATE PayPalList SET Erledigt={!}, Response={$} WHERE Erledigt={!};", True, "OK", False))
+        PayPal.Start()
+        ' The dialog stays open after a PayPal refund, so print is clicked a second time (SpeicherBeleg each time).
+        Dim d As New FrmGutschrift
+        Dim Privat As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        GetType(FrmGutschrift).GetField("mKontoNr", Privat).SetValue(d, KontoNr)
+        Dim SpeicherBeleg As Reflection.MethodInfo = GetType(FrmGutschrift).GetMethod("SpeicherBeleg", Privat)
+        Try
+            Assert.True(CBool(SpeicherBeleg.Invoke(d, Nothing)))
+            Assert.True(CBool(SpeicherBeleg.Invoke(d, Nothing)))
+        Finally
+            PayPal.Dispose()
+            d.Dispose()
+        End Try
+        Assert.Equal(1, Con.ExecuteSCInt("SELECT Count(*) FROM PayPalList WHERE Typ=?;", 2))
+    End Sub
+
+    <Fact>
     Public Sub Kartenzahlung_AmTerminal()
         Hotel.NeuesHotel()
         Terminal.BSCard.Annehmen = True
