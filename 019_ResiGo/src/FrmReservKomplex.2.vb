@@ -152,6 +152,10 @@ Partial Class FrmReservKomplex
 
             Me.Text = Me.Texte(7) + " " + cRS.ReservierungsNr
         Else
+            If Not Lz.AufgabenRechte("Reservierung", "Neu") Then
+                Cursor.Current = Cursors.Default
+                Exit Sub
+            End If
             Me.NeueReservierung()
         End If
         Cursor.Current = Cursors.Default
@@ -190,6 +194,10 @@ Partial Class FrmReservKomplex
             Me.LadeGastdatenAusKlasse()
 
         Else
+            If Not Lz.AufgabenRechte("Reservierung", "Neu") Then
+                Cursor.Current = Cursors.Default
+                Exit Sub
+            End If
             Me.NeueReservierung()
         End If
         Cursor.Current = Cursors.Default
