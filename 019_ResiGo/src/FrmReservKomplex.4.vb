@@ -260,7 +260,7 @@ Partial Friend Class FrmReservKomplex
             If erg.Length > 0 Then
                 If cGS.GetKunde(erg) Then
                     LadeAdresseGastAusKlasse()
-                    ErrorProvider1.SetError(tbKurznameFirma, "")
+                    ErrorProvider1.SetError(tbKurznameGast, "")
                     Vorbereitung = False
                 End If
                 ' A letter salutation is generated only when none has been entered.
