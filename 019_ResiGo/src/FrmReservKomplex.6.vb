@@ -47,7 +47,8 @@ Partial Class FrmReservKomplex
                 lblUmsatzTotalLfd.Text = FormatCurrency(.UmsatzLfdJahr)
                 lblUmsatzTotalLast.Text = FormatCurrency(.UmsatzVorJahr)
             End With
-            ' When the history has no entries, the list view is neither cleared nor refilled.
+            ' When the history has no entries, the list view is cleared but not refilled.
+            lvHistorieGast.Items.Clear()
             If Leg.Legende.Count > 0 Then
                 With lvHistorieGast
                     .BeginUpdate()
@@ -92,6 +93,7 @@ Partial Class FrmReservKomplex
                 lblUmsatzTotalLfdFirma.Text = FormatCurrency(.UmsatzLfdJahr)
                 lblUmsatzTotalLastFirma.Text = FormatCurrency(.UmsatzVorJahr)
             End With
+            lvHistorieFirma.Items.Clear()
             If Leg.Legende.Count > 0 Then
                 lvHistorieFirma.BeginUpdate()
                 lvHistorieFirma.Items.Clear()
