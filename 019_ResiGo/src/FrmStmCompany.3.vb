@@ -252,6 +252,11 @@ Partial Class FrmStmCompany
         If lvSaison.SelectedItems.Count <= 0 Then
             Exit Sub
         End If
+        ' A season taken from the list earlier and still in the editor goes back into KT's list
+        ' before the new selection replaces it.
+        If Not IsNothing(AktivKS) AndAlso btnDelete.Visible Then
+            KT.KurtaxeSaisonZeiten.Add(AktivKS)
+        End If
         ' Tag holds the same ClsKurtaxeSaison object that sits in KT's list, so the Remove call
         ' below finds it by reference.
         AktivKS = lvSaison.SelectedItems(0).Tag
