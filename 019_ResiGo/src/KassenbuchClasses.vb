@@ -136,6 +136,7 @@ Class ClsKassenbuch
                     mBuchPeriode.Insert()
                     AnzOffenePerioden = NewPeriodenID
                 Loop
+                mBuchPeriode.GetPeriode(NeuePeriodenID)
             ElseIf NeuePeriodenID > maxPeriodenID Then
 
                 Dim AddPeriodenID As New List(Of Integer) 'ID aller fehlenden Perioden
@@ -168,7 +169,14 @@ Class ClsKassenbuch
                 mBuchPeriode.Insert()
                 mBuchPeriode.BildePeriodenSummen(TestPeriodenID)
                 mBuchPeriode.MachÜbertrag(TestPeriodenID, NeuePeriodenID)
+                mBuchPeriode.BildePeriodenSummen(NeuePeriodenID)
                 mBuchPeriode.GetPeriode(iActivePeriodenID)
+            Else
+                mBuchPeriode.Periode = NeuePeriodenID
+                mBuchPeriode.Insert()
+                mBuchPeriode.MachÜbertrag(GetPeriodeMinus(NeuePeriodenID), NeuePeriodenID)
+                mBuchPeriode.BildePeriodenSummen(NeuePeriodenID)
+                mBuchPeriode.GetPeriode(NeuePeriodenID)
             End If
         End If
     End Sub
@@ -281,6 +289,7 @@ Class ClsKassenbuch
     ''' <param name="buchung"></param>
     ''' <remarks></remarks>
     Friend Sub DeleteBuchung(ByVal buchung As cKassenbuchung)
+        If mIsClosed Then Exit Sub
         Dim str As String = ""
         If buchung.BetragEinnahmen <> 0 Then
             str = Mu.TransText("Kassenbucheintrag gelöscht") & " " & Mu.TransText("Betrag") & ":" & FormatCurrency(buchung.BetragEinnahmen, 2) & " " & buchung.BuchText & " " & _
@@ -312,8 +321,8 @@ Class ClsKassenbuch
         ' The reversal goes into the active period, not the period of the original booking, and is
         ' signed because MitSignatur defaults to True.
         SaveBuchung(buchung)
-        ' DeleteBuchung runs Delete before SaveBuchung checks mIsClosed, so when SaveBuchung
-        ' skips, the original row is already marked Storno 1 and no reversing row is written.
+        ' DeleteBuchung returns at the start while mIsClosed is True, so the original row is
+        ' only marked Storno 1 when SaveBuchung can write the reversing row.
         TesteZukunft()
         mBuchPeriode.GetPeriode(iActivePeriodenID)
     End Sub
@@ -346,10 +355,12 @@ Class ClsKassenbuch
     ''' <remarks></remarks>
     Friend Sub ClosePeriode()
         Dim sqlCmd As String
-        ' Closes the active period and every earlier one. mBuchPeriode is not reloaded, so its
-        ' Abschluss keeps the value loaded before.
+        ' Closes the active period and every earlier one. Abschluss of mBuchPeriode and the
+        ' closed flag are set in memory as well.
         sqlCmd = Fl.ImplantSQL("UPDATE KassenbuchPerioden SET Abschluss={!} WHERE Periode <= {#};", True, iActivePeriodenID)
         Con.ExecuteNQ(sqlCmd)
+        mBuchPeriode.Abschluss = True
+        mIsClosed = True
     End Sub
     ''' <summary>
     ''' Bereinigung der Kassenbuchperiode , Leere Einträge werden Gelöscht
@@ -995,6 +1006,7 @@ Public Class clsKassenbuchungen
     ''' <remarks></remarks>
     Friend Sub LoadKassenbuchungen(ByVal myPeriode As Integer)
         ' The running totals start again at zero for each load.
+        List.Clear()
         mEinnahmen = 0
         mAusgaben = 0
 
