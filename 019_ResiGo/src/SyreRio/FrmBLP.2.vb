@@ -189,7 +189,7 @@ Partial Public Class FrmBLP
                 EreignisText = ""
                 StartPos = 0
                 Dauer = 0
-                For i = 0 To mAnzTageImRaster - 1
+                For i = 0 To AnzTage
                     If LetzterText <> Zeile2(i).Ereignis Then
                         If LetzterText <> "" Then
                             ZeichneEreignis(EreignisText, StartPos, Dauer, Doppelt, 2, ZeichenFarbe, ZeichenFont)
@@ -275,6 +275,7 @@ Partial Public Class FrmBLP
         Schrift.Dispose()
         SF.Dispose()
         Pinsel.Dispose()
+        Rahmen.Dispose()
     End Sub
 
     ''' <summary>
