@@ -14,6 +14,7 @@ Partial Public Class FrmBLP
     Private Sub BtmWarteliste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btmWarteliste.Click
         If FunktionStop OrElse jf Then Exit Sub
         jf = True
+        Try
         If cfgWartezimmer Then
             'Warteliste abschalten
             cfgWartezimmer = False
@@ -33,7 +34,9 @@ Partial Public Class FrmBLP
             ZeichneRasterUndDatum()
             Me.ResumeLayout()
         End If
-        jf = False
+        Finally
+            jf = False
+        End Try
     End Sub
 
     ''' <summary>
@@ -142,6 +145,7 @@ Partial Public Class FrmBLP
             ' shown.
             If mAnzRooms < 1 Then
                 Mel.Message(27)
+                Me.ResumeLayout()
                 mNeuZeichnenInArbeit = False
                 SofortRaus = True
                 jh = False
@@ -188,6 +192,7 @@ Partial Public Class FrmBLP
             counter = 6
 
             If mAnzZimmerImRaster = 0 Then
+                Me.ResumeLayout()
                 mNeuZeichnenInArbeit = False
                 SofortRaus = True
                 jh = False
@@ -200,6 +205,7 @@ Partial Public Class FrmBLP
 
             ' RW is 0 when there are more days than pixels. The redraw stops then.
             If RW = 0 Then
+                Me.ResumeLayout()
                 mNeuZeichnenInArbeit = False
                 jh = False
                 Exit Sub
@@ -436,7 +442,9 @@ Partial Public Class FrmBLP
                     grZimmer.FillRectangle(BsBack, xy)
                 Else
                     Dim xy As New RectangleF(xStart, ergY + 2, picZimmer.Width - 2, T - 2)
-                    grZimmer.FillRectangle(New SolidBrush(Color.Transparent), xy)
+                    Using BsTransparent As New SolidBrush(Color.Transparent)
+                        grZimmer.FillRectangle(BsTransparent, xy)
+                    End Using
                 End If
 
                 'Jetzt auch die Zimmerinhalte anzeigen 27.09.2012
@@ -658,6 +666,7 @@ Partial Public Class FrmBLP
                     ' The blend factor is twice the occupancy, so 0.3 gives 0.6.
                     OccupancyPercent *= 2
 
+                    If Not LGrFrei Is Nothing Then LGrFrei.Dispose()
                     LGrFrei = New Drawing.Drawing2D.LinearGradientBrush(xRectA, Color.SandyBrown, PicFreieZimmer.BackColor, Drawing2D.LinearGradientMode.Vertical)
                     Dim blend As New Blend
                     blend.Factors(0) = OccupancyPercent
@@ -665,7 +674,9 @@ Partial Public Class FrmBLP
 
                     grFreieZimmer.FillRectangle(LGrFrei, xRectA)
                 Else
-                    grFreieZimmer.FillRectangle(New SolidBrush(Color.GhostWhite), xRectA)
+                    Using BsGhost As New SolidBrush(Color.GhostWhite)
+                        grFreieZimmer.FillRectangle(BsGhost, xRectA)
+                    End Using
                 End If
                 counter = 47
                 grFreieZimmer.DrawString(Text, F, bsB, xRahmen, staFormat)
@@ -720,6 +731,9 @@ Partial Public Class FrmBLP
             Fl.SchreibProblemLog("Fehler in ZeichneRasterUndDatum - FEHLERZAHL: " & CStr(counter) & vbNewLine & ex.Message)
 
 
+            Me.ResumeLayout()
+            mNeuZeichnenInArbeit = False
+            jh = False
             Throw New Exception("ZeichneRasterUndDatum" & ex.Message)
         End Try
 
