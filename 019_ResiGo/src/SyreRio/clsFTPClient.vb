@@ -112,12 +112,14 @@ Public Class clsFTPClient
 
     Sub FTPUpload(ByVal LocalFile As String, ByVal FtpFileName As String, ByVal Verlaufanzeige As Boolean)
         Try
+            mErrorText = ""
             Dim mFTPStr As String
             Me.mLocalFile = LocalFile
             Me.mFTPFile = FtpFileName
             mFTPStr = CreateHost()
             My.Computer.Network.UploadFile(Me.mLocalFile, mFTPStr, mUser, mPasswort, Verlaufanzeige, 50000, FileIO.UICancelOption.ThrowException)
         Catch ex As IO.IOException
+            mErrorText = ex.Message
         Catch ex As Exception
             mErrorText = ex.Message
         End Try
@@ -125,6 +127,7 @@ Public Class clsFTPClient
 
     Sub FTPDownload(ByVal LocalFile As String, ByVal FtpFileName As String, ByVal Verlaufanzeige As Boolean)
         Try
+            mErrorText = ""
             Dim mFTPStr As String
             Me.mLocalFile = LocalFile
             Me.mFTPFile = FtpFileName
@@ -141,6 +144,7 @@ Public Class clsFTPClient
 
     Sub FTPDelete(ByVal FtpFileName As String)
         Try
+            mErrorText = ""
             Dim mFTPStr As String
             Dim mFTPRequest As FtpWebRequest
             Dim mFTPResponse As FtpWebResponse
@@ -151,6 +155,7 @@ Public Class clsFTPClient
             mFTPRequest.KeepAlive = True
             mFTPRequest.Method = "DELE"
             mFTPResponse = CType(mFTPRequest.GetResponse, FtpWebResponse)
+            mFTPResponse.Close()
         Catch ex As Exception
             mErrorText = ex.Message
         End Try
@@ -158,14 +163,17 @@ Public Class clsFTPClient
 
     Sub FTPCreateFolder(ByVal FtpFolderName As String)
         Try
+            mErrorText = ""
             Dim mFtpFolder As String
             Me.mFTPFolder = FtpFolderName
-            mFtpFolder = CreateHost() & mFTPFolder
+            Me.mFTPFile = ""
+            mFtpFolder = CreateHost() & Me.mFTPFolder
             Dim mFTPRequest As FtpWebRequest = CType(FtpWebRequest.Create(mFtpFolder), FtpWebRequest)
             mFTPRequest.Credentials = New NetworkCredential(mUser, mPasswort)
             mFTPRequest.KeepAlive = True
             mFTPRequest.Method = "MKD"
             Dim mFTPResponse As FtpWebResponse = CType(mFTPRequest.GetResponse, FtpWebResponse)
+            mFTPResponse.Close()
         Catch ex As Exception
             mErrorText = ex.Message
         End Try
@@ -175,6 +183,7 @@ Public Class clsFTPClient
         'this function gets a list of files/folders in current FTP directory and returns it to the sub
         Dim mListFiles As New List(Of String)
         Try
+            mErrorText = ""
             Dim mFTPFolder As String
             If Wildcard <> "" Then
                 mFTPFolder = "ftp://" & mHost & "/" & Wildcard
@@ -188,8 +197,10 @@ Public Class clsFTPClient
         Dim mFTPResponse As FtpWebResponse = CType(mFTPRequest.GetResponse, FtpWebResponse)
             Dim reader As New StreamReader(mFTPResponse.GetResponseStream())
         Dim strList() As String = reader.ReadToEnd.Replace(vbLf, "").Split(vbCr)
+            reader.Close()
+            mFTPResponse.Close()
             For Each File As String In strList
-                If Not (File = "." Or File = "..") Then
+                If Not (File = "." Or File = ".." Or File = "") Then
                     mListFiles.Add(File)
                 End If
             Next
