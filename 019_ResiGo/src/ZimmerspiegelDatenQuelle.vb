@@ -353,7 +353,6 @@ Public Class ZimmerspiegelDatenQuelle
                     List.Add(mMa)
 
                 Catch ex As Exception
-                    Con.ReaderClos(rSC)
                     gbl_ErrorBehandelt = True
 
                     Fl.SchreibProblemLog("Fehler beim Zimmer einsen Zimmer: " & tmpZ)
@@ -391,6 +390,7 @@ Public Class ZimmerspiegelDatenQuelle
 
         Dim rs As OleDbDataReader = Con.ReaderRead(SQL)
         Dim mEr As ClsEreignis
+        Try
         With Fl
             While rs.Read
                 mEr = New ClsEreignis
@@ -415,7 +415,9 @@ Public Class ZimmerspiegelDatenQuelle
             End While
 
         End With
+        Finally
         Con.ReaderClos(rs)
+        End Try
 
         Return List
 
@@ -513,7 +515,7 @@ Public Class ZimmerspiegelDatenQuelle
         Dim cntInOutIN As Integer = 0
 
         SQL = "SELECT Count(GastID) AS X FROM Guests WHERE ReservNr={$} AND GastArt=0 AND GInaktiv={!};"
-        SQL = Fl.ImplantSQL(SQL, TReserv, True, False)
+        SQL = Fl.ImplantSQL(SQL, TReserv, False)
         cntAll = Con.ExecuteSCInt(SQL)
 
         SQL = "SELECT Count(GastID) AS X FROM Guests WHERE ReservNr={$} AND CheckIN={!} AND CheckOUT={!} AND GastArt=0 AND GInaktiv={!};"

@@ -158,6 +158,22 @@ Public Class ZimmerspiegelTests
     End Sub
 
     <Fact>
+    Public Sub Gruppe_AlleEingecheckt_BietetDieGruppenaktion()
+        Dim f As FrmBLP = NeuerPlan()
+        Dim heute As Date = Cnf.Arbeitsdatum
+        BlitzReservierung(f, "Muster", 1)
+        For Each Zimmer As String In {"101", "102"}
+            KlickeGast(f, Zimmer, heute)
+            Knopf(f, "chin")
+            f.NeuzeichnenZimmerspiegel()
+        Next
+        ' Both guests of the reservation are in house: the toolbox offers the action for all of them.
+        KlickeGast(f, "101", heute)
+        Assert.Contains("gruppenaktion", Knoepfe(f))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub ZimmerSauberUndSchmutzig_ImZimmerMenue()
         Dim f As FrmBLP = NeuerPlan()
         KlickeZimmer(f, "102")
