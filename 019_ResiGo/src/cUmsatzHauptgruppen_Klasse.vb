@@ -138,7 +138,7 @@ Class cUmsatzHauptgruppeGaeste
         Next
         If Not gefunden Then
             uhgs = uhg.Hauptgruppen.AddNew
-            uhgs.Betrag = Betrag
+            uhgs.Betrag = CDec(CType(Betrag, Single) * Anz)
             uhgs.Hauptgruppen_ID = HauptgruppeSplitt
         End If
 
@@ -152,7 +152,7 @@ Class cUmsatzHauptgruppeGaeste
         Next
         If Not gefunden Then
             uhgs = uhg.Hauptgruppen.AddNew
-            uhgs.Betrag = CType(Betrag, Single) * Anz
+            uhgs.Betrag = -CDec(CType(Betrag, Single) * Anz)
             uhgs.Hauptgruppen_ID = HauptgruppeStamm
         End If
     End Sub
