@@ -36,8 +36,9 @@ Public Class clsAT_QRCode
         MwStSumme(4) = ConvertDecimal(MwStSonder)
         ' The timestamp comes from the local clock at construction. It is zero-padded to a fixed
         ' yyyy-MM-ddTHH:mm:ss shape, with no fraction and no time zone.
-        DatumUhrzeit = Now.Year.ToString & "-" & Now.Month.ToString.PadLeft(2, "0"c) & "-" & Now.Day.ToString.PadLeft(2, "0"c)
-        DatumUhrzeit &= "T" & Now.Hour.ToString.PadLeft(2, "0"c) & ":" & Now.Minute.ToString.PadLeft(2, "0"c) & ":" & Now.Second.ToString.PadLeft(2, "0"c)
+        Dim Jetzt As DateTime = Now
+        DatumUhrzeit = Jetzt.Year.ToString & "-" & Jetzt.Month.ToString.PadLeft(2, "0"c) & "-" & Jetzt.Day.ToString.PadLeft(2, "0"c)
+        DatumUhrzeit &= "T" & Jetzt.Hour.ToString.PadLeft(2, "0"c) & ":" & Jetzt.Minute.ToString.PadLeft(2, "0"c) & ":" & Jetzt.Second.ToString.PadLeft(2, "0"c)
 
         ' The append order is the field order of the QR text, so moving a line changes every code
         ' produced.
