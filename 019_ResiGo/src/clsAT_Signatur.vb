@@ -54,8 +54,9 @@ Public Class clsAT_Signatur
         MwStSumme(2) = ConvertDecimal(MwStErm2)
         MwStSumme(3) = ConvertDecimal(MwStNull)
         MwStSumme(4) = ConvertDecimal(MwStSonder)
-        DatumUhrzeit = Now.Year.ToString & "-" & Now.Month.ToString.PadLeft(2, "0"c) & "-" & Now.Day.ToString.PadLeft(2, "0"c)
-        DatumUhrzeit &= "T" & Now.Hour.ToString.PadLeft(2, "0"c) & ":" & Now.Minute.ToString.PadLeft(2, "0"c) & ":" & Now.Second.ToString.PadLeft(2, "0"c)
+        Dim Jetzt As Date = Now
+        DatumUhrzeit = Jetzt.Year.ToString & "-" & Jetzt.Month.ToString.PadLeft(2, "0"c) & "-" & Jetzt.Day.ToString.PadLeft(2, "0"c)
+        DatumUhrzeit &= "T" & Jetzt.Hour.ToString.PadLeft(2, "0"c) & ":" & Jetzt.Minute.ToString.PadLeft(2, "0"c) & ":" & Jetzt.Second.ToString.PadLeft(2, "0"c)
 
         ' Field order is KassenID, BillNr, timestamp, five amounts, AES counter, certificate
         ' serial, then the chained hash. Every field but the last ends with "_".
