@@ -51,11 +51,13 @@ Friend Class ClsAlleStammListen
         If InAction = True Then Exit Sub
 
         InAction = True
+        Try
 
         'Array aufräumen
         Arr.Clear()
 
         Dim dr As OleDbDataReader = Con.ReaderRead(SQL)
+        Try
 
         'Leerdatensatz / Default
         If LeerElement = True Then Arr.Add("")
@@ -72,10 +74,14 @@ Friend Class ClsAlleStammListen
                 Arr.Add(Wert)
             End If
         End While
+        Finally
         ' The reader is closed before InAction is reset, so the next call never starts while
         ' this reader is still open.
         Con.ReaderClos(dr)
+        End Try
+        Finally
         InAction = False
+        End Try
 
     End Sub
 
