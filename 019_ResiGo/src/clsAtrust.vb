@@ -227,7 +227,7 @@ Public Class clsatrust
         d = d.AddMonths(ab)
 
 
-        If d >= pNeuesDatum Then
+        If d <= pNeuesDatum Then
             Dim pfad As String = ""
             anweisung = ("SELECT savedate,savelast,backuppath FROM Fiskal")
             Dim r As OleDb.OleDbDataReader = Con.ReaderRead(anweisung)
