@@ -275,8 +275,8 @@ Public Class clsBarSumme
 
 
     Public Function GetTagessumme(ByVal Datum As DateTime) As Decimal
-        Dim sql As String = "SELECT Sum(BetragBrutto) AS X FROM BarSummenList WHERE BillDate={@};"
-        sql = Fl.ImplantSQL(sql, {Datum})
+        Dim sql As String = "SELECT Sum(BetragBrutto) AS X FROM BarSummenList WHERE BillJahr={#} AND BillMonat={#} AND BillTag={#};"
+        sql = Fl.ImplantSQL(sql, {Datum.Year, Datum.Month, Datum.Day})
 
         Return Con.ExecuteSCDec(sql)
 
