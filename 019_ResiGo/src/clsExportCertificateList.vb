@@ -41,7 +41,7 @@ Public Class clsExportCertificateList
             File.Delete(strFileName)
         End If
 
-        StringVerschluesseln(strJson, "ENCRYPTION_KEY_PLACEHOLDER")
+        My.Computer.FileSystem.WriteAllText(strFileName, StringVerschluesseln(strJson, "ENCRYPTION_KEY_PLACEHOLDER"), False)
 
         Call SaveDB(List)
     End Sub
@@ -206,7 +206,7 @@ Public Class clsExportCertificateList
                             Else
                                 Dim strLead As String = "FAIL - "
                                 If strErg.StartsWith(strLead) Then
-                                    Dim strError As String = strErg.Remove(0, strLead.Length - 1)
+                                    Dim strError As String = strErg.Remove(0, strLead.Length)
                                     pResponse = strError
                                 End If
                                 bRes = False
