@@ -59,8 +59,7 @@ Public Class clsFibuExport
     Private Erlösgruppen As ClsErloesgruppen
 
     ''' <summary>
-    ''' Created once per instance and not cleared between days or exports. Each rate's computed VAT
-    ''' keeps accumulating for as long as the object lives.
+    ''' Rebuilt at the start of each exported day, so each rate's computed VAT covers that day only.
     ''' </summary>
     Private cDiff As New clsMwStDifferenzen
     Private CD As clsMwStDifferenz
@@ -476,6 +475,8 @@ Public Class clsFibuExport
             StartTrans()
 
         Catch ex As Exception
+            If swriter IsNot Nothing Then swriter.Close()
+            If sfsave IsNot Nothing Then sfsave.Close()
             gbl_ErrorBehandelt = True
             iErrMessage = ex.Message
         End Try
@@ -547,6 +548,7 @@ Public Class clsFibuExport
             ' A new group list is built for each day, so one day's revenue groups never carry into
             ' the next.
             Erlösgruppen = New ClsErloesgruppen(mVerrechnung)
+            cDiff = New clsMwStDifferenzen
 
             'Datum zusammenbauen
             Dim iDate_As_String As String = iDate.Day.ToString.PadLeft(2, "0"c) & iDate.Month.ToString.PadLeft(2, "0"c) & iDate.Year.ToString
@@ -577,12 +579,12 @@ Public Class clsFibuExport
                         ' In gross mode GPreis includes VAT, and the net amount is gross / (100 +
                         ' rate) * 100, rounded to 2 places. Example: 119.00 at 19 % gives 100.00
                         ' net and 19.00 VAT.
-                        iGPreis = Fl.CommercialRound(Convert.ToSingle(iGPreisBrutto) / (100 + iMwStProzent) * 100, 2)
+                        iGPreis = Fl.CommercialRound(iGPreisBrutto / (100 + CDec(iMwStProzent)) * 100, 2)
                     Else
                         iGPreis = Fl.GetDec(1, iReader)
                         ' In net mode the VAT is added on top. Example: 100.00 at 19 % gives 19.00
                         ' VAT and 119.00 gross.
-                        Dim iMwSt As Decimal = Fl.CommercialRound(Convert.ToSingle(iGPreis) * iMwStProzent / 100, 2)
+                        Dim iMwSt As Decimal = Fl.CommercialRound(iGPreis * CDec(iMwStProzent) / 100, 2)
                         iGPreisBrutto = iGPreis + iMwSt
                     End If
 
@@ -642,10 +644,10 @@ Public Class clsFibuExport
                     Dim iGPreisBrutto As Decimal
                     If Not cnf.Netto Then
                         iGPreisBrutto = Fl.GetDec(0, iReader)
-                        iSumme = Fl.CommercialRound(Convert.ToSingle(iGPreisBrutto) / (100 + iSatzMwSt) * 100, 2)
+                        iSumme = Fl.CommercialRound(iGPreisBrutto / (100 + CDec(iSatzMwSt)) * 100, 2)
                     Else
                         iSumme = Fl.GetDec(0, iReader)
-                        Dim iMwSt As Decimal = Fl.CommercialRound(Convert.ToSingle(iSumme) * iSatzMwSt / 100, 2)
+                        Dim iMwSt As Decimal = Fl.CommercialRound(iSumme * CDec(iSatzMwSt) / 100, 2)
                         iGPreisBrutto = iSumme + iMwSt
                     End If
 
@@ -732,10 +734,10 @@ Public Class clsFibuExport
             While iReader.Read
 
                 iSummeMwSt = Fl.GetDec(0, iReader)
+                iSatzMwSt = Fl.GetSng(1, iReader)
                 ' Rates whose VAT sum is 0 write no VAT line, but they still go through the
                 ' rounding step below.
                 If iSummeMwSt <> 0 Then
-                    iSatzMwSt = Fl.GetSng(1, iReader)
 
                     iZeile = New Text.StringBuilder
                     AddZeile(iDate_As_String)
