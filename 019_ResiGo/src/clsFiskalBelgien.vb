@@ -267,7 +267,7 @@ Public Class cFiskalBelgienCol
     Private Function PruefeAufUngueltigeZeichen(ByVal Value As String) As String
         ' Uppercasing and space removal run before the mapping, so the mapping sees upper-case
         ' input only. Any character still outside A-Z, 0-9 and _ afterwards is dropped, e.g. ".",
-        ' "," or "-". Multi-letter replacements such as "CE" or "SS" pass the check because Asc
+        ' "," or "-". Multi-letter replacements such as "OE" or "SS" pass the check because Asc
         ' reads only their first character.
         Dim sBu As New StringBuilder
         '*********************************************************************************************
@@ -283,7 +283,7 @@ Public Class cFiskalBelgienCol
                 Case Chr(138)
                     Stelle = "S"
                 Case Chr(140)
-                    Stelle = "CE"
+                    Stelle = "OE"
                 Case Chr(142)
                     Stelle = "Z"
                 Case Chr(159)
@@ -378,14 +378,15 @@ Public Class cFiskalBelgienCol
         ' Output is 40 upper-case hex characters. Hex drops leading zeros, so a byte of 10 gives
         ' "A" and is padded to "0A". For input from CreateHash, ASCII encoding is lossless because
         ' cleaned fields contain only A-Z, 0-9, _ and pad spaces.
-        Dim SHA1Hash As New System.Security.Cryptography.SHA1CryptoServiceProvider
         Dim bytValue() As Byte
         Dim bytHash() As Byte
         Dim strReturn As String = ""
         Dim strTemp As String = ""
 
         bytValue = System.Text.Encoding.ASCII.GetBytes(strString)
-        bytHash = SHA1Hash.ComputeHash(bytValue)
+        Using SHA1Hash As New System.Security.Cryptography.SHA1CryptoServiceProvider
+            bytHash = SHA1Hash.ComputeHash(bytValue)
+        End Using
 
         For i = 0 To bytHash.Length - 1
             strTemp = Hex(bytHash(i))
