@@ -313,12 +313,16 @@ Friend Class ClsFreeRooms
 			SQLString = Fl.ImplantSQL("SELECT Rooms_ID FROM Rooms WHERE CID={$} AND Sondernutzen={!};", Cnf.CID, True)
 			dr = Con.ReaderRead(SQLString)
 
-			While dr.Read
-				' Quotes are doubled so an ID stays one SQL literal.
-				SonderNutzen &= ",'" & Replace(Fl.GetString(0, dr), "'", "''") & "'"
-			End While
+			If Not dr Is Nothing Then
+				While dr.Read
+					' Quotes are doubled so an ID stays one SQL literal.
+					SonderNutzen &= ",'" & Replace(Fl.GetString(0, dr), "'", "''") & "'"
+				End While
 
-			Con.ReaderClos(dr)
+				Con.ReaderClos(dr)
+			Else
+				Fl.SchreibProblemLog("LeseAlleDaten " & SQLString)
+			End If
 
 			' Drops the leading comma. For example, ",'01A','01B'" becomes "'01A','01B'".
 			If SonderNutzen.Length > 1 Then
@@ -624,12 +628,16 @@ Friend Class ClsFreeCategorys
 			SQLString = Fl.ImplantSQL("SELECT Categorys_ID FROM Categorys WHERE CID={$} AND Sondernutzen={!};", Cnf.CID, False)
 			dr = Con.ReaderRead(SQLString)
 			
-			While dr.Read
-				' The prefix is dropped because ClsFreeRooms adds Cnf.CID again.
-				Katlist.Add(Fl.GetString(0, dr).Substring(2))
-			End While
-			
-			Con.ReaderClos(dr)
+			If Not dr Is Nothing Then
+				While dr.Read
+					' The prefix is dropped because ClsFreeRooms adds Cnf.CID again.
+					Katlist.Add(Fl.GetString(0, dr).Substring(2))
+				End While
+				
+				Con.ReaderClos(dr)
+			Else
+				Fl.SchreibProblemLog("LeseDatenAlleKategorien " & SQLString)
+			End If
 			
 			For	Each sc In Katlist
 				' Each category runs one query per day again, so the cost grows with categories
