@@ -836,7 +836,7 @@ Friend Class ClsFuncLib
         If ReservNr = "" And GastID > 0 Then
             sql = "SELECT ReservNr FROM Guests WHERE GastID=" & GastID.ToString & ";"
             ReservNr = Con.ExecuteSCString(sql)
-            ReservNr = ReservNr.Substring(2)
+            If ReservNr.Length >= 2 Then ReservNr = ReservNr.Substring(2)
         End If
 
         datText = Now()
@@ -1242,11 +1242,11 @@ Friend Class ClsFuncLib
         Dim v As Decimal
 
         tmp = value * Convert.ToDecimal(Math.Pow(10, dec))
-        v = Math.Floor(tmp)
-        If (tmp - v) >= 0.5 Then
+        v = Math.Floor(Math.Abs(tmp))
+        If (Math.Abs(tmp) - v) >= 0.5 Then
             v += 1
         End If
-        Return v / Convert.ToDecimal(Math.Pow(10, dec))
+        Return Math.Sign(tmp) * v / Convert.ToDecimal(Math.Pow(10, dec))
 
     End Function
     Private Function Rappenrundung(ByVal value As Decimal, ByVal dec As Integer) As Decimal
@@ -1521,7 +1521,7 @@ Friend Class ClsFuncLib
                         Dim sFehler As String = "FAIL - "
                         If mysignal.StartsWith(sFehler) Then
                             Dim sGrund As String = ""
-                            sGrund = mysignal.Remove(0, sFehler.Length - 1)
+                            sGrund = mysignal.Remove(0, sFehler.Length)
                             If Not sGrund.Trim = "" Then
                                 Mel.Message(sGrund)
                             End If
@@ -1819,6 +1819,7 @@ Friend Class ClsFuncLib
                 mydeb += 1
                 sql = Fl.ImplantSQL("UPDATE Fiskal Set CounterDEB={#}", mydeb)
                 Con.ExecuteNQ(sql)
+                Erg = True
 
                 If MelEnd <> "" Then
                     'Arbeitsprotkoll
@@ -2689,7 +2690,7 @@ Friend Class ClsFuncLib
                             Dim sFehler As String = "FAIL - "
                             If sresult.StartsWith(sFehler) Then
                                 Dim sGrund As String = ""
-                                sGrund = sresult.Remove(0, sFehler.Length - 1)
+                                sGrund = sresult.Remove(0, sFehler.Length)
 
                                 pResponse = sGrund
                             End If
@@ -2755,7 +2756,7 @@ Friend Class ClsFuncLib
             Dim pinfo As ProcessStartInfo = New ProcessStartInfo(pFilename)
             pinfo.WindowStyle = ProcessWindowStyle.Hidden
             pinfo.Arguments = "w"
-            pinfo.RedirectStandardOutput = True
+            pinfo.RedirectStandardOutput = pReadContent
             pinfo.UseShellExecute = False
             ' Hidden command window!
             pinfo.CreateNoWindow = True
@@ -2831,7 +2832,7 @@ Friend Class ClsFuncLib
                 PProdID = Application.ProductVersion
             End If
             sql = "INSERT INTO " & myTablename & " (WORKTEXT,USERID,DATUM,PROTOKOLLTYPE,ANZEIGETYP,MESSAGENUMBER) VALUES ({$},{$},{§},{#},{#},{#})"
-            sql = Fl.ImplantSQL(sql, pWorkText, UserKennung, DateT, SBType, SBType, SBType)
+            sql = Fl.ImplantSQL(sql, pWorkText, UserKennung, DateT, pMessageTyp, SBType, SBType)
 
         End If
 
