@@ -50,6 +50,7 @@ Friend Class ClsHistorie
          ' inserts another row.
          Con.ExecuteNQ(sql)
 		End If
+		Return True
 	End Function
 
 	Friend ReadOnly Property Storniert() As Boolean
