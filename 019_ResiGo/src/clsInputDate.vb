@@ -130,9 +130,8 @@ Friend Class clsInputDate
 
     Private Sub mTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles mTextBox.TextChanged
         If Not Me.TestStop Then
-            ' Focus tries to move input focus to this box, and the entry is checked again only
-            ' when that fails.
-            If Not Me.mTextBox.Focus Then
+            ' The entry is checked again only when this box does not have input focus.
+            If Not Me.mTextBox.Focused Then
                 Me.DateStringOK()
             End If
         End If
