@@ -151,8 +151,8 @@ Class clsInputNum
 	End Sub
 
 	Private Sub mTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mTextBox.Validating
-		' EndTest always sets this flag, even when called from here. The Validating that follows
-		' any EndTest call is therefore skipped once.
+		' EndTest always sets this flag. The Validating that follows an EndTest call from outside is
+		' therefore skipped once; a call from here clears the flag again.
 		If ValidatingIsErledigt Then
 			ValidatingIsErledigt = False
 			Exit Sub
@@ -160,6 +160,7 @@ Class clsInputNum
 		If Not EndTest() Then
 			e.Cancel = True
 		End If
+		ValidatingIsErledigt = False
 	End Sub
 
 	''' <summary>

@@ -70,6 +70,39 @@ Public Class ReservierungTests
         f.Close()
     End Sub
 
+    ''' <summary>
+    ''' The children field (0 to 100) left once with a valid number, then with one out of range:
+    ''' the second leaving is refused too, with its message, and the field is emptied.
+    ''' </summary>
+    <Fact>
+    Public Sub Kinderzahl_AusserhalbDesBereichs_AuchNachGueltigerEingabeAbgewiesen()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        f.unAnzKinder.Text = "2"
+        Dim Gueltig As New System.ComponentModel.CancelEventArgs
+        Ereignis(f.unAnzKinder, "OnValidating", Gueltig)
+        Assert.False(Gueltig.Cancel)
+        f.unAnzKinder.Text = "500"
+        Dim Meldung As String = Nothing
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim m As FrmMessage = Application.OpenForms.OfType(Of FrmMessage)().FirstOrDefault(Function(x) x.Visible)
+                                If m Is Nothing Then Return
+                                Meldung = m.Meldung.Text
+                                m.Button1.PerformClick()
+                            End Sub
+        tm.Start()
+        Dim Ungueltig As New System.ComponentModel.CancelEventArgs
+        Try
+            Ereignis(f.unAnzKinder, "OnValidating", Ungueltig)
+        Finally
+            tm.Dispose()
+        End Try
+        Assert.True(Ungueltig.Cancel)
+        Assert.Equal("", f.unAnzKinder.Text)
+        Assert.Equal("Der Wert liegt außerhalb des erlaubten Bereichs.", Meldung)
+        f.Close()
+    End Sub
+
     <Fact>
     Public Sub Speichern_OhneNamen_WirdAbgelehnt()
         Hotel.NeuesHotel()
