@@ -62,7 +62,7 @@ Friend Class clsInputTime
 
             End If
             If TestStop = False Then
-                If mTextBox.Focus = False Then
+                If mTextBox.Focused = False Then
                     ZeitStringOK()
                 End If
             End If
