@@ -185,7 +185,7 @@ Friend Class clsKassenbuchung
             sWhere = " WHERE CID={$} AND Periode={#}"
 
             'LfdNr = Periode zählen
-            sql = Fl.ImplantSQL("SELECT MAX(LfdNr) FROM KassenBuch" & sWhere & ";", mCID, mPeriode)
+            sql = Fl.ImplantSQL("SELECT MAX(LfdNr) FROM KassenBuch" & sWhere & ";", Cnf.CID, mPeriode)
             LfdNr = Con.ExecuteSCInt(sql)
             ' 0 means no numbered booking exists yet in this month, whether or not the carry-over
             ' row exists. The carry-over is created or refreshed before the first booking.
@@ -289,7 +289,7 @@ Friend Class clsKassenbuchung
 
         'EinnahmeSumme Vormonat
         sql = Fl.ImplantSQL("Select sum(Betrag) as X FROM KassenBuch WHERE CID={$} AND Periode={#} AND Einnahme={!};", _
-            mCID, VormonatPeriode, True)
+            Cnf.CID, VormonatPeriode, True)
         r = Con.ReaderRead(sql)
         If r.Read Then
             Einnahme = Fl.GetDec(0, r)
@@ -298,7 +298,7 @@ Friend Class clsKassenbuchung
 
         'AusgabeSumme Vormonat
         sql = Fl.ImplantSQL("Select sum(Betrag) as X FROM KassenBuch WHERE CID={$} AND Periode={#} AND Einnahme={!};", _
-            mCID, VormonatPeriode, False)
+            Cnf.CID, VormonatPeriode, False)
         r = Con.ReaderRead(sql)
         If r.Read Then
             Ausgabe = Fl.GetDec(0, r)
@@ -310,7 +310,7 @@ Friend Class clsKassenbuchung
         'wurde ein Saldo ID gefunden ?
         saldoid = 0
         sql = Fl.ImplantSQL("SELECT ID FROM KassenBuch WHERE CID={$} AND Periode={#} AND LfdNr=0;", _
-            mCID, AktuellePeriode)
+            Cnf.CID, AktuellePeriode)
         saldoid = Con.ExecuteSCInt(sql)
         ' An existing carry-over row keeps its date and text; only the amount is replaced.
         If saldoid > 0 Then
