@@ -78,7 +78,7 @@ Friend Class clsKatRessourcen
 
     Friend Function GetKatRessourcen(ByVal Von As Date, ByVal Bis As Date) As DataTable
         Dim dt As DataTable
-        ' Holds at most 51 category numbers (indexes 0 to 50).
+        ' Starts with room for 51 category numbers (indexes 0 to 50) and grows as needed.
         Dim KatNr(50) As String
         Dim SQLString As String
         Dim dr As OleDbDataReader
@@ -94,6 +94,7 @@ Friend Class clsKatRessourcen
         While dr.Read
             ' Categorys_ID carries the company prefix (see mCid & mKategorie below). The first two
             ' characters are dropped, which assumes a two-character CID.
+            If n > UBound(KatNr) Then ReDim Preserve KatNr(n * 2)
             KatNr(n) = Fl.GetString(0, dr).Substring(2)
             n += 1
         End While
