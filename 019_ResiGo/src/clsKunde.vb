@@ -398,6 +398,7 @@ Friend Class ClsKunde
             mRabatt = 0.0
 
             mUmsatzSteuerID = ""
+            mPreisliste = ""
 
 
             'Daten aus DB lesen
