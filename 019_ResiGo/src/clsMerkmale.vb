@@ -98,9 +98,12 @@ Friend Class clsMerkmale
                 If DateiName.Length <= 0 Then Continue For
                 If System.IO.File.Exists(DateiName) Then
                     Try
-                        Dim ImageFileReader As New System.IO.StreamReader(DateiName)
-                        Dim RoomSignImage As Image = System.Drawing.Image.FromStream(ImageFileReader.BaseStream)
-                        ImageFileReader.Close()
+                        Dim RoomSignImage As Image
+                        Using ImageFileReader As New System.IO.StreamReader(DateiName)
+                            Using SourceImage As Image = System.Drawing.Image.FromStream(ImageFileReader.BaseStream)
+                                RoomSignImage = New System.Drawing.Bitmap(SourceImage)
+                            End Using
+                        End Using
                         .Picture = RoomSignImage
                         .IsPicture = True
                         Continue For
@@ -117,9 +120,12 @@ Friend Class clsMerkmale
                         Dim NewFileName As String = gbl_AppPfad & "RoomSign" & DateiName.Substring(Index1)
                         If System.IO.File.Exists(NewFileName) Then
                             Try
-                                Dim ImageFileReader As New System.IO.StreamReader(NewFileName)
-                                Dim RoomSignImage As Image = System.Drawing.Image.FromStream(ImageFileReader.BaseStream)
-                                ImageFileReader.Close()
+                                Dim RoomSignImage As Image
+                                Using ImageFileReader As New System.IO.StreamReader(NewFileName)
+                                    Using SourceImage As Image = System.Drawing.Image.FromStream(ImageFileReader.BaseStream)
+                                        RoomSignImage = New System.Drawing.Bitmap(SourceImage)
+                                    End Using
+                                End Using
                                 .Picture = RoomSignImage
                                 .IsPicture = True
                             Catch
