@@ -184,8 +184,10 @@ Friend Class clsMultiling
                 sTmp = "INSERT INTO MultilingElemente(FormName, ControlName, TextID) VALUES({$},{$},{#});"
                 sTmp = Fl.ImplantSQL(sTmp, mFormName, ControlName, LastTextID)
                 ConSys.ExecuteNQ(sTmp)
+                dtForm.Rows.Add(Elemente, ControlName)
             End If
         Catch ex As Exception
+            Elemente = cText
             gbl_ErrorBehandelt = True
             Fl.SchreibProblemLog(sFilter & " ; " & sTmp & " ; " & ex.Message)
         End Try
@@ -236,7 +238,7 @@ Friend Class clsMultiling
             ' tried as a second fallback.
             If TranslateIn > 1 And toReturn = GText And IdFound = 1 Then
                 Dim EnglischText As String = ""
-                sTmp = "SELECT T1 FROM Multiling WHERE HashCode =" & iHashCode.ToString & ";"
+                sTmp = "SELECT T1 FROM Multiling WHERE Text_ID =" & LastTextID.ToString & ";"
                 LDR = ConSys.ReaderRead(sTmp)
                 If LDR.Read Then
                     'gefunden
@@ -318,6 +320,7 @@ Friend Class clsMultiling
         Dim FormName As String = ctl.Name
         Dim cName As String = ""
         Dim ContainerControl As Control = Nothing
+        Dim lvColumn As ColumnHeader = Nothing
         Dim foundControl As Control = FindControll(ctl, SearchRec)
         If Not foundControl Is Nothing Then
             If TypeOf foundControl Is System.Windows.Forms.TextBox Or
@@ -342,7 +345,7 @@ Friend Class clsMultiling
             ElseIf TypeOf foundControl Is ToolBar Then
                 Dim tb As ToolBar = foundControl
                 For Each TBI As ToolBarButton In tb.Buttons
-                    ctrlr = ctl.RectangleToScreen(TBI.Rectangle)
+                    ctrlr = tb.RectangleToScreen(TBI.Rectangle)
                     If ctrlr.IntersectsWith(SearchRec) Then
                         cName = tb.Name & "/B" & TBI.Text
                         ContainerControl = foundControl
@@ -360,6 +363,7 @@ Friend Class clsMultiling
                     ctrlr.Width += CHD.Width
                     If ctrlr.IntersectsWith(SearchRec) Then
                         cName = foundControl.Name & "Ch" & CHD.Index.ToString
+                        lvColumn = CHD
                         ContainerControl = foundControl
                         Exit For
                     End If
@@ -416,7 +420,8 @@ Friend Class clsMultiling
                     End If
                     FrmMultLing.Close()
                     FrmMultLing = Nothing
-                    ContainerControl.Text = t2
+                    If t2 = "" Then t2 = t0
+                    If lvColumn IsNot Nothing Then lvColumn.Text = t2 Else ContainerControl.Text = t2
                 End If
             End If
         End If
