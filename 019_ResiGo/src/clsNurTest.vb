@@ -322,7 +322,7 @@ Friend Class ClsGruppenFixleistung
             ' Both Anzahl and EPreis recompute GPreis, so they can be set in either order.
             ' Example: 1.5 × 3.333 = 4.9995, which rounds to 5.00. A value written straight to
             ' GPreis is lost on the next change of either field.
-            mGpreis = Fl.CommercialRound(CType(mEpreis * mAnzahl, Decimal), 2)
+            mGpreis = Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
     Friend Property EPreis() As Decimal
@@ -331,7 +331,7 @@ Friend Class ClsGruppenFixleistung
         End Get
         Set(ByVal value As Decimal)
             mEpreis = value
-            mGpreis = Fl.CommercialRound(CType(mEpreis * mAnzahl, Decimal), 2)
+            mGpreis = Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -482,6 +482,10 @@ Friend Class ClsReservKategorieTest
                 Test = "Cleistung" & ZalB
                 mLeistung3 = Fl.GetString(Test, DR)
             End If
+        Else
+            mLeistung1 = ""
+            mLeistung2 = ""
+            mLeistung3 = ""
         End If
         Con.ReaderClos(DR)
         ' Values of two characters or fewer are kept unchanged. Longer ones lose their first two
