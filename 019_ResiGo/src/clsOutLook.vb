@@ -63,6 +63,7 @@ Public Class clsOutLook
             ' Outlook text uses FormatCurrency.
             iSMTP = False
             SendOutlookMail(Mu.TransText("Reservierungsbestätigung"), res.EMail, MachDruckText, Sofort)
+            Return True
          Catch
             gbl_ErrorBehandelt = True
             Mel.Message(172)
@@ -326,16 +327,23 @@ Public Class clsOutLook
       SmtpMail.Credentials = New System.Net.NetworkCredential(Cnf.SmtpUser, Cnf.SmtpPasswort)
       SmtpMail.EnableSsl = Cnf.SmtpSSL
 
-      SmtpMail.SendAsync(newmailMessage, "gesendet")
+      SmtpMail.SendAsync(newmailMessage, newmailMessage)
 
    End Sub
 
    ''' <summary>
-   ''' Runs when SendAsync completes and shows message 195 with the guest address.
+   ''' Runs when SendAsync completes and shows message 195 with the guest address, or message
+   ''' 172 if the send failed. Then releases the message and the client.
    ''' </summary>
    Private Sub smtp_send(ByVal Sender As Object, ByVal e As AsyncCompletedEventArgs)
-      Mel.Variablele_1 = res.EMail
-      Mel.Message(195)
+      If e.Error IsNot Nothing Then
+         Mel.Message(172)
+      Else
+         Mel.Variablele_1 = res.EMail
+         Mel.Message(195)
+      End If
+      DirectCast(e.UserState, System.Net.Mail.MailMessage).Dispose()
+      DirectCast(Sender, System.Net.Mail.SmtpClient).Dispose()
    End Sub
 
 End Class
