@@ -276,9 +276,9 @@ Friend Class clsPreislisten
             ' queries.
             Dim sImp As String = Fl.ImplantSQL("{$}", s)
             AlleRows = dtL.Select("Artikel_ID=" & sImp)
-            ' GetUpperBound gives -1 for an empty result, so mCount >= 0 means at least one match.
-            mCount = AlleRows.GetUpperBound(0)
-            If mCount >= 0 Then
+            ' GetUpperBound gives -1 for an empty result, so mCount > 0 means at least one match.
+            mCount = AlleRows.GetUpperBound(0) + 1
+            If mCount > 0 Then
                 AktiverZeiger = 0
                 AktivRow = AlleRows(AktiverZeiger)
                 SetPropertys()
