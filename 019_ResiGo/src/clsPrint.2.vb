@@ -13,7 +13,7 @@ Class ClsPrintParm
         Dim dir As New System.IO.DirectoryInfo(myPfad)
 
         For Each diFi As System.IO.FileInfo In dir.GetFiles("PrD00*.DAT")
-            TeileFD = diFi.Name.Split("-"c)
+            TeileFD = diFi.Name.Split(New Char() {"-"c}, 5)
             ' File names are split on '-'. Part 1 is the document type number, part 2 the country,
             ' part 3 the language and part 4 the display name with its four-character '.DAT'
             ' ending. A part 4 of only '.DAT' is skipped.
@@ -29,7 +29,7 @@ Class ClsPrintParm
         ' the local language from any country.
         If AL.Count < 1 Then
             For Each diFi As System.IO.FileInfo In dir.GetFiles("PrD00*.DAT")
-                TeileFD = diFi.Name.Split("-"c)
+                TeileFD = diFi.Name.Split(New Char() {"-"c}, 5)
                 If TeileFD(1) = CInt(mDocumentenTyp).ToString AndAlso (TeileFD(3) = Cnf.SystemSpracheWindows) AndAlso TeileFD(4).Length > 4 Then
                     Dim ND As New Dokumente
                     ND.DisplayName = TeileFD(4).Substring(0, TeileFD(4).Length - 4)
@@ -42,7 +42,7 @@ Class ClsPrintParm
         ' The last fallback is US English. If it also finds nothing, the returned list is empty.
         If AL.Count < 1 Then
             For Each diFi As System.IO.FileInfo In dir.GetFiles("PrD00*.DAT")
-                TeileFD = diFi.Name.Split("-"c)
+                TeileFD = diFi.Name.Split(New Char() {"-"c}, 5)
                 If TeileFD(1) = CInt(mDocumentenTyp).ToString AndAlso (TeileFD(2) = "US" And (TeileFD(3) = "EN")) AndAlso TeileFD(4).Length > 4 Then
                     Dim ND As New Dokumente
                     ND.DisplayName = TeileFD(4).Substring(0, TeileFD(4).Length - 4)
@@ -366,9 +366,12 @@ Class clsTextPrint
         If PrintD.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' One print job is sent per copy chosen in the dialog. Each job starts again from the
             ' first word because FirstTime is reset after its last page.
-            For i As Integer = 0 To PrintD.PrinterSettings.Copies - 1
+            Dim mCopies As Short = PrintD.PrinterSettings.Copies
+            PrintD.PrinterSettings.Copies = 1
+            For i As Integer = 0 To mCopies - 1
                 PD.Print()
             Next
+            PrintD.PrinterSettings.Copies = mCopies
         Else
             result = False
         End If
@@ -433,7 +436,6 @@ Class clsTextPrint
 
                             e.Graphics.DrawString(Line, mFont, FColor, MarginLeft, MarginTop + mPrintLine)
                             mPrintLine = CInt(mPrintLine + e.Graphics.MeasureString(Line, mFont).Height)
-                            AktBuchstabe += 1
                             If mPrintLine > PageHeight - e.Graphics.MeasureString(Line, mFont).Height Then
                                 'Seite voll
                                 mPrintLine = 0
@@ -451,6 +453,7 @@ Class clsTextPrint
                     Loop Until AktBuchstabe >= mLine.Length
                     ' Reste des Wortes hier. Noch nicht gedruckt, da Seite noch nicht voll
                     e.Graphics.DrawString(Line, mFont, FColor, MarginLeft, MarginTop + mPrintLine)
+                    Line = Line & " "
                     AktBuchstabe = 0 'Den Buchstabenzähler soll das Wort und neue Zeile auf 0 zurücksetzen
                     AktWort += 1
                 ElseIf mLine = ControlChars.CrLf Then
@@ -480,7 +483,7 @@ Class clsTextPrint
                 ' The page counts as full once another line of the current height would pass the
                 ' printable height. HasMorePages makes PrintDocument raise PrintPage again for the
                 ' next page.
-                If mPrintLine > PageHeight - e.Graphics.MeasureString(Line, mFont).Height Then
+                If mPrintLine > PageHeight - mFont.GetHeight(e.Graphics) Then
                     'Seite voll
                     mPrintLine = 0
                     e.HasMorePages = True
