@@ -50,7 +50,7 @@ Friend Class clsProxy
 
         ' Addresses shorter than seven characters get no prefix.
         If mAdresse.Length >= 7 Then
-            If mAdresse.Substring(0, 7) <> "http://" Then
+            If Not mAdresse.StartsWith("http://", StringComparison.OrdinalIgnoreCase) AndAlso Not mAdresse.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
                 mAdresse = "http://" & mAdresse
             End If
         End If
