@@ -35,10 +35,14 @@ Public Class clsQRCodeCreate
         ' text.
         Me.UpdateQrCodeCache(Text)
         Dim L_Graphics As Graphics
-        L_Graphics = Graphics.FromImage(New Bitmap(Size, Size))
+        Using L_Bitmap As New Bitmap(Size, Size)
+        L_Graphics = Graphics.FromImage(L_Bitmap)
+        Using L_Graphics
         m_Renderer.Measure(m_QrCode.Matrix.Width)
 
         m_Renderer.Draw(L_Graphics, m_QrCode.Matrix)
+        End Using
+        End Using
         ' The file is always written as BMP, whatever extension DateiName carries.
         m_Renderer.CreateImageFile(m_QrCode.Matrix, DateiName, ImageFormat.Bmp)
 
