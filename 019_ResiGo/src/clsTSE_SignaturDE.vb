@@ -383,16 +383,17 @@ CheckCreateAnother:
                             ' Only the first error can cause a repeat. ErrorBufferTooSmall sets
                             ' Retry to 1 and sends the whole request again as a new row.
                             If Retry = 0 Then
-                                If ErrorCache.ToUpper = CStr(eSeReturnCode.ErrorBufferTooSmall).ToUpper Then
+                                If ErrorCache.ToUpper = eSeReturnCode.ErrorBufferTooSmall.ToString.ToUpper Then
                                     Retry += 1
                                     GoTo CheckCreateAnother
                                 End If
+                                SavedError = ErrorCache
                             Else
-                                If mTSECaption.ToUpper = CStr(eSeReturnCode.ErrorNoTransaction).ToUpper Then
+                                If ErrorCache.ToUpper = eSeReturnCode.ErrorNoTransaction.ToString.ToUpper Then
                                     'EintragNachträglichSchließen
                                     SavedError = ErrorCache
                                     mTSECaption = "Vorgang wurde schon in der TSE geschlossen."
-                                ElseIf mTSECaption.ToUpper = CStr(eSeReturnCode.ErrorBufferTooSmall).ToUpper Then
+                                ElseIf ErrorCache.ToUpper = eSeReturnCode.ErrorBufferTooSmall.ToString.ToUpper Then
                                     'EintragNachträglichSchließen
                                     SavedError = ErrorCache
                                     mTSECaption = "Starten Sie die Signatur.exe neu, um weiter arbeiten zu können."
@@ -402,7 +403,7 @@ CheckCreateAnother:
                                 End If
                             End If
                             If pWithoutErrorMessage = False Then
-                                If IsNumeric(mTSECaption) And mTSECaption = "4111" Or mTSECaption.ToUpper = "ERRORNOSTARTUP" Then
+                                If IsNumeric(ErrorCache) And ErrorCache = "4111" Or ErrorCache.ToUpper = "ERRORNOSTARTUP" Then
                                     Mel.Message("Es konnte keine Verbindung zur TSE hergestellt werden. Bitte starten Sie die Signatur.exe neu.")
                                 End If
                             End If
@@ -433,9 +434,11 @@ CheckCreateAnother:
                         Exit Do
                     End If
                 Loop
-                ' Reached only when all 2000 polls found no answer. The TSE fields keep the values
-                ' they held before this call.
+                ' Reached only when all 2000 polls found no answer. Status and caption then mark a
+                ' failure; the other TSE fields keep the values they held before this call.
                 EintragAusfall()
+                mTSEStatus = 2
+                mTSECaption = "Die TSE hat nicht rechtzeitig geantwortet."
 TSEFILLED:
                 ' Unit data is loaded once per instance. An unset string is Nothing, which equals
                 ' "" in a Visual Basic string comparison. On that first load the unit's serial
@@ -689,6 +692,8 @@ CheckCreateAnother:
                     End If
                 Loop
                 EintragAusfall()
+                mTSEStatus = 2
+                mTSECaption = "Die TSE hat nicht rechtzeitig geantwortet."
 TSEFILLED2:
                 If mTSEAlgorithm = "" Then
                     Dim aTSEUnit As New clsTSEUnit
@@ -988,7 +993,7 @@ TSEFILLED2:
                     Dim ErrorCache As String = ConSig.ExecuteSCStringADO(sql)
                     ' Unlike WriteTSE, errors here always show a message box.
                     If ErrorCache <> "" Then
-                        If IsNumeric(mTSECaption) And mTSECaption = "4111" Or mTSECaption.ToUpper = "ERRORNOSTARTUP" Then
+                        If IsNumeric(ErrorCache) And ErrorCache = "4111" Or ErrorCache.ToUpper = "ERRORNOSTARTUP" Then
                             Mel.Message("Es konnte keine Verbindung zur TSE hergestellt werden. Bitte starten Sie die Signatur.exe neu.")
                         Else
                             Mel.Message(ErrorCache)
@@ -1066,7 +1071,7 @@ TSEFILLED:
         Else
             ' Without a given name, the file is named from the current short date and time, whose
             ' format depends on the system culture.
-            tmpFile = Now.ToShortDateString & "_" & Now.ToShortTimeString & ".tar"
+            tmpFile = Now.ToShortDateString & "_" & Now.ToShortTimeString.Replace(":", "-") & ".tar"
         End If
 
         Dim tmpCompleteFile As String = IO.Path.Combine(tmpPath, tmpFile)
@@ -1123,7 +1128,7 @@ TSEFILLED:
         If Dateiname <> "" Then
             tmpFile = Dateiname
         Else
-            tmpFile = Now.ToShortDateString & "_" & Now.ToShortTimeString & ".tar"
+            tmpFile = Now.ToShortDateString & "_" & Now.ToShortTimeString.Replace(":", "-") & ".tar"
         End If
 
 
@@ -1197,7 +1202,7 @@ TSEFILLED:
     Private Sub TSEGegenBuchung(ByVal pBuchung As ClsBuchung, ByVal pTSEID_FROM As String, ByVal pTSEID_TO As String)
         If IsNumeric(pTSEID_FROM) And IsNumeric(pTSEID_TO) Then
             Dim bContent As String = ""
-            Dim ClsTSENext As New clsTSE_SignaturDE
+            Dim ClsTSENext As New clsTSE_SignaturDE(mProcessTSE)
             ClsTSENext.WriteTSE(eTabelle.ProcessUndBuchungen, bContent, pTSEID_FROM, iWorkstationID, eTseTransaction.Update, eTSEProcessDataType.Bestellung, eTseDBType.Process, , , True)
             bContent = ""
             ClsTSENext.WriteTSE(eTabelle.ProcessUndBuchungen, bContent, pTSEID_TO, iWorkstationID, eTseTransaction.Update, eTSEProcessDataType.Bestellung, eTseDBType.Process, , , True)
@@ -1208,7 +1213,7 @@ TSEFILLED:
         Dim lLineBreak As String = ";"
         If IsNumeric(pTSEID) Then
             Dim tmptext As String = pBuchung.Anzahl & lLineBreak & pBuchung.Bezeichnung & lLineBreak & pBuchung.GPreis
-            Dim ReWriteTSE As New clsTSE_SignaturDE
+            Dim ReWriteTSE As New clsTSE_SignaturDE(mProcessTSE)
             ReWriteTSE.WriteTSE(eTabelle.ProcessUndBuchungen, tmptext, pTSEID, iWorkstationID, eTseTransaction.Update, eTSEProcessDataType.Bestellung, eTseDBType.Process, , , True)
         End If
     End Sub
