@@ -140,6 +140,8 @@ Friend Class clsZimmersperren
             Dim sql As String = "INSERT INTO RoomSperre(Room_ID, ReservNr, Von, Bis, Sperrgrund ) VALUES({$},{$},{@},{@},{$});"
             sql = Fl.ImplantSQL(sql, Cnf.CID & RoomSperre.Room_ID, Cnf.CID & ReservNR, RoomSperre.Von, RoomSperre.Bis, RoomSperre.Sperrgrund)
             RoomSperre.SperrID = Con.ExecuteQKey(sql)
+            RoomSperre.ReservNr = ReservNR
+            RoomSperre.Neu = False
         End If
 
     End Sub
