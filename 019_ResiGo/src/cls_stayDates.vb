@@ -214,8 +214,7 @@ Friend Class ClsBases
 #Region "Private Methoden"
 
     ''' <summary>
-    ''' Loads only active rows. Kinder and Wartezimmer are not read, so loaded items keep 0 and
-    ''' False.
+    ''' Loads only active rows.
     ''' </summary>
     Private Sub LoadBase(ByVal GastID As Integer)
         List.Clear()
@@ -223,7 +222,7 @@ Friend Class ClsBases
         Dim x As String
         Dim Zak As ClsBase
         Dim mBinaktiv As String = FL.ImplantSQL(" AND BInaktiv={!} ", False)
-        Rdr = Con.ReaderRead("Select BaseID, GastID, Datum, Rooms_ID, CheckINStatus, CheckOutStatus, KommtVon, GehtNach, AnzPers From Base WHERE GastID = " & GastID.ToString & mBinaktiv & " ORDER BY Datum;")
+        Rdr = Con.ReaderRead("Select BaseID, GastID, Datum, Rooms_ID, CheckINStatus, CheckOutStatus, KommtVon, GehtNach, AnzPers, Kinder, Wartezimmer From Base WHERE GastID = " & GastID.ToString & mBinaktiv & " ORDER BY Datum;")
 
         While Rdr.Read
             Zak = New ClsBase
@@ -250,6 +249,8 @@ Friend Class ClsBases
                     Zak.KommtVon = ""
                 End If
                 Zak.AnzPers = .GetInt(8, Rdr)
+                Zak.Kinder = .GetInt(9, Rdr)
+                Zak.Wartezimmer = .GetBool(10, Rdr)
             End With
             List.Add(Zak)
         End While

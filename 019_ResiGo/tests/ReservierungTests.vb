@@ -223,4 +223,18 @@ Public Class ReservierungTests
         Assert.False(g.Geburtstag)
     End Sub
 
+    <Fact>
+    Public Sub Umzug_BehaeltDieKinderDerAufenthaltstage()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Dim g As ClsGast = EinzigerGast(ResNr())
+        ' Both nights in 102 stored with one child each.
+        Con.ExecuteNQ(Fl.ImplantSQL("UPDATE Base SET Kinder={#} WHERE GastID={#};", 1, g.GastID))
+        ' The whole stay moved to 101 (message 55, other category: Ja).
+        Antworte(1)
+        Assert.True(Blog.Reservierung.Umzug(g.GastID, "102", "101", g.Anreise, g.Abreise.AddDays(-1)))
+        Assert.Equal(2, Con.ExecuteSCInt("SELECT Count(*) FROM Base WHERE GastID=? AND Rooms_ID=? AND Kinder=?;", g.GastID, Cnf.CID & "101", 1))
+    End Sub
+
 End Class
