@@ -63,6 +63,7 @@ Partial Public Class FrmBLP
             mNeuZeichnenInArbeit = False
             SofortRaus = True
             hz = False
+            Me.ResumeLayout()
             Exit Sub
         End If
 
@@ -109,6 +110,7 @@ Partial Public Class FrmBLP
             mNeuZeichnenInArbeit = False
             SofortRaus = True
             hz = False
+            Me.ResumeLayout()
             Exit Sub
         End If
 
@@ -122,6 +124,7 @@ Partial Public Class FrmBLP
         If RW = 0 Then
             mNeuZeichnenInArbeit = False
             hz = False
+            Me.ResumeLayout()
             Exit Sub
         End If
 
@@ -158,6 +161,11 @@ Partial Public Class FrmBLP
 
         ' The bitmap uses the size measured before PicZimTag was trimmed to whole cells, so it is
         ' at least as large as the trimmed picture.
+        If grZimTag IsNot Nothing Then grZimTag.Dispose()
+        If grZimmer IsNot Nothing Then grZimmer.Dispose()
+        If grDatum IsNot Nothing Then grDatum.Dispose()
+        If grFreieZimmer IsNot Nothing Then grFreieZimmer.Dispose()
+        If grEvent IsNot Nothing Then grEvent.Dispose()
         bmZimTag = New Bitmap(CellWidth, CellHeight)
         grZimTag = Graphics.FromImage(bmZimTag)
         Try
@@ -348,7 +356,7 @@ Partial Public Class FrmBLP
             Else 'normaler Zimmerhintergrund
                 rd1 = New RectangleF(midTopMonat, hCount + 2, picZimmer.Width - 2, hp - 2)
 
-                grZimmer.FillRectangle(New SolidBrush(Color.Transparent), rd1)
+                grZimmer.FillRectangle(Brushes.Transparent, rd1)
 
             End If
 
@@ -579,8 +587,9 @@ Partial Public Class FrmBLP
                 factorumbruch.Positions(1) = 1
                 Gradient.Blend = factorumbruch
                 grFreieZimmer.FillRectangle(Gradient, tmpFrameRectangle)
+                Gradient.Dispose()
             Else
-                grFreieZimmer.FillRectangle(New SolidBrush(Color.GhostWhite), tmpFrameRectangle)
+                grFreieZimmer.FillRectangle(Brushes.GhostWhite, tmpFrameRectangle)
             End If
             '' ===>>>
             grFreieZimmer.DrawString(FreieZimmerAnzeige, datumFont, datumBrush, rd1, baseFormat)
