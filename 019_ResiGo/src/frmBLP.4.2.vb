@@ -179,7 +179,7 @@ Partial Friend Class frmBLP
                 StartPosX = 0
                 EreLen = 0
 
-                For i = 0 To mAnzTageImRaster - 1
+                For i = 0 To Anz
                     If EreignisOld <> ArPrint2(i).Ereignis Then 'ein neuer Tag oder ew gibt es nicht
 
                         If EreignisOld <> "" Then
@@ -286,6 +286,7 @@ Partial Friend Class frmBLP
         FontBrush.Dispose()
         SchriftAusrichtung.Dispose()
         BEreignis.Dispose()
+        FEreignis.Dispose()
 
     End Sub
     Private Function ZeichneGastZimmer(ByVal YPos As Integer, ByVal Zimmer As String, ByRef MatrixZeile As Integer) As Integer
@@ -536,9 +537,9 @@ Partial Friend Class frmBLP
 
                         ' On a clash the stay moves down one row: StartY grows by RH, ColOut
                         ' counts the steps, and the scan starts again. It only steps while MxZeile
-                        ' + 1 is below the upper bound. Otherwise it returns -1 before anything is
+                        ' + 1 does not exceed the upper bound. Otherwise it returns -1 before anything is
                         ' stored or drawn.
-                        If MxZeile + 1 < arMatrix.GetUpperBound(0) Then
+                        If MxZeile + 1 <= arMatrix.GetUpperBound(0) Then
                             ColOut += 1
                             MxZeile = MxZeile + 1
                             StartY = StartY + RH
@@ -966,8 +967,10 @@ Partial Friend Class frmBLP
             xw = SymbolRahmen
             ImageLeft = CInt(StartX + (Anztage * RW) - xw)
             BmpUnterkunftskategorie = New Bitmap(SymbolRahmen, SymbolRahmen)
+            BmpUnterkunftskategorie.Dispose()
             BmpUnterkunftskategorie = ImListSymbole.Images(7)
             grZimTag.DrawImage(BmpUnterkunftskategorie, ImageLeft, ImageTop, SymbolRahmen, SymbolRahmen)
+            BmpUnterkunftskategorie.Dispose()
         End If
 
         ' Each digit is an index into ImListSymbole and is read one character at a time, so only
@@ -1008,8 +1011,10 @@ Partial Friend Class frmBLP
         For ii_ = 0 To StringContent.Length - 1
             ImageColumn = CInt(StringContent.Substring(ii_, 1))
             Image = New Bitmap(SymbolRahmen, SymbolRahmen)
+            Image.Dispose()
             Image = ImListSymbole.Images(ImageColumn)
             grZimTag.DrawImage(Image, ImageLeft, ImageTop, SymbolRahmen, SymbolRahmen)
+            Image.Dispose()
             ImageLeft += SymbolRahmen
             Sh += SymbolRahmen
         Next
@@ -1029,6 +1034,7 @@ Partial Friend Class frmBLP
         grZimTag.DrawString(sb1.ToString, AkF, FontBrush, RectangleF_, SchriftAusrichtung)
         FontBrush.Dispose()
         SchriftAusrichtung.Dispose()
+        Frame.Dispose()
 
         ' Number of rows the stay was moved down, or -1 in the double-display overlap case.
         Return ColOut
