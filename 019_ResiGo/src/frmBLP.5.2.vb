@@ -143,7 +143,7 @@ Partial Friend Class frmBLP
 
         ' When the cell size is not usable, the function returns an empty Point, which reads the
         ' same as cell (0,0).
-        If RW <= 9 Or RH <= 0 Then Exit Function
+        If RW <= 0 Or RH <= 0 Then Exit Function
         'Point holen
         Dim P0 As Point
         Dim P1 As Point
@@ -423,6 +423,7 @@ Partial Friend Class frmBLP
                     If FirstRoomInRaster + mAnzZimmerImRaster > mAnzRooms Then
                         FirstRoomInRaster = mAnzRooms - mAnzZimmerImRaster
                     End If
+                    If FirstRoomInRaster <= 0 Then FirstRoomInRaster = 0
                 Else
                     If FirstRoomInRaster <= 0 Then FirstRoomInRaster = 0
                 End If
