@@ -92,6 +92,8 @@ Partial Friend Class frmBLP
         sf.FormatFlags = StringFormatFlags.DirectionVertical
 
         e.Graphics.DrawString(yDatum, Font2, Brush2, 710, 50, sf)
+        Brush2.Dispose()
+        sf.Dispose()
 
         ' This is the left edge of the room column, so more rooms make the column wider: 10 rooms
         ' give 350 and 20 rooms give 50, the floor, so the column is never wider than 650.
