@@ -466,7 +466,7 @@ Partial Friend Class FrmErststart
                     MWstKey = 2
                     Umbuchung = False
                 End If
-                If Application.CurrentCulture.Name = "fr-Fr" Then Umbuchung = False
+                If Application.CurrentCulture.Name = "fr-FR" Then Umbuchung = False
                 FruehstueckPreis = 10
                 If Cnf.SystemSpracheWindows = "DE" Then
                     sCode = "FRÜ"
