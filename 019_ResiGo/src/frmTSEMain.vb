@@ -1004,7 +1004,7 @@ Exit_Sub:
 
                 If mSignaturWorking = "Ja" Then
 
-                    Dim mSQL As String = Fl.ImplantSQL("SELECT COUNT(*) FROM WORKSTATIONS WHERE SignaturStart={!}", True)
+                    Dim mSQL As String = Fl.ImplantSQL("SELECT COUNT(*) FROM WORKSTATIONS WHERE SignaturStart={!} AND Workstations_ID<>{$}", True, mArbeitsplatzID)
                     Dim mWorkstations As Integer = Con.ExecuteSCInt(mSQL)
 
                     If mWorkstations > 0 Then
@@ -1177,6 +1177,7 @@ Exit_Sub:
 
         Catch ex As Exception
 
+            Mel.Message(ex.Message)
 
         Finally
 
@@ -1203,7 +1204,7 @@ Exit_Sub:
 
             If sender Is rbtnExportComplete Then
 
-                mVisibleComplete = False
+                mVisibleComplete = True
                 SelectedExport = clsTSE_SignaturDE.eTSEExportType.All
 
 

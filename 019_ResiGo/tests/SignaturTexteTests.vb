@@ -59,6 +59,39 @@ Public Class SignaturTexteTests
         Assert.Equal(1, Con.ExecuteSCInt("SELECT Fiskalstatus FROM Bills WHERE BillNr=?;", Cnf.CID & b.BillNr))
     End Sub
 
+    ''' <summary>
+    ''' A workstation where the signature unit is started, selected in the signature window and
+    ''' switched off after the question: its start flag is cleared.
+    ''' </summary>
+    <Fact>
+    Public Sub Signaturstart_AmGewaehltenArbeitsplatzAbschalten()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ("INSERT INTO Workstations (WORKSTATIONS_ID, CRSERIALNUMBER, TSESTATE, SignaturStart) VALUES (?, ?, ?, ?)", "KASSE-1", "S-1", 1, True)
+        Dim Meldungen As New List(Of String)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim m As FrmMessage = Application.OpenForms.OfType(Of FrmMessage)().FirstOrDefault(Function(x) x.Visible)
+                                If m Is Nothing Then Return
+                                Meldungen.Add(m.Meldung.Text)
+                                m.Button1.PerformClick()
+                            End Sub
+        tm.Start()
+        Dim f As New frmTSEMain
+        Try
+            f.Show()
+            Application.DoEvents()
+            Meldungen.Clear()
+            f.TabControl1.SelectedTab = f.TabPage4
+            f.lvDevices.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "KASSE-1").Selected = True
+            f.btnSigstart.PerformClick()
+        Finally
+            tm.Dispose()
+            f.Close()
+        End Try
+        Assert.Equal({"Sind Sie sicher, dass die Signatureinheit an diesem Arbeitsplatz nicht mehr gestartet werden soll?"}, Meldungen)
+        Assert.False(Con.ExecuteSCBool("SELECT SignaturStart FROM Workstations WHERE WORKSTATIONS_ID=?", "KASSE-1"))
+    End Sub
+
     <Fact>
     Public Sub Start_LiestDenArbeitsplatzDerTSE()
         Hotel.NeueDatenbank()
