@@ -1105,21 +1105,24 @@ Partial Module modResiStart
 
                                 Txt = Fl.ImplantSQL("SELECT TOP 1 FEHLERZAEHLER,SAMMELBELEG,STATUS,SONDERBELEG,KASSEN_ID,AUSFALLDATUM FROM STATUS", New Object() {})
                                 Dim oReader As OleDbDataReader = ConSig.ReaderRead(Txt)
-                                While oReader.Read
+                                Try
+                                    While oReader.Read
 
-                                    Fehlerzähler = Fl.GetInt(0, oReader)
-                                    Sammelbeleg = Fl.GetInt(1, oReader)
-                                    Status = Fl.GetInt(2, oReader)
-                                    Sonderbeleg = Fl.GetInt(3, oReader)
-                                    KassenID = Fl.GetString(4, oReader)
-                                    Ausfalldatum = Fl.GetDate(5, oReader)
+                                        Fehlerzähler = Fl.GetInt(0, oReader)
+                                        Sammelbeleg = Fl.GetInt(1, oReader)
+                                        Status = Fl.GetInt(2, oReader)
+                                        Sonderbeleg = Fl.GetInt(3, oReader)
+                                        KassenID = Fl.GetString(4, oReader)
+                                        Ausfalldatum = Fl.GetDate(5, oReader)
 
-                                End While
-                                ' The reader is closed right after the loop. A read error skips
-                                ' this line and goes straight to the catch below.
-                                Con.ReaderClos(oReader)
+                                    End While
+                                Finally
+                                    ' The reader is closed in Finally. A read error still closes
+                                    ' it and then goes to the catch below.
+                                    Con.ReaderClos(oReader)
+                                End Try
 
-                                Txt = Fl.ImplantSQL("Insert INTO Status (FEHLERZAEHLER,SAMMELBELEG,STATUS,SONDERBELEG,KASSEN_ID,AUSFALLDATUM) VALUES ({#},{#},{#},{#},{$},{$})", New Object() {Fehlerzähler, Sammelbeleg, Status, Sonderbeleg, KassenID, Ausfalldatum})
+                                Txt = Fl.ImplantSQL("Insert INTO FiskalSTATUS (FEHLERZAEHLER,SAMMELBELEG,STATUS,SONDERBELEG,KASSEN_ID,AUSFALLDATUM) VALUES ({#},{#},{#},{#},{$},{$})", New Object() {Fehlerzähler, Sammelbeleg, Status, Sonderbeleg, KassenID, Ausfalldatum})
                                 Con.ExecuteNQ(Txt)
 
                             End If
