@@ -27,6 +27,9 @@ Friend Class ClsConection
         ' Only a database named RESIGO, in any case, triggers the lookup; otherwise mSQLDateFormat
         ' stays Nothing.
         If mConection.Database.ToUpper = "RESIGO" Then
+            Dim WarGeschlossen As Boolean = mConection.State = ConnectionState.Closed
+            If WarGeschlossen Then mConection.Open()
+            mCommand.Connection = mConection
             mConection.ChangeDatabase("master")
 
             ' The session language's dateformat is a day/month/year order code such as dmy;
@@ -38,6 +41,7 @@ Friend Class ClsConection
             mSQLDateFormat = mCommand.ExecuteScalar
 
             mConection.ChangeDatabase(AktuelleDatenbank)
+            If WarGeschlossen Then mConection.Close()
         End If
 
     End Sub
@@ -63,8 +67,8 @@ Friend Class ClsConection
     End Sub
 
     Sub New()
-        ' Built from an empty string. Setting ConectionString later changes only the stored text
-        ' and the provider flag, not this connection object.
+        ' Built from an empty string. Setting ConectionString later also updates this connection
+        ' object while it is closed.
         mConection = New OleDbConnection(mConString)
     End Sub
 
@@ -131,7 +135,8 @@ Friend Class ClsConection
         Dim value = ""
 
         mCommand.CommandText = SQL
-        value = mCommand.ExecuteScalar
+        Dim result As Object = mCommand.ExecuteScalar
+        If Not IsDBNull(result) Then value = result
 
         ' A query with no row gives Nothing, which is returned as an empty string.
         If value Is Nothing Then value = ""
@@ -146,7 +151,8 @@ Friend Class ClsConection
 
         mCommand.CommandText = SQL
         ' A query with no row gives Nothing, which VB converts to 0.
-        value = mCommand.ExecuteScalar
+        Dim result As Object = mCommand.ExecuteScalar
+        If Not IsDBNull(result) Then value = result
 
         Return value
 
@@ -158,7 +164,8 @@ Friend Class ClsConection
 
         mCommand.CommandText = SQL
         ' A query with no row gives Nothing, which VB converts to 0.
-        value = mCommand.ExecuteScalar
+        Dim result As Object = mCommand.ExecuteScalar
+        If Not IsDBNull(result) Then value = result
 
         Return value
 
@@ -174,12 +181,14 @@ Friend Class ClsConection
         Catch
             mIsTransaction = False
         End Try
+        Return mIsTransaction
     End Function
 
     Friend Function TransactionEnde() As Boolean
         If mIsTransaction Then
             Try
                 myTrans.Commit()
+                Return True
             Catch
                 ' A failed commit is rolled back. In both cases the flag is cleared afterwards.
                 myTrans.Rollback()
@@ -227,6 +236,7 @@ Friend Class ClsConection
         End Get
         Set(value As String)
             mConString = value
+            If mConection.State = ConnectionState.Closed Then mConection.ConnectionString = value
             ' Same provider test as the constructor. Setting the string here does not read the
             ' server date format.
             If ConectionString.IndexOf("JET.") > -1 Then
@@ -315,6 +325,7 @@ Friend Class ClsConection
             ' "{$}". Longer brace groups are passed over one character at a time.
             If pos2 > 0 And pos2 = pos1 + 2 Then
                 index += 1
+                worked = False
                 marker = Mid(sqlstr, pos1 + 1, pos2 - pos1 - 1)
                 markerLength = Len(marker) + 2
                 Select Case marker
@@ -422,7 +433,7 @@ Friend Class ClsConection
                 End If
                 ' The search resumes after the inserted text, so braces inside substituted values
                 ' are never read as markers.
-                pos1 += 1 + value.Length
+                pos1 += Math.Max(1, value.Length)
             Else
                 pos1 += 1
             End If
