@@ -236,13 +236,13 @@ Public Class ClsConfiguration
             Dim Kulture As String = cltr.Name
 
             Select Case Kulture
-                Case "ca-ES", "eu-ES", "gl-ES", "sq-AL"
+                Case "", "ca-ES", "eu-ES", "gl-ES", "sq-AL"
 
                 Case Else
 
-                ' InStr is 1-based, so using it as a 0-based start skips the hyphen: "de-DE" gives
-                ' InStr 3 and Substring(3, 2) = "DE".
-                Dim Kurzform = Kulture.Substring(InStr(Kulture, "-"), 2)
+                ' InStrRev is 1-based, so using it as a 0-based start skips the last hyphen: "de-DE" gives
+                ' InStrRev 3 and Substring(3, 2) = "DE".
+                Dim Kurzform = Kulture.Substring(InStrRev(Kulture, "-"), 2)
                 Dim Lang As String = cltr.DisplayName
                 ' This takes the text inside the last parentheses, e.g. "German (Germany)" gives
                 ' Substring(8, 7) = "Germany". Names without parentheses are skipped.
@@ -262,7 +262,7 @@ Public Class ClsConfiguration
 
         ' Region and language come from Application.CurrentCulture: "de-DE" gives region "DE" and
         ' language "DE".
-        mNationKurzZeichen = Kulture2.Substring(InStr(Kulture2, "-"), 2)
+        mNationKurzZeichen = Kulture2.Substring(InStrRev(Kulture2, "-"), 2)
         Dim Sprache = Kulture2
         Sprache = Sprache.Substring(0, InStr(Sprache, "-") - 1)
 
