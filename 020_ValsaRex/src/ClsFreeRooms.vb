@@ -101,6 +101,7 @@ Public Class ClsFreeRooms
                 If DtStr <> ZimBelegt Then
                     'nur zälen wenn Zimmer nicht gleichist
                     ZimZahl = ZimZahl + 1
+                    ZimBelegt = DtStr
                 End If
             End If
 

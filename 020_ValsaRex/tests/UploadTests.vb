@@ -69,6 +69,18 @@ Public Class UploadTests
     End Sub
 
     <Fact>
+    Public Sub ARoomWithTwoGuestRowsCountsOnce()
+        For Each Gast As Integer In {2, 3}
+            ConDB.ExecuteNQ("INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer) VALUES ('01', #12/15/2026#, '01102', " & Gast & ", 1, False)")
+        Next
+
+        Senden()
+
+        ' Room 101 (the reservation) and room 102 (two guests) are taken on the 15th: none free.
+        Assert.Contains("15122026" & vbTab & "7" & vbTab & "1" & vbTab & "1250" & vbTab & "DZ" & vbTab & "0" & vbTab, Empfangen())
+    End Sub
+
+    <Fact>
     Public Sub SendsOnlyTheDaysThatChangedSinceTheLastUpload()
         Senden()
         ConDB.ExecuteNQ("INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer) VALUES ('01', #12/14/2026#, '01102', 2, 1, False)")
