@@ -313,13 +313,16 @@ Public Class clsMultiling
             Dim ergString As String
             ergString = "SELECT T0, T" + Sprache.ToString + " FROM Multiling WHERE Text_ID =" + Index.ToString + ";"
             Dim sqlDR As OleDbDataReader = ConSys.ReaderRead(ergString)
-            While sqlDR.Read
-                ggText = sqlDR.GetString(0)
-                re = sqlDR.GetString(1)
-                If re = "" Then re = ggText
+            Try
+                While sqlDR.Read
+                    ggText = sqlDR.GetString(0)
+                    If sqlDR.IsDBNull(1) Then re = "" Else re = sqlDR.GetString(1)
+                    If re = "" Then re = ggText
 
-            End While
-            ConSys.ReaderClos(sqlDR)
+                End While
+            Finally
+                ConSys.ReaderClos(sqlDR)
+            End Try
         End If
         Return re
     End Function
