@@ -73,7 +73,7 @@ Public Class FrmErrorPartner
         Try
             ' A frame without method information throws here, and the Catch appends a marker line
             ' instead of the frame.
-            Dim mi As MethodInfo = sf.GetMethod
+            Dim mi As MethodBase = sf.GetMethod
             If (mi.IsPrivate) Then
                 sTemp &= "Private "
             ElseIf (mi.IsPublic) Then
@@ -97,7 +97,8 @@ Public Class FrmErrorPartner
             ' Drops the leading ", ". For example, ", ByVal a As Int32, ByVal b As String" becomes
             ' "ByVal a As Int32, ByVal b As String".
             If (sParamInfo.Length > 2) Then sTemp &= sParamInfo.Substring(2)
-            Dim rt As Type = mi.ReturnType
+            Dim rt As Type = GetType(System.Void)
+            If TypeOf mi Is MethodInfo Then rt = DirectCast(mi, MethodInfo).ReturnType
             sTemp &= ") As " & rt.ToString()
             ' Appending "" turns Nothing into an empty string. File and line appear only when
             ' debug symbols were found.
@@ -156,7 +157,7 @@ Public Class FrmErrorPartner
             smtp.Credentials = New System.Net.NetworkCredential("<SMTP_USER>", "<SMTP_PASSWORD>")
             ' SendAsync returns at once. Only exceptions raised before sending reach the Catch,
             ' and later results arrive through SendCompleted.
-            smtp.SendAsync(MailNachricht, "gesendet")
+            smtp.SendAsync(MailNachricht, MailNachricht)
 
         Catch
             gbl_ErrorBehandelt = True
@@ -177,7 +178,16 @@ Public Class FrmErrorPartner
 
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
 
-        Mel.Message(110)
+        Dim Nachricht As MailMessage = TryCast(e.UserState, MailMessage)
+        If Nachricht IsNot Nothing Then Nachricht.Dispose()
+        Dim Client As SmtpClient = TryCast(Sender, SmtpClient)
+        If Client IsNot Nothing Then Client.Dispose()
+
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Mel.Message(109)
+        Else
+            Mel.Message(110)
+        End If
 
     End Sub
 End Class
