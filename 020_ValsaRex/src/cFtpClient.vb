@@ -60,6 +60,9 @@ Public Class cFtpClient
         Try
             'Copy the contents of the file to the request stream.
             LoadStream(source, pFTP.GetRequestStream)
+            If Status <> 0 Then
+                Return False
+            End If
 
             'Get response from server and close the stream
             pFTPResponse = CType(pFTP.GetResponse(), FtpWebResponse)
@@ -100,12 +103,13 @@ Public Class cFtpClient
             pByteStream = New FileStream(pSrcFile, FileMode.Open, FileAccess.Read)
         Catch ex As Exception
             Status = 2
+            LastMessage = ex.Message
         End Try
 
         'Write the file contents into the request stream
         Try
             ' An empty file writes nothing, but both streams are still closed.
-            If pByteStream.Length > 0 Then
+            If pByteStream IsNot Nothing AndAlso pByteStream.Length > 0 Then
                 Dim bytes As Byte()
 
                 ' Reading stops once Read returns 0. That last pass writes zero bytes.
@@ -116,13 +120,14 @@ Public Class cFtpClient
                 Loop While bytesRead <> 0
 
             End If
-
-            'Close the file and request (response) stream
-            pByteStream.Close()
-            ' The request stream is closed here, before UploadFile reads the server response.
-            s.Close()
         Catch ex As Exception
             Status = 3
+            LastMessage = ex.Message
+        Finally
+            'Close the file and request (response) stream
+            If pByteStream IsNot Nothing Then pByteStream.Close()
+            ' The request stream is closed here, before UploadFile reads the server response.
+            s.Close()
         End Try
     End Sub
 
