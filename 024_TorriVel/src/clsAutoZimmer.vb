@@ -293,6 +293,8 @@ Friend Class ClsAutoZimmer
     ''' </summary>
     Private Function SucheZimmer() As String
         Dim Gef As Boolean = False
+        mGefundenesZimmer = ""
+        mGefundeneKategorie = ""
 
         'optimal = ZimTage(A) , ZimTage(Z), alle dazwischen = 0, 
         For Each ZT As ZimmerTage In ar
