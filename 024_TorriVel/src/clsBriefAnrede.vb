@@ -25,10 +25,10 @@ Friend Class ClsBriefAnrede
     Private mpName2 As Boolean = False
 
     ''' <summary>
-    ''' This constructor does not load the table, so LadeParameter never sets a switch or a text for
-    ''' this instance.
+    ''' This constructor loads the table through New() before the salutation is built.
     ''' </summary>
     Friend Sub New(ByVal Anrede As String, ByVal Titel As String, ByVal Vorname As String, ByVal Familienname As String, ByVal NamensZusatz As String)
+        Me.New()
         mAnrede = Anrede
         mTitel = Titel
         mVorname = Vorname

@@ -60,6 +60,15 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub TheGuestsGetTheLetterSalutationOfTheirAnrede()
+        Ausfuehren(Ordner, "INSERT INTO Anrede (Anrede, Brieftext, gvAnrede, gvName1) VALUES ('Frau', 'Sehr geehrte', True, True)")
+
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.Equal("Sehr geehrte Frau Berger", Wert(Ordner, "ResiGo.mdb", "SELECT Briefanrede FROM Guests WHERE ReservNr='011001' AND GastArt=1"))
+    End Sub
+
+    <Fact>
     Public Sub ARoomWithoutItsOwnWebArticleIsBookedWithTheCategoryArticle()
         ' No article carries Lanlavik room 101: the DZ category's article for two persons is taken.
         Ausfuehren(Ordner, "UPDATE Artikel SET InternetID=0 WHERE Artikel_ID='01DZ'")
