@@ -1800,8 +1800,9 @@ lWeiter1:
 
                     For i = 1 To 99
 
-                        RootName = Name1.ToUpper.Trim & i.ToString
-                        If RootName.Length > 14 Then RootName = RootName.Substring(0, 14)
+                        RootName = Name1.ToUpper.Trim
+                        If RootName.Length > 14 - i.ToString.Length Then RootName = RootName.Substring(0, 14 - i.ToString.Length)
+                        RootName = RootName & i.ToString
                         Count = pp.ConDB.ExecuteSCInt(pp.ConDB.ImplantSQL(sql, RootName))
                         If Count = 0 Then Exit For
 
