@@ -431,8 +431,9 @@ Friend Class ClsKunde
 		For Zaehler = 1 To 99
             ' Example: "Sachs" gives SACHS1, SACHS2 and so on; the candidate is cut to 14
             ' characters.
-            Kuerzel = Name1.ToUpper.Trim & Zaehler.ToString
-			If Kuerzel.Length > 14 Then Kuerzel = Kuerzel.Substring(0, 14)
+            Kuerzel = Name1.ToUpper.Trim
+			If Kuerzel.Length > 14 - Zaehler.ToString.Length Then Kuerzel = Kuerzel.Substring(0, 14 - Zaehler.ToString.Length)
+			Kuerzel = Kuerzel & Zaehler.ToString
             If pp.ConDB.ExecuteSCInt(pp.ConDB.ImplantSQL(SQLCount, Kuerzel)) = 0 Then Exit For
 		Next 
 		
