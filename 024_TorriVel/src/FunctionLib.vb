@@ -263,14 +263,13 @@ Public Class FunctionLib
     End Function
 
     Private Function Runden(ByVal value As Decimal, ByVal dec As Integer) As Decimal
-        ' Halves round toward positive infinity, because Floor is used. 2.345 with dec 2 becomes
-        ' 234.5, then 235, then 2.35. -2.345 becomes -234.5; Floor gives -235, the remainder 0.5
-        ' lifts it to -234, giving -2.34.
+        ' Halves round away from zero. 2.345 with dec 2 becomes 234.5, then 235, then 2.35;
+        ' -2.345 gives -2.35.
         Dim x As Decimal = value * System.Convert.ToDecimal(Math.Pow(10, dec))
-        Dim y As Decimal = Math.Floor(x)
+        Dim y As Decimal = Math.Floor(Math.Abs(x))
 
-        If System.Convert.ToDouble(x - y) >= 0.5 Then y += 1
-        Return y / System.Convert.ToDecimal(Math.Pow(10, dec))
+        If System.Convert.ToDouble(Math.Abs(x) - y) >= 0.5 Then y += 1
+        Return Math.Sign(x) * y / System.Convert.ToDecimal(Math.Pow(10, dec))
 
     End Function
 
@@ -390,6 +389,7 @@ Public Class FunctionLib
     Friend Sub SchreibArbeitsProtokoll(ByVal WorkText As String, Optional ByVal GastID As Integer = 0, Optional ByVal ReservNr As String = "")
         Dim SQ, hc, hc2 As String
         Dim rc, lfd As Integer
+        Dim Jetzt As Date = Now
 
         ' Without text or a CID nothing is logged.
         If WorkText = "" Or pp.CID = "" Then
@@ -403,7 +403,7 @@ Public Class FunctionLib
             End If
             SQ = "INSERT INTO ArbeitsProtokoll (CID, Datum, User_ID, ReservNr, GastID, WorkText) " & _
                  "VALUES({$},{§},{$},{$},{#},{$});"
-            SQ = pp.ConDB.ImplantSQL(SQ, pp.CID, Now, "LANLAVIK", ReservNr, GastID, WorkText)
+            SQ = pp.ConDB.ImplantSQL(SQ, pp.CID, Jetzt, "LANLAVIK", ReservNr, GastID, WorkText)
             ' rc is used as the new row's id in the statements that follow.
             rc = pp.ConDB.ExecuteQKey(SQ)
             'Hashcode erstellen und schreiben
@@ -411,7 +411,7 @@ Public Class FunctionLib
             SQ = pp.ConDB.ImplantSQL(SQ, rc)   'SQL-String aufbauen
             lfd = pp.ConDB.ExecuteSCInt(SQ)    'SQL-statement
             ' Checking a row needs this exact field order and the "PB16" prefix.
-            hc = "PB16" & lfd.ToString & rc.ToString & Now.ToString & "LANLAVIK" & ReservNr & GastID.ToString & WorkText
+            hc = "PB16" & lfd.ToString & rc.ToString & Jetzt.ToString & "LANLAVIK" & ReservNr & GastID.ToString & WorkText
             hc2 = SHA1StringHash(hc)
             SQ = pp.ConDB.ImplantSQL("UPDATE ARBEITSPROTOKOLL SET Hashcode={$} WHERE ID={#}", hc2, rc)
             pp.ConDB.ExecuteNQ(SQ)
