@@ -253,10 +253,10 @@ Public Class ClsConfiguration
 			If NationCode.Length >= 2 Then
 				' These four cultures never write into Countrys.
 				If NationCode <> "ca-ES" And NationCode <> "eu-ES" And NationCode <> "gl-ES" And NationCode <> "sq-AL" Then
-					' InStr is 1-based, so Substring starts right after the hyphen: "de-DE" gives
-					' InStr 3 and "DE". Without a hyphen InStr is 0 and the first two letters are
+					' InStrRev is 1-based, so Substring starts right after the last hyphen: "de-DE" gives
+					' InStrRev 3 and "DE". Without a hyphen InStrRev is 0 and the first two letters are
 					' taken, so "de" gives "de".
-					Zeichen = NationCode.Substring(InStr(NationCode, "-"), 2)
+					Zeichen = NationCode.Substring(InStrRev(NationCode, "-"), 2)
 					DisplayText = Nation.DisplayName
 					iPosBeg = InStrRev(DisplayText, "(")
 					' Both positions come from 1-based InStrRev, so as 0-based indexes they point
@@ -277,10 +277,11 @@ Public Class ClsConfiguration
 		Next Nation
 
 		NationCode = Application.CurrentCulture.Name
-		' The current culture name must contain a hyphen. Without one InStr is 0, and the length
-		' -1 on the next line throws. "de-AT" gives region "AT" and language "DE".
-		mNationKurzZeichen = NationCode.Substring(InStr(NationCode, "-"), 2)
-		s = NationCode.Substring(0, InStr(NationCode, "-") - 1)
+		' "de-AT" gives region "AT" and language "DE"; the region is the last part, after a script
+		' part too, and a name without a hyphen keeps the region.
+		Dim Teile() As String = NationCode.Split("-"c)
+		If Teile.Length > 1 Then mNationKurzZeichen = Teile(Teile.Length - 1)
+		s = Teile(0)
 		mSystemSpracheWindows = s.ToUpper
 		' A language not in the list yields 0, the German entry.
 		mSystemSpracheNummer = mSprachen.GetNummerFromKurzForm(mSystemSpracheWindows)
