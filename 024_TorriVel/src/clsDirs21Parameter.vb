@@ -222,12 +222,11 @@ Public Class clsDirs21Parameter
         'Fremdsprachenkennzeichen (DE) oder (IT) wird aus der Systen-Region geholt
         SystemLang = System.Windows.Forms.Application.CurrentCulture.Name
         If SystemLang <> "" Then
-            ' InStr is 1-based, so its result used as a 0-based index points just past the hyphen.
-            ' For "de-CH" InStr gives 3 and Substring(3, 2) is "CH". Expects a name of the form
-            ' language-region.
-            mNationKurzZeichen = SystemLang.Substring(InStr(SystemLang, "-") - 1 + 1, 2)
-            ' For "de-CH" this is Substring(0, 2), "de", stored as "DE".
-            KurzL = SystemLang.Substring(0, InStr(SystemLang, "-") - 1)
+            ' For "de-CH" the last part is "CH" (also after a script part); a name without a
+            ' hyphen keeps the region. The first part, "de", is stored as "DE".
+            Dim Teile() As String = SystemLang.Split("-"c)
+            If Teile.Length > 1 Then mNationKurzZeichen = Teile(Teile.Length - 1)
+            KurzL = Teile(0)
             mSystemSpracheWindows = KurzL.ToUpper
             ' A language not in clsSprachen maps to 1 (EN), e.g. "sv-SE" gives 1.
             mSystemSpracheNummer = mSprachen.GetNummerFromKurzForm(mSystemSpracheWindows)
