@@ -139,6 +139,7 @@ Module PBSignaturStartModul
     Private Sub ErrorHandler(ByVal sender As Object, ByVal t As ThreadExceptionEventArgs)
         ' A flag set by a caught error swallows exactly one following exception.
         If pp.ErrorBehandelt = True Then pp.ErrorBehandelt = False : Exit Sub
+        MessageBox.Show(t.Exception.Message, "Error message", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Dim Ende As Boolean = False
         If IsNothing(pp) = False Then
             If pp.ConDB.IsTransaction = True Then
