@@ -203,7 +203,7 @@ Public Class clsAtrust
         Dim ts2 As TimeSpan
         Dim difference As Double
         Dim errCode As Integer = 0
-        ts1 = Now.TimeOfDay
+        ts1 = New TimeSpan(Now.Ticks)
         Try
             errCode = rkw.Sign(sha, retBytes)
         Catch ex As Exception
@@ -212,7 +212,7 @@ Public Class clsAtrust
             pp.ErrorBehandelt = True
         End Try
 
-        ts2 = Now.TimeOfDay
+        ts2 = New TimeSpan(Now.Ticks)
         difference = ts2.TotalMilliseconds - ts1.TotalMilliseconds
 
         item.Header = hdr
