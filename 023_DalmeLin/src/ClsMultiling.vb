@@ -8,6 +8,7 @@ Public Class clsMultiling
 	Private TranslateIn As Integer
 	Private mFormName As String
 	Private LodedFormName As String
+	Private LodedSprache As Integer
 	Private LastTextID As Integer
 	Private dtForm As DataTable
 
@@ -106,9 +107,10 @@ Public Class clsMultiling
 							If Tbb.Text.Length > 0 Then
 								cnt = Tbb.Text
 								Tbb.Text = Me.Elemente(cname & "/B" & cnt, Tbb.Text)
+							Else
+								cnt = Tbb.Name
 							End If
-							' cnt stays empty for buttons without text, so their tooltip key is
-							' just cname & "/T".
+							' Buttons without text are keyed by their name, e.g. cname & "/TtbbSave".
 							If Tbb.ToolTipText.Length > 0 Then
 								Tbb.ToolTipText = Me.Elemente(cname & "/T" & cnt, Tbb.ToolTipText)
 							End If
@@ -175,8 +177,8 @@ Public Class clsMultiling
 		Dim r As DataRow
 		Dim ret As String = ""
 
-		' The table is cached per form and reloaded only when the form name changes.
-		If Me.LodedFormName <> Me.mFormName Then
+		' The table is cached per form and reloaded only when the form name or the language changes.
+		If Me.LodedFormName <> Me.mFormName Or LodedSprache <> TranslateIn Then
 			If Not dtForm Is Nothing Then dtForm.Clear()
 			' The column is picked by language number, e.g. TranslateIn = 2 reads T2. The RIGHT
 			' JOIN keeps elements that have no text row; their NULL falls back to cText below.
@@ -184,6 +186,7 @@ Public Class clsMultiling
 			Sqls = ConSys.ImplantSQL(Sqls, Me.mFormName)
 			dtForm = ConSys.TableRead("Form", Sqls, True)
 			LodedFormName = Me.mFormName
+			LodedSprache = TranslateIn
 		End If
 
 		' Quotes are doubled so a name with ' does not break the Select filter.
@@ -203,6 +206,7 @@ Public Class clsMultiling
 			Sqls = "INSERT INTO MultilingElemente(FormName, ControlName, TextID) VALUES({$},{$},{#});"
 			Sqls = ConSys.ImplantSQL(Sqls, Me.mFormName, ControlName, Me.LastTextID)
 			ConSys.ExecuteNQ(Sqls)
+			dtForm.Rows.Add(ret, ControlName)
 		End If
 
 		'' Rückgabewert
