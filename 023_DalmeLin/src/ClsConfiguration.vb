@@ -254,10 +254,10 @@ Public Class ClsConfiguration
 			If NationCode.Length >= 2 Then
 				' These four cultures never write into Countrys.
 				If NationCode <> "ca-ES" And NationCode <> "eu-ES" And NationCode <> "gl-ES" And NationCode <> "sq-AL" Then
-					' InStr is 1-based, so Substring starts right after the hyphen: "de-DE" gives
-					' InStr 3 and "DE". Without a hyphen InStr is 0 and the first two letters are
+					' InStrRev is 1-based, so Substring starts right after the last hyphen: "de-DE" gives
+					' InStrRev 3 and "DE". Without a hyphen InStrRev is 0 and the first two letters are
 					' taken, so "de" gives "de".
-					Zeichen = NationCode.Substring(InStr(NationCode, "-"), 2)
+					Zeichen = NationCode.Substring(InStrRev(NationCode, "-"), 2)
 					DisplayText = Nation.DisplayName
 					iPosBeg = InStrRev(DisplayText, "(")
 					' Both positions come from 1-based InStrRev, so as 0-based indexes they point
