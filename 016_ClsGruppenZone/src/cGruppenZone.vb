@@ -1591,6 +1591,7 @@ Public Class cGruppenZone
     Private Sub StarteBewegen(ByVal btm As Windows.Forms.Control)
         BewegenObjekt = btm
 
+        RemoveHandler BewegenObjekt.MouseDown, AddressOf CMouseDown
         AddHandler BewegenObjekt.MouseDown, AddressOf CMouseDown
         PlatziereDieAnfasserUmDasObjekt()
         btm.Cursor = Cursors.SizeAll
