@@ -959,6 +959,7 @@ Public Class cZone
         BewegenObjekt = btm
 
         'MOUSEDOWN ANBINDEN
+        RemoveHandler BewegenObjekt.MouseDown, New MouseEventHandler(AddressOf CMouseDown)
         AddHandler BewegenObjekt.MouseDown, New MouseEventHandler(AddressOf CMouseDown)
 
         'Platziere die Anfasser um das Objekt
