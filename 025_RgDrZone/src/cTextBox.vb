@@ -48,6 +48,7 @@ Public Class cTextBox
         End Get
         Set(ByVal value As ContextMenu)
             ' The menu goes to the base control, which makes it the menu shown on right-click.
+            mContextMenu = value
             MyBase.ContextMenu = value
         End Set
     End Property
