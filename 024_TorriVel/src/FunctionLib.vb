@@ -399,7 +399,8 @@ Public Class FunctionLib
             If ReservNr = "" And GastID > 0 Then
                 SQ = "SELECT ReservNr FROM Guests WHERE GastID=" & GastID.ToString & ";"
                 ' The first two characters of the looked-up value are dropped.
-                ReservNr = pp.ConDB.ExecuteSCString(SQ).Substring(2)
+                ReservNr = pp.ConDB.ExecuteSCString(SQ)
+                If ReservNr.Length >= 2 Then ReservNr = ReservNr.Substring(2)
             End If
             SQ = "INSERT INTO ArbeitsProtokoll (CID, Datum, User_ID, ReservNr, GastID, WorkText) " & _
                  "VALUES({$},{§},{$},{$},{#},{$});"
