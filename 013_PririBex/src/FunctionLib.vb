@@ -226,11 +226,13 @@ Public Class FunctionLib
             If ReservNr = "" And GastID > 0 Then
                 SQ = "SELECT ReservNr FROM Guests WHERE GastID=" & GastID.ToString & ";"
                 ' The first two characters of the looked-up value are dropped.
-                ReservNr = pp.ConDB.ExecuteSCString(SQ).Substring(2)
+                ReservNr = pp.ConDB.ExecuteSCString(SQ)
+                If ReservNr.Length >= 2 Then ReservNr = ReservNr.Substring(2)
             End If
             SQ = "INSERT INTO ArbeitsProtokoll (CID, Datum, User_ID, ReservNr, GastID, WorkText) " & _
                  "VALUES({$},{§},{$},{$},{#},{$});"
-            SQ = pp.ConDB.ImplantSQL(SQ, pp.CID, Now, "NORDANEX", ReservNr, GastID, WorkText)
+            Dim Datum As Date = Now
+            SQ = pp.ConDB.ImplantSQL(SQ, pp.CID, Datum, "NORDANEX", ReservNr, GastID, WorkText)
             ' rc is used as the new row's id in the statements that follow.
             rc = pp.ConDB.ExecuteQKey(SQ)
             'Hashcode erstellen und schreiben
@@ -238,7 +240,7 @@ Public Class FunctionLib
             SQ = pp.ConDB.ImplantSQL(SQ, rc)   'SQL-String aufbauen
             lfd = pp.ConDB.ExecuteSCInt(SQ)    'SQL-statement
             ' Checking a row needs this exact field order and the "PB16" prefix.
-            hc = "PB16" & lfd.ToString & rc.ToString & Now.ToString & "NORDANEX" & ReservNr & GastID.ToString & WorkText
+            hc = "PB16" & lfd.ToString & rc.ToString & Datum.ToString & "NORDANEX" & ReservNr & GastID.ToString & WorkText
             hc2 = SHA1StringHash(hc)
             SQ = pp.ConDB.ImplantSQL("UPDATE ARBEITSPROTOKOLL SET Hashcode={$} WHERE ID={#}", hc2, rc)
             pp.ConDB.ExecuteNQ(SQ)
