@@ -294,16 +294,15 @@ Public Class FunctionLib
     End Function
 
     ''' <summary>
-    ''' Halves round towards positive infinity. With dec 2, 1.235 gives 1.24 but -1.235 gives -1.23,
-    ''' because Floor(-123.5) is -124 and the 0.5 remainder adds 1.
+    ''' Halves round away from zero. With dec 2, 1.235 gives 1.24 and -1.235 gives -1.24.
     ''' </summary>
     Private Function Runden(ByVal value As Decimal, ByVal dec As Integer) As Decimal
         Dim MulterValue As Decimal = value * CType(Math.Pow(10, dec), Decimal)
-        Dim Flo As Decimal = Math.Floor(MulterValue)
-        If MulterValue - Flo >= 0.5 Then
+        Dim Flo As Decimal = Math.Floor(Math.Abs(MulterValue))
+        If Math.Abs(MulterValue) - Flo >= 0.5 Then
             Flo = Flo + 1S
         End If
-        Return Flo / CType(Math.Pow(10, dec), Decimal)
+        Return Math.Sign(MulterValue) * Flo / CType(Math.Pow(10, dec), Decimal)
     End Function
 
     ''' <summary>
