@@ -473,7 +473,7 @@ Public Class ClsFuncLib
                         Dim VonSt As String = "FAIL - "
                         If SigString.StartsWith(VonSt) Then
                             Dim TextSt As String = ""
-                            TextSt = SigString.Remove(0, VonSt.Length - 1)
+                            TextSt = SigString.Remove(0, VonSt.Length)
                             If Not TextSt.Trim = "" Then
                                 Mel.Message(TextSt)
                             End If
@@ -579,7 +579,7 @@ Public Class ClsFuncLib
                 'ACHTUNG - Abweichende DB-Bezeichnungen zu AT-Signatur
                 MySql = "INSERT INTO " & MessageDB & " (WORKTEXT,USERID,DATUM,PROTOKOLLTYPE,ANZEIGETYP,MESSAGENUMBER)" &
                         " VALUES ({$},{$},{§},{#},{#},{#})"
-                MySql = ConDB.ImplantSQL(MySql, pWorkText, MyUser, MyDate, SignaturTyp, SignaturTyp, SignaturTyp)
+                MySql = ConDB.ImplantSQL(MySql, pWorkText, MyUser, MyDate, pMessageTyp, SignaturTyp, SignaturTyp)
 
             End If
             ' The key returned here is used both to find the predecessor and to target the hash
@@ -626,7 +626,8 @@ Public Class ClsFuncLib
             MySql = "SELECT ReservNr FROM Guests WHERE GastID=" & GastID.ToString & ";"
             ' The first two characters of the stored ReservNr are cut off, so a stored value needs
             ' at least two characters.
-            ReservNr = ConDB.ExecuteSCString(MySql).Substring(2)
+            ReservNr = ConDB.ExecuteSCString(MySql)
+            If ReservNr.Length >= 2 Then ReservNr = ReservNr.Substring(2)
         End If
 
         Dim MyDate As Date = Date.Now
@@ -687,15 +688,14 @@ Public Class ClsFuncLib
 
         ' 10 ^ dec is computed as Double and then converted to Decimal.
         valShift = value * CDec(10 ^ dec)
-        valFloor = Math.Floor(valShift)
+        valFloor = Math.Floor(Math.Abs(valShift))
 
-        ' Rounds halves upward: 2.345 with dec 2 gives 234.5, floor 234, remainder 0.5, so 2.35,
-        ' where Math.Round's default gives 2.34. Because Floor goes toward minus infinity, -2.345
-        ' becomes -2.34.
-        If valShift - valFloor >= 0.5 Then
-            Runden = (valFloor + 1) / CDec(10 ^ dec)
+        ' Rounds halves away from zero: 2.345 with dec 2 gives 234.5, floor 234, remainder 0.5, so
+        ' 2.35, where Math.Round's default gives 2.34; -2.345 becomes -2.35.
+        If Math.Abs(valShift) - valFloor >= 0.5 Then
+            Runden = Math.Sign(valShift) * (valFloor + 1) / CDec(10 ^ dec)
         Else
-            Runden = valFloor / CDec(10 ^ dec)
+            Runden = Math.Sign(valShift) * valFloor / CDec(10 ^ dec)
         End If
 
     End Function
