@@ -160,7 +160,7 @@ Partial Public Class frmTSEMain
                     lPVers = Application.ProductVersion
                 End If
                 lSQL = "INSERT INTO " & lDBName & " (WORKTEXT,USERID,DATUM,PROTOKOLLTYPE,ANZEIGETYP,MESSAGENUMBER) VALUES ({$},{$},{§},{#},{#},{#})"
-                lSQL = Fl.ImplantSQL(lSQL, {pWorkText, lUser, lSDatum, lTypID, lTypID, lTypID})
+                lSQL = Fl.ImplantSQL(lSQL, {pWorkText, lUser, lSDatum, pMessageTyp, lTypID, lTypID})
             End If
             ' The hash needs this row's own ID, so the row is inserted first and the hash is
             ' filled in by a later UPDATE.
