@@ -310,7 +310,7 @@ Partial Public Class FrmBLP
                 StartPosX = 0
                 EreLen = 0
 
-                For i = 0 To mAnzTageImRaster - 1
+                For i = 0 To Anz
                     If EreignisOld <> ArPrint2(i).Ereignis Then 'ein neuer Tag oder ew gibt es nicht
 
                         If EreignisOld <> "" Then
@@ -412,6 +412,7 @@ Partial Public Class FrmBLP
         FontBrush.Dispose()
         SchriftAusrichtung.Dispose()
         BEreignis.Dispose()
+        FEreignis.Dispose()
 
     End Sub
 
@@ -641,6 +642,7 @@ Partial Public Class FrmBLP
         Static noreentry As Boolean
         If noreentry = True Then Exit Sub
         noreentry = True
+        Try
         If cfgWartezimmer = True Then
             ' Turning the waiting rooms off restarts the grid at the first room and clears the
             ' waiting rooms before reloading.
@@ -658,7 +660,9 @@ Partial Public Class FrmBLP
             ZeichneRasterUndDatum()
             Me.ResumeLayout()
         End If
-        noreentry = False
+        Finally
+            noreentry = False
+        End Try
     End Sub
 
     Private Sub frmBLP_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
