@@ -37,10 +37,9 @@ Public Class clsPreislisten : Inherits clsPreisliste
             ' Single quotes are doubled because the article is embedded in a quoted
             ' DataTable.Select filter expression.
             AlleRows = dtL.Select("Artikel_ID= '" & (pp.CID & Artikel).Replace("'", "''") & "'")
-            ' Here mCount receives the highest index, not the count, so it is -1 when no entry
-            ' matches.
-            mCount = AlleRows.GetUpperBound(0)
-            If mCount >= 0 Then
+            ' GetUpperBound gives -1 for an empty result, so mCount > 0 means at least one match.
+            mCount = AlleRows.GetUpperBound(0) + 1
+            If mCount > 0 Then
                 AktiverZeiger = 0
                 AktivRow = AlleRows(AktiverZeiger)
                 SetPropertys()
