@@ -918,8 +918,8 @@ Public Class clsPreislisten
         If dtL.Rows.Count() > 0 And AlleGeladen = True Then
             ' Quotes are doubled so the key cannot break the DataTable filter.
             AlleRows = dtL.Select("Artikel_ID= '" & (Cnf.CID & Artikel).Replace("'", "''") & "'")
-            mCount = AlleRows.GetUpperBound(0)
-            If mCount >= 0 Then
+            mCount = AlleRows.GetUpperBound(0) + 1
+            If mCount > 0 Then
                 AktiverZeiger = 0
                 AktivRow = AlleRows(AktiverZeiger)
                 SetPropertys()
