@@ -508,7 +508,9 @@ Public Class FrmLocation
                 If IO.File.Exists(LogoPfad) Then
                     Dim vImage As Image
                     Dim vMyFile As New IO.StreamReader(LogoPfad)
-                    vImage = Image.FromStream(vMyFile.BaseStream)
+                    Using vSource As Image = Image.FromStream(vMyFile.BaseStream)
+                        vImage = New Bitmap(vSource)
+                    End Using
                     vMyFile.Close()
                     vMyFile = Nothing
                     PictureBox1.Image = vImage
