@@ -144,8 +144,9 @@ Friend Class ClsBusinesReservierung
                     ' cut to 14 characters.
                     Zaehler = 1
                     Do
-                        origKurzname = Name1.ToUpper.Trim & Zaehler.ToString
-                        If origKurzname.Length > 14 Then origKurzname = origKurzname.Substring(0, 14)
+                        origKurzname = Name1.ToUpper.Trim
+                        If origKurzname.Length > 14 - Zaehler.ToString.Length Then origKurzname = origKurzname.Substring(0, 14 - Zaehler.ToString.Length)
+                        origKurzname = origKurzname & Zaehler.ToString
                         TestStr = Fl.ImplantSQL(SqlStr, origKurzname)
                         If Con.ExecuteSCInt(TestStr) = 0 Then
                             Exit Do
