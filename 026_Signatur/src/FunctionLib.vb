@@ -404,9 +404,6 @@ Public Class FunctionLib
         Try
             Antwort = My.Computer.Network.Ping(URL)
         Catch ex As Exception
-            ' Setting this makes ErrorHandler skip the next unhandled UI exception once, then
-            ' reset the flag.
-            pp.ErrorBehandelt = True
             Antwort = False
         End Try
         Return Antwort
