@@ -16,9 +16,6 @@ Friend Class FunctionLib
             If Config IsNot Nothing AndAlso Config.Server <> "" Then URL = New Uri(Config.Server).Host
             Antwort = My.Computer.Network.Ping(URL)
         Catch ex As Exception
-            ' Setting this makes ErrorHandler skip the next unhandled UI exception once, then
-            ' reset the flag.
-            pp.ErrorBehandelt = True
             Antwort = False
         End Try
         Return Antwort
