@@ -56,7 +56,7 @@ Public Class clsWebTransDays
     End Function
 
     Public Sub SaveState(ByVal Dateiname As String)
-        Dim fs As New System.IO.FileStream(Dateiname, System.IO.FileMode.OpenOrCreate)
+        Dim fs As New System.IO.FileStream(Dateiname, System.IO.FileMode.Create)
         Dim FormatTesten As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
         FormatTesten.Serialize(fs, Me)
         fs.Close()
@@ -75,8 +75,11 @@ Public Class clsWebTransDays
         Dim LoadUns As New clsWebTransDays
         Dim fs As New System.IO.FileStream(Dateiname, IO.FileMode.Open, IO.FileAccess.Read)
 
-        LoadUns = FormatTesten.Deserialize(fs)
-        fs.Close()
+        Try
+            LoadUns = FormatTesten.Deserialize(fs)
+        Finally
+            fs.Close()
+        End Try
         Return LoadUns
     End Function
 
