@@ -143,7 +143,7 @@ End Class
     End Function
 
     Public Sub SaveState(ByVal Dateiname As String)
-        Dim b As New FileStream(Dateiname, FileMode.OpenOrCreate)
+        Dim b As New FileStream(Dateiname, FileMode.Create)
         Dim d As New BinaryFormatter
         d.Serialize(b, Me)
         b.Close()
@@ -156,8 +156,11 @@ End Class
         Dim b As New clsWebTransDays
         ' FileMode.Open throws if no state file exists yet, so the caller must handle a first run.
         Dim c As New FileStream(Dateiname, FileMode.Open, FileAccess.Read)
-        LoadState = CType(d.Deserialize(c), clsWebTransDays)
-        c.Close()
+        Try
+            LoadState = CType(d.Deserialize(c), clsWebTransDays)
+        Finally
+            c.Close()
+        End Try
     End Function
 
     ' Nur die eigenen Typen der Zustandsdatei zulassen
