@@ -218,7 +218,7 @@ Friend Class CMessage
         If Not IsNothing(pp) Then
             Return pp.Usersprache
         Else
-            Return pp.SystemSpracheNummer
+            Return 0
         End If
     End Function
 
