@@ -238,7 +238,7 @@ Public Class CMessage
 		If Not IsNothing(Cnf) Then
 			getSprache = Cnf.UserSprache
 		Else
-			getSprache = Cnf.SystemSpracheNummer
+			getSprache = 0
 		End If
 		
 	End Function
