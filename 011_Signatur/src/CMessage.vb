@@ -231,7 +231,7 @@ Friend Class CMessage
 		If IsNothing(pp) = False Then
 			getSprache = pp.Usersprache
 		Else
-			getSprache = pp.SystemSpracheNummer
+			getSprache = 0
 		End If
 	End Function
 
