@@ -115,7 +115,8 @@ Friend Class ClsConection
     Friend Function ExecuteSCString(ByVal SQL As String) As String
         ExecuteSCString = ""
         mCommand.CommandText = SQL
-        ExecuteSCString = CStr(mCommand.ExecuteScalar)
+        Dim Wert As Object = mCommand.ExecuteScalar
+        If Not IsDBNull(Wert) Then ExecuteSCString = CStr(Wert)
         ' ExecuteScalar returns Nothing when the query yields no row, and that is returned as an
         ' empty string.
         If ExecuteSCString Is Nothing Then ExecuteSCString = ""
@@ -124,12 +125,14 @@ Friend Class ClsConection
     Friend Function ExecuteSCInt(ByVal SQL As String) As Integer
         mCommand.CommandText = SQL
         ' With no row ExecuteScalar returns Nothing, which CInt turns into 0.
-        ExecuteSCInt = CInt(mCommand.ExecuteScalar)
+        Dim Wert As Object = mCommand.ExecuteScalar
+        If Not IsDBNull(Wert) Then ExecuteSCInt = CInt(Wert)
     End Function
 
     Friend Function ExecuteSCDbl(ByVal SQL As String) As Double
         mCommand.CommandText = SQL
-        ExecuteSCDbl = CDbl(mCommand.ExecuteScalar)
+        Dim Wert As Object = mCommand.ExecuteScalar
+        If Not IsDBNull(Wert) Then ExecuteSCDbl = CDbl(Wert)
     End Function
 
 #End Region
@@ -263,6 +266,7 @@ Friend Class ClsConection
 
                     If ind2 > 0 And ind2 = ind + 2 Then
                         nummer += 1
+                        ersetzt = False
                         zu_ersetzen = Mid(s, ind + 1, ind2 - ind - 1)
                         l = Len(zu_ersetzen) + 2
                         Select Case zu_ersetzen
@@ -367,7 +371,7 @@ Friend Class ClsConection
                         End If
                         ' The search resumes past the inserted text, so braces inside a
                         ' substituted value are not read as placeholders.
-                        ind = ind + (1 + sb.Length)
+                        ind = ind + Math.Max(1, sb.Length)
 
                     Else
                         ' Steps one character past a brace that does not start a placeholder.
