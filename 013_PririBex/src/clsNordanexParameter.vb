@@ -191,7 +191,7 @@ Public Class clsNordanexParameter
         Dim n As String = System.Windows.Forms.Application.CurrentCulture.Name
         If n <> "" Then
             '** Nation - genau 2 stellig
-            mNationKurzZeichen = n.Substring(InStr(n, "-"), 2)
+            mNationKurzZeichen = n.Substring(InStrRev(n, "-"), 2)
             '** Sprache - bis zum "-"
             l = n.Substring(0, InStr(n, "-") - 1)
             mSystemSpracheWindows = l.ToUpper
