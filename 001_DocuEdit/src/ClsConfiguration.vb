@@ -97,7 +97,7 @@ Public Class ClsConfiguration
 
         ' Region and language come from Application.CurrentCulture: "de-DE" gives region "DE" and
         ' language "DE".
-        mNationKurzZeichen = Kulture2.Substring(InStr(Kulture2, "-"), 2)
+        mNationKurzZeichen = Kulture2.Substring(InStrRev(Kulture2, "-"), 2)
         Dim Sprache = Kulture2
         Sprache = Sprache.Substring(0, InStr(Sprache, "-") - 1)
 
