@@ -280,7 +280,7 @@ Public Class ClsConfiguration
 		NationCode = Application.CurrentCulture.Name
 		' The current culture name must contain a hyphen. Without one InStr is 0, and the length
 		' -1 on the next line throws. "de-AT" gives region "AT" and language "DE".
-		mNationKurzZeichen = NationCode.Substring(InStr(NationCode, "-"), 2)
+		mNationKurzZeichen = NationCode.Substring(InStrRev(NationCode, "-"), 2)
 		s = NationCode.Substring(0, InStr(NationCode, "-") - 1)
 		mSystemSpracheWindows = s.ToUpper
 		' A language not in the list yields 0, the German entry.
