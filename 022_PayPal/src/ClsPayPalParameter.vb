@@ -151,7 +151,7 @@ Friend Class ClsPayPalParameter
     Private Sub NationSymbole()
         Dim Kultur As String = Application.CurrentCulture.Name
         If Kultur <> "" Then
-            mNationKurzZeichen = Kultur.Substring(InStr(Kultur, "-"), 2)
+            mNationKurzZeichen = Kultur.Substring(InStrRev(Kultur, "-"), 2)
             mSystemSpracheNummer = mSprachen.GetNummerFromKurzForm(Kultur.Substring(0, InStr(Kultur, "-") - 1))
         End If
         mUsersprache = mSystemSpracheNummer
