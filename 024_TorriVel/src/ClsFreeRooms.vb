@@ -116,6 +116,7 @@ Public Class ClsFreeRooms
                     Next
                 End If
                 If GF = True Then DirsID = DirsID + 1 Else RoomID = RoomID + 1
+                c = Gastname
             End If
         End While
         pp.ConDB.ReaderClos(R)
