@@ -100,7 +100,7 @@ Friend Class clsMultiling
             Do While DMr.Read
                 Call DMr.GetString(0)
                 T0Text = DMr.GetString(0)
-                GetText = DMr.GetString(1)
+                If DMr.IsDBNull(1) Then GetText = "" Else GetText = DMr.GetString(1)
                 ' An empty translation falls back to the source text in T0. With Sprache 0 both
                 ' columns are T0.
                 If GetText = "" Then GetText = T0Text
@@ -306,6 +306,7 @@ Friend Class clsMultiling
             strSQL = "INSERT INTO MultilingElemente(FormName, ControlName, TextID) VALUES({$},{$},{#});"
             strSQL = mCon.ImplantSQL(strSQL, mFormName, ControlName, LastTextID)
             Call mCon.ExecuteNQ(strSQL)
+            dtForm.Rows.Add(Elemente, ControlName)
         End If
 
     End Function
