@@ -719,6 +719,7 @@ Public Class ClsPauschale
         tx = "SELECT * FROM Pauschalen WHERE Artikel_ID={$};"
         tx = ConDB.ImplantSQL(tx, Cnf.CID & mArtikel)
         rdr = ConDB.ReaderRead(tx)
+        mArtikel = ""
         Do While rdr.Read
             ' Columns are read by position, so the table's column order must match. With several
             ' rows, the last one wins.
