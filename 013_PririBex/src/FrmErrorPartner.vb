@@ -129,9 +129,8 @@ Friend Class FrmErrorPartner
     Private Overloads Function GetStackFrameInfo(ByVal sf As StackFrame) As String
         Dim sb As String = ""
         Try
-            ' A constructor frame yields ConstructorInfo, so the cast throws and the Catch below
-            ' returns what was built so far.
-            With DirectCast(sf.GetMethod(), MethodInfo)
+            ' A constructor frame yields ConstructorInfo, which has no return type.
+            With sf.GetMethod()
                 ' get method modifier
                 If .IsPrivate() Then
                     sb += "Private "
@@ -165,7 +164,8 @@ Friend Class FrmErrorPartner
                     sb += sbParams.Substring(2)
                 End If
 
-                Dim sbReturnType As Type = .ReturnType
+                Dim sbReturnType As Type = GetType(System.Void)
+                If TypeOf sf.GetMethod() Is MethodInfo Then sbReturnType = DirectCast(sf.GetMethod(), MethodInfo).ReturnType
 
                 ' get return type
                 sb = sb & ") As " + sbReturnType.ToString()
@@ -227,14 +227,13 @@ Friend Class FrmErrorPartner
             mail.Body = Vorbereitung
             Dim smtp As New SmtpClient("smtp.1und1.de", 587)
             smtp.EnableSsl = True
-            ' SendCompleted also fires on failure or cancel, so message 110 appears for every
-            ' completion.
+            ' SendCompleted also fires on failure or cancel; smtp_send tells them apart.
             AddHandler smtp.SendCompleted, New SendCompletedEventHandler(AddressOf smtp_send)
             smtp.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.Network
             smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER", "SMTP_PASSWORD")
             ' SendAsync returns at once; only errors raised before the send starts reach the
             ' Catch.
-            smtp.SendAsync(mail, "gesendet")
+            smtp.SendAsync(mail, mail)
 
         Catch
             StartModulNordanex.pp.ErrorBehandelt = True
@@ -248,6 +247,12 @@ Friend Class FrmErrorPartner
     End Sub
 
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        StartModulNordanex.Mel.Message(110)
+        CType(e.UserState, MailMessage).Dispose()
+        CType(Sender, SmtpClient).Dispose()
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            StartModulNordanex.Mel.Message(109)
+        Else
+            StartModulNordanex.Mel.Message(110)
+        End If
     End Sub
 End Class
