@@ -89,7 +89,7 @@ Public Class FrmErrorPartner
         Try
 
             ' A missing method throws here and is handled by the Catch below.
-            Dim m As Reflection.MethodInfo = sf.GetMethod()
+            Dim m As Reflection.MethodBase = sf.GetMethod()
 
             ' public, private...
             If m.IsPrivate Then
@@ -118,7 +118,8 @@ Public Class FrmErrorPartner
             If sPars.Length > 2 Then res &= sPars.Substring(2)
 
             ' return value
-            Dim rt As System.Type = m.ReturnType
+            Dim rt As System.Type = GetType(System.Void)
+            If TypeOf m Is Reflection.MethodInfo Then rt = DirectCast(m, Reflection.MethodInfo).ReturnType
             res &= ") As " & rt.ToString
 
             ' if source code is available, append location info
@@ -178,7 +179,7 @@ Public Class FrmErrorPartner
             smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER", "SMTP_PASSWORD")
             ' Returns at once; errors raised before sending go to the Catch, completion goes to
             ' smtp_send.
-            smtp.SendAsync(Msg, "gesendet")
+            smtp.SendAsync(Msg, Msg)
 
         Catch
             gbl_ErrorBehandelt = True
@@ -193,7 +194,13 @@ Public Class FrmErrorPartner
     End Sub
 
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
-        Mel.Message(110)
+        CType(e.UserState, System.Net.Mail.MailMessage).Dispose()
+        CType(Sender, System.Net.Mail.SmtpClient).Dispose()
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Mel.Message(109)
+        Else
+            Mel.Message(110)
+        End If
     End Sub
 
 End Class
