@@ -82,7 +82,7 @@ Friend Class FrmErrorPartner
     Private Function GetStackFrameInfo(ByVal sf As StackFrame) As String
         GetStackFrameInfo = ""
         Try
-            Dim mi As Reflection.MethodInfo = sf.GetMethod
+            Dim mi As Reflection.MethodBase = sf.GetMethod
             If mi.IsPrivate Then
                 GetStackFrameInfo &= "Private "
             ElseIf mi.IsPublic Then
@@ -105,7 +105,8 @@ Friend Class FrmErrorPartner
             ' Removes the leading ", " of the first parameter. A method without parameters gives
             ' "Foo()".
             If params.Length > 2 Then GetStackFrameInfo &= params.Substring(2)
-            Dim rt As Type = mi.ReturnType
+            Dim rt As Type = GetType(System.Void)
+            If TypeOf mi Is Reflection.MethodInfo Then rt = DirectCast(mi, Reflection.MethodInfo).ReturnType
             GetStackFrameInfo &= ") As " & rt.ToString
 
             ' If available, return file name, line and column information
@@ -178,11 +179,13 @@ Friend Class FrmErrorPartner
             mSmtpClient.DeliveryMethod = SmtpDeliveryMethod.Network
             mSmtpClient.Credentials = New NetworkCredential("SMTP_USER_PLACEHOLDER", "SMTP_PASSWORD_PLACEHOLDER")
             ' SendAsync returns at once. Delivery failures arrive in smtp_send, not in this Catch.
-            mSmtpClient.SendAsync(mMailMessage, "gesendet")
+            mSmtpClient.SendAsync(mMailMessage, mMailMessage)
         Catch
             pp.ErrorBehandelt = True
         End Try
     End Sub
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+        CType(e.UserState, MailMessage).Dispose()
+        CType(Sender, SmtpClient).Dispose()
     End Sub
 End Class
