@@ -941,6 +941,7 @@ Public Class clsPreislisten
     Private Sub LeseDaten(SQL As String)
         dtL = ConDB.TableRead("Preisliste", SQL, False)
         AktiverZeiger = -1
+        mCount = 0
         If dtL.Rows.Count > 0 Then
             AlleRows = dtL.Select()
             mCount = AlleRows.GetUpperBound(0) + 1
