@@ -62,7 +62,7 @@ MustInherit Class ClsBasBillItem
         End Get
         Set(ByVal Value As Decimal)
             mEpreis = Value
-            mGpreis = Fl.CommercialRound(CType(mEpreis * mAnzahl, Decimal), 2)
+            mGpreis = Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -72,9 +72,9 @@ MustInherit Class ClsBasBillItem
     ''' </summary>
     Friend ReadOnly Property GPreis() As Decimal
         Get
-            ' Decimal times Single widens to Single in VB, so the product carries only about seven
-            ' significant digits before it is converted to Decimal and rounded to 2 places.
-            Return Fl.CommercialRound(CType(mEpreis * mAnzahl, Decimal), 2)
+            ' Anzahl is converted to Decimal first, so the product keeps Decimal precision before it
+            ' is rounded to 2 places.
+            Return Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Get
     End Property
 
