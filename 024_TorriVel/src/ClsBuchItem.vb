@@ -131,7 +131,7 @@ Friend MustInherit Class ClsBuchItem
             mAnzahl = Value
             ' GPreis follows EPreis × Anzahl rounded to two places, for example 3.333 × 3 = 9.999
             ' → 10.00. Setting either value later discards a GPreis set directly.
-            mGpreis = Dris21StartModul.Fl.CommercialRound(mEPreis * mAnzahl, 2)
+            mGpreis = Dris21StartModul.Fl.CommercialRound(mEPreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -143,7 +143,7 @@ Friend MustInherit Class ClsBuchItem
             mEPreis = Value
             ' This is the same recomputation as in Anzahl, so the order in which EPreis and Anzahl
             ' are set does not change the result.
-            mGpreis = Dris21StartModul.Fl.CommercialRound(mEPreis * mAnzahl, 2)
+            mGpreis = Dris21StartModul.Fl.CommercialRound(mEPreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
