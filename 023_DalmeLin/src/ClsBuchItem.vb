@@ -131,9 +131,9 @@ Friend MustInherit Class ClsBuchItem
         End Get
         Set(ByVal Value As Single)
             mAnzahl = Value
-            ' Decimal times Single is evaluated as Single in VB, then rounded to 2 places. For
+            ' Anzahl is converted to Decimal before multiplying, then rounded to 2 places. For
             ' example, EPreis 12.50 and Anzahl 3 give GPreis 37.50.
-            mGpreis = Fl.CommercialRound(mEPreis * mAnzahl, 2)
+            mGpreis = Fl.CommercialRound(mEPreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -144,7 +144,7 @@ Friend MustInherit Class ClsBuchItem
         Set(ByVal Value As Decimal)
             mEPreis = Value
             ' Setting EPreis or Anzahl overwrites any GPreis assigned earlier.
-            mGpreis = Fl.CommercialRound(mEPreis * mAnzahl, 2)
+            mGpreis = Fl.CommercialRound(mEPreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
