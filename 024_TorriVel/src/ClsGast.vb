@@ -957,6 +957,7 @@ Friend Class ClsGast
             ' February birthday over to 1 March.
             TempDatum = DateSerial(1900, mAnreise.Month, mAnreise.Day)
             LDatum = DateSerial(1900, mAbreise.Month, mAbreise.Day)
+            Dim Jahreswechsel As Boolean = (TempDatum > LDatum)
 
             If TempDatum > LDatum Then
                 Dim TempDatum1 As Date = TempDatum
@@ -967,7 +968,7 @@ Friend Class ClsGast
             Dim TempDatum2 As Date = DateSerial(1900, GeburtsDatum.Month, GeburtsDatum.Day)
 
             ' Both bounds are inclusive, so a birthday on the departure day also counts.
-            If TempDatum2 >= TempDatum And TempDatum2 <= LDatum Then
+            If (Not Jahreswechsel And TempDatum2 >= TempDatum And TempDatum2 <= LDatum) Or (Jahreswechsel And (TempDatum2 <= TempDatum Or TempDatum2 >= LDatum)) Then
                 mGeburtsTag = True
             End If
         Else
@@ -1293,6 +1294,7 @@ Friend Class ClsGast
                     ' flagged.
                     mChangeGastBas = True
                     mChangeGastFix = True
+                    mAnreise = Value
                     GeburtstagImAufenthalt()
                 End If
                 mAnreise = Value
@@ -1312,6 +1314,7 @@ Friend Class ClsGast
                 If La <> mAbreise Then
                     mChangeGastBas = True
                     mChangeGastFix = True
+                    mAbreise = La
                     GeburtstagImAufenthalt()
                 End If
                 mAbreise = La
