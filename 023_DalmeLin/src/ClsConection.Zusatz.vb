@@ -14,6 +14,7 @@ Partial Class ClsConection
     Friend Function TableRead(ByVal TableName As String, ByVal SQL As String, ByVal ParamArray Werte() As Object) As DataTable
         TableRead = New DataTable(TableName)
         mDataAdapter.SelectCommand = New OleDb.OleDbCommand(SQL, mConection)
+        If mIsTransaction Then mDataAdapter.SelectCommand.Transaction = myTrans
         Binde(mDataAdapter.SelectCommand, Werte)
         mLastFillCount = mDataAdapter.Fill(TableRead)
     End Function

@@ -79,6 +79,7 @@ Friend Class ClsConection
 
     Friend Function DatasetFromXML(ByVal dts As DataSet, ByVal TabellenName As String, ByVal SQL As String) As DataSet
         mDataAdapter.SelectCommand = New OleDb.OleDbCommand(SQL, mConection)
+        If mIsTransaction Then mDataAdapter.SelectCommand.Transaction = myTrans
         ' The table named TabellenName must already exist in dts; rows are added to it.
         mDataAdapter.Fill(dts.Tables(TabellenName))
         Return dts
@@ -87,6 +88,7 @@ Friend Class ClsConection
     Friend Function TableRead(ByVal TableName As String, ByVal SQL As String, Optional ByVal Schema As Boolean = False) As DataTable
         TableRead = New DataTable(TableName)
         mDataAdapter.SelectCommand = New OleDb.OleDbCommand(SQL, mConection)
+        If mIsTransaction Then mDataAdapter.SelectCommand.Transaction = myTrans
         ' Fill opens and closes the connection itself when it is closed. The number of rows added
         ' is kept for LastFillCount.
         mLastFillCount = mDataAdapter.Fill(TableRead)
