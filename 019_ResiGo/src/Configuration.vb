@@ -169,9 +169,9 @@ Friend Class Configuration
         Dim k As String
 
         s = Application.CurrentCulture.Name
-        ' InStr is 1-based, so its result equals the 0-based index just after the hyphen. For
-        ' "de-DE", InStr gives 3 and Substring(3, 2) gives "DE".
-        mNationKurzZeichen = s.Substring(InStr(s, "-"), 2)
+        ' InStrRev is 1-based, so its result equals the 0-based index just after the last hyphen. For
+        ' "de-DE", InStrRev gives 3 and Substring(3, 2) gives "DE".
+        mNationKurzZeichen = s.Substring(InStrRev(s, "-"), 2)
         ' For "de-DE" this is Substring(0, 2), which gives "de" and becomes "DE". A culture name
         ' with no hyphen gives a length of -1 here, and Substring throws.
         k = s.Substring(0, InStr(s, "-") - 1)
