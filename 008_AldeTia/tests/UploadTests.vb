@@ -39,8 +39,8 @@ Public Class UploadTests
         Directory.Delete(FtpWurzel, True)
     End Sub
 
-    <Fact>
-    Public Sub SendsFreeRoomsAndDayPricesOfTwoRoomsOverThreeDays()
+    ''' <summary>One upload of the 14th to the 16th, as FrmWebRes runs it.</summary>
+    Private Sub LadeHoch()
         AppPfad = Ordner
         Cnf = New ClsConfiguration("01")
         Dim cWR As New clsWebRessourcen(#12/14/2026#, #12/16/2026#)
@@ -49,6 +49,11 @@ Public Class UploadTests
         cWR.MeldeTexte(New String(10) {})
         cWR.GO()
         cWR.SaveWebres()
+    End Sub
+
+    <Fact>
+    Public Sub SendsFreeRoomsAndDayPricesOfTwoRoomsOverThreeDays()
+        LadeHoch()
 
         ' Day, hotel, breakfast extra (1) at 12.50, category, free rooms, prices for 1-4 persons
         ' in cents (the fixed 150.00 for three), beds, currency, each field at its width.
@@ -66,14 +71,7 @@ Public Class UploadTests
         For Each Gast As Integer In {2, 3}
             ConDB.ExecuteNQ("INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer) VALUES ('01', #12/15/2026#, '01102', " & Gast & ", 1, False)")
         Next
-        AppPfad = Ordner
-        Cnf = New ClsConfiguration("01")
-        Dim cWR As New clsWebRessourcen(#12/14/2026#, #12/16/2026#)
-        cWR.HotelID = CStr(Cnf.WebresID)
-        cWR.MitPreise = Cnf.WebresMitPreise
-        cWR.MeldeTexte(New String(10) {})
-        cWR.GO()
-        cWR.SaveWebres()
+        LadeHoch()
 
         ' Room 101 (the reservation) and room 102 (two guests) are taken on the 15th: none free.
         Assert.Contains("15122026" & "4711" & "1" & "01250" & " DZ" & "0000", File.ReadAllText(FtpWurzel & "<ACCOUNT_ID>_4711.txt"))
@@ -82,14 +80,7 @@ Public Class UploadTests
     <Fact>
     Public Sub FailedUploadKeepsTheDaysForTheNextRun()
         Beende(Ftp)
-        AppPfad = Ordner
-        Cnf = New ClsConfiguration("01")
-        Dim cWR As New clsWebRessourcen(#12/14/2026#, #12/16/2026#)
-        cWR.HotelID = CStr(Cnf.WebresID)
-        cWR.MitPreise = Cnf.WebresMitPreise
-        cWR.MeldeTexte(New String(10) {})
-        cWR.GO()
-        cWR.SaveWebres()
+        LadeHoch()
 
         ' The FTP server is gone: no state is saved, so the next run sends the same days again.
         Assert.False(File.Exists(Ordner & "WebTrans.dat"))
