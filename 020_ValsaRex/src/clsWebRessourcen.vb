@@ -332,7 +332,7 @@ Public Class clsWebRessourcen
             If sTmp.Length > 0 Then
                 RaiseEvent ActionNew(mTexte(2), 1)
                 ErgText = TrasResigo(sTmp)
-                Saven = True
+                Saven = (ErgText = mTexte(3))
             End If
         End If
 

@@ -94,4 +94,16 @@ Public Class UploadTests
         Assert.Equal(Uploads, File.ReadAllLines(FtpLog).Length)
     End Sub
 
+    <Fact>
+    Public Sub DaysOfAFailedUploadAreSentWithTheNext()
+        ' The upload fails (the server has no folder for it): the days stay unsent.
+        Directory.Delete(FtpWurzel & "DataUpload")
+        Assert.NotEqual("Keine Veränderungen", Senden())
+        Assert.False(File.Exists(Ordner & "GlobalTrans.dat"))
+
+        Directory.CreateDirectory(FtpWurzel & "DataUpload")
+        Senden()
+        Assert.Equal(3, File.ReadAllLines(FtpWurzel & "DataUpload/resigo_7_geheim.txt").Length)
+    End Sub
+
 End Class
