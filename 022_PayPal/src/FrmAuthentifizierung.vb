@@ -67,6 +67,7 @@ Public Class FrmAuthentifizierung
             TextBox1.Text = ""
             Mel.Message(216)
         End If
+        browser.Dispose()
 
     End Sub
 
