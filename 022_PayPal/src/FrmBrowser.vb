@@ -32,10 +32,11 @@ Public Class FrmBrowser
         'Nachfolgende Registry Regelung ist notwendig da beim Scripten der Seite der IE in den Compatibility Mode geht
         'Was zur folge hat das das Script einen Fehler aufwirft und die Authentifizierung nicht funktioniert
         Dim registryKey As RegistryKey
-        registryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION", True)
+        registryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\Main\FeatureControl\FEATURE_BROWSER_EMULATION")
         ' 11000 selects IE11 emulation, and only for executables with exactly these names.
         registryKey.SetValue("PayPal.vshost.exe", 11000, RegistryValueKind.DWord)  ' Set for Debug
         registryKey.SetValue("PayPal.exe", 11000, RegistryValueKind.DWord)         ' Set for Usage
+        registryKey.Close()
 
         WebBrowser1.ScriptErrorsSuppressed = True
         WebBrowser1.Navigate(url)
@@ -64,8 +65,10 @@ Public Class FrmBrowser
                 WebBrowser1.Visible = False
 
                 If urn.IndexOf("?error") > -1 Then
+                    Timer1.Enabled = False
                     Mel.Message(urn)
                     Me.Close()
+                    Exit Sub
                 End If
 
                 Label1.Visible = True
@@ -88,14 +91,16 @@ Public Class FrmBrowser
                 Dim request As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
                 request.Method = "GET"
                 request.Proxy = Nothing
-                Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
-                Dim responseStream As Stream = response.GetResponseStream()
-                Dim responseReader As New StreamReader(responseStream)
+                Using response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+                    Dim responseStream As Stream = response.GetResponseStream()
+                    Using responseReader As New StreamReader(responseStream)
 
-                ' ReadToEnd consumes the whole stream, so this loop runs at most once.
-                Do While responseReader.Peek() >= 0
-                    strResp = responseReader.ReadToEnd
-                Loop
+                        ' ReadToEnd consumes the whole stream, so this loop runs at most once.
+                        Do While responseReader.Peek() >= 0
+                            strResp = responseReader.ReadToEnd
+                        Loop
+                    End Using
+                End Using
                 Dim jsonReader As JsonTextReader = New JsonTextReader(New System.IO.StringReader(strResp))
 
                 Dim key As String = ""
