@@ -111,6 +111,7 @@ Public Class FrmPayPal
         If JetztBeenden = True Then
             BinAmArbeiten = False
             Me.Close()
+            Exit Sub
         End If
 
         If iGehtLos = True Then
@@ -364,6 +365,8 @@ Public Class FrmPayPal
             If Mel.Message(223) = 1 Then
                 mFensterOffen = False
                 Me.Close()
+            Else
+                pp.ConSys.CloseConnection()
             End If
         End If
     End Sub
@@ -500,7 +503,11 @@ Public Class FrmPayPal
         Dim fileName As String = Path.GetFileName(Link)
         Dim pathRoot As String = Path.GetPathRoot(Link)
         Dim client As New WebClient()
-        Picturedata = Fl.ByteArrayToString(client.DownloadData(Link))
+        Try
+            Picturedata = Fl.ByteArrayToString(client.DownloadData(Link))
+        Catch ex As WebException
+            Picturedata = ""
+        End Try
 
         Return Picturedata
     End Function
@@ -864,6 +871,7 @@ Public Class FrmPayPal
             pp.ConSys.OpenConnection()
         Catch
             pp.ErrorBehandelt = True
+            Timer1.Enabled = True
             Exit Sub
         End Try
 
@@ -891,6 +899,7 @@ Public Class FrmPayPal
             pp.ConSys.OpenConnection()
         Catch
             pp.ErrorBehandelt = True
+            Timer1.Enabled = True
             Exit Sub
         End Try
 
@@ -898,6 +907,7 @@ Public Class FrmPayPal
             Mel.Message(413)
             pp.ConDB.CloseConnection()
             pp.ConSys.CloseConnection()
+            Timer1.Enabled = True
             Exit Sub
         End If
 

@@ -74,6 +74,13 @@ Public Class PayPalTests
     End Sub
 
     <Fact>
+    Public Sub TabWhosePhotoIsGoneIsSyncedAndPollingGoesOn()
+        S.WarteBis(Function() S.Lies("SELECT CustomerName FROM PayPalCustomer WHERE ID=?;", "T-2") = "Eva Gast", "tab T-2")
+
+        Assert.Equal("", S.Lies("SELECT PhotoMemo FROM PayPalCustomer WHERE ID=?;", "T-2"))
+    End Sub
+
+    <Fact>
     Public Sub StartReportsTheLocationOpen()
         S.WarteBis(Function() CStr(Teil(CType(S.Dienst()("locations"), ArrayList)(0), "availability")) = "open", "location L-1 open")
     End Sub

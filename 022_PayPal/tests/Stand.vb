@@ -13,6 +13,7 @@ Imports Xunit
 ''' the payment TX-1; its access tokens last one second, so PayPal refreshes its token on almost
 ''' every tick. The hotel has account 7 with two bookings and a cancelled one; PayPalCustomer
 ''' still holds tab T-0, which the service no longer lists.
+''' The location also has the open tab T-2 of Eva Gast, whose photo the service no longer has.
 ''' </summary>
 Public Class Stand
     Implements IDisposable
@@ -42,6 +43,7 @@ Public Class Stand
         Dim Server As String = "http://127.0.0.1:" & Port
         Dim Tab As New Dictionary(Of String, Object) From {{"id", "T-1"}, {"status", "open"}, {"customerId", "C-1"}, {"customerName", "Max Gast"},
             {"photoUrl", Server & "/photos/max.png"}, {"createDate", "2024-05-17T10:00:00"}, {"updateDate", "2024-05-17T10:05:00"}}
+        Dim OhneFoto As New Dictionary(Of String, Object) From {{"id", "T-2"}, {"status", "open"}, {"customerName", "Eva Gast"}, {"photoUrl", Server & "/photos/eva.png"}}
         Dim Ort As New Dictionary(Of String, Object) From {{"id", "L-1"}, {"name", "Hotel am See"}, {"mobility", "fixed"}, {"availability", "closed"},
             {"address", New Dictionary(Of String, Object) From {{"line1", "Seeweg 1"}, {"city", "Seedorf"}, {"postalCode", "6900"}, {"country", "AT"}}},
             {"latitude", 47.5D}, {"longitude", 9.75D}, {"phoneNumber", "05574 1234"}}
@@ -49,7 +51,7 @@ Public Class Stand
             {"clients", New Dictionary(Of String, Object) From {{"APP-1", "SECRET-1"}}},
             {"refresh_tokens", {"R-1"}},
             {"locations", {Ort}},
-            {"tabs", New Dictionary(Of String, Object) From {{"L-1", {Tab}}}},
+            {"tabs", New Dictionary(Of String, Object) From {{"L-1", {Tab, OhneFoto}}}},
             {"photos", New Dictionary(Of String, Object) From {{"max.png", Foto}}},
             {"expires_in", 1},
             {"sales", New Dictionary(Of String, Object) From {{"TX-1", New Dictionary(Of String, Object) From {{"state", "completed"}, {"amount", New Dictionary(Of String, Object) From {{"total", "95.00"}, {"currency", "EUR"}}}}}}}}))
