@@ -88,7 +88,7 @@ Module PBPayPalStartModul
                 txt1 = "Zugriffsprobleme auf Laufwerk "
                 txt2 = ". Das Programm kann nicht gestartet werden. Bitte wenden Sie sich an Ihren Systemadministrator!"
                 txt3 = "Fehlermeldung"
-            ElseIf Sprache = "sp" Then
+            ElseIf Sprache = "es" Then
                 txt1 = "Problemas de acceso a la unidad "
                 txt2 = ". El programa no se puede iniciar. ¡Póngase en contacto con su administrador de sistema!"
                 txt3 = "Aviso de erro"
@@ -98,7 +98,7 @@ Module PBPayPalStartModul
                 txt3 = "Messaggio errore"
             Else
                 txt1 = "Access problems on disk drive "
-                txt2 = ". The program cannot be explained. Please, contact your system administrator!"
+                txt2 = ". The program cannot be started. Please, contact your system administrator!"
                 txt3 = "Error message"
             End If
             MessageBox.Show(txt1 & NetDrive & txt2, txt3, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -125,7 +125,7 @@ Module PBPayPalStartModul
             If Sprache = "de" Then
                 txt1 = "Zugriffsprobleme auf Datenbank."
                 txt3 = "Fehlermeldung"
-            ElseIf Sprache = "sp" Then
+            ElseIf Sprache = "es" Then
                 txt1 = "Problemas de acceso a la unidad."
                 txt3 = "Aviso de erro"
             Else
