@@ -92,6 +92,10 @@ Public Class FrmAppConfig
 
                 pp.ConDB.CloseConnection()
                 pp.ConSys.CloseConnection()
+            Else
+                iVorbereitung = True
+                cbxLive.Checked = Not cbxLive.Checked
+                iVorbereitung = False
             End If
         End If
     End Sub
