@@ -162,6 +162,7 @@ Public Class ClsResigoTelefon
 
         GetArbeitsdatum()
         Dim mReader As New System.IO.StreamReader(TelefonDatei, System.Text.Encoding.ASCII)
+        Try
         Dim Zeile As String = mReader.ReadLine
         While Not Zeile Is Nothing
 
@@ -256,11 +257,11 @@ Public Class ClsResigoTelefon
                     ' The Mon formats take only the day. Month and year come from the working
                     ' date.
                     Case "DD.Mon.YY"
-                        Tag = GetInt(_datum.Substring(0, 2))
+                        If _datum.Length >= 2 Then Tag = GetInt(_datum.Substring(0, 2))
                         Monat = Cnf.Arbeitsdatum.Month
                         Jahr = Cnf.Arbeitsdatum.Year
                     Case "DD.Mon.YYYY"
-                        Tag = GetInt(_datum.Substring(0, 2))
+                        If _datum.Length >= 2 Then Tag = GetInt(_datum.Substring(0, 2))
                         Monat = Cnf.Arbeitsdatum.Month
                         Jahr = Cnf.Arbeitsdatum.Year
                     Case "MM.DD.YY"
@@ -336,6 +337,7 @@ Public Class ClsResigoTelefon
                     mDauerSekunden = mDauerStundeTimeStamp.Second + (mDauerStundeTimeStamp.Minute * 60) + (mDauerStundeTimeStamp.Hour * 60 * 60)
                 Else
                     mDauerSekunden = CInt(DateDiff(DateInterval.Second, mBeginnStundeTimeStamp, mDauerStundeTimeStamp))
+                    If mDauerSekunden < 0 Then mDauerSekunden += 86400
                 End If
 
                 mDauerStundeH = mDauerSekunden \ 3600
@@ -370,7 +372,9 @@ Public Class ClsResigoTelefon
             Zeile = mReader.ReadLine
         End While
 
-        mReader.Close()
+        Finally
+            mReader.Close()
+        End Try
 
         Return mErrorStatus
 
@@ -406,10 +410,12 @@ Public Class ClsResigoTelefon
             If Ab > 0 Then
                 _Von = Ab - 1
             Else
-                _Von = LenZeile - Ab
+                _Von = LenZeile + Ab
             End If
+            ' A negative length takes the field that ends at the start position.
             If Len < 0 Then
-                _Von = _Von - Len
+                Len = -Len
+                _Von = _Von - Len + 1
             End If
 
 

@@ -129,6 +129,20 @@ Public Class BuchungTests
     End Sub
 
     <Fact>
+    Public Sub CallRecordWithoutADateIsStillPostedUnderADayOnlyFormat()
+        TelefonStandard()
+        INISetValue(mIniDateiNameTelefon, "Splitting", "DateFormat", "DD.Mon.YY")
+        ' The logger wrote extension, number and units only; the date field lies past the line end.
+        Dim Datei As String = SchreibeDatei("TELEFON.DAT", "201 089123456789 0004")
+
+        Assert.Equal(0, New ClsResigoTelefon().ReadFileTelefon(Datei))
+
+        Dim t As DataTable = Lies("SELECT GPreis FROM Buchungen")
+        Assert.Equal(1, t.Rows.Count)
+        Assert.Equal(1D, t.Rows(0)("GPreis"))
+    End Sub
+
+    <Fact>
     Public Sub LinesForAnUnknownGuestOrAnEmptyRoomAreRefused()
         KasseEinrichten()
         Dim Datei As String = SchreibeDatei("OSUMSATZ.DAT", Umsatzzeile("109", 99, "5.00"), Umsatzzeile("101", GastID, "3.20"))
