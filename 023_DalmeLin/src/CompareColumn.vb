@@ -15,8 +15,9 @@ Friend Class CompareColumn
         Dim xValue As String
         Dim yValue As String
         Try
-            xValue = CType(x, ListViewItem).SubItems(SortC).Text
-            yValue = CType(y, ListViewItem).SubItems(SortC).Text
+            ' A row without column SortC sorts as empty text.
+            xValue = If(SortC < CType(x, ListViewItem).SubItems.Count, CType(x, ListViewItem).SubItems(SortC).Text, String.Empty)
+            yValue = If(SortC < CType(y, ListViewItem).SubItems.Count, CType(y, ListViewItem).SubItems(SortC).Text, String.Empty)
             If SortO = SortOrder.Ascending Then
                 Return String.Compare(xValue, yValue)
             Else
@@ -24,7 +25,7 @@ Friend Class CompareColumn
             End If
 
         Catch
-            ' On any exception, such as a missing column, the items count as equal (0) and the
+            ' On any exception the items count as equal (0) and the
             ' flag is set.
             gbl_ErrorBehandelt = True
         End Try
