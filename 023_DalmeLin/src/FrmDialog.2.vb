@@ -180,7 +180,7 @@ Partial Public Class FrmDialog
             LeseKasse()
 
             kiuDateiname = Me.tbSendPfad.Text & Me.tbSendDateiNname.Text
-            If kiuDateiname.Length = 0 Then
+            If Me.tbSendDateiNname.Text.Length = 0 Then
                 lblStatus.Text = Texte(9)
                 ModStart.mKassenInterfaceUniversal = False
             Else
@@ -274,7 +274,7 @@ Partial Public Class FrmDialog
                     iErrorIcon = False
                     ModStart.ConSys.CloseConection()
                 Else
-                    iErrorIcon = False
+                    iErrorIcon = True
                     NotifyIcon1.Icon = Me.Icon
                 End If
             End If
@@ -590,9 +590,12 @@ Partial Public Class FrmDialog
                 ' Leaving here returns 0 and skips the reset of iZaehler below, so the check runs
                 ' again on the very next tick.
                 If Fl.SignaturBistDuDa(True) = False Then
+                    ConDB.CloseConection()
+                    ConSys.CloseConection()
+                    ConSig.CloseConection()
                     Exit Function
                 End If
-                NotifyIcon1.Icon = New Drawing.Icon(GetType(FrmDialog), "POS_ACTION.ico")
+                NotifyIcon1.Icon = IconAktion
 
                 ' Result codes: 0 is success, 1 means the file is unreadable, 3 an unknown guest
                 ' number and 4 no account found. Code 2 sets no status text. Every nonzero code
@@ -616,9 +619,9 @@ Partial Public Class FrmDialog
                 End Select
 
                 If iResult = 0 Then
-                    NotifyIcon1.Icon = New Drawing.Icon(GetType(FrmDialog), "POS_OK.ico")
+                    NotifyIcon1.Icon = IconOK
                 Else
-                    NotifyIcon1.Icon = New Drawing.Icon(GetType(FrmDialog), "POS_ERROR.ico")
+                    NotifyIcon1.Icon = IconError
                 End If
                 ConDB.CloseConection()
                 ConSys.CloseConection()
