@@ -134,6 +134,7 @@ Module ModStart
             Dim FileObject As IO.StreamReader
             FileObject = New IO.StreamReader(strFlashPfad)
             sInhalt = FileObject.ReadLine
+            FileObject.Close()
             If sInhalt <> "" Then
                 AppPfad = sInhalt
                 If Not AppPfad.EndsWith("\") Then AppPfad &= "\"
@@ -162,7 +163,7 @@ Module ModStart
                 mText1 = "Zugriffsprobleme auf Laufwerk "
                 mText2 = ". Das Programm kann nicht gestartet werden. Bitte wenden Sie sich an Ihren Systemadministrator!" & ex.Message
                 mText3 = "Fehlermeldung"
-            ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "sp" Then
+            ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "es" Then
                 mText1 = "Problemas de acceso a la unidad "
                 mText2 = ". El programa no se puede iniciar. ¡Póngase en contacto con su administrador de sistema!" & ex.Message
                 mText3 = "Aviso de erro"
@@ -180,7 +181,7 @@ Module ModStart
                 mText3 = "Messaggio errore"
             Else
                 mText1 = "Access problems on disk drive "
-                mText2 = ". The program cannot be explained. Please, contact your system administrator!" & ex.Message
+                mText2 = ". The program cannot be started. Please, contact your system administrator!" & ex.Message
                 mText3 = "Error message"
             End If
             MessageBox.Show(mText1 & AppPfad & mText2, mText3, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -201,7 +202,7 @@ Module ModStart
                 mText1 = "Zugriffsprobleme auf Datenbank. "
                 mText2 = "SyreRio kann keine Verbindung zur Datenbank herstellen. Bitte prüfen Sie die Netzwerkverbindung oder die Zugriffsrechte auf die Datenbank."
                 mText3 = "Fehlermeldung"
-            ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "sp" Then
+            ElseIf Application.CurrentCulture.Name.Substring(0, 2) = "es" Then
                 mText1 = "Problemas de acceso a la unidad."
                 mText2 = "SyreRio no puede hacer conexión con el banco de datos. Compruebe la conexión de red o los derechos de acceso al banco de datos."
                 mText3 = "Aviso de erro"
@@ -484,7 +485,7 @@ EndProg:
             End If
 
             'Neues Konto eintragen
-            If KontoNr = 0 Then
+            If KontoNr = 0 And GastIDGruppe <> 0 Then
                 SQL = "SELECT Anrede, Titel, Vorname, Name1, Name2, Strasse, Nation, PLZ, Ort, Land, LandKurz, NationKurz FROM Guests WHERE GastID={#};"
                 SQL = ConDB.ImplantSQL(SQL, GastIDGruppe)
                 Drd = ConDB.ReaderRead(SQL)
