@@ -67,12 +67,13 @@ Public Class clsArticle
 
     Private Sub LoadArtikel()
         Dim SQL As String = ""
+        Dim Reader As OleDb.OleDbDataReader = Nothing
         Try
             SQL = "SELECT Artikel.*, Hauptgruppen.Bereich, Hauptgruppen.Bezeichnung AS HGRechtext FROM Hauptgruppen INNER JOIN Artikel ON Hauptgruppen.Hauptgruppen_ID = Artikel.HauptGruppen_ID WHERE Artikel.CID={$} AND Artikel.Artikel_ID={$} ORDER BY Artikel_ID;"
             ' Article keys are stored with the client id as a prefix, so the lookup key is Cnf.CID
             ' followed by the article code.
             SQL = ConDB.ImplantSQL(SQL, Cnf.CID, Cnf.CID & mArtikel)
-            Dim Reader As OleDb.OleDbDataReader = ConDB.ReaderRead(SQL)
+            Reader = ConDB.ReaderRead(SQL)
             ' If several rows match, the last row read sets the fields.
             Do While Reader.Read
                 ' Both texts come from the same ZusatzText column; the two flags decide where it
@@ -99,11 +100,12 @@ Public Class clsArticle
                 mMEab = ClsFuncLib.GetBool("MEab", Reader)
                 mSO = ClsFuncLib.GetBool("SO", Reader)
                 mPauschale = ClsFuncLib.GetBool("Pauschale", Reader)
-                mArtikelGeladen = True
                 SetzZusatzPropertys()
+                mArtikelGeladen = True
             Loop
             ConDB.ReaderClos(Reader)
         Catch
+            If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then ConDB.ReaderClos(Reader)
             gbl_ErrorBehandelt = True
             SchreibProblemLog("Problem LoadArtikel beim DB auslesen" & vbCrLf & SQL)
         End Try
@@ -142,9 +144,9 @@ Public Class clsArticle
         ' mode VAT is taken out of the price, so 119 at 19 % gives 119 / 119 * 19 = 19.00 and net
         ' 100.00.
         If Cnf.Netto Then
-            d = CSng(mBasisPreisAktuell) * mMwstProzent / 100
+            d = mBasisPreisAktuell * CDec(mMwstProzent) / 100
         Else
-            d = CSng(mBasisPreisAktuell) / (100 + mMwstProzent) * mMwstProzent
+            d = mBasisPreisAktuell / (100 + CDec(mMwstProzent)) * CDec(mMwstProzent)
         End If
         ' Decimal.Round defaults to banker's rounding, so 0.125 becomes 0.12.
         mMwstBetrag = Decimal.Round(d, 2)
@@ -152,9 +154,9 @@ Public Class clsArticle
         d = 0
         ' This is the same split for the additional VAT key, applied to the same current price.
         If Cnf.Netto Then
-            d = CSng(mBasisPreisAktuell) * mMwstProzentZusatz / 100
+            d = mBasisPreisAktuell * CDec(mMwstProzentZusatz) / 100
         Else
-            d = CSng(mBasisPreisAktuell) / (100 + mMwstProzentZusatz) * mMwstProzentZusatz
+            d = mBasisPreisAktuell / (100 + CDec(mMwstProzentZusatz)) * CDec(mMwstProzentZusatz)
         End If
 
         mMwstBetragZusatz = Decimal.Round(d, 2)
