@@ -29,13 +29,13 @@ Public Class clsIniDateien
     Friend Sub INIDeleteKey(ByVal IniName As String, ByVal Sect As String, ByVal Key As String)
         'delete an Key from an INI File
         Dim X As Integer
-        X = WritePrivateProfileString(Sect, Key, "", IniName)
+        X = WritePrivateProfileString(Sect, Key, Nothing, IniName)
     End Sub
 
     Friend Sub INIDeleteSection(ByVal IniName As String, ByVal Sect As String)
         'delete a Section(Key and Value) from an INI File
         Dim X As Integer, Tmp As String = ""
-        X = WritePrivateProfileString(Sect, "", "", IniName)
+        X = WritePrivateProfileString(Sect, Nothing, Nothing, IniName)
     End Sub
 
     Public Function INIGetInt(ByVal IniName As String, ByVal Sect As String, ByVal Key As String) As Integer
