@@ -37,8 +37,8 @@ Public Class clsResigoPOSUniversal
 
     ''' <summary>
     ''' Posts every line of the file and returns 0, or the last error status set: 1 when the file
-    ''' could not be renamed, 3 for a bad guest id or till setting, 4 for a guest without an
-    ''' account. A later line's error overwrites an earlier one.
+    ''' could not be renamed or a line could not be read, 3 for a bad guest id or till setting, 4
+    ''' for a guest without an account. A later line's error overwrites an earlier one.
     ''' </summary>
     Public Function ReadFile(Dateiname As String) As Integer
 
@@ -68,6 +68,7 @@ Public Class clsResigoPOSUniversal
         Call GetArbeitsdatum()
 
         Dim streamReader As IO.StreamReader = New IO.StreamReader(myIniDatei)
+        Try
 
         strNachricht = streamReader.ReadLine()
         Dim strTeil As String
@@ -273,6 +274,13 @@ Public Class clsResigoPOSUniversal
             ' eine Zeile aus der Datei lesen
             strNachricht = streamReader.ReadLine()
         End While
+        Catch
+            ' A line that cannot be read stops the file as status 1; lines before it stay posted.
+            streamReader.Close()
+            RetteDatei(myIniDatei)
+            mErrorStatus = 1
+            Return mErrorStatus
+        End Try
 
         ' Strom schließen
         streamReader.Close()

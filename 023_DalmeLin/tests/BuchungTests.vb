@@ -86,6 +86,19 @@ Public Class BuchungTests
     End Sub
 
     <Fact>
+    Public Sub ALineWithoutADateStopsTheSalesFileWhichIsKeptAsAnErrorFile()
+        KasseEinrichten()
+        Dim Ohne As String = Umsatzzeile("101", GastID, "8.90").Replace(Arbeitsdatum.ToString("yyyyMMdd"), Space(8))
+        Dim Datei As String = SchreibeDatei("OSUMSATZ.DAT", Umsatzzeile("101", GastID, "12.50"), Ohne)
+
+        Assert.Equal(1, New clsResigoPOSUniversal().ReadFile(Datei))
+
+        Assert.Equal(12.5D, Lies("SELECT EPreis FROM Buchungen").Rows(0)(0))
+        Assert.False(File.Exists(Datei & "temp"))
+        Assert.Single(Directory.GetFiles(AppPfad, "OSERROR*.ERR"))
+    End Sub
+
+    <Fact>
     Public Sub InAustriaTheWindowsTimerPostsTheSalesFile()
         Schreibe("UPDATE Companys SET SignaturUnit=?", ClsFuncLib.eSignaturUnit.SignaturAT)
         KasseEinrichten()
