@@ -210,7 +210,7 @@ Friend Class clsBasesResiGo
         BILS = pp.ConDB.ImplantSQL(" AND BInaktiv={!} ", False)
 
         READER = pp.ConDB.ReaderRead("Select BaseID, GastID, Datum, Rooms_ID, CheckINStatus, " &
-        "CheckOutStatus, KommtVon, GehtNach, AnzPers " &
+        "CheckOutStatus, KommtVon, GehtNach, AnzPers, Kinder, Wartezimmer " &
         "From Base WHERE GastID = " & GastID.ToString & BILS & " ORDER BY Datum;")
 
         While READER.Read
@@ -237,9 +237,11 @@ Friend Class clsBasesResiGo
                     O.KommtVon = ""
                 End If
 
-                ' Kinder and Wartezimmer are not read, so loaded items hold 0 and False. A
-                ' later SaveBase writes those values back.
+                ' Kinder and Wartezimmer are read as well, so a later SaveBase writes the
+                ' stored values back.
                 O.AnzPers = .GetInt(8, READER)
+                O.Kinder = .GetInt(9, READER)
+                O.Wartezimmer = .GetBool(10, READER)
             End With
             List.Add(O)
         End While
