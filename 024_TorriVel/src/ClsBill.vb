@@ -424,6 +424,7 @@ Class ClsBill
                             ' so bleibt der Anteil übrig der dem Hauptartikel
                             ' zugeschrieben wird.
                             d = d - bit.GPreis
+                            bit.Anzahl = bit.Anzahl * BillItem.Anzahl
 
                             sqlstr = "INSERT INTO BillItems (BillNr, CID, BuchDatum, Artikel_ID, " & _
                                      "Bezeichnung, Anzahl, Epreis, GPreis, MwstProzent, " & _
@@ -445,6 +446,7 @@ Class ClsBill
                 End If
                 Dim bti As ClsBillItem
                 bti = BillItem
+                Dim ep As Decimal = bti.EPreis
                 If ar Then
                     bti.EPreis = d
                 End If
@@ -460,6 +462,9 @@ Class ClsBill
                                bti.GPreis, BillItem.MwStProzent, CInt(bti.Buchart), _
                                mCID & bti.Hauptgruppe, CInt(bti.HauptgruppenArt), bti.BuchGastID, bti.MwstBezeichnung, _
                                bti.MwStProzentZusatz, bti.MwstBezeichnungZusatz, bti.RabattProzent, bti.RabattBetrag, bti.BasisPreis)
+                If ar Then
+                    bti.EPreis = ep
+                End If
 
 
                 pp.ConDB.ExecuteNQ(sqlstr)
@@ -791,13 +796,17 @@ Class ClsBill
                         .MwStProzentZusatz = Mwst(.MwstKeyZusatz).Prozent
                         gp = Fl.CommercialRound(CSng(.EPreis) * .Anzahl, 2)
                         If pp.Netto Then
-                            ' Credits go into both the main and the additional bucket whatever the
-                            ' additional key's rate is.
+                            ' Credits go into the additional bucket only when its key differs from
+                            ' the main key and its rate is above zero.
                             Mwst(.MwstKey).SummeNetto += gp
-                            Mwst(.MwstKeyZusatz).SummeNetto += gp
+                            If .MwstKeyZusatz <> .MwstKey AndAlso Mwst(.MwstKeyZusatz).Prozent > 0 Then
+                                Mwst(.MwstKeyZusatz).SummeNetto += gp
+                            End If
                         Else
                             Mwst(.MwstKey).SummeBrutto += gp
-                            Mwst(.MwstKeyZusatz).SummeBrutto += gp
+                            If .MwstKeyZusatz <> .MwstKey AndAlso Mwst(.MwstKeyZusatz).Prozent > 0 Then
+                                Mwst(.MwstKeyZusatz).SummeBrutto += gp
+                            End If
                         End If
 
                         mGutschrift += gp
@@ -1055,6 +1064,8 @@ Class ClsBill
                 .Zusatztext = buch.Zusatztext
                 .MwstKy = buch.MwStKey
                 .MwstKyZusatz = buch.MwStKeyZusatz
+                .RabattProzent = buch.RabattProzent
+                .RabattBetrag = buch.RabattBetrag
                 .Buchdatum = BillDate.ToShortDateString
             End With
 
@@ -1069,6 +1080,8 @@ Class ClsBill
                 .EPreis = buch.EPreis
                 .MwstKy = buch.MwStKey
                 .MwstKyZusatz = buch.MwStKeyZusatz
+                .RabattProzent = buch.RabattProzent
+                .RabattBetrag = buch.RabattBetrag
                 .Buchdatum = BillDate.ToShortDateString
             End With
         End If
@@ -1356,7 +1369,7 @@ Class ClsBill
             ' Pool entries already used in Bills are deleted and the loop tries the next one.
             ' Entries shorter than three characters are deleted as well. An entry of exactly three
             ' characters ends the search: a new number is drawn and that entry stays in the pool.
-            If temp <> "" And temp.Length > 3 Then
+            If temp <> "" AndAlso temp.Length > 3 Then
                 'Überprüfen ob die Nummer nicht schon verbraucht wurde.
                 Dim c As String = pp.ConDB.ExecuteSCString(pp.ConDB.ImplantSQL("SELECT BillNr FROM Bills Where CID={$} and BillNr={$};", mCID, mCID & temp))
                 If c = mCID & temp Then
@@ -1367,7 +1380,7 @@ Class ClsBill
                     'Nummer ist noch nicht vergeben. Kann also verwendet werden. Pool bleibt vorerst unverändert.
                     Exit Do
                 End If
-            ElseIf temp <> "" And temp.Length < 3 Then
+            ElseIf temp <> "" AndAlso temp.Length < 3 Then
                 'Wenn die Nummer sehr kurz ist, vermutlich ein Fehler. Pool wird nun darum bereinigt, Neue Nummer wird verbraucht.
                 sql = pp.ConDB.ImplantSQL("DELETE FROM BillRettNum WHERE RechnungsNr={$} and CID={$};", temp, pp.CID)
                 pp.ConDB.ExecuteNQ(sql)
