@@ -158,12 +158,12 @@ Friend Class clsarticleResiGo
         'Basis MwSt und Betrag berechnen
         Dim dec As Decimal = 0
         If pp.Netto Then
-            dec = mBasisPreisAktuell * mMwstProzent / 100
+            dec = mBasisPreisAktuell * CDec(mMwstProzent) / 100
         Else
-            ' Because mMwstProzent is a Single, Visual Basic evaluates these Decimal-and-Single
-            ' expressions as Single, and only the result is turned back into Decimal. Example for
+            ' mMwstProzent is a Single, so it is converted to Decimal first and these expressions
+            ' are evaluated in Decimal. Example for
             ' gross prices: 119.00 at 19 % gives 119 / 119 * 19 = 19.00 tax.
-            dec = mBasisPreisAktuell / (100 + mMwstProzent) * mMwstProzent
+            dec = mBasisPreisAktuell / (100 + CDec(mMwstProzent)) * CDec(mMwstProzent)
         End If
         ' Decimal.Round with no mode rounds a midpoint to the even digit, so 0.125 becomes 0.12,
         ' not 0.13.
@@ -172,11 +172,11 @@ Friend Class clsarticleResiGo
         'MwsT Zusatz und Betrag berechnen
         Dim decZusatz As Decimal = 0
         If pp.Netto Then
-            decZusatz = mBasisPreisAktuell * mMwstProzentZusatz / 100
+            decZusatz = mBasisPreisAktuell * CDec(mMwstProzentZusatz) / 100
         Else
             ' The additional tax is also taken out of the full current price, not out of the net
             ' amount after the main tax.
-            decZusatz = mBasisPreisAktuell / (100 + mMwstProzentZusatz) * mMwstProzentZusatz
+            decZusatz = mBasisPreisAktuell / (100 + CDec(mMwstProzentZusatz)) * CDec(mMwstProzentZusatz)
         End If
         mMwstBetragZusatz = Decimal.Round(decZusatz, 2)
 
@@ -610,7 +610,7 @@ Friend Class ClsGruppenFixleistung
             mAnzahl = Value
             ' The line total is rebuilt whenever the quantity or the unit price changes, so the
             ' two can be set in either order. Example: 12.50 × 3 gives 37.50.
-            mGpreis = Fl.CommercialRound(mEpreis * mAnzahl, 2)
+            mGpreis = Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -620,7 +620,7 @@ Friend Class ClsGruppenFixleistung
         End Get
         Set(ByVal Value As Decimal)
             mEpreis = Value
-            mGpreis = Fl.CommercialRound(mEpreis * mAnzahl, 2)
+            mGpreis = Fl.CommercialRound(mEpreis * CDec(mAnzahl), 2)
         End Set
     End Property
 
@@ -682,7 +682,7 @@ Friend Class ClsHistorie
     End Sub
 
     ''' <summary>
-    ''' No return value is assigned, so the function returns the Boolean default.
+    ''' Returns True once the statement has been executed.
     ''' </summary>
     Friend Function SaveHistorie() As Boolean
 
@@ -705,10 +705,12 @@ Friend Class ClsHistorie
             strSQL = pp.ConDB.ImplantSQL(strSQL, mKurzname, mGastID, mAnreise, mAbreise, mSchnittPreis, mReservierungsNr, mAbreiseZimmer, mCID, mStorniertAm, mStornoGrund, mAnzPersonen)
         End If
 
-        ' After an insert mHistorieID stays 0, so saving the same object again inserts another
+        ' After an insert the new ID is read back, so saving the same object again updates the
         ' row.
         pp.ConDB.ExecuteNQ(strSQL)
+        If mHistorieID = 0 Then mHistorieID = pp.ConDB.ExecuteSCInt("SELECT @@IDENTITY;")
 
+        Return True
     End Function
 
     Friend ReadOnly Property Storniert() As Boolean
