@@ -83,7 +83,7 @@ Module Dris21StartModul
                 Caption = "Messaggio errore"
             Else
                 Fehler = "Access problems on disk drive "
-                Fehlertext = ". The program cannot be explained. Please, contact your system administrator!"
+                Fehlertext = ". The program cannot be started. Please, contact your system administrator!"
                 Caption = "Error message"
             End If
             MessageBox.Show(Fehler & Neti & Fehlertext, Caption, MessageBoxButtons.OK, MessageBoxIcon.Error)
