@@ -92,7 +92,7 @@ Public Class FrmListeReservierungen
         pp.ConD21DB.CloseConnection()
 
         If iAenderungSetzen Then
-            ' The marker file is written only when the last booking in this session reported a
+            ' The marker file is written only when a booking in this session reported a
             ' change. Its presence is the signal; its content is not.
             Threading.Thread.Sleep(1000)
             Dim Pfad As String = pp.Path & "NewRes.txt"
@@ -134,6 +134,7 @@ Public Class FrmListeReservierungen
         End If
 
         Showing = True
+        Try
         Cursor.Current = Cursors.WaitCursor
 
         ' The extras belong to the old selection. They are filled again only when a row gets
@@ -207,8 +208,10 @@ Public Class FrmListeReservierungen
             lvReserv.Items.Item(0).Selected = True
         End If
 
+        Finally
         Cursor.Current = Cursors.Default
         Showing = False
+        End Try
 
     End Sub
 
@@ -429,6 +432,7 @@ Public Class FrmListeReservierungen
 
         Buchening = True
         Cursor.Current = Cursors.WaitCursor
+        Try
 
         If Not IsNothing(lvReserv.SelectedItems) AndAlso lvReserv.SelectedItems.Count > 0 Then
             If lvReserv.SelectedItems.Item(0).BackColor = Color.Red Then
@@ -438,15 +442,16 @@ Public Class FrmListeReservierungen
 
                 Dim B As New ClsBucheInResiGo
 
-                ' Holds only the result of the latest booking. FormClosing reads it to decide on
-                ' the marker file.
-                iAenderungSetzen = B.BucheReservierungInResiGo(id)
+                ' Stays set once any booking in this session reports a change. FormClosing reads it
+                ' to decide on the marker file.
+                Dim Geaendert As Boolean = B.BucheReservierungInResiGo(id)
+                If Geaendert Then iAenderungSetzen = True
 
                 For Each z As FrmSylaza.iBuchSave In B.iBuchList
                     iBuchList.Add(z)
                 Next
 
-                If iAenderungSetzen Then
+                If Geaendert Then
                     ' Set before Message(194) is shown so that call can use the last room.
                     Mel.Variablele_1 = B.LetztesZimmer
                     Mel.Message(194)
@@ -457,8 +462,10 @@ Public Class FrmListeReservierungen
         ' Reloads even when nothing was booked; a booked row then has a hotel number.
         ZeigeListe()
 
+        Finally
         Cursor.Current = Cursors.Default
         Buchening = False
+        End Try
 
     End Sub
 
