@@ -35,7 +35,7 @@ Public Class cTimespans
         ' Any change in the four values closes the running range at the previous day and opens a
         ' new one at Datum. For example, equal values on the 1st to 3rd and a new price on the 4th
         ' give ranges 1st–3rd and 4th onward.
-        If id <> LastObjekt.ID Or Available <> LastObjekt.Available Or Price <> LastObjekt.Price Or
+        If IsNothing(ActivObject) Or id <> LastObjekt.ID Or Available <> LastObjekt.Available Or Price <> LastObjekt.Price Or
         MinSty <> LastObjekt.MinSty Then
             If Not IsNothing(ActivObject) Then
                 ActivObject.Until = LastDate
