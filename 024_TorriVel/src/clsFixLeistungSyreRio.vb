@@ -59,7 +59,7 @@ Friend Class clsFixLeistungResiGo
             mAbweichenderPreis, mBezeichnung, mEvent, mGebucht, mPreisliste, mPauschale, mVerlaengerung, mMwstKey, mMwstKeyZusatz, mRabattProzent, mRabattBetrag, mBasisPreis)
 
 
-        mFixID = pp.ConDB.ExecuteSCInt(SQL)
+        mFixID = pp.ConDB.ExecuteQKey(SQL)
     End Sub
 
     ''' <summary>
