@@ -177,6 +177,10 @@ Friend Class clsKassenbuchung
 
         End If
 
+        If mCID = "" Then
+            CID = pp.CID
+        End If
+
         ' An existing row gets only amount, texts, numbers and account updated. Datum, Periode and
         ' Einnahme stay as stored.
         If mID > 0 Then
@@ -198,7 +202,7 @@ Friend Class clsKassenbuchung
             mNewLfd += 1
 
             mSQL = "INSERT INTO Kassenbuch (CID, LfdNr, Datum, Periode, Betrag, Einnahme, BuchText, BelegNr, RechnungsNr, Konto,RechnungsNrInt,BuchIDInt) VALUES({$},{#},{@},{#},{€},{!},{$},{$},{$},{#},{$},{#});"
-            mSQL = pp.ConDB.ImplantSQL(mSQL, pp.CID, mNewLfd, mDatum, mPeriode, mBetrag, mEinnahme, mBuchText, mBelegNr, mRechnungsNr, mKonto, mRechnungsNrInt, mBuchIDInt)
+            mSQL = pp.ConDB.ImplantSQL(mSQL, mCID, mNewLfd, mDatum, mPeriode, mBetrag, mEinnahme, mBuchText, mBelegNr, mRechnungsNr, mKonto, mRechnungsNrInt, mBuchIDInt)
 
             ' The new key is kept in mID, so a second save updates instead of inserting again.
             mID = pp.ConDB.ExecuteQKey(mSQL)
@@ -277,6 +281,13 @@ Friend Class clsKassenbuchung
 
         NewPeriode = mNewJahr.ToString & mNewMonat.ToString.PadLeft(2, "0")
 
+        ' Months without any booking are skipped: the latest earlier period with rows holds the balance.
+        mSQL = pp.ConDB.ImplantSQL("SELECT MAX(Periode) FROM KassenBuch WHERE CID={$} AND Periode<{#};", mCID, AktuellePeriode)
+        Dim mLetztePeriode As Integer = pp.ConDB.ExecuteSCInt(mSQL)
+        If mLetztePeriode > 0 Then
+            NewPeriode = mLetztePeriode
+        End If
+
         '--------- Jetzt die Einnahmen Auslesen
         mSQL = pp.ConDB.ImplantSQL("Select sum(Betrag) as X FROM KassenBuch WHERE CID={$} AND Periode={#} AND Einnahme={!};", mCID, NewPeriode, True)
         mAccReader = pp.ConDB.ReaderRead(mSQL)
@@ -318,7 +329,7 @@ Friend Class clsKassenbuchung
 
 
             mSQL = "INSERT INTO Kassenbuch (CID, LfdNr, Datum, Periode, Betrag, Einnahme, BuchText) VALUES({$},{#},{@},{#},{€},{!},{$});"
-            mSQL = pp.ConDB.ImplantSQL(mSQL, pp.CID, 0, mDatum, AktuellePeriode, mSumm3, True, "---")
+            mSQL = pp.ConDB.ImplantSQL(mSQL, mCID, 0, mDatum, AktuellePeriode, mSumm3, True, "---")
 
             pp.ConDB.ExecuteNQ(mSQL)
         End If
