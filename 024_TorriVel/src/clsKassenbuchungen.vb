@@ -68,9 +68,9 @@ Friend Class clsKassenbuchungen
 
     Friend Sub ClosePeriode()
         Dim mSQL As String
-        ' Closing is cumulative: every row with Periode up to and including this one gets
+        ' Closing is cumulative: every row of pp.CID with Periode up to and including this one gets
         ' Abschluss, so closing March also closes earlier months.
-        mSQL = pp.ConDB.ImplantSQL("UPDATE KassenBuch SET Abschluss={!} WHERE Periode <= {#};", True, mPeriode)
+        mSQL = pp.ConDB.ImplantSQL("UPDATE KassenBuch SET Abschluss={!} WHERE CID={$} AND Periode <= {#};", True, pp.CID, mPeriode)
 
         pp.ConDB.ExecuteNQ(mSQL)
     End Sub
