@@ -110,12 +110,13 @@ Friend Class clsPreisFindung
         pp.ConDB.ReaderClos(Rdr)
 
         If mKategorie <> "" Then  'mPersonen würde ich hier auslassen, Existieren die Sonderpreise?
-          If mPersonen < 1 Then mPersonen = 1
-          ' The clamp writes back to mPersonen, so per-person extras in ErmittelPreisBasis are
-          ' also multiplied by at most 4.
-          If mPersonen > 4 Then mPersonen = 4
+          Dim SonderPersonen As Integer = mPersonen
+          If SonderPersonen < 1 Then SonderPersonen = 1
+          ' The clamp applies to the special price lookup only, so per-person extras in
+          ' ErmittelPreisBasis use the full person count.
+          If SonderPersonen > 4 Then SonderPersonen = 4
           sql = "SELECT Preis FROM Sonderpreise WHERE Categorys_ID={$} AND Datum={@} AND Personen={#};"
-          sql = pp.ConDB.ImplantSQL(sql, pp.CID & mKategorie, DAT, mPersonen)
+          sql = pp.ConDB.ImplantSQL(sql, pp.CID & mKategorie, DAT, SonderPersonen)
           ' A special price of 0 means none.
           tp.Sonderpreis = pp.ConDB.ExecuteSCDec(sql)
         End If
