@@ -167,7 +167,6 @@ Public Class clsTextPrint
                                 Druckzeile, mFont, FColor, RandL, RandO + HoeheZeile)
                             'Testzeile zu gross
                             HoeheZeile += e.Graphics.MeasureString(Druckzeile, mFont).Height
-                            AktBuchstabe += 1
 
                             'STOP, wenn zu wenig Platz: Neue Seite
                             If HoeheZeile > TestHoch - e.Graphics.MeasureString(Druckzeile, mFont).Height Then
@@ -181,6 +180,8 @@ Public Class clsTextPrint
                     '################# Druck der Druckzeile
                     e.Graphics.DrawString( _
                          Druckzeile, mFont, FColor, RandL, RandO + HoeheZeile)
+                    HoeheZeile += e.Graphics.MeasureString(Druckzeile, mFont).Height
+                    Druckzeile = ""
                     AktBuchstabe = 0
                     AktWort += 1 'Nächstes Wort
                 ElseIf WortInhalt = vbCrLf Then
