@@ -418,7 +418,7 @@ Public Class clsWebPreisfindung
             End If
         End If
         If Epreis = 0 Then
-            If Abdatum > MinDatum And tp.Datum >= Abdatum Then
+            If BasisPreisAb <> 0 And Abdatum > MinDatum And tp.Datum >= Abdatum Then
                 Epreis = BasisPreisAb
             Else
                 Epreis = BasisPreis

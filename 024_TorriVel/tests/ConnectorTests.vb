@@ -40,6 +40,15 @@ Public Class ConnectorTests
     End Function
 
     <Fact>
+    Public Sub AnArticleWithAPriceDateButNoNewPriceIsSentAtItsBasePrice()
+        ' The DZ article has a date for a new price but no new price: its days keep the base price.
+        Ausfuehren(Ordner, "UPDATE Artikel SET AbDatum=#12/01/2026# WHERE Artikel_ID='01DZ'")
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.Equal("100", Tag("101", "2026-12-14")("Price"))
+    End Sub
+
+    <Fact>
     Public Sub APendingBookingIsStoredCommittedAndBookedWithItsGuestAndNights()
         Lauf(Ordner, Port, "Timer1_Tick")
 
