@@ -1,7 +1,7 @@
 Public Class frmBildPropertys
 
     ''' <summary>
-    ''' OK is set only by the two buttons, and StarteForm returns it once ShowDialog has ended.
+    ''' OK is cleared before each dialog and set by the two buttons, and StarteForm returns it once ShowDialog has ended.
     ''' </summary>
     Dim OK As Boolean = False
     Dim mBildObject As cPictureBox = Nothing
@@ -19,6 +19,7 @@ Public Class frmBildPropertys
 
         If btm Is Nothing Then Return OK
         mBildObject = btm
+        OK = False
 
         cbProportionen.Checked = mBildObject.ProportionBehalten
 
@@ -56,6 +57,10 @@ Public Class frmLinienPropertys
 
         If btm Is Nothing Then Return OK
         mLinie = btm
+
+        ' Kept within the control's 1 to 5, so a line whose LinienBreite is 0 opens too.
+        NumericUpDown1.Value = Math.Min(Math.Max(mLinie.LinienBreite, NumericUpDown1.Minimum), NumericUpDown1.Maximum)
+        lblColor.BackColor = mLinie.BackColor
 
         Me.ShowDialog()
         Return OK

@@ -39,4 +39,28 @@ Public Class ZonenPropertysTests
         Fenster.Close()
     End Sub
 
+    ''' The line's "Eigenschaften" opens frmLinienPropertys on the line's own width and colour, so OK
+    ''' without a change keeps them.
+    <Fact>
+    Public Sub LinePropertiesOkWithoutChangeKeepsWidthAndColour()
+        Dim Texte As New ArrayList
+        For i As Integer = 0 To 14
+            Texte.Add("Text " & i)
+        Next
+        Dim Zone As New cZone(Texte, False)
+        Dim Fenster As New Form
+        Fenster.Controls.Add(Zone)
+        Fenster.Show()
+        Dim Linie As cLinie = Zone.AddNewLine()
+        Linie.LinienBreite = 3
+        Linie.BackColor = Color.Red
+
+        AddHandler Zone.PropLinie.Shown, Sub() Zone.PropLinie.btnOK.PerformClick()
+        Assert.True(Zone.PropLinie.StarteForm(Linie))
+
+        Assert.Equal(3, Linie.LinienBreite)
+        Assert.Equal(Color.Red.ToArgb, Linie.BackColor.ToArgb)
+        Fenster.Close()
+    End Sub
+
 End Class
