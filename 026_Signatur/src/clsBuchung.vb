@@ -1118,11 +1118,12 @@ Friend Class clsBuchung
 
     Friend Sub SaveBuchung()
         ' Static local flag that blocks a nested call to SaveBuchung on the same instance
-        ' while a save is running. It is cleared only at the end of the block, after the
-        ' update or insert has returned.
+        ' while a save is running. It is cleared when the block ends, also when the
+        ' update or insert throws.
         Static bBuchung As Boolean
         If Not bBuchung Then
             bBuchung = True
+            Try
             If mBuchID > 0 Then
                 ' If BuchID no longer exists in ProcessItems, the scalar result differs from
                 ' mBuchID and the key is reset to 0, so the item is inserted as a new row
@@ -1139,17 +1140,17 @@ Friend Class clsBuchung
             ' 3.00, Anzahl 250 and BasisMenge 1000 give 0.75. BasisMenge of 0 or 1 takes the
             ' other branch, so there is never a division by zero.
             If mBasisMenge > 1 And mPreisBerechnen Then
-                ' Anzahl is a Single, so the product is formed with that type before rounding.
-                mGPreis = Fl.CommercialRound(mEPreis * mAnzahl / mBasisMenge, 3)
+                ' Anzahl is converted to Decimal, so the product is formed in Decimal.
+                mGPreis = mEPreis * CDec(mAnzahl) / mBasisMenge
             Else
-                ' The total is rounded to 3 places here and to 2 places only after the
-                ' minimum-cent check below, so the check sees the 3-place value.
-                mGPreis = Fl.CommercialRound(mEPreis * mAnzahl, 3)
+                ' The total is kept unrounded here and rounded to 2 places only after the
+                ' minimum-cent check below, which compares the 3-place value.
+                mGPreis = mEPreis * CDec(mAnzahl)
             End If
             ' A positive total below one cent is raised to 0.01, so a nonzero item never shows
             ' as 0.00; for example 0.005 becomes 0.01. Zero stays zero, and negative totals
             ' are not raised but only rounded to 2 places.
-            If mGPreis < 0.01 And mGPreis > 0 Then
+            If Fl.CommercialRound(mGPreis, 3) < 0.01 And Fl.CommercialRound(mGPreis, 3) > 0 Then
                 mGPreis = 0.01D
             Else
                 mGPreis = Fl.CommercialRound(mGPreis, 2)
@@ -1167,7 +1168,9 @@ Friend Class clsBuchung
                 ' and later saves update the same row.
                 InsertBuchung(eTabelle.ProcessUndBuchungen)
             End If
-            bBuchung = False
+            Finally
+                bBuchung = False
+            End Try
         End If
     End Sub
 
@@ -1183,7 +1186,7 @@ Friend Class clsBuchung
         ' their stored values.
         Dim Sql As String = "UPDATE " & GetTabelle(Tabelle) & " SET ProcessID={#},BonNr={#},BonDate={§},UsersID={$}," &
                 "Artikel_ID={#},EPreis={€},Anzahl={%},MwStKey1={#},MwStProzent={%},MwStBezeichnung={$}, " &
-                "MwStKey2={#},MwStProzentZusatz={%},MwStBezeichnungZusatz={$},Storno={#},BonTextLang={$},BillText={$},Printer_ID={$}," &
+                "MwStKey2={#},MwStProzentZusatz={%},MwStBezeichnungZusatz={$},Storno={!},BonTextLang={$},BillText={$},Printer_ID={$}," &
                 "ZusatzTextLong={$},HauptGruppenID={$}," &
                 "BasisBuchID={#},RabattProzent={%},RabattBetrag={€},BasisPreis={€},Prisliste={$},Gang={#},Abgerufen={§}, " &
                 "Buchart={#},ZahlArtAkonto={$},BelegNr={$},BelegDatum={@},Portion={#},AusserHaus={!}, " &
