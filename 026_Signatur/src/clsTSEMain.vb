@@ -311,7 +311,7 @@ REP:
                 SET_Connection(False)
                 Worm = False
                 Set_Exception("Es konnte keine Verbindung zur TSE hergestellt werden")
-                If i <= 2 Then
+                If i >= 1 Then
                     Return Worm
                 End If
                 Dim p As String = Path.Combine(mTSEDBInformations.TSEDrive, seio)
@@ -369,7 +369,8 @@ REP:
                 Case eTSEprovider.cryptovision
                     Try
                         Dim errorCode As SeReturnCode = SeReturnCode.NoErrorSet
-                        Dim transactionCode As SeReturnCode
+                        Dim transactionCode As SeReturnCode = SeReturnCode.NoErrorSet
+                        Dim reconnected As Boolean = False
 
                         While True
 
@@ -381,6 +382,7 @@ REP:
                                     ret.ReturnCode = SeReturnCode.NoErrorSet
                                     Dim retCode As SeReturnCode
                                     Dim unblocked As Boolean
+                                    Dim timeRetried As Boolean = False
                                     'update time
                                     Do
                                         retCode = mTSE_CryptoVision.UpdateTimeNow(mTSEDBInformations.TSEDirectTimeAdmin, mTSEDBInformations.timeAdminPin, ret)
@@ -472,13 +474,14 @@ REP:
 
 
                                         ' The Do loop repeats only while unblocked is True,
-                                        ' which happens after a successful authentication or
+                                        ' which happens once after a successful authentication or
                                         ' after the time-admin PIN was unblocked with the PUK.
                                         ' Any other authentication outcome leaves the loop.
                                         unblocked = False
                                         If ret.AuthenticationResult = SeAuthenticationResult.authenticationOk Then
                                             errorCode = ret.ReturnCode
-                                            unblocked = True
+                                            unblocked = Not timeRetried
+                                            timeRetried = True
 
                                         Else
                                             unblocked = False
@@ -535,7 +538,7 @@ REP:
 
                                         errorCode = ret.AuthenticationResult
                                     End If
-                                    errorCode = ret.ReturnCode
+                                    If errorCode = SeReturnCode.ExecutionOk Then errorCode = retCode
                                     Exit While
                                 Else
 
@@ -546,7 +549,8 @@ REP:
                                     If x.ReturnCode = SeReturnCode.ErrorIO Then
                                         ' PERFORM RECONNECT
 
-                                        If OPEN() Then
+                                        If Not reconnected AndAlso OPEN() Then
+                                            reconnected = True
                                             SET_Connection(True)
 
                                             Dim retry_Auth As New clsCryptovisionVB.cvReturnAuthenticateUser
@@ -676,6 +680,7 @@ REP:
                                 mResponse_Date = sigma.Response_Date
                                 mResponse_Signatur = sigma.Response_Signatur
                             End With
+                            success = True
 
                         Catch ex As Exception
                             ' The inner exception's message, when present, replaces the outer
@@ -769,6 +774,7 @@ REP:
         Try
 
             Dim retries As Boolean = False
+            Dim ioRetried As Boolean = False
             Dim wait As Single = 2
 SE_RETRY:
             Select Case mTSEDBInformations.TSEProvider
@@ -825,10 +831,11 @@ SE_RETRY:
                             Call SET_Connection(False)
                             Me.Close()
                             ' After an IO error the device is closed, then there is a wait of
-                            ' `wait` before reopening. A successful reopen restarts the whole
-                            ' export from SE_RETRY.
+                            ' `wait` before reopening. A successful first reopen restarts the
+                            ' whole export from SE_RETRY.
                             Call Fl.waitSeconds(wait)
-                            If Me.OPEN Then
+                            If Not ioRetried AndAlso Me.OPEN Then
+                                ioRetried = True
                                 Call SET_Connection(True)
                                 GoTo SE_RETRY
                             End If
@@ -919,6 +926,7 @@ SE_RETRY:
         Try
 
             Dim retries As Boolean = False
+            Dim ioRetried As Boolean = False
 
 SE_RETRY:
             Select Case mTSEDBInformations.TSEProvider
@@ -949,7 +957,8 @@ SE_RETRY:
                             Call SET_Connection(False)
                             Me.Close()
 
-                            If Me.OPEN Then
+                            If Not ioRetried AndAlso Me.OPEN Then
+                                ioRetried = True
                                 Call SET_Connection(True)
                                 GoTo SE_RETRY
                             End If

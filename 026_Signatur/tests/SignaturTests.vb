@@ -150,6 +150,24 @@ Public Class SignaturTests
     End Sub
 
     <Fact>
+    Public Sub Abschluss_ohne_Transaktionsnummer_wird_nicht_als_signiert_gemeldet()
+        Using p As New Programm
+            Dim tse As String = Path.Combine(p.Ordner, "TSE")
+            Directory.CreateDirectory(tse)
+            Assert.Equal(0, New clsCryptovisionVB().InitializeTSE(tse, "12345", "123456", "22222", "654321", "KASSE-1", "Admin", "TimeAdmin"))
+            Deutschland(p, tse)
+            p.Starten()
+            Dim vorgang As String = "Beleg^0.00_12.50_0.00_0.00_0.00^12.50:Bar"
+            p.Erledigt("TSESignatur", TSEAnfrage(p, eTseTransaction.Start, New clsTSEContentClass With {.Content = vorgang, .ProcessType = "Kassenbeleg-V1"}))
+            Dim e As DataRow = p.Erledigt("TSESignatur", TSEAnfrage(p, eTseTransaction.Finish, New clsTSEContentClass With {.Content = vorgang, .ProcessType = "Kassenbeleg-V1", .TransactionNumber = ""}))
+
+            ' No step was signed, so none of the start's signature comes back.
+            Assert.Equal("-", CStr(e("TSEID")))
+            Assert.Equal("", CStr(e("Information")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TSE_nicht_erreichbar_steht_in_der_Anfrage_und_im_TSE_Status()
         Using p As New Programm
             Deutschland(p, Path.Combine(p.Ordner, "keine TSE"))
