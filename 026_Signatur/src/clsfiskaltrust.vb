@@ -16,7 +16,7 @@ Public Class clsfiskaltrust
     Private port As String = ""
     Private anbindung As String = "0"
     Private reqdata As New ReceiptRequest
-    Private resdata As New ReceiptResponse
+    Private resdata As ReceiptResponse
     Private liPayment As List(Of PayItem)
     Private liItem As List(Of ChargeItem)
     Private liValidPayments As List(Of clsPayments)
@@ -149,7 +149,7 @@ Public Class clsfiskaltrust
         Dim factory As ChannelFactory(Of IPOS)
 
         If url.StartsWith("http://") Or url.StartsWith("https://") Then
-            Dim bHTTP = New BasicHttpBinding(BasicHttpSecurityMode.None)
+            Dim bHTTP = New BasicHttpBinding(If(url.StartsWith("https://"), BasicHttpSecurityMode.Transport, BasicHttpSecurityMode.None))
             bHTTP.MaxReceivedMessageSize = maxBytes
             binding = bHTTP
         ElseIf url.StartsWith("net.pipe://") Then
@@ -224,6 +224,7 @@ Public Class clsfiskaltrust
         If IsNothing(liItem) Then
             liItem = New List(Of ChargeItem)()
         End If
+        ClearList(liItem)
         Dim pDaten As String = "Bondate,Billtext, Anzahl, EPreis, GPreis, MwStProzent,HauptGruppenID,ArtikelNr,Buchart,ZahlartaKonto "
         ' This filter is reused for the payment query below.
         Dim pWhere As String = pp.ConDB.ImplantSQL(" WHERE BillNr={$} ", pBillnr)
@@ -251,11 +252,11 @@ Public Class clsfiskaltrust
         pp.ConDB.ReaderClos()
         'Payment
         Dim pITem As PayItem
-        ' Items and payments are appended to the existing lists, which are emptied only in
-        ' CreateNullBelegTrust.
+        ' Both lists are emptied before this bill's items and payments are added.
         If IsNothing(liPayment) Then
             liPayment = New List(Of PayItem)()
         End If
+        ClearList(liPayment)
         pDaten = "Betrag,Zahlart,Zahlartgruppe,Zahlarttext,Fremdwaehrung,Fremdwaehrungsbetrag,Wechselkurs "
         pStatement = "SELECT " & pDaten & " FROM Billzahlarten " & pWhere
         pp.ConDB.ReaderRead(pStatement)
@@ -813,6 +814,9 @@ lb_Ex:
 
     Friend Sub SearchBill(ByVal pBill As Anfragen)
 
+        resdata = Nothing
+        mSignature = ""
+        mCaption = ""
         Dim pret As Boolean = Verbindungstest()
         If Not pret Then
             SetCaption(cAusfallSicherheitseinrichtung)
@@ -821,8 +825,8 @@ lb_Ex:
         End If
         Dim pBillnr As String = pBill.Text
         billanfrage = pBill
-        ' Only Exception and Belegart are reset. Signature, Caption and Information keep earlier
-        ' values on this instance, and their setters write only when empty.
+        ' Exception and Belegart are reset here, Signature and Caption above. Information keeps
+        ' earlier values on this instance, and its setter writes only when empty.
         mException = ""
         mBelegArt = 0
 
@@ -963,8 +967,7 @@ lb_Ex:
     ''' <summary>Zeigt an, ob eine Rückantwort erfolgt ist, wichtig, da sonst neu Versucht werden muss</summary>
     Public ReadOnly Property ResponseReceive() As Boolean
         Get
-            ' resdata starts as a new ReceiptResponse, so this is True even before the first Sign
-            ' call.
+            ' resdata is Nothing until a Sign call of the current search returns.
             Return Not IsNothing(resdata)
         End Get
     End Property
