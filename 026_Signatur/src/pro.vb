@@ -61,9 +61,10 @@ Module pro
 
                     ' Old file text goes after the new entries, so the newest entries stay at the
                     ' top of the file.
-                    mCommandLists.Add("------------------------------------------------------------------" & vbNewLine)
-                    mCommandLists.Add(mOldText & vbNewLine)
-                    File.WriteAllLines(mFile, mCommandLists)
+                    Dim mLines As New List(Of String)(mCommandLists)
+                    mLines.Add("------------------------------------------------------------------" & vbNewLine)
+                    mLines.Add(mOldText & vbNewLine)
+                    File.WriteAllLines(mFile, mLines)
                     CommandList_Clear()
                 End If
             Catch ex As Exception
