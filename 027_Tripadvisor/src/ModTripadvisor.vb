@@ -225,7 +225,7 @@ Module ModTripadvisor
 
         For Each r As String In tReq
             tMsgfromRequest = Post(server & email_req, r)
-            If Not MeldungEnthaeltFehler(tMsgfromRequest) Then
+            If tMsgfromRequest Is Nothing OrElse Not MeldungEnthaeltFehler(tMsgfromRequest) Then
                 tOKMsg = tOKMsg & tMsgfromRequest & d
             Else
                 ' Substring check, so an error text already contained in a longer one is also
@@ -315,6 +315,7 @@ Module ModTripadvisor
             If response.StatusCode = 200 Then
                 Success = True
             End If
+            response.Close()
 
         Catch ex As System.Net.WebException
             SchreibeAntwort(ErstellteFehlerMeldung(ex.Message, "99"))
@@ -341,6 +342,8 @@ Module ModTripadvisor
             Dim myPage As String = Nothing
 
             rueckgabe = sr.ReadToEnd
+            sr.Close()
+            response.Close()
         Catch ex As System.Net.WebException
             rueckgabe = ErstellteFehlerMeldung(ex.Message, "99")
 
@@ -384,6 +387,8 @@ Module ModTripadvisor
 
 
                 rueckgabe = sr.ReadToEnd
+                sr.Close()
+                response.Close()
 
         Catch ex As System.Net.WebException
             ' GetResponse throws WebException for network failures and non-success status codes.
@@ -433,6 +438,8 @@ Module ModTripadvisor
                 Dim sr As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream())
 
                 rueckgabe = sr.ReadToEnd
+                sr.Close()
+                response.Close()
 
         Catch ex As System.Net.WebException
             rueckgabe = ErstellteFehlerMeldung(ex.Message, "99")

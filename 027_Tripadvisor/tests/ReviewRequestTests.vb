@@ -52,9 +52,9 @@ Public Class ReviewRequestTests
         Return d.FullName
     End Function
 
-    Private Sub Starte(ByVal ApiKey As String)
+    Private Sub Starte(ByVal ApiKey As String, Optional ByVal AufPort As Integer = 0)
         File.WriteAllText(Ordner & "tripadconfig.ini", "[Daten]" & vbCrLf & "scenario=0" & vbCrLf & "location=4711" & vbCrLf & "partner=ResiGo" & vbCrLf &
-                          "apikey=" & ApiKey & vbCrLf & "server=http://127.0.0.1:" & Port & vbCrLf)
+                          "apikey=" & ApiKey & vbCrLf & "server=http://127.0.0.1:" & If(AufPort = 0, Port, AufPort) & vbCrLf)
         File.WriteAllText(Ordner & "req.txt", Anfrage)
         Dim Lauf As Process = Process.Start(New ProcessStartInfo("mono", """" & Ordner & "Tripadvisor.exe"" 0/req/ans") With {.UseShellExecute = False})
         Assert.True(Lauf.WaitForExit(60000))
@@ -78,6 +78,28 @@ Public Class ReviewRequestTests
 
         Assert.Single(File.ReadAllLines(Log))
         Assert.Equal("{""error"":{""message"":""The remote server returned an error: (403) Forbidden."",""code"":""99"",""type"":""""}}", File.ReadAllText(Ordner & "ans.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub AcceptedRequestWithoutAnswerBodyEndsWithoutError()
+        ' An API that answers 201 with an empty body.
+        Dim Frei As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Frei.Start()
+        Dim LeerPort As Integer = CType(Frei.LocalEndpoint, Net.IPEndPoint).Port
+        Frei.Stop()
+        Dim Leer As New Net.HttpListener
+        Leer.Prefixes.Add("http://127.0.0.1:" & LeerPort & "/")
+        Leer.Start()
+        Leer.BeginGetContext(Sub(a)
+                                 Dim Anfrage As Net.HttpListenerContext = Leer.EndGetContext(a)
+                                 Anfrage.Response.StatusCode = 201
+                                 Anfrage.Response.Close()
+                             End Sub, Nothing)
+
+        Starte("KEY123", LeerPort)
+
+        Assert.False(File.Exists(Ordner & "ans.txt"))
+        Leer.Stop()
     End Sub
 
 End Class
