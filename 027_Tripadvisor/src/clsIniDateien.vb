@@ -51,12 +51,12 @@ Public Class clsIniDateien
     End Sub
 
     Friend Sub INIDeleteKey(ByVal IniName As String, ByVal Sect As String, ByVal Key As String)
-        Dim Value As String = ""
+        Dim Value As String = Nothing
         WritePrivateProfileString(Sect, Key, Value, IniName)
     End Sub
 
     Friend Sub INIDeleteSection(ByVal IniName As String, ByVal Sect As String)
-        Dim Key As String = ""
+        Dim Key As String = Nothing
         Dim Value As String = ""
         WritePrivateProfileString(Sect, Key, Value, IniName)
     End Sub
