@@ -435,7 +435,7 @@ Module StartWEB
         CaptionMessage = "Messaggio errore"
       Else
         Msg = "Access problems on disk drive "
-        Notlage = ". The program cannot be explained. Please, contact your system administrator!"
+        Notlage = ". The program cannot be started. Please, contact your system administrator!"
         CaptionMessage = "Error message"
       End If
       MessageBox.Show(Msg & LW & Notlage, CaptionMessage, MessageBoxButtons.OK, MessageBoxIcon.Error)
