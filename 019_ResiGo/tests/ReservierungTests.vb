@@ -223,6 +223,24 @@ Public Class ReservierungTests
         Assert.False(g.Geburtstag)
     End Sub
 
+    ' Breakfast made a package booked once: the guest's own price 12.47 over the two nights is
+    ' 24.94 on the first day, to the cent.
+    <Fact>
+    Public Sub Fixleistung_EigenerPreisEinmalGebucht_CentGenau()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Con.ExecuteNQ("UPDATE Artikel SET Pauschale=? WHERE Artikel_ID=?;", True, Cnf.CID & "FRÜ")
+        Con.ExecuteNQ("INSERT INTO Pauschalen (Artikel_ID, EinmalBuchen) VALUES (?,?);", Cnf.CID & "FRÜ", True)
+        Dim g As New ClsGast(EinzigerGast(ResNr()).GastID)
+        g.FixArtikel2 = "FRÜ"
+        g.FixAnzahl2 = 1
+        g.FixAbwPr2 = True
+        g.FixEpreis2 = 12.47D
+        g.SaveGast()
+        Assert.Equal(24.94D, Con.ExecuteSCDec("SELECT EPreis FROM Fixleistungen WHERE GastID=? AND Artikel_ID=? AND Datum=?;", g.GastID, Cnf.CID & "FRÜ", g.Anreise))
+    End Sub
+
     <Fact>
     Public Sub Umzug_BehaeltDieKinderDerAufenthaltstage()
         Dim f As FrmReservKomplex = NeueBuchung()
