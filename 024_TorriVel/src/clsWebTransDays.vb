@@ -145,8 +145,11 @@ End Class
     Public Sub SaveState(ByVal Dateiname As String)
         Dim b As New FileStream(Dateiname, FileMode.Create)
         Dim d As New BinaryFormatter
-        d.Serialize(b, Me)
-        b.Close()
+        Try
+            d.Serialize(b, Me)
+        Finally
+            b.Close()
+        End Try
     End Sub
     Public Shared Function LoadState(ByVal Dateiname As String) As clsWebTransDays
         Dim d As New BinaryFormatter
