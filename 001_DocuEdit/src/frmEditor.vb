@@ -1430,7 +1430,7 @@ Public Class frmEditor
                             .Width = CInt(mZone.Width * drObject.RelativWidth)
                             ' For lines the stored LinienBreite is the height in pixels, not a
                             ' relative value.
-                            .Height = drObject.LinienBreite
+                            .LinienBreite = drObject.LinienBreite
                             .BackColor = drObject.Linienfarbe
                             .Visible = True
                         End With

@@ -120,6 +120,9 @@ Public Class EditorTests
         ed.ListBox1.SelectedItem = ed.ListBox1.Items.Cast(Of String).First(Function(v) v.StartsWith("CA025"))
         Rufe(ed, "ListBox1_DoubleClick", ed.ListBox1, EventArgs.Empty)
         Assert.Equal("An [CA025]", Text.Text)
+        ' A line of width 4 in the same zone.
+        Rufe(Zone, "CreateLinienObjekt")
+        Zone.Druckobjekte.OfType(Of RgDrZone.cLinie).Single.LinienBreite = 4
 
         Beantworte(Of FrmSpeichern)(Sub(d) d.Button1.PerformClick())
         Klicke(ed, "save")
@@ -145,6 +148,7 @@ Public Class EditorTests
         Assert.Equal(drZonenTypen.FirmaAdresse, CType(Geladen.ZonenTyp, drZonenTypen))
         Assert.Equal(Zone.RelativLeft, Geladen.RelativLeft, 3)
         Assert.Equal("An [CA025]", CType(Geladen.Druckobjekte(0), RgDrZone.cTextBox).Text)
+        Assert.Equal(4, Geladen.Druckobjekte.OfType(Of RgDrZone.cLinie).Single.LinienBreite)
     End Sub
 
     <Fact>
