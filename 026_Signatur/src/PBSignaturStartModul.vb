@@ -73,7 +73,7 @@ Module PBSignaturStartModul
                 MeldungsText3 = "Messaggio errore"
             Else
                 MeldungsText1 = "Access problems on disk drive "
-                MeldungsText2 = ". The program cannot be explained. Please, contact your system administrator!"
+                MeldungsText2 = ". The program cannot be started. Please, contact your system administrator!"
                 MeldungsText3 = "Error message"
             End If
             Dim MsgText As String = MeldungsText1 & MainPath & MeldungsText2
