@@ -158,10 +158,10 @@ Friend Class FrmErrorPartner
             Cmd = "SELECT Telefon,Telefax,EMail,Name1 FROM Companys ;"
             Dim Rdr1 As OleDbDataReader = pp.ConDB.ReaderRead(Cmd)
             If Rdr1.Read Then
-                Fon = pp.ConDB.GetString(1, Rdr1)
+                Fon = pp.ConDB.GetString(0, Rdr1)
                 Fax = pp.ConDB.GetString(1, Rdr1)
-                EMail = pp.ConDB.GetString(1, Rdr1)
-                AName = pp.ConDB.GetString(1, Rdr1)
+                EMail = pp.ConDB.GetString(2, Rdr1)
+                AName = pp.ConDB.GetString(3, Rdr1)
             End If
             pp.ConDB.ReaderClos(Rdr1)
         Catch ex As Exception
@@ -185,6 +185,7 @@ Friend Class FrmErrorPartner
         End Try
     End Sub
     Private Sub smtp_send(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing Then MessageBox.Show(KeinInternet)
         CType(e.UserState, MailMessage).Dispose()
         CType(Sender, SmtpClient).Dispose()
     End Sub
