@@ -62,12 +62,12 @@ Public Class FrmLocation
         End If
 
         'Koordinaten setzen
-        tbxLatitude.Text = tbxLatitude.Text.Replace(".", ",")
-        tbxLongitude.Text = tbxLongitude.Text.Replace(".", ",")
-        ' Points were turned into commas above because IsNumeric and the CType to Single in
-        ' JSONLocation both parse with the current culture. With a comma as decimal separator,
-        ' "48.137" becomes "48,137" and reads as 48.137. Text that still fails IsNumeric is saved
-        ' as 0.
+        tbxLatitude.Text = tbxLatitude.Text.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+        tbxLongitude.Text = tbxLongitude.Text.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
+        ' Points were turned into the current culture's decimal separator above because IsNumeric
+        ' and the CType to Double in JSONLocation both parse with the current culture. With a
+        ' comma as decimal separator, "48.137" becomes "48,137" and reads as 48.137. Text that
+        ' still fails IsNumeric is saved as 0.
         If IsNumeric(tbxLatitude.Text) = False Then
             tbxLatitude.Text = "0"
         End If
@@ -107,9 +107,9 @@ Public Class FrmLocation
 
         'jetzt bauen wir das JSON-Paket
         Dim LocationString As String = JSONLocation()
-        ' Encoding.ASCII replaces every non-ASCII character, such as an umlaut in a street name,
-        ' with "?". ContentLength in SendRequest is taken from this byte array.
-        Dim jsonDataBytes As Byte() = Encoding.ASCII.GetBytes(LocationString)
+        ' Encoding.UTF8 keeps every character, such as an umlaut in a street name, as its UTF-8
+        ' bytes. ContentLength in SendRequest is taken from this byte array.
+        Dim jsonDataBytes As Byte() = Encoding.UTF8.GetBytes(LocationString)
 
         'wir senden die Daten    
         Dim uri As Uri
@@ -216,6 +216,11 @@ Public Class FrmLocation
                     Exit For
                 End If
             Next
+        ElseIf LocationObj.ID = "" AndAlso tbxID.Text <> "" Then
+            LocationObj.ID = tbxID.Text
+            iListOfLocation.Add(LocationObj)
+            cbxLocation.Items.Add(tbxName.Text & " | " & tbxID.Text)
+            cbxLocation.Text = tbxName.Text & " | " & tbxID.Text
         End If
 
         Cursor.Current = Cursors.Default
@@ -508,10 +513,13 @@ Public Class FrmLocation
                 If IO.File.Exists(LogoPfad) Then
                     Dim vImage As Image
                     Dim vMyFile As New IO.StreamReader(LogoPfad)
-                    Using vSource As Image = Image.FromStream(vMyFile.BaseStream)
-                        vImage = New Bitmap(vSource)
-                    End Using
-                    vMyFile.Close()
+                    Try
+                        Using vSource As Image = Image.FromStream(vMyFile.BaseStream)
+                            vImage = New Bitmap(vSource)
+                        End Using
+                    Finally
+                        vMyFile.Close()
+                    End Try
                     vMyFile = Nothing
                     PictureBox1.Image = vImage
 
@@ -584,13 +592,13 @@ Public Class FrmLocation
 
             jsonWriter.WritePropertyName("latitude")
             ' Speichern has already made both coordinate fields numeric, so these casts get
-            ' parseable text. The writer emits the Single with a point whatever the culture. A
-            ' Single keeps only about seven significant digits, so 11,5753822 is sent as roughly
-            ' 11.57538.
-            jsonWriter.WriteValue(CType(tbxLatitude.Text, Single))
+            ' parseable text. The writer emits the Double with a point whatever the culture. A
+            ' Double keeps about fifteen significant digits, so 11,5753822 is sent as
+            ' 11.5753822.
+            jsonWriter.WriteValue(CType(tbxLatitude.Text, Double))
 
             jsonWriter.WritePropertyName("longitude")
-            jsonWriter.WriteValue(CType(tbxLongitude.Text, Single))
+            jsonWriter.WriteValue(CType(tbxLongitude.Text, Double))
 
             jsonWriter.WritePropertyName("displayMessage")
             jsonWriter.WriteValue(tbxInfotext.Text)
@@ -670,8 +678,8 @@ Public Class FrmLocation
 
         Dim Dict As Dictionary(Of String, Object) = serializer.Deserialize(Of Dictionary(Of String, Object))(resp)
 
-        ' An exception while reading drops the location being read and all later ones without a
-        ' message. Locations already added are still listed.
+        ' An exception while reading drops the location being read and all later ones and shows
+        ' the exception message. Locations already added are still listed.
         Try
             'Daten einlesen
             For Each Dic As KeyValuePair(Of String, Object) In Dict
@@ -729,7 +737,7 @@ Public Class FrmLocation
                 End If
             Next
         Catch ex As Exception
-
+            Mel.Message(ex.Message)
         End Try
 
         For Each Location As clsLocation In iListOfLocation
@@ -871,6 +879,7 @@ Public Class FrmLocation
     ''' </summary>
     Private Sub Loeschen()
         Cursor.Current = Cursors.WaitCursor
+        If tbxID.Text = "" Then Exit Sub
         If Mel.Message(220) = 2 Then Exit Sub
         'Loeschen
         Dim uri As Uri
@@ -948,9 +957,9 @@ Public Class FrmLocation
     End Structure
 
     ''' <summary>
-    ''' An empty address returns a Geocode whose fields are Nothing. Each delimiter becomes "+,", so
-    ''' "Hauptstr 1,80331,Ort" is appended to the base URL as "+Hauptstr
-    ''' 1+,80331+,Ort&amp;sensor=true".
+    ''' An empty address returns a Geocode whose fields are Nothing. The address is escaped and each
+    ''' delimiter becomes "+,", so "Hauptstr 1,80331,Ort" is appended to the base URL as
+    ''' "+Hauptstr%201+,80331+,Ort&amp;sensor=true".
     ''' </summary>
     Public Function GeocodeAdress(adrString As String,
                                   Optional ByVal delim As String = ",") As Geocode
@@ -965,7 +974,7 @@ Public Class FrmLocation
             Exit Function
         End If
 
-        geocodeURL &= "+" & Replace(adrString, delim, "+,") & Me.gcadrAdd
+        geocodeURL &= "+" & Replace(Uri.EscapeDataString(adrString), Uri.EscapeDataString(delim), "+,") & Me.gcadrAdd
         Dim settings As New Xml.XmlReaderSettings()
         ' A DTD in the reply is rejected rather than processed.
         settings.DtdProcessing = Xml.DtdProcessing.Prohibit
