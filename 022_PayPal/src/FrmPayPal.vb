@@ -556,9 +556,8 @@ Public Class FrmPayPal
 
         Dim mJson As New clsCreateJson
 
-        ' ASCII encoding replaces every character outside 7-bit ASCII with "?". This applies to
-        ' all request bodies in this form.
-        SendeJson = Encoding.ASCII.GetBytes(mJson.CreateJsonInvoice(KontoNR))
+        ' UTF-8 keeps umlauts in item names and in the address as they are.
+        SendeJson = Encoding.UTF8.GetBytes(mJson.CreateJsonInvoice(KontoNR))
 
 
         If Config.Live = True Then
@@ -877,6 +876,7 @@ Public Class FrmPayPal
 
         Dim mAuthen As New FrmAuthentifizierung
         mAuthen.StarteAuthentifizierung()
+        mAuthen.Dispose()
 
         Timer1.Enabled = True
         RefreshToken()
@@ -975,8 +975,8 @@ Public Class FrmPayPal
         Dim Serializer As New JavaScriptSerializer
         Dim o As Dictionary(Of String, Object) = Serializer.Deserialize(Of Dictionary(Of String, Object))(Result)
 
-        ' A parse error ends the loop silently. Locations added before the error are still
-        ' searched below.
+        ' A parse error ends the loop and shows the exception message. Locations added before the
+        ' error are still searched below.
         Try
             For Each item As KeyValuePair(Of String, Object) In o
                 If item.Key.ToUpper = "LOCATIONS" Then
@@ -1032,7 +1032,7 @@ Public Class FrmPayPal
                 End If
             Next
         Catch ex As Exception
-
+            Mel.Message(ex.Message)
         End Try
 
         For Each Location As clsLocation In LocationsL
@@ -1064,7 +1064,7 @@ Public Class FrmPayPal
         Dim Response As String
 
         mJson = JSONLocationOpenClosed(Location, OpenClosed)
-        SendeJson = Encoding.ASCII.GetBytes(mJson)
+        SendeJson = Encoding.UTF8.GetBytes(mJson)
 
         Dim uri As Uri
         If Config.Live = True Then
@@ -1125,7 +1125,7 @@ Public Class FrmPayPal
     End Function
 
     ''' <summary>
-    ''' Latitude and longitude are held as text and converted with CSng, which uses the current
+    ''' Latitude and longitude are held as text and converted with CDbl, which uses the current
     ''' culture.
     ''' </summary>
     Public Function JSONLocationOpenClosed(ByVal Location As clsLocation, ByVal OpenClose As String) As String
@@ -1172,10 +1172,10 @@ Public Class FrmPayPal
             writer.WriteValue(Location.Telefon)
 
             writer.WritePropertyName("latitude")
-            writer.WriteValue(CSng(Location.Latitude))
+            writer.WriteValue(CDbl(Location.Latitude))
 
             writer.WritePropertyName("longitude")
-            writer.WriteValue(CSng(Location.Longitude))
+            writer.WriteValue(CDbl(Location.Longitude))
 
             writer.WritePropertyName("tabType")
             writer.WriteValue("standard")

@@ -86,6 +86,15 @@ Public Class PayPalTests
     End Sub
 
     <Fact>
+    Public Sub OpeningKeepsTheLocationsStreetAndPosition()
+        S.WarteBis(Function() S.Anfragen().Any(Function(a) CStr(a("method")) = "POST" AndAlso CStr(a("path")).EndsWith("/locations/L-1")), "location L-1 sent back")
+
+        Dim Ort As Object = CType(S.Dienst()("locations"), ArrayList)(0)
+        Assert.Equal("Seestraße 1", Teil(Teil(Ort, "address"), "line1"))
+        Assert.Equal(47.5037215D, CDec(Teil(Ort, "latitude")))
+    End Sub
+
+    <Fact>
     Public Sub StillPollsAfterSeveralTokenRefreshes()
         S.WarteBis(Function() S.Anfragen().Where(Function(a) CStr(a("path")).EndsWith("/tokenservice")).Count >= 4, "four token refreshes")
 

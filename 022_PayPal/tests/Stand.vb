@@ -45,8 +45,8 @@ Public Class Stand
             {"photoUrl", Server & "/photos/max.png"}, {"createDate", "2024-05-17T10:00:00"}, {"updateDate", "2024-05-17T10:05:00"}}
         Dim OhneFoto As New Dictionary(Of String, Object) From {{"id", "T-2"}, {"status", "open"}, {"customerName", "Eva Gast"}, {"photoUrl", Server & "/photos/eva.png"}}
         Dim Ort As New Dictionary(Of String, Object) From {{"id", "L-1"}, {"name", "Hotel am See"}, {"mobility", "fixed"}, {"availability", "closed"},
-            {"address", New Dictionary(Of String, Object) From {{"line1", "Seeweg 1"}, {"city", "Seedorf"}, {"postalCode", "6900"}, {"country", "AT"}}},
-            {"latitude", 47.5D}, {"longitude", 9.75D}, {"phoneNumber", "05574 1234"}}
+            {"address", New Dictionary(Of String, Object) From {{"line1", "Seestraße 1"}, {"city", "Seedorf"}, {"postalCode", "6900"}, {"country", "AT"}}},
+            {"latitude", 47.5037215D}, {"longitude", 9.75D}, {"phoneNumber", "05574 1234"}}
         File.WriteAllText(Zustand, New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {
             {"clients", New Dictionary(Of String, Object) From {{"APP-1", "SECRET-1"}}},
             {"refresh_tokens", {"R-1"}},
