@@ -159,13 +159,14 @@ Friend Class clsPreisFindung
                 pp.ConDB.ReaderClos(Rdr)
 
                 ' Special category prices are looked up only when no price list is forced. Persons
-                ' are clamped to 1 to 4 on the field itself, so package prices computed later in
-                ' ErmittelPreisBasis also count at most 4 persons.
+                ' are clamped to 1 to 4 for this lookup only, so package prices computed later in
+                ' ErmittelPreisBasis use the full person count.
                 If mKategorie <> "" Then
-                    If mPersonen < 1 Then mPersonen = 1
-                    If mPersonen > 4 Then mPersonen = 4
+                    Dim SonderPersonen As Integer = mPersonen
+                    If SonderPersonen < 1 Then SonderPersonen = 1
+                    If SonderPersonen > 4 Then SonderPersonen = 4
                     sSQL = "SELECT Preis FROM Sonderpreise WHERE Categorys_ID={$} AND Datum={@} AND Personen={#};"
-                    sSQL = pp.ConDB.ImplantSQL(sSQL, {pp.CID & mKategorie, r, mPersonen})
+                    sSQL = pp.ConDB.ImplantSQL(sSQL, {pp.CID & mKategorie, r, SonderPersonen})
                     Tag.Sonderpreis = pp.ConDB.ExecuteSCDec(sSQL)
                 End If
             Else
@@ -387,7 +388,7 @@ Friend Class clsPreisFindung
         End If
 
         If Preis = 0 Then
-            If (Abdatum > MinDatum) And (tp.Datum >= Abdatum) Then
+            If BasisPreisAb <> 0 And (Abdatum > MinDatum) And (tp.Datum >= Abdatum) Then
                 Preis = BasisPreisAb
             Else
                 Preis = BasisPreis

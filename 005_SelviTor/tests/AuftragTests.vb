@@ -89,6 +89,41 @@ Public Class AuftragTests
     End Sub
 
     <Fact>
+    Public Sub ResAfterAPriceDateWithNoNewPriceKeepsTheBasePrice()
+        ' LOGIS has a date for a new price but no new price: its nights keep 80.00.
+        Dim c As clsConnectionOleDB = S.Datenbank()
+        c.ExecuteNQ("UPDATE Artikel SET AbDatum=? WHERE Artikel_ID='01LOGIS';", New Date(2025, 1, 1))
+        c.CloseConnection()
+        Try
+            Dim antwort As String = Reservierung("RES11", New Date(2025, 1, 6), New Date(2025, 1, 8), "Preisdatum")
+
+            Assert.Equal("Zimmer: 101 Kategorie: DZ Gesamtpreis: " & FormatCurrency(160) & vbNewLine, antwort)
+        Finally
+            c = S.Datenbank()
+            c.ExecuteNQ("UPDATE Artikel SET AbDatum=NULL WHERE Artikel_ID='01LOGIS';")
+            c.CloseConnection()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ResForSixPersonsChargesThePerPersonPackageForAllSix()
+        ' LOGIS at 80.00 includes a per-person breakfast at 10.00: one night for six is 140.00.
+        Dim c As clsConnectionOleDB = S.Datenbank()
+        c.ExecuteNQ("INSERT INTO Artikel (Artikel_ID, Bezeichnung, CID, HauptGruppen_ID, MwStKey, BasisPreis, ProPerson) VALUES (?,?,?,?,?,?,?);", "01FRUE", "Frühstück", "01", "01LOG", 1, 10D, True)
+        c.ExecuteNQ("INSERT INTO Arrangement (Artikel_ID, ZusatzArtikel_ID, EPreis, Anzahl, Typ, GPreis) VALUES (?,?,?,?,?,?);", "01LOGIS", "01FRUE", 10D, 1, 1, 10D)
+        c.CloseConnection()
+        Try
+            Dim antwort As String = S.Auftrag("RES", "RES12", "03.02.2025", "04.02.2025", "DZ", "", "6", "", "Herr", "Max", "Sechs", "", "Seeweg 1", "12345", "Seedorf", "Deutschland", "DE", "max@example.org", "0170 1234", "", "False", "")
+
+            Assert.Equal("Auf Warteliste Kategorie: DZ Gesamtpreis: " & FormatCurrency(140) & vbNewLine, antwort)
+        Finally
+            c = S.Datenbank()
+            c.ExecuteNQ("DELETE FROM Arrangement WHERE Artikel_ID='01LOGIS';")
+            c.CloseConnection()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BistDuDaAnswersX()
         Assert.Equal("X", S.Auftrag("BISTDUDA", "PING1"))
     End Sub
