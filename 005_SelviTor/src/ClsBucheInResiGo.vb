@@ -481,8 +481,9 @@ Public Class ClsBucheInResiGo
             End If
         End If
 
-        ' A counter of 99 or more gives the fixed fallback name instead of the numbered one.
-        If lNr >= 99 Then
+        ' A counter past 99, when 1 to 99 are all taken, gives the fixed fallback name instead of
+        ' the numbered one.
+        If lNr > 99 Then
             verz = "Unbekannt"
         Else
             verz = KurzName
