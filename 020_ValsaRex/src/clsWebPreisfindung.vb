@@ -399,7 +399,7 @@ Public Class clsWebPreisfindung
         ' This is also reached for a night without a list, for an article missing from the list,
         ' and for every package night.
         If tmpBasisPreis = 0 Then
-            If Abdatum > MinDatum And tp.Datum >= Abdatum Then
+            If BasisPreisAb <> 0 And Abdatum > MinDatum And tp.Datum >= Abdatum Then
                 tmpBasisPreis = BasisPreisAb
             Else
                 tmpBasisPreis = BasisPreis

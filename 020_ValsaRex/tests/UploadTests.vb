@@ -69,6 +69,15 @@ Public Class UploadTests
     End Sub
 
     <Fact>
+    Public Sub ANightPricedByAnArticleWithAPriceDateButNoNewPriceKeepsItsBasePrice()
+        ConDB.ExecuteNQ("UPDATE Artikel SET AbDatum=#12/01/2026# WHERE Artikel_ID='01UE'")
+
+        Senden()
+
+        Assert.StartsWith("14122026" & vbTab & "7" & vbTab & "1" & vbTab & "1250" & vbTab & "DZ" & vbTab & "2" & vbTab & "8000" & vbTab & "8000" & vbTab & "15000" & vbTab & "8000" & vbTab, Empfangen())
+    End Sub
+
+    <Fact>
     Public Sub ARoomWithTwoGuestRowsCountsOnce()
         For Each Gast As Integer In {2, 3}
             ConDB.ExecuteNQ("INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer) VALUES ('01', #12/15/2026#, '01102', " & Gast & ", 1, False)")
