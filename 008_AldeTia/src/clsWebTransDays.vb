@@ -58,8 +58,11 @@ Public Class clsWebTransDays
     Public Sub SaveState(ByVal Dateiname As String)
         Dim fs As New System.IO.FileStream(Dateiname, System.IO.FileMode.Create)
         Dim FormatTesten As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-        FormatTesten.Serialize(fs, Me)
-        fs.Close()
+        Try
+            FormatTesten.Serialize(fs, Me)
+        Finally
+            fs.Close()
+        End Try
     End Sub
 
     ''' <summary>
