@@ -166,8 +166,11 @@ Public Class clsWebTransDays
     Public Sub SaveState(ByVal Dateiname As String)
         Dim stream As New FileStream(Dateiname, FileMode.Create)
         Dim formatter As New BinaryFormatter
-        formatter.Serialize(stream, Me)
-        stream.Close()
+        Try
+            formatter.Serialize(stream, Me)
+        Finally
+            stream.Close()
+        End Try
     End Sub
 
     Public Shared Function LoadState(ByVal Dateiname As String) As clsWebTransDays
