@@ -431,7 +431,7 @@ Public Class ClsBucheInResiGo
     ''' <summary>
     ''' Tries the surname, then surname plus second name, then plus first name, each cut to 16
     ''' characters. If all are taken, it appends 1 to 99 to the surname, cut to 14. Returns "" for
-    ''' an empty surname and "Unbekannt" unless a number from 1 to 98 was free.
+    ''' an empty surname and "Unbekannt" unless a number from 1 to 99 was free.
     ''' </summary>
     Private Function Autokurzname(ByVal Name1 As String, ByVal Name2 As String, ByVal Vorname As String) As String
         ' Erzeugt eindeutige Kurzname
@@ -461,7 +461,7 @@ Public Class ClsBucheInResiGo
             End If
         End If
 
-        If x >= 99 Then Return "Unbekannt"
+        If x > 99 Then Return "Unbekannt"
         Return tmpstr
     End Function
     ''' <summary>

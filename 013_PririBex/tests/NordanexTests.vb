@@ -53,6 +53,20 @@ Public Class NordanexTests
     End Sub
 
     <Fact>
+    Public Sub KurznameMitZaehler99WirdVergeben()
+        Dim c = S.Datenbank()
+        For Each Kurzname As String In {"MUSTER", "MUSTER MAX"}.Concat(Enumerable.Range(1, 98).Select(Function(i) "MUSTER" & i))
+            c.ExecuteNQ("INSERT INTO Kunden (Kurzname, Name1) VALUES (?,?);", Kurzname, "Muster")
+        Next
+        c.CloseConnection()
+        S.Reservierungen(S.Buchung(14))
+
+        S.Takt(S.Hauptfenster())
+
+        Assert.Equal({"MUSTER99"}, S.Zeilen("ResiGo", "SELECT Kurzname FROM Reservations;").Single)
+    End Sub
+
+    <Fact>
     Public Sub StornoLoeschtDieReservierungImHotel()
         S.Reservierungen(S.Buchung(14))
         Dim f As FrmNordanex = S.Hauptfenster()
