@@ -1766,7 +1766,7 @@ lWeiter1:
     ''' Finds an unused short name in Kunden. It tries NAME1, then NAME1 NAME2, then adds the first
     ''' name, each cut to 16 characters. After that it tries NAME1 with a counter, cut to 14
     ''' characters. Example: with MEIER and MEIER HANS both taken, it tries MEIER1, MEIER2 and so
-    ''' on. An empty family name returns an empty string, and reaching counter 99 returns Unbekannt.
+    ''' on. An empty family name returns an empty string, and with 1 to 99 all taken it returns Unbekannt.
     ''' </summary>
     Private Function Autokurzname(ByVal Name1 As String, ByVal Name2 As String, ByVal Vorname As String) As String
 
@@ -1816,7 +1816,7 @@ lWeiter1:
 
         End If
 
-        If i >= 99 Then
+        If i > 99 Then
             Return "Unbekannt"
         Else
             Return RootName
