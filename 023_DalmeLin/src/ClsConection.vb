@@ -21,15 +21,15 @@ Friend Class ClsConection
 
     ''' <summary>
     ''' Reads the date order of the session language from master, then switches back to the original
-    ''' database. It runs only when the database is named RESIGO; otherwise mSQLDateFormat keeps no
-    ''' value. This method opens and closes the connection itself.
+    ''' database. It runs whenever the connection reports a database name; otherwise mSQLDateFormat
+    ''' keeps no value. This method opens and closes the connection itself.
     ''' </summary>
     Private Sub TestDateformat()
         'Den Server im Master auswerten
         OpenConection()
         Dim dBase As String = mConection.Database
 
-        If mConection.Database.ToUpper = "RESIGO" Then
+        If Not String.IsNullOrEmpty(dBase) Then
             mConection.ChangeDatabase("master")
             Dim SQL As String = "SELECT dateformat FROM sys.syslanguages WHERE name = @@LANGUAGE"
             mCommand.CommandText = SQL
