@@ -59,4 +59,21 @@ Public Class SignaturTests
         Assert.Equal(1, CInt(Lies("SELECT TSESTATE FROM Buchungen").Rows(0)(0)))
     End Sub
 
+    <Fact>
+    Public Sub WithNetPricesTheChargeIsSentWithItsVatToTheCent()
+        Schreibe("UPDATE Companys SET Netto=?, Mwst1=?", True, 19)
+        Cnf = New ClsConfiguration("01")
+        INISetValue(mIniDateinameKasse, "CashRegisterNo00", "Umsatz", "1")
+        INISetValue(mIniDateinameKasse, "CashRegisterNo00", "Item1", "BAR")
+        INISetValue(mIniDateinameKasse, "CashRegisterNo00", "Text1", "Bankett")
+        Dim Datei As String = SchreibeDatei("OSUMSATZ.DAT", "  101         1    3451.71      0.00      0.00      0.00" & Arbeitsdatum.ToString("yyyyMMdd") & "00 ")
+        Signaturprogramm.Start()
+
+        Assert.Equal(0, New clsResigoPOSUniversal().ReadFile(Datei))
+
+        ' 3451.71 plus 19 % VAT of 655.8249 gives 4107.53.
+        Dim Update = JsonConvert.DeserializeObject(Of clsTSE_SignaturDE.clsTSEContentClass)(CStr(ConSig.TableRead("t", "SELECT Signatur FROM TSESIGNATUR ORDER BY ID").Rows(1)(0)))
+        Assert.Equal("1;""Bankett"";4107.53" & vbCr, Update.Content)
+    End Sub
+
 End Class
