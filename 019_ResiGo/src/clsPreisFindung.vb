@@ -140,13 +140,14 @@ Friend Class clsPreisFindung
                 modResiStart.Con.ReaderClos(Rdr)
 
                 If mKategorie <> "" Then
-                    If mPersonen < 1 Then mPersonen = 1
-                    ' This clamp stays in mPersonen, so per-person add-on prices in
-                    ' ErmittelPreisBasis also use at most four persons.
-                    If mPersonen > 4 Then mPersonen = 4
+                    Dim SonderPersonen As Integer = mPersonen
+                    If SonderPersonen < 1 Then SonderPersonen = 1
+                    ' The clamp applies to the special price lookup only, so per-person add-on
+                    ' prices in ErmittelPreisBasis use the full person count.
+                    If SonderPersonen > 4 Then SonderPersonen = 4
 
                     StrSQL = "SELECT Preis FROM Sonderpreise WHERE Categorys_ID={$} AND Datum={@} AND Personen={#};"
-                    StrSQL = modResiStart.Fl.ImplantSQL(StrSQL, modResiStart.Cnf.CID & mKategorie, TagesDatum, mPersonen)
+                    StrSQL = modResiStart.Fl.ImplantSQL(StrSQL, modResiStart.Cnf.CID & mKategorie, TagesDatum, SonderPersonen)
                     ' The special rate is looked up only when no price list was forced and a
                     ' category is given. Otherwise Sonderpreis stays 0.
                     cEinzeltagespreis.Sonderpreis = modResiStart.Con.ExecuteSCDec(StrSQL)
@@ -595,7 +596,7 @@ Friend Class clsPreisFindung
             End If
         End If
         If Preis = 0 Then
-            If (Abdatum > modResiStart.MinDatum) And (tp.Datum >= Abdatum) Then
+            If BasisPreisAb <> 0 And (Abdatum > modResiStart.MinDatum) And (tp.Datum >= Abdatum) Then
 
                 Preis = BasisPreisAb
             Else

@@ -388,4 +388,22 @@ Public Class ScreenTests
         f.Close()
     End Sub
 
+    ' An article with a date for a new price but no new price keeps its base price from that date on.
+    <Fact>
+    Public Sub Preisfindung_PreisdatumOhneNeuenPreis_BleibtBeimBasispreis()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ(Fl.ImplantSQL("UPDATE Artikel SET AbDatum={@} WHERE Artikel_ID={$};", Cnf.Arbeitsdatum, Cnf.CID & "DZ2"))
+        Dim p As New clsPreisFindung(Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(2), "DZ2", "", "DZ", 2)
+        Assert.Equal(2 * New clsArticle("DZ2").BasisPreis, p.Gesamtpreis)
+    End Sub
+
+    ' A package extra charged per person counts all five persons, not four.
+    <Fact>
+    Public Sub Preisfindung_ZusatzProPerson_FuerFuenfPersonen()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ(Fl.ImplantSQL("INSERT INTO Arrangement (Artikel_ID, ZusatzArtikel_ID, EPreis, Anzahl, Typ) VALUES ({$},{$},{€},{#},{#});", Cnf.CID & "DZ2", Cnf.CID & "FRÜ-PP", 10D, 1, 0))
+        Dim p As New clsPreisFindung(Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(2), "DZ2", "", "DZ", 5)
+        Assert.Equal(100D, p.ArrangementGesamtPreis)
+    End Sub
+
 End Class
