@@ -156,9 +156,9 @@ Friend Class ClsBusinesReservierung
                 End If
             End If
         End If
-        ' Zaehler stays 0 unless the counter stage was reached. Once it reaches 99, "Unbekannt" is
-        ' returned instead of a name.
-        If Zaehler >= 99 Then
+        ' Zaehler stays 0 unless the counter stage was reached. Once counters 1 to 99 are all taken,
+        ' "Unbekannt" is returned instead of a name.
+        If Zaehler > 99 Then
             Return "Unbekannt"
         Else
             Return origKurzname
