@@ -94,14 +94,14 @@ Class ClsConection
 
   End Sub
   ''' <summary>
-  ''' This only runs when the current database is ResiGo, in any case. Otherwise mSQLDateFormat
+  ''' This runs whenever the connection reports a database name. Otherwise mSQLDateFormat
   ''' stays Nothing. The query runs in master, then the connection switches back.
   ''' </summary>
   Private Sub TestDateformat()
     Dim sLita As String
     Dim cmdString As String
     sLita = mConStr.Database
-    If mConStr.Database.ToUpper = "RESIGO" Then
+    If Not String.IsNullOrEmpty(sLita) Then
       mConStr.ChangeDatabase("master")
       cmdString = "SELECT dateformat FROM sys.syslanguages WHERE name = @@LANGUAGE"
       Cmd.CommandText = cmdString
