@@ -24,9 +24,8 @@ Friend Class ClsConection
         ' master.
         Dim AktuelleDatenbank As String = mConection.Database
 
-        ' Only a database named RESIGO, in any case, triggers the lookup; otherwise mSQLDateFormat
-        ' stays Nothing.
-        If mConection.Database.ToUpper = "RESIGO" Then
+        ' Any named database triggers the lookup; otherwise mSQLDateFormat stays Nothing.
+        If Not String.IsNullOrEmpty(AktuelleDatenbank) Then
             Dim WarGeschlossen As Boolean = mConection.State = ConnectionState.Closed
             If WarGeschlossen Then mConection.Open()
             mCommand.Connection = mConection
