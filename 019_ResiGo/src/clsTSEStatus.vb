@@ -40,6 +40,7 @@ Public Class clsTSEUnit
     ''' </summary>
     Public Sub New()
         LoadTSE_Settings()
+        LoadInfomations()
     End Sub
     Private Sub LoadTSE_Settings()
 
@@ -102,7 +103,7 @@ Public Class clsTSEUnit
         Con.ExecuteNQ(Sql)
 
         ' Reloads from the table so the fields show what was stored. This includes cdcHash, cdcId
-        ' and TSEUniqueID, which the constructor does not read.
+        ' and TSEUniqueID.
         LoadInfomations()
 
 
