@@ -880,7 +880,7 @@ TSEFILLED2:
                             ' With net prices, VAT is added per unit and rounded to cents: 10.00
                             ' at 19 % gives 10.00 + 1.90 = 11.90. MwStKey is used as the list
                             ' index, so it must be 0 to 5; index 0 is the 0 % placeholder.
-                            lEpreis += Fl.CommercialRound(CDec(CSng(buchung.EPreis) * VatsListPosBill.Item(buchung.MwStKey).Prozent / 100), 2)
+                            lEpreis += Fl.CommercialRound(buchung.EPreis * CDec(VatsListPosBill.Item(buchung.MwStKey).Prozent) / 100, 2)
                         End If
                         ' Under German culture FormatCurrency gives text like "1.234,50 €", which
                         ' the next lines turn into 1234.50.
