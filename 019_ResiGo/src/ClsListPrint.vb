@@ -652,14 +652,7 @@ Public Class ClsListPrint
                             If strpict.IndexOf("##QR-A4##") > -1 Then
                                 BildImage = Fl.QRCodeCreate(QRCode)
                             Else
-                                Dim mStreamReader As StreamReader = New StreamReader(strpict)
-								Try
-									Using StreamBild As Image = Image.FromStream(mStreamReader.BaseStream)
-										BildImage = New Bitmap(StreamBild)
-									End Using
-								Finally
-									mStreamReader.Close()
-								End Try
+                                BildImage = Fl.BildAusDatei(strpict)
 							End If
 
 							e.DrawImage(BildImage, sp, Kopfzeile, bb, h4)
@@ -1222,15 +1215,7 @@ Public Class ClsListPrint
 			End If
 
 			If strpict <> "" Then
-				Dim fromStream As Image
-				Dim mStreamReader As StreamReader = New StreamReader(strpict)
-				Try
-					Using StreamBild As Image = Image.FromStream(mStreamReader.BaseStream)
-						fromStream = New Bitmap(StreamBild)
-					End Using
-				Finally
-					mStreamReader.Close()
-				End Try
+				Dim fromStream As Image = Fl.BildAusDatei(strpict)
 
 				e.DrawImage(fromStream, Rect.Left, Rect.Top, Rect.Width, Rect.Height)
 			End If

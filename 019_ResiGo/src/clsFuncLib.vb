@@ -2036,6 +2036,16 @@ Friend Class ClsFuncLib
         Return retVal
     End Function
 
+    ''' <summary>
+    ''' Reads a picture file into a copy in memory, so the file is closed again at once, also when
+    ''' it is no picture.
+    ''' </summary>
+    Friend Function BildAusDatei(ByVal Datei As String) As Image
+        Using Leser As New StreamReader(Datei), Quelle As Image = Image.FromStream(Leser.BaseStream)
+            Return New Bitmap(Quelle)
+        End Using
+    End Function
+
     Friend Function QRCodeCreate(ByVal pQRCode As String) As Bitmap
         Return CType(QRCodeCreate(pQRCode, 6, BarCodeType.QRCode), Bitmap)
 

@@ -98,12 +98,7 @@ Friend Class clsMerkmale
                 If DateiName.Length <= 0 Then Continue For
                 If System.IO.File.Exists(DateiName) Then
                     Try
-                        Dim RoomSignImage As Image
-                        Using ImageFileReader As New System.IO.StreamReader(DateiName)
-                            Using SourceImage As Image = System.Drawing.Image.FromStream(ImageFileReader.BaseStream)
-                                RoomSignImage = New System.Drawing.Bitmap(SourceImage)
-                            End Using
-                        End Using
+                        Dim RoomSignImage As Image = Fl.BildAusDatei(DateiName)
                         .Picture = RoomSignImage
                         .IsPicture = True
                         Continue For
@@ -120,12 +115,7 @@ Friend Class clsMerkmale
                         Dim NewFileName As String = gbl_AppPfad & "RoomSign" & DateiName.Substring(Index1)
                         If System.IO.File.Exists(NewFileName) Then
                             Try
-                                Dim RoomSignImage As Image
-                                Using ImageFileReader As New System.IO.StreamReader(NewFileName)
-                                    Using SourceImage As Image = System.Drawing.Image.FromStream(ImageFileReader.BaseStream)
-                                        RoomSignImage = New System.Drawing.Bitmap(SourceImage)
-                                    End Using
-                                End Using
+                                Dim RoomSignImage As Image = Fl.BildAusDatei(NewFileName)
                                 .Picture = RoomSignImage
                                 .IsPicture = True
                             Catch
