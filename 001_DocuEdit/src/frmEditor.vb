@@ -1802,7 +1802,7 @@ Public Class frmEditor
             If (DBereich.BereichsTyp = BereichsTypen.Faltlinie) Or (DBereich.BereichsTyp = BereichsTypen.Footer) Then
                 If mAnfasser.Top > 0 Then
                     With DBereich
-                        .Height = CInt(mPanel.Height - mAnfasser.Top)
+                        .Height = mPanel.Height - mAnfasser.Top
                         .Top = mAnfasser.Top
                     End With
 
@@ -1817,7 +1817,7 @@ Public Class frmEditor
                 ' top is snapped back to it, so the height never goes negative.
                 If mAnfasser.Top > DBereich.Top Then
                     With DBereich
-                        .Height = CInt(Math.Abs(mAnfasser.Top - DBereich.Top))
+                        .Height = Math.Abs(mAnfasser.Top - DBereich.Top)
                     End With
                 Else
                     mAnfasser.Top = DBereich.Top
