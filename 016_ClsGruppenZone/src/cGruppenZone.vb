@@ -1999,7 +1999,7 @@ Public Class cGruppenZone
     ''' </summary>
     Public ReadOnly Property Druckobjekte() As ArrayList
         Get
-            Return CType(mDruckobjekte, ArrayList)
+            Return mDruckobjekte
         End Get
     End Property
 
