@@ -23,7 +23,7 @@ Public Class FrmDocuNeu
         lblDocuTyp.Text = Mu.TransText("Dokumenttyp")
         lblBeschreibung.Text = Mu.TransText("Beschreibung")
         Controls.AddRange(New Control() {lblDocuTyp, cbbDocuTyp, lblBeschreibung, txtBeschreibung})
-        For ia As Integer = 0 To 6
+        For ia As Integer = drDocumentenTypen.Keine To drDocumentenTypen.Zahlungsnachweis
             cbbDocuTyp.Items.Add(Mu.TransText(CType(ia, drDocumentenTypen).ToString))
         Next
         cbbDocuTyp.SelectedIndex = drDocumentenTypen.Rechnung
