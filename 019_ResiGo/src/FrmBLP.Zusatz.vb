@@ -1,7 +1,7 @@
-' What the other copies of the room plan (frmBLP.*.2.vb, frmBLP.7.vb and SyreRio/FrmBLP*.vb, which
-' stay out of the build) alone add to FrmBLP: the settings and working fields, the constructor, the
-' event and guest drawing routines (from frmBLP.7.vb and frmBLP.4.2.vb) and the form's keyboard,
-' activation, waiting-list and closing handlers (from SyreRio/frmBLP.ctrl.vb).
+' What the other copies of the room plan (frmBLP.Kopie.*.vb and SyreRio/FrmBLP*.vb, which stay out
+' of the build) alone add to FrmBLP: the settings and working fields, the constructor, the event and
+' guest drawing routines (from frmBLP.Kopie.Felder.vb and frmBLP.Kopie.Zeichnen.vb) and the form's
+' keyboard, activation, waiting-list and closing handlers (from SyreRio/frmBLP.ctrl.vb).
 Partial Public Class FrmBLP
 
     ''' <summary>MarkierungsMerker.Typ: 0 marks free rooms (the rubber box), 1 a guest, 2 a stay being moved.</summary>

@@ -1,6 +1,6 @@
 -- ResiGo.mdb, the hotel database of the suite (Jet DDL; one statement per ';' at a line end).
 -- Read by the Jet stand-in (stubs/Jet) when ResiGo.mdb does not exist yet.
--- The state after all of DBSetup's steps (modResiStart.5.vb), so VersionsKontrolle.DBVersion
+-- The state after all of DBSetup's steps (modResiStart.DatenbankUpdate.vb), so VersionsKontrolle.DBVersion
 -- starts at 120 and a new database needs no upgrade. The rows at the end are the one
 -- VersionsKontrolle row and the rows DBSetup itself inserts (Fiskal, TSEInfos,
 -- TaxonomieDatenExport).

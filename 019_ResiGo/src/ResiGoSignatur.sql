@@ -1,6 +1,6 @@
 -- ResiGoSignatur.mdb, the fiscal signature queue of the suite (Jet DDL; one statement per ';'
 -- at a line end). Read by the Jet stand-in (stubs/Jet) when ResiGoSignatur.mdb does not exist
--- yet. TSESIGNATUR is in the state after all of DBSetup's steps (modResiStart.5.vb).
+-- yet. TSESIGNATUR is in the state after all of DBSetup's steps (modResiStart.DatenbankUpdate.vb).
 
 CREATE TABLE Signatur (
     ID COUNTER PRIMARY KEY,
