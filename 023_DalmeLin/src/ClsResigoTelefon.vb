@@ -493,7 +493,7 @@ Public Class ClsResigoTelefon
                 MySql &= " ) VALUES({$}, {#}, {#}, {$}, {#}, {$}, {$}, {$}, {%}, {€} ,{@} ,{#} ,{#} ,{$} ,{#} ,{@}, {€} );"
                 ' Anzahl is the unit count at the derived unit price. BuchDatum is the working
                 ' date, while BelegDatum is the call date.
-                MySql = ConDB.ImplantSQL(MySql, CID, mKonto, mGastID, "AUTO", 0, CID & mZimmer, CID & mBuchartikel, mBFlags, mEinheiten, mEpreis, Cnf.Arbeitsdatum, mMwSt, mMwStZusatz, mHauptgruppeBuchen, mHauGruArt, mDatum, mEinheiten * mEpreis)
+                MySql = ConDB.ImplantSQL(MySql, CID, mKonto, mGastID, "AUTO", eBuchArten.Artikel, CID & mZimmer, CID & mBuchartikel, mBFlags, mEinheiten, mEpreis, Cnf.Arbeitsdatum, mMwSt, mMwStZusatz, mHauptgruppeBuchen, mHauGruArt, mDatum, mEinheiten * mEpreis)
                 ConDB.ExecuteNQ(MySql)
 
                 ' This runs only after the insert, and an exception in the insert skips it.

@@ -415,10 +415,10 @@ Public Class clsResigoPOSUniversal
         CID = cnf.CID
 
 
-        ' BuchArt 3 marks a disbursement or group booking. Article bookings use 0 and carry the
-        ' article's tax keys instead of 0.
+        ' BuchArt Auslage (3) marks a disbursement or group booking. Article bookings use Artikel (0)
+        ' and carry the article's tax keys instead of 0.
         strSQL = "INSERT INTO Buchungen ( CID, KontenID, BuchGastID, Users_ID, BuchArt, Rooms_ID, Bezeichnung, Anzahl, EPreis, BuchDatum, BelegNr, Artikel_ID, MwStKey, MwStKeyZusatz, GPreis ) VALUES({$},{#},{#},{$},{#},{$},{$},{%},{€},{@},{$},{$},{#},{#},{€});"
-        strSQL = ConDB.ImplantSQL(strSQL, CID, mKontoNr, mGastID, mKassenName, 3, CID & mZimmerNr, mKassenName & " " & Text, 1, Betrag, mDatumZeit, mBelegNr, CID & mArtikel, 0, 0, Betrag)
+        strSQL = ConDB.ImplantSQL(strSQL, CID, mKontoNr, mGastID, mKassenName, eBuchArten.Auslage, CID & mZimmerNr, mKassenName & " " & Text, 1, Betrag, mDatumZeit, mBelegNr, CID & mArtikel, 0, 0, Betrag)
 
         ConDB.ExecuteNQ(strSQL)
         Call SaldoEintragenTotal(mGastID, mKontoNr)
@@ -454,7 +454,7 @@ Public Class clsResigoPOSUniversal
         If Text = "" Then Text = ArticleClass.Bezeichnung
 
         strSQL = "INSERT INTO Buchungen ( CID, KontenID, BuchGastID, Users_ID, BuchArt, Rooms_ID, Artikel_ID, Bezeichnung, Anzahl, EPreis, BuchDatum, MwStKey, MwStKeyZusatz, Hauptgruppen_ID, HauptgruppenArt, BelegNr, BelegDatum, GPreis ) VALUES({$}, {#}, {#}, {$}, {#}, {$}, {$}, {$}, {%}, {€} ,{@} ,{#} ,{#} ,{$} ,{#} ,{$} ,{@}, {€} );"
-        strSQL = ConDB.ImplantSQL(strSQL, CID, mKontoNr, mGastID, mKassenName, 0, CID & mZimmerNr, CID & Artikel, Text, 1, Betrag, mDatumZeit, MwStSchluessel, MwStSchluesselZusatz, Hauptgruppe, HauptgruppenBereich, mBelegNr, mDatumZeit, Betrag)
+        strSQL = ConDB.ImplantSQL(strSQL, CID, mKontoNr, mGastID, mKassenName, eBuchArten.Artikel, CID & mZimmerNr, CID & Artikel, Text, 1, Betrag, mDatumZeit, MwStSchluessel, MwStSchluesselZusatz, Hauptgruppe, HauptgruppenBereich, mBelegNr, mDatumZeit, Betrag)
 
         ConDB.ExecuteNQ(strSQL)
         Call SaldoEintragenTotal(mGastID, mKontoNr)
@@ -477,7 +477,7 @@ Public Class clsResigoPOSUniversal
         If mArtikel.Length > 10 Then mArtikel = mArtikel.Substring(0, 10)
 
         strSQL = "INSERT INTO Buchungen ( CID, KontenID, BuchGastID, Users_ID, BuchArt, Rooms_ID, Bezeichnung, Anzahl, EPreis, BuchDatum, BelegNr, Artikel_ID, MwStKey, MwStKeyZusatz, GPreis ) VALUES({$},{#},{#},{$},{#},{$},{$},{%},{€},{@},{$},{$},{#},{#},{€});"
-        strSQL = ConDB.ImplantSQL(strSQL, CID, mKontoNr, mGastID, mKassenName, 3, CID & mZimmerNr, s, 1, Betrag, mDatumZeit, mBelegNr, CID & mArtikel, 0, 0, Betrag)
+        strSQL = ConDB.ImplantSQL(strSQL, CID, mKontoNr, mGastID, mKassenName, eBuchArten.Auslage, CID & mZimmerNr, s, 1, Betrag, mDatumZeit, mBelegNr, CID & mArtikel, 0, 0, Betrag)
 
         ConDB.ExecuteNQ(strSQL)
 
