@@ -714,7 +714,7 @@ TSEFILLED2:
 
         Try
             If Fl.TSE_GetSignaturUnitCompany = ClsFuncLib.eSignaturUnit.SignaturDE Then
-                Dim sql As String = ConDB.ImplantSQL("SELECT COUNT(BUCHID) FROM Buchungen WHERE KontenID={#} AND TSESTATE={#}", pProcess.KontoNr, 0)
+                Dim sql As String = ConDB.ImplantSQL("SELECT COUNT(BUCHID) FROM Buchungen WHERE KontenID={#} AND TSESTATE={#}", pProcess.KontoNr, eTSESend.NotSend)
                 If ConDB.ExecuteSCInt(sql) > 0 Then
                     sql = ConDB.ImplantSQL("SELECT COUNT(ID) FROM KontenSignatur WHERE KontoID={#} AND FINISH={!}", pProcess.KontoNr, False)
                     ' No unfinished KontenSignatur row means the transaction was never started, so
@@ -851,7 +851,7 @@ TSEFILLED2:
                     End If
                 Next
                 If SqlMiddle <> "" Then
-                    Sql = ConDB.ImplantSQL(Sql, 1)
+                    Sql = ConDB.ImplantSQL(Sql, eTSESend.Send)
                     Sql &= SqlMiddle
                     ConDB.ExecuteNQ(Sql)
                 End If
@@ -865,7 +865,7 @@ TSEFILLED2:
                 If Not tmpResult Then
                     'Übergabe fehlgeschlagen
                     If SqlMiddle <> "" Then
-                        Sql = ConDB.ImplantSQL(SqlRollback, 0)
+                        Sql = ConDB.ImplantSQL(SqlRollback, eTSESend.NotSend)
                         Sql &= SqlMiddle
                         ConDB.ExecuteNQ(Sql)
                     End If
