@@ -224,7 +224,7 @@ Public Class FunctionLib
             FontSize = St(1).Replace(".", iDecimalSeparator).Replace(",", iDecimalSeparator)
             ' A size above 100 is taken to have lost its separator, e.g. "825" becomes 8.25.
             If FontSize > 100 Then FontSize = FontSize / 100
-            MyFontSize = CType(FontSize, Single)
+            MyFontSize = FontSize
         Else
             MyFontSize = 8.0!
         End If
