@@ -938,12 +938,10 @@ Class ClsBill
 
     Private Function GetBezeichnugZurGruppe(ByVal Hauptgruppe As String) As String
         Dim sql As String
-        Dim temp As String
         ' This is one database query per call, and every booking calls it at least once. Groups
         ' are matched by this label, so two groups with the same label end up on one line.
         sql = pp.ConDB.ImplantSQL("SELECT Bezeichnung FROM Hauptgruppen WHERE Hauptgruppen_ID={$};", pp.CID + Hauptgruppe)
-        temp = pp.ConDB.ExecuteSCString(sql)
-        Return temp
+        Return pp.ConDB.ExecuteSCString(sql)
     End Function
 
     ''' <summary>
