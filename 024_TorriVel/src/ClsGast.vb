@@ -553,7 +553,7 @@ Friend Class ClsGast
     Private Sub TransBasisInKlasse()
 
         Dim x As Double
-        Dim BasisK As ClsBaseResiGO
+        Dim BasisK As ClsBaseResiGo
 
         ' Runs only when a setter has flagged the nightly rows and the guest has a database ID.
         If mChangeGastBas AndAlso mGastID > 0 Then
@@ -570,7 +570,7 @@ Friend Class ClsGast
                 ' departure on the 13th gives rows for the 11th and 12th, with CheckOutStatus on
                 ' the 12th.
                 For x = pp.Arbeitsdatum.ToOADate To mAbreise.ToOADate - 1
-                    BasisK = New ClsBaseResiGO()
+                    BasisK = New ClsBaseResiGo()
 
                     With BasisK
 
@@ -620,7 +620,7 @@ Friend Class ClsGast
                 ' times and the guest is left with no nightly rows.
                 For x = mAnreise.ToOADate To mAbreise.ToOADate - 1
 
-                    BasisK = New ClsBaseResiGO()
+                    BasisK = New ClsBaseResiGo()
 
                     With BasisK
 
