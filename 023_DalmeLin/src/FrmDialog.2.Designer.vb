@@ -1,4 +1,0 @@
-Partial Class FrmDialog
-    Inherits System.Windows.Forms.Form
-
-End Class
