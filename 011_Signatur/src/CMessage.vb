@@ -482,7 +482,7 @@ Friend Class CMessage
 			End If
 			' This is the left offset that centres the button row. It is 0 when the form was just
 			' widened to boxW.
-			posi = CInt(.ClientSize.Width - boxW) \ 2
+			posi = (.ClientSize.Width - boxW) \ 2
 
 			For j = 1 To i
 				Select Case j
