@@ -217,7 +217,7 @@ REP:
         End If
 
         If Not IsNothing(mTSE_Swissbit.WormError) Then
-            If mTSE_Swissbit.WormError <> 0 Then
+            If mTSE_Swissbit.WormError <> eWormError.WORM_ERROR_NOERROR Then
                 Get_WormException = Get_WormException & "(" & mTSE_Swissbit.WormError.ToString() & ")"
             End If
         End If
@@ -444,7 +444,7 @@ REP:
                                             ' A return code of 0 counts as success, and only
                                             ' then are the device's response values copied into
                                             ' the fields read by the Response_ properties.
-                                            If transactionCode = 0 Then
+                                            If transactionCode = SeReturnCode.ExecutionOk Then
 
                                                 With mTSE_CryptoVision
                                                     mResponse_TransactionNumber = .Response_TransactionNubmer
@@ -489,7 +489,7 @@ REP:
                                             ' Unblocking uses the stored time-admin PUK and sets
                                             ' the PIN back to the stored time-admin PIN, so the
                                             ' database values stay valid afterwards.
-                                            If ret.RemainRetries <> 0 Or ret.AuthenticationResult <> 0 Then
+                                            If ret.RemainRetries <> 0 Or ret.AuthenticationResult <> SeAuthenticationResult.authenticationOk Then
 
                                                 Dim retunblock As clsCryptovisionVB.cvReturnUnblockUser = mTSE_CryptoVision.UnblockUser(mTSEDBInformations.TSEDirectTimeAdmin, mTSEDBInformations.timeAdminPuk, mTSEDBInformations.timeAdminPin)
 
@@ -511,7 +511,7 @@ REP:
 
                                     pro.CommandList_AddDoku("Trans - Auth R : " & pProcessType & ret.ReturnCode.ToString)
 
-                                    If ret.ReturnCode <> 0 Then
+                                    If ret.ReturnCode <> SeReturnCode.ExecutionOk Then
                                         errorCode = ret.ReturnCode
                                     Else
                                         Select Case ret.AuthenticationResult
