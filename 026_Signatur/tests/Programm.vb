@@ -72,14 +72,6 @@ Friend Class Programm
         Loop
     End Function
 
-    Friend Sub Warte(ByVal bedingung As Func(Of Boolean))
-        Dim bis As Date = Now.AddMinutes(1)
-        Do Until bedingung()
-            If Now > bis Then Throw New TimeoutException()
-            Threading.Thread.Sleep(100)
-        Loop
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
         If mProzess IsNot Nothing AndAlso Not mProzess.HasExited Then
             mProzess.Kill()
