@@ -295,11 +295,11 @@ Friend Class CMessage
     End Function
 
     Private Sub ZeigeMessage()
-        Dim frmavb As New clsFrmMessage()
+        Dim frmMsg As New clsFrmMessage()
         Dim sStr() As String
         Dim abst, i, ii, x As Integer
         Dim breite As Integer = 0
-        frmavb.SuspendLayout()
+        frmMsg.SuspendLayout()
 
         abst = 5
         Dim FontGroesse As Integer
@@ -322,7 +322,7 @@ Friend Class CMessage
         mMsgEinl = mMsgEinl.Replace("[4]", mVar4)
         mMsgTitel = mMsgTitel.Replace("[4]", mVar4)
 
-        With frmavb
+        With frmMsg
             .Raster1.ButtonText = mMsgTitel
             .Einleitung.Text = mMsgEinl
             .Meldung.Text = mMsgText
@@ -362,13 +362,13 @@ Friend Class CMessage
         End If
         ii = sStr.GetUpperBound(0)
         ' CInt rounds the font size, e.g. 8.25 becomes 8.
-        FontGroesse = CInt(frmavb.Button1.Font.Size)
+        FontGroesse = CInt(frmMsg.Button1.Font.Size)
 
 
         For i = 1 To ii
             Select Case i
                 Case 1
-                    With frmavb.Button1
+                    With frmMsg.Button1
                         .Text = sStr(i)
                         ' The width is a rough estimate of font size times (characters + 2). For
                         ' example, size 8 with "Abbrechen" gives 8 * 11 = 88 pixels.
@@ -382,15 +382,15 @@ Friend Class CMessage
                     ' 0, or one above the number of visible buttons, sets no AcceptButton or
                     ' CancelButton.
                     If ((mMsgDefault > 0) And (mMsgDefault = i)) Then
-                        frmavb.AcceptButton = frmavb.Button1
+                        frmMsg.AcceptButton = frmMsg.Button1
                         ' TabIndex 0 gives the default button the initial focus.
-                        frmavb.Button1.TabIndex = 0
+                        frmMsg.Button1.TabIndex = 0
                     End If
                     If ((mMsgCancel > 0) And (mMsgCancel = i)) Then
-                        frmavb.CancelButton = frmavb.Button1
+                        frmMsg.CancelButton = frmMsg.Button1
                     End If
                 Case 2
-                    With frmavb.Button2
+                    With frmMsg.Button2
                         .Text = sStr(i)
                         .Width = FontGroesse * (.Text.Length + 2)
                         breite += .Width
@@ -398,14 +398,14 @@ Friend Class CMessage
                         .Tag = i.ToString
                     End With
                     If ((mMsgDefault > 0) And (mMsgDefault = i)) Then
-                        frmavb.AcceptButton = frmavb.Button2
-                        frmavb.Button2.TabIndex = 0
+                        frmMsg.AcceptButton = frmMsg.Button2
+                        frmMsg.Button2.TabIndex = 0
                     End If
                     If ((mMsgCancel > 0) And (mMsgCancel = i)) Then
-                        frmavb.CancelButton = frmavb.Button2
+                        frmMsg.CancelButton = frmMsg.Button2
                     End If
                 Case 3
-                    With frmavb.Button3
+                    With frmMsg.Button3
                         .Text = sStr(i)
                         .Width = FontGroesse * (.Text.Length + 2)
                         breite += .Width
@@ -413,14 +413,14 @@ Friend Class CMessage
                         .Tag = i.ToString
                     End With
                     If ((mMsgDefault > 0) And (mMsgDefault = i)) Then
-                        frmavb.AcceptButton = frmavb.Button3
-                        frmavb.Button3.TabIndex = 0
+                        frmMsg.AcceptButton = frmMsg.Button3
+                        frmMsg.Button3.TabIndex = 0
                     End If
                     If ((mMsgCancel > 0) And (mMsgCancel = i)) Then
-                        frmavb.CancelButton = frmavb.Button3
+                        frmMsg.CancelButton = frmMsg.Button3
                     End If
                 Case 4
-                    With frmavb.Button4
+                    With frmMsg.Button4
                         .Text = sStr(i)
                         .Width = FontGroesse * (.Text.Length + 2)
                         breite += .Width
@@ -428,25 +428,25 @@ Friend Class CMessage
                         .Tag = i.ToString
                     End With
                     If ((mMsgDefault > 0) And (mMsgDefault = i)) Then
-                        frmavb.AcceptButton = frmavb.Button4
-                        frmavb.Button4.TabIndex = 0
+                        frmMsg.AcceptButton = frmMsg.Button4
+                        frmMsg.Button4.TabIndex = 0
                     End If
                     If ((mMsgCancel > 0) And (mMsgCancel = i)) Then
-                        frmavb.CancelButton = frmavb.Button4
+                        frmMsg.CancelButton = frmMsg.Button4
                     End If
             End Select
         Next
         ' Adds one gap before each button and one after the last. For example, 3 buttons give 4 *
         ' 5 = 20 pixels.
         breite += ((ii + 1) * abst)
-        With frmavb
+        With frmMsg
             Dim ButtonWidth, sabstd As Integer
             Dim FS As System.Drawing.Size
             ' Only widens the form. Height is kept, and a narrower button row leaves the form at
             ' its designed width.
             If breite > .ClientSize.Width Then
                 FS.Width = breite
-                FS.Height = frmavb.ClientSize.Height
+                FS.Height = frmMsg.ClientSize.Height
                 .ClientSize = FS
             End If
 
@@ -473,12 +473,12 @@ Friend Class CMessage
                 End Select
             Next
         End With
-        frmavb.ResumeLayout()
-        frmavb.ShowDialog()
+        frmMsg.ResumeLayout()
+        frmMsg.ShowDialog()
         ' mReturnButton is kept after the reset below, so ReturnButton still reports the last
         ' pressed button.
-        mReturnButton = frmavb.ReturnButton
-        frmavb.Close()
+        mReturnButton = frmMsg.ReturnButton
+        frmMsg.Close()
 
         ' The reset leaves the next call free of this message's texts. Colours are not reset and
         ' carry over on this instance.
@@ -501,8 +501,8 @@ Friend Class CMessage
         mVar2 = ""
         mVar3 = ""
         mVar4 = ""
-        If frmavb IsNot Nothing Then
-            frmavb.Dispose()
+        If frmMsg IsNot Nothing Then
+            frmMsg.Dispose()
         End If
 
     End Sub
