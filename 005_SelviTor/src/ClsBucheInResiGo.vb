@@ -152,8 +152,8 @@ Public Class ClsBucheInResiGo
             With G
                 .CID = StartWEB.pp.CID
                 .ReservNr = StartWEB.pp.CID & iResNr
-                .Anreise = CDate(iAnreise)
-                .Abreise = CDate(iAbreise)
+                .Anreise = iAnreise
+                .Abreise = iAbreise
                 .Bemerkung = WEBRes.Bemerkung
                 .Rooms_ID = StartWEB.pp.CID & mZimmerNr
                 .AufWarteliste = mWartezimmer
