@@ -22,9 +22,7 @@ Friend Class ClsConnectionSQL
     Private MinDatum As Date = DateSerial(1900, 1, 1)
 
     Friend Function SchemaTable() As DataTable
-        Dim Tabelle As New DataTable
-        Tabelle = mConStr.GetSchema("Tables")
-        Return Tabelle
+        Return mConStr.GetSchema("Tables")
     End Function
 
 
@@ -189,14 +187,12 @@ Friend Class ClsConnectionSQL
         Return Cmd.ExecuteNonQuery()
     End Function
     Friend Function ExecuteQKey(ByVal SQL As String) As Integer
-        Dim ReturnCode As Integer
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Cmd.ExecuteNonQuery()
         Cmd.CommandText = "SELECT @@IDENTITY;"
 
-        ReturnCode = CInt(Cmd.ExecuteScalar())
-        Return ReturnCode
+        Return CInt(Cmd.ExecuteScalar())
     End Function
     Friend Function ExecuteSCString(ByVal SQL As String) As String
         iSQLStringSave = SQL
@@ -355,11 +351,9 @@ Partial Public Class clsConnectionOleDB
     Private Shared ReadOnly MinDatum As Date = DateSerial(1900, 1, 1)
 
     Friend Function SchemaTable() As DataTable
-        Dim Tabelle As New DataTable
         ' The restrictions are catalog, schema, table name and table type. "TABLE" leaves out
         ' views and system tables.
-        Tabelle = mConStr.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-        Return Tabelle
+        Return mConStr.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
     End Function
 
     Friend Sub New(ByVal ConCfg As clsConCFG, ByVal gbl_AppPfad As String)
@@ -437,14 +431,12 @@ Partial Public Class clsConnectionOleDB
         Return Cmd.ExecuteNonQuery()
     End Function
     Public Function ExecuteQKey(ByVal SQL As String) As Integer
-        Dim ReturnCode As Integer = 0
         iSQLStringSave = SQL
         Cmd.CommandText = SQL
         Cmd.ExecuteNonQuery()
         Cmd.CommandText = "SELECT @@IDENTITY;"
 
-        ReturnCode = CInt(Cmd.ExecuteScalar())
-        Return ReturnCode
+        Return CInt(Cmd.ExecuteScalar())
     End Function
     Public Function ExecuteSCString(ByVal SQL As String) As String
         iSQLStringSave = SQL
