@@ -682,19 +682,19 @@ Public Class clsConCFG
         ' DBListe empty.
         Dim dateiname As String = iPfad & "Conn.cfg"
         If IO.File.Exists(dateiname) Then
-            Dim strencryptet As String = ""
+            Dim strKlartext As String = ""
             Dim aDBlist As String()
             Dim ms As String
             Dim Ms2() As String
 
             Dim Item As clsconCFGItem
 
-            strencryptet = PBUtilitys.cEncryptDecrypt.DateiLadenUndEntschluesseln(dateiname)
+            strKlartext = PBUtilitys.cEncryptDecrypt.DateiLadenUndEntschluesseln(dateiname)
 
             ' Conn.cfg holds records separated by ChrW(6), and fields inside a record
             ' separated by ChrW(7). The field order must match the order SaveEinstellungen
             ' writes them in.
-            aDBlist = strencryptet.Split(ChrW(6))
+            aDBlist = strKlartext.Split(ChrW(6))
             For Each ms In aDBlist
 
                 Ms2 = ms.Split(ChrW(7))
