@@ -1119,7 +1119,7 @@ Public Class clsRessourcen
                 ' A stay of 0 nights is divided by 1 to avoid division by zero. Example: total 530
                 ' over 5 nights gives 106.
                 If mAnzNacht = 0 Then mAnzNacht = 1
-                Return CDec(mGesamtpreis / mAnzNacht)
+                Return mGesamtpreis / mAnzNacht
             End Get
         End Property
         ReadOnly Property Gesamtpreis() As Decimal
@@ -1357,7 +1357,7 @@ Public Class clsRessourcen
             End If
 
             ' Math.Round on a Decimal rounds half to even, so 0.125 becomes 0.12.
-            mMwstBetrag = CDec(Math.Round(d1, 2))
+            mMwstBetrag = Math.Round(d1, 2)
 
             d2 = 0
             If pp.Netto = True Then
@@ -1366,7 +1366,7 @@ Public Class clsRessourcen
                 d2 = CDec((CSng(mBasisPreisAktuell) / (100 + mMwstProzentZusatz)) * mMwstProzentZusatz)
             End If
 
-            mMwstBetragZusatz = CDec(Math.Round(d2, 2))
+            mMwstBetragZusatz = Math.Round(d2, 2)
 
             ' With net prices, the price itself is the net amount.
             If pp.Netto = True Then
