@@ -46,7 +46,7 @@ Public Class FrmNordanex
         Timer1.Enabled = True
     End Sub
 
-    Private Sub FrmSylaza_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmNordanex_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Timer1.Enabled = False
 
         If StartModulNordanex.Initialisierung() = True Then
@@ -169,7 +169,7 @@ Public Class FrmNordanex
         Me.Close()
     End Sub
 
-    Private Sub FrmDrirs21_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub FrmNordanex_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Dim mOK As Boolean = True
 
         If StartModulNordanex.NichtFragen Then
