@@ -396,8 +396,8 @@ Public Class ClsBucheInResiGo
     ''' persons, and last a waiting room in the booked category. Only the last step sets
     ''' iWartezimmer. Returns "" for an empty category or when all steps fail.
     ''' </summary>
-    Private Function GetZimmer(ByVal Kateegorie As String, ByVal Anreise As Date, ByVal Abreise As Date, ByVal Personen As Integer) As String
-        If StartModulNordanex.Fl.IsLeerStr(Kateegorie) Then Return ""
+    Private Function GetZimmer(ByVal Kategorie As String, ByVal Anreise As Date, ByVal Abreise As Date, ByVal Personen As Integer) As String
+        If StartModulNordanex.Fl.IsLeerStr(Kategorie) Then Return ""
         Dim zimmer As String = ""
         Dim AutoZimmer As ClsAutoZimmer
 
@@ -406,8 +406,8 @@ Public Class ClsBucheInResiGo
 
         AutoZimmer = New ClsAutoZimmer
         AutoZimmer.NurDurchgehendFrei = True
-        zimmer = AutoZimmer.GetAutozimmer(Kateegorie, Anreise, Abreise, 0)
-        iNeueKategorie = Kateegorie
+        zimmer = AutoZimmer.GetAutozimmer(Kategorie, Anreise, Abreise, 0)
+        iNeueKategorie = Kategorie
 
         If zimmer.Length = 0 Then
             zimmer = AutoZimmer.GetAutozimmer(Personen, Anreise, Abreise, 0)
@@ -418,9 +418,9 @@ Public Class ClsBucheInResiGo
             iNeueKategorie = AutoZimmer.GefundeneKategorie
         End If
         If zimmer.Length = 0 Then
-            zimmer = AutoZimmer.GetAutoWartezimmer(Kateegorie, Anreise, Abreise)
+            zimmer = AutoZimmer.GetAutoWartezimmer(Kategorie, Anreise, Abreise)
             iWartezimmer = True
-            iNeueKategorie = Kateegorie
+            iNeueKategorie = Kategorie
 
         End If
 

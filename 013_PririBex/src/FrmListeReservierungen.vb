@@ -4,7 +4,7 @@ Imports PririBex.StartModulNordanex
 Public Class FrmListeReservierungen
     Dim Aktiv As Boolean = False
     Dim iAenderungSetzen As Boolean = False
-    Dim BuchenErlabt As Boolean = False
+    Dim BuchenErlaubt As Boolean = False
     Dim Texte(3) As String
 
     Public Sub ZeigeResListe()
@@ -22,9 +22,9 @@ Public Class FrmListeReservierungen
         ' Booking is offered only if cIDLeistungen has entries. This is checked once each time the
         ' dialog opens.
         If IDLeistung.Count > 0 Then
-            BuchenErlabt = True
+            BuchenErlaubt = True
         Else
-            BuchenErlabt = False
+            BuchenErlaubt = False
         End If
 
         With Me.lvReserv
@@ -188,7 +188,7 @@ Public Class FrmListeReservierungen
 
             Dim iOBJ As ClsNordanexReservierung = lvReserv.SelectedItems(0).Tag
 
-            If BuchenErlabt Then
+            If BuchenErlaubt Then
                 ' A row that already has a SyreRio number cannot be booked a second time.
                 If iOBJ.ResiGoResNr > 0 Then
                     btnInSyreRio.Enabled = False

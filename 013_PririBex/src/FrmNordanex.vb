@@ -625,7 +625,7 @@ Public Class FrmNordanex
 
     Private Function LeseReservierungen(ByVal X As String, ByRef Anz As Integer) As String
         Dim request As WebRequest
-        Dim mResulst As WebResponse
+        Dim mResult As WebResponse
         Dim Antwort As String
         Dim bOk As Boolean = False
 
@@ -633,7 +633,7 @@ Public Class FrmNordanex
 
         Antwort = ""
         request = Nothing
-        mResulst = Nothing
+        mResult = Nothing
         Try
             Dim postData As String = "otaRQ=" & X
             Dim byteSender As New Text.UTF8Encoding()
@@ -648,17 +648,17 @@ Public Class FrmNordanex
             newStream.Close()
 
 
-            mResulst = request.GetResponse
-            Dim readStream As New IO.StreamReader(mResulst.GetResponseStream)
+            mResult = request.GetResponse
+            Dim readStream As New IO.StreamReader(mResult.GetResponseStream)
             Antwort = readStream.ReadToEnd()
             readStream.Close()
             If request Is Nothing Then
             Else
                 newStream.Close() ' the request stream itself: Mono refuses GetRequestStream once the request is sent
             End If
-            If mResulst Is Nothing Then
+            If mResult Is Nothing Then
             Else
-                mResulst.GetResponseStream.Close()
+                mResult.GetResponseStream.Close()
             End If
 
             If Antwort = "" Then

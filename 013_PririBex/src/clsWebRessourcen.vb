@@ -20,7 +20,7 @@ Public Class clsWebRessourcen
     ''' IndexOutOfRangeException.
     ''' </summary>
     Private mTexte(10) As String
-    Private Indenifikation As String = ""
+    Private Identifikation As String = ""
     Private GruppenString As String = ""
     Private SchlussString As String = ""
     Protected Class Katlist
@@ -405,13 +405,13 @@ Public Class clsWebRessourcen
         ' Called after the last Eintragen and before Count is read.
         Timespans.Abschluss()
         If Timespans.Count > 0 Then
-            MachIndenifikationsString()
+            MachIdentifikationsString()
             GruppenString = "<Inventories>"
             For Each T In Timespans
                 MachZimmerGruppenString(T)
             Next
             SchlussString = "</Inventories> </OTA_HotelInvCountNotifRQ>"
-            Ret = SendeRoomsTimeSpan(Indenifikation & GruppenString & SchlussString)
+            Ret = SendeRoomsTimeSpan(Identifikation & GruppenString & SchlussString)
             If Ret = "" Then
                 For Each T In Timespans
                     ' Log lines are written only after a successful send, one per span. The price
@@ -465,8 +465,8 @@ Public Class clsWebRessourcen
         End With
         GruppenString = GruppenString & StrB.ToString
     End Sub
-    Private Sub MachIndenifikationsString()
-        Indenifikation = ""
+    Private Sub MachIdentifikationsString()
+        Identifikation = ""
         Dim HotelID As String = """" & StartModulNordanex.cConfig.HotelID & """"
         Dim StrB As System.Text.StringBuilder
         StrB = New System.Text.StringBuilder
@@ -520,7 +520,7 @@ Public Class clsWebRessourcen
             .Append("</POS>")
 
         End With
-        Indenifikation = StrB.ToString
+        Identifikation = StrB.ToString
 
 
     End Sub
