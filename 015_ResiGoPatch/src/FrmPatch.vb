@@ -188,11 +188,11 @@ Public Class FrmPatch
         applCKUI = System.Windows.Forms.Application.CurrentCulture.Name
 
         ' For "de-AT", InStr gives 3 and Substring(3, 2) gives "AT", the part after the hyphen.
-        Dim mSprachKurzzeichen As String = applCKUI.Substring(InStr(applCKUI, "-"), 2)
-        Dim mLaenderKurzzeichen As String = applCKUI.Substring(0, InStr(applCKUI, "-") - 1)
+        Dim mLaenderKurzzeichen As String = applCKUI.Substring(InStr(applCKUI, "-"), 2)
+        Dim mSprachKurzzeichen As String = applCKUI.Substring(0, InStr(applCKUI, "-") - 1)
 
 
-        If mSprachKurzzeichen.ToUpper <> "AT" Then
+        If mLaenderKurzzeichen.ToUpper <> "AT" Then
             MessageBox.Show("Der Patch kann nur in Österreich installiert werden.")
         Else
 
