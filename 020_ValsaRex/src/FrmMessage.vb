@@ -40,10 +40,10 @@ Friend Class FrmMessage
         Dim rect As New Rectangle(0, 0, Width, Height)
         Dim brush As LinearGradientBrush
         Select Case Verlauf
-            Case 1 : brush = New LinearGradientBrush(rect, Color1, Color2, LinearGradientMode.Vertical)
-            Case 2 : brush = New LinearGradientBrush(rect, Color2, Color1, LinearGradientMode.Vertical)
-            Case 3 : brush = New LinearGradientBrush(rect, Color1, Color2, LinearGradientMode.Horizontal)
-            Case 4 : brush = New LinearGradientBrush(rect, Color2, Color1, LinearGradientMode.Horizontal)
+            Case CMessage.Verlauf.ObenNachUnten : brush = New LinearGradientBrush(rect, Color1, Color2, LinearGradientMode.Vertical)
+            Case CMessage.Verlauf.UntenNachOben : brush = New LinearGradientBrush(rect, Color2, Color1, LinearGradientMode.Vertical)
+            Case CMessage.Verlauf.LinsNachRechts : brush = New LinearGradientBrush(rect, Color1, Color2, LinearGradientMode.Horizontal)
+            Case CMessage.Verlauf.RechtsNachLinks : brush = New LinearGradientBrush(rect, Color2, Color1, LinearGradientMode.Horizontal)
             Case Else : brush = New LinearGradientBrush(rect, Color2, Color1, LinearGradientMode.BackwardDiagonal)
         End Select
         e.Graphics.FillRectangle(brush, rect)
