@@ -116,16 +116,13 @@ Friend Class ClsConection
 
     Friend Function ExecuteQKey(SQL As String) As Integer
 
-        Dim key As Integer = 0
         mCommand.CommandText = SQL
         mCommand.ExecuteNonQuery()
 
         ' This runs on the same command and connection as the insert, so @@IDENTITY refers to that
         ' session.
         mCommand.CommandText = "SELECT @@IDENTITY;"
-        key = mCommand.ExecuteScalar
-
-        Return key
+        Return mCommand.ExecuteScalar
 
     End Function
 
