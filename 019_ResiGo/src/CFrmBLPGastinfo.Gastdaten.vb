@@ -56,7 +56,7 @@ Partial Friend Class CFrmBLPGastinfo
         ' focus.
         If r.Value > Cnf.Arbeitsdatum Then
             Antwort = Mel.Message(13)
-            If Antwort = 2 Then
+            If Antwort = MessageReturn.NO Then
                 r.Text = ""
                 e.Cancel = True
             End If

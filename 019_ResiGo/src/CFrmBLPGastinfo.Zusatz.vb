@@ -109,7 +109,7 @@ Partial Friend Class CFrmBLPGastinfo
     Private Sub Storno()
         If cGs.Checkin Then Exit Sub
         Mel.Variablele_1 = cGs.Kurzname
-        If Mel.Message(31) <> 1 Then Exit Sub
+        If Mel.Message(31) <> MessageReturn.YES Then Exit Sub
         Select Case cGs.Storno("")
             Case 0
                 RaiseEvent KillMarkierung(Me)

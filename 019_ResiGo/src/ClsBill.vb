@@ -342,7 +342,7 @@ Friend Class ClsBill
 				If art.ArtikelGeladen And art.IsArrangemntsEnthalten Then
 					ZusatzPreis = bi.EPreis
 					For Each zusatz As clsArrangement In art.Arrangements
-						If zusatz.Typ = 0 Then
+						If zusatz.Typ = EinzelArtikelTypen.StandartArtikel Then
 							HatSubItems = True
 							Dim zusatzArt As New clsArticle(zusatz.ZusatzArtikel)
 							Dim zusatzBill As New ClsBillItem
@@ -797,7 +797,7 @@ Friend Class ClsBill
 							Dim zusatzArt As New clsArticle(b.Artikel)
 							If zusatzArt.ArtikelGeladen And zusatzArt.IsArrangemntsEnthalten Then
 								For Each zusatz As clsArrangement In zusatzArt.Arrangements
-									If zusatz.Typ = 0 Then
+									If zusatz.Typ = EinzelArtikelTypen.StandartArtikel Then
 										BruttoBillItem = Fl.CommercialRound(zusatz.EPreis * CDec(zusatz.Anzahl), 2)
 										' Credit notes carry negative prices, so the sub share is
 										' negated to keep the remainder correct.

@@ -184,7 +184,7 @@ Friend Class ClsBuchung
          Dim AltGastID As Integer = Con.ExecuteSCInt("Select GastID FROM Konten WHERE KontoID=" & AltesKonto.ToString & ";")
          'Reset to store as new Buchung
          mBuchID = 0
-         mTSESendState = 0
+         mTSESendState = eTSESend.NotSend
          SaveBuchung()
          ' TSE data is sent for the new account here. Stornieren already called CheckSendTSEData
          ' for the old account when it cancelled the row.

@@ -67,7 +67,7 @@ Friend Class ClsBusinesBuchung
                     BuchAlt.Stornieren()
                     BuchNeu.BuchID = 0
                     BuchNeu.KontoNr = BuchKonto
-                    BuchNeu.TSESendState = 0
+                    BuchNeu.TSESendState = eTSESend.NotSend
                     BuchNeu.SaveBuchung()
                     ' Both accounts now hold changed postings, the new booking on one and the
                     ' cancellation on the other, so TSE data is checked for each.

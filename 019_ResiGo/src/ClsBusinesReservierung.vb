@@ -638,9 +638,9 @@ Friend Class ClsBusinesReservierung
             ' keeps the nights in the current reservation.
             iMessage = Mel.Message(159)
 
-            If iMessage = 1 Then
+            If iMessage = MessageReturn.YES Then
                 bZeigMessage = False
-            ElseIf iMessage = 2 Then
+            ElseIf iMessage = MessageReturn.NO Then
                 bZeigMessage = True
             End If
 
@@ -893,9 +893,9 @@ Friend Class ClsBusinesReservierung
             ' answer, keeps it in the current reservation.
             iMessage = Mel.Message(159)
 
-            If iMessage = 1 Then
+            If iMessage = MessageReturn.YES Then
                 bZeigMessage = False
-            ElseIf iMessage = 2 Then
+            ElseIf iMessage = MessageReturn.NO Then
                 bZeigMessage = True
             End If
 
@@ -1126,7 +1126,7 @@ Friend Class ClsBusinesReservierung
                 bret = False
                 Mel.Variablele_1 = lKategorieAlt
                 Mel.Variablele_2 = lKategorieNeu
-                If Mel.Message(55) = 1 Then
+                If Mel.Message(55) = MessageReturn.YES Then
                     'kann weitergefahren werden'
                     bret = True
                 End If

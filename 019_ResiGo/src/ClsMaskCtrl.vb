@@ -381,7 +381,7 @@ Friend Class ClsMaskCtrl
                     If SatztSperren() Then
                         Dim DelKey As String = mAktuellerKey
                         If DeleteTest() Then
-                            If Mel.Message(7) = 1 Then
+                            If Mel.Message(7) = MessageReturn.YES Then
                                 If [Delete]() Then
                                     mAktuellerKey = DelKey
                                     SatzFreigeben(DelKey)
@@ -960,7 +960,7 @@ Friend Class ClsMaskCtrl
                 If mAktuellerKey.ToUpper <> mKeyObj.Text.ToUpper Then
                     Mel.Variablele_1 = mAktuellerKey.ToUpper.Trim
                     Mel.Variablele_2 = mKeyObj.Text.ToUpper.Trim
-                    If Mel.Message(26) <> 1 Then
+                    If Mel.Message(26) <> MessageReturn.YES Then
                         mKeyObj.Text = mAktuellerKey
                         InArb = False : Exit Sub
                     Else

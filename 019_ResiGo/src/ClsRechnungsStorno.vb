@@ -170,7 +170,7 @@ Public Class ClsRechnungsStorno
                     .GastID = b.GastID : .Hauptgruppe = b.Hauptgruppe : .HauptgruppenArt = b.HauptgruppenArt : .MwStKey = b.MwStKey : .MwStKeyZusatz = b.MwStKeyZusatz : .Pauschale = b.Pauschale : .Preisliste = b.Preisliste
                     .RabattProzent = b.RabattProzent : .Verlaengerung = b.Verlaengerung : .ZahlartAconto = b.ZahlartAconto : .Zimmer = b.Zimmer : .Zusatztext = b.Zusatztext
                     ' TSESendState is reset to 0 rather than copied.
-                    .TSESendState = 0
+                    .TSESendState = eTSESend.NotSend
                     .SaveBuchung()
                     KtoNew.Buchungen.Add(bN)
                     If iNeuKonto = True Then
@@ -181,7 +181,7 @@ Public Class ClsRechnungsStorno
                             .BelegNr = b.BelegNr : .Bezeichnung = b.Bezeichnung : .BuchArt = b.BuchArt : .Buchdatum = b.Buchdatum : .EventText = b.EventText : .FixPreis = b.FixPreis
                             .GastID = b.GastID : .Hauptgruppe = b.Hauptgruppe : .HauptgruppenArt = b.HauptgruppenArt : .MwStKey = b.MwStKey : .MwStKeyZusatz = b.MwStKeyZusatz : .Pauschale = b.Pauschale : .Preisliste = b.Preisliste
                             .RabattProzent = b.RabattProzent : .Verlaengerung = b.Verlaengerung : .ZahlartAconto = b.ZahlartAconto : .Zimmer = b.Zimmer : .Zusatztext = b.Zusatztext
-                            .TSESendState = 0
+                            .TSESendState = eTSESend.NotSend
                             .SaveBuchung()
                             KtoZusatz.Buchungen.Add(bNeu)
                         End With

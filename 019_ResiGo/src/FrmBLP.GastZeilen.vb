@@ -689,7 +689,7 @@ GoHome:
                     .Zimmer = z
                     .Von = minDat
                     .Bis = maxDat
-                    .Typ = 0 'eigentlich leer
+                    .Typ = MarkierungsTyp.ZimmerMark 'eigentlich leer
                     ' Each row gets its own cursor form, with handlers wired before it is shown.
                     .Rahmen = New FrmBLPCursor
                     .Rahmen.Owner = Me

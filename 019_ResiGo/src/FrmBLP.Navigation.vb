@@ -66,7 +66,7 @@ Partial Public Class FrmBLP
 
             Gg = New ClsGast(GastID)
             Mel.Variablele_1 = Gg.Kurzname
-            If Mel.Message(31) = 1 Then
+            If Mel.Message(31) = MessageReturn.YES Then
                 SqlErg = 0
                 SqlErg = Gg.Storno("")
                 ' A Storno result of 0 is success. A result of 2 shows message 112, and any other

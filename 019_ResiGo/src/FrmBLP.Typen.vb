@@ -13,7 +13,7 @@ Partial Public Class FrmBLP
 
     Private Enum ToolBoxArten
         ''' <summary>
-        ''' ToolboxAktiv is compared with -1 when the form moves, so Keine means no toolbox is
+        ''' ToolboxAktiv is compared with Keine when the form moves, so Keine means no toolbox is
         ''' redrawn.
         ''' </summary>
         Keine = -1
@@ -279,7 +279,7 @@ Partial Public Class FrmBLP
             End If
 
             'ToolBox neu Zeichnen
-            If ToolboxAktiv > -1 Then
+            If ToolboxAktiv > ToolBoxArten.Keine Then
                 ZeigToolbox(ToolboxAktiv)
             End If
 

@@ -310,7 +310,7 @@ Partial Public Class FrmBLP
     Private Sub picZimmer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picZimmer.Click
         '---- mZimmerClickLaeuft Verhindert das Blinken und Verkleinern des Picture Boxes beim Doppelklick
 
-        If FunktionStop Or ToolboxAktiv > -1 Then Exit Sub
+        If FunktionStop Or ToolboxAktiv > ToolBoxArten.Keine Then Exit Sub
         If mZimmerClickLaeuft Then Exit Sub
         mZimmerClickLaeuft = True
 

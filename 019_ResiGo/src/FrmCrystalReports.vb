@@ -85,7 +85,7 @@ Public Class FrmCrystalReports
             gbl_ErrorBehandelt = True
             ' Only engine errors are caught here. Any other exception reaches the caller.
             If oRpt IsNot Nothing Then oRpt.Dispose()
-            mel.Message(146) 'den Bericht kann nicht gedruckt werden 
+            mel.Message(MessageEnum.DruckError) 'den Bericht kann nicht gedruckt werden 
             Exit Sub
         End Try
     End Sub

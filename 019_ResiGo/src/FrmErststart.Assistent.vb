@@ -501,10 +501,10 @@ Partial Class FrmErststart
         ' wizard open without saving.
         If dtZim.Rows.Count = 0 Then
             i = Mel.Message(113)
-            If i <> 1 Then S = False
+            If i <> MessageReturn.YES Then S = False
         ElseIf dtZim.Rows.Count = 1 Then
             i = Mel.Message(114)
-            If i <> 1 Then S = False
+            If i <> MessageReturn.YES Then S = False
         End If
         If S Then
             SpeichernErstStart()

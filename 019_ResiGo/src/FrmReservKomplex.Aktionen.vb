@@ -598,7 +598,7 @@ Partial Friend Class FrmReservKomplex
                 If nr.Length = 0 Then
                     ' A waiting room is used only after the user confirms message 34. mWartezimmer
                     ' records that the assigned number is such a room.
-                    If Mel.Message(34) = 1 Then
+                    If Mel.Message(34) = MessageReturn.YES Then
                         nr = .GetAutoWartezimmer(cbKategorie.Text, dtpAnreise.Value, dtpAbreise.Value)
                         mWartezimmer = True
                         mKat = cbKategorie.Text
@@ -662,7 +662,7 @@ Partial Friend Class FrmReservKomplex
         If cGS.GastID > 0 Then
             Mel.Variablele_1 = cGS.Kurzname
             Select Case Mel.Message(31)
-                Case 1
+                Case MessageReturn.YES
                     Dim erg As Integer = 0
                     erg = cGS.Storno("")
                     ' cGS.Storno returns 0 on success. The codes 1, 2 and 3 each show their own
@@ -696,7 +696,7 @@ Partial Friend Class FrmReservKomplex
             Mel.Variablele_1 = cRS.ReservierungsNr
             Mel.Variablele_2 = cRS.Kurzname
             Select Case Mel.Message(33)
-                Case 1
+                Case MessageReturn.YES
                     ' After a successful cancellation, the form starts over with a new empty
                     ' reservation.
                     If cRS.Storno("") = 0 Then

@@ -204,7 +204,7 @@ Partial Friend Class FrmReservKomplex
                 If udGebdatGastX.Value > Cnf.Arbeitsdatum Then
                     ' Only an answer of 2 clears the date and keeps focus; any other answer keeps
                     ' the future date.
-                    If Mel.Message(13) = 2 Then
+                    If Mel.Message(13) = MessageReturn.NO Then
                         udGebdatGast.Text = ""
                         udGebdatGastX.Value = MinDatum
                         e.Cancel = True
@@ -214,7 +214,7 @@ Partial Friend Class FrmReservKomplex
 
             If T.Name = "udGebDatPartnerGast" Then
                 If udGebDatPartnerGastX.Value > Cnf.Arbeitsdatum Then
-                    If Mel.Message(13) = 2 Then
+                    If Mel.Message(13) = MessageReturn.NO Then
                         udGebDatPartnerGast.Text = ""
                         udGebDatPartnerGastX.Value = MinDatum
                         e.Cancel = True
@@ -224,7 +224,7 @@ Partial Friend Class FrmReservKomplex
 
             If T.Name = "udGebdatFirma" Then
                 If udGebDatFirmaX.Value > Cnf.Arbeitsdatum Then
-                    If Mel.Message(13) = 2 Then
+                    If Mel.Message(13) = MessageReturn.NO Then
                         udGebDatFirma.Text = ""
                         udGebDatFirmaX.Value = MinDatum
                         e.Cancel = True
@@ -234,7 +234,7 @@ Partial Friend Class FrmReservKomplex
 
             If T.Name = "udGebDatPartnerFirma" Then
                 If udGebDatPartnerFirmaX.Value > Cnf.Arbeitsdatum Then
-                    If Mel.Message(13) = 2 Then
+                    If Mel.Message(13) = MessageReturn.NO Then
                         udGebDatPartnerFirma.Text = ""
                         udGebDatPartnerFirmaX.Value = MinDatum
                         e.Cancel = True

@@ -737,29 +737,29 @@ Partial Friend Class FrmReservKomplex
                         ' room is cleared here, the function returns True.
                         Dim test As Integer = cZT.IstZimmerFrei(tbZimmerNr.Text, dtpAnreise.Value, dtpAbreise.Value, cGs.GastID)
                         Select Case test
-                            Case 1
-                                If Mel.Message(28) <> 1 Then
+                            Case ClsReservZimmerTest.Zimmerstatus.Teilbelegt
+                                If Mel.Message(28) <> MessageReturn.YES Then
                                     tbZimmerNr.Text = ""
                                     SaveOk = True
                                 Else
                                     cbKategorie.Text = cZT.Kategorie
                                 End If
-                            Case 2
-                                If Mel.Message(29) <> 1 Then
+                            Case ClsReservZimmerTest.Zimmerstatus.Belegt
+                                If Mel.Message(29) <> MessageReturn.YES Then
                                     tbZimmerNr.Text = ""
                                     SaveOk = True
                                 Else
                                     cbKategorie.Text = cZT.Kategorie
                                 End If
-                            Case -1
+                            Case ClsReservZimmerTest.Zimmerstatus.Fehler
                                 Call Mel.Message(90)
                                 tbZimmerNr.Text = ""
                                 SaveOk = True
-                            Case -2
+                            Case ClsReservZimmerTest.Zimmerstatus.VollBelegt
                                 Call Mel.Message(89)
                                 tbZimmerNr.Text = ""
                                 SaveOk = True
-                            Case 0
+                            Case ClsReservZimmerTest.Zimmerstatus.Frei
                                 cbKategorie.Text = cZT.Kategorie
                         End Select
                         ' The same rule applies to the room's beds. With Betten at 0 the person
@@ -813,7 +813,7 @@ Partial Friend Class FrmReservKomplex
                     ' More than 100 nights must be confirmed with answer 1. Any other answer makes
                     ' the function return True, but the count is kept and departure is still
                     ' moved.
-                    If Mel.Message(17) = 1 Then
+                    If Mel.Message(17) = MessageReturn.YES Then
                     Else
                         SaveOk = True
                     End If
