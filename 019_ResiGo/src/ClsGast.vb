@@ -783,10 +783,10 @@ Friend Class ClsGast
                                 Dim preis2 As Decimal = 0
                                 If Preisfindung.FixTage > 0 Then
                                     preis2 = fixpreis * Preisfindung.FixTage
-                                    .EPreis = Fl.CommercialRound(CDec(preis2), 2)
+                                    .EPreis = Fl.CommercialRound(preis2, 2)
                                 Else
                                     preis2 = fixpreis * Preisfindung.Tagesarry.Count
-                                    .EPreis = Fl.CommercialRound(CDec(preis2), 2)
+                                    .EPreis = Fl.CommercialRound(preis2, 2)
                                 End If
                             Else
                                 .EPreis = 0

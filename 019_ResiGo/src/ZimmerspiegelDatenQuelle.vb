@@ -223,7 +223,7 @@ Public Class ZimmerspiegelDatenQuelle
         ' is none, the orderer fields keep their defaults.
         For Each mgU As clsGäste In List
 
-            txt = CStr(Cnf.CID) & mgU.ReservierungsNr
+            txt = Cnf.CID & mgU.ReservierungsNr
 
             SQL = Fl.ImplantSQL("SELECT Kurzname, Telefon, Saldo FROM Guests WHERE ReservNr = {$} AND GastArt = 1 AND GInaktiv={!};", txt, False)
             objCmd = Con.ReaderRead(SQL)
