@@ -10,7 +10,7 @@ Partial Friend Class CFrmBLPGastinfo
         mPlausibilitaetInArbeit = True
         ' Becomes True whenever a room number is cleared or more than 100 nights are not
         ' confirmed. This value is what the function returns.
-        Dim SaveOk As Boolean = False
+        Dim Abbrechen As Boolean = False
 
         'WERTEBEREICHE WERDEN NICHT NOCH EINMAL GETESTET
         'SIE SIND SCHON IM VORFELD UND BEI DER EINGABE GETESTET
@@ -123,25 +123,25 @@ Partial Friend Class CFrmBLPGastinfo
                             Case ClsReservZimmerTest.Zimmerstatus.Teilbelegt
                                 If Mel.Message(28) <> MessageReturn.YES Then
                                     tbZimmerNr.Text = ""
-                                    SaveOk = True
+                                    Abbrechen = True
                                 Else
                                     cbKategorie.Text = cZT.Kategorie
                                 End If
                             Case ClsReservZimmerTest.Zimmerstatus.Belegt
                                 If Mel.Message(29) <> MessageReturn.YES Then
                                     tbZimmerNr.Text = ""
-                                    SaveOk = True
+                                    Abbrechen = True
                                 Else
                                     cbKategorie.Text = cZT.Kategorie
                                 End If
                             Case ClsReservZimmerTest.Zimmerstatus.Fehler
                                 Call Mel.Message(90)
                                 tbZimmerNr.Text = ""
-                                SaveOk = True
+                                Abbrechen = True
                             Case ClsReservZimmerTest.Zimmerstatus.VollBelegt
                                 Call Mel.Message(89)
                                 tbZimmerNr.Text = ""
-                                SaveOk = True
+                                Abbrechen = True
                             Case ClsReservZimmerTest.Zimmerstatus.Frei
                                 cbKategorie.Text = cZT.Kategorie
                         End Select
@@ -198,7 +198,7 @@ Partial Friend Class CFrmBLPGastinfo
                     ' moved.
                     If Mel.Message(17) = MessageReturn.YES Then
                     Else
-                        SaveOk = True
+                        Abbrechen = True
                     End If
                 End If
                 dtpAbreise.Value = DateAdd(DateInterval.Day, unNaechte.Value, dtpAnreise.Value)
@@ -700,7 +700,7 @@ Partial Friend Class CFrmBLPGastinfo
 
         'ENDE
         mPlausibilitaetInArbeit = False
-        Return SaveOk
+        Return Abbrechen
 
     End Function
 

@@ -627,7 +627,7 @@ Partial Friend Class FrmReservKomplex
         mPlausiInArbeit = True
         ' Becomes True whenever a room number is cleared or more than 100 nights are not
         ' confirmed. This value is what the function returns.
-        Dim SaveOk As Boolean = False
+        Dim Abbrechen As Boolean = False
 
         'WERTEBEREICHE WERDEN NICHT NOCH EINMAL GETESTET
         'SIE SIND SCHON IM VORFELD UND BEI DER EINGABE GETESTET
@@ -740,25 +740,25 @@ Partial Friend Class FrmReservKomplex
                             Case ClsReservZimmerTest.Zimmerstatus.Teilbelegt
                                 If Mel.Message(28) <> MessageReturn.YES Then
                                     tbZimmerNr.Text = ""
-                                    SaveOk = True
+                                    Abbrechen = True
                                 Else
                                     cbKategorie.Text = cZT.Kategorie
                                 End If
                             Case ClsReservZimmerTest.Zimmerstatus.Belegt
                                 If Mel.Message(29) <> MessageReturn.YES Then
                                     tbZimmerNr.Text = ""
-                                    SaveOk = True
+                                    Abbrechen = True
                                 Else
                                     cbKategorie.Text = cZT.Kategorie
                                 End If
                             Case ClsReservZimmerTest.Zimmerstatus.Fehler
                                 Call Mel.Message(90)
                                 tbZimmerNr.Text = ""
-                                SaveOk = True
+                                Abbrechen = True
                             Case ClsReservZimmerTest.Zimmerstatus.VollBelegt
                                 Call Mel.Message(89)
                                 tbZimmerNr.Text = ""
-                                SaveOk = True
+                                Abbrechen = True
                             Case ClsReservZimmerTest.Zimmerstatus.Frei
                                 cbKategorie.Text = cZT.Kategorie
                         End Select
@@ -815,7 +815,7 @@ Partial Friend Class FrmReservKomplex
                     ' moved.
                     If Mel.Message(17) = MessageReturn.YES Then
                     Else
-                        SaveOk = True
+                        Abbrechen = True
                     End If
                 End If
                 dtpAbreise.Value = DateAdd(DateInterval.Day, unNaechteX.Value, dtpAnreise.Value)
@@ -1317,7 +1317,7 @@ Partial Friend Class FrmReservKomplex
 
         'ENDE
         mPlausiInArbeit = False
-        Return SaveOk
+        Return Abbrechen
 
     End Function
 
