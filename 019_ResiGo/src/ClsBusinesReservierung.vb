@@ -292,7 +292,7 @@ Friend Class ClsBusinesReservierung
             Dim resultstr As String = ofrmmess.StarteMesserschmittFenster(Abreise, Zimmer, Anzahl)
             ofrmmess.Close()
             If resultstr <> "" Then
-                If Mel.Message(198) = DialogResult.Cancel Then
+                If Mel.Message(198) = MessageReturn.NO Then
                     'man will nicht fortfahren
                     result = False
                 End If
@@ -479,7 +479,7 @@ Friend Class ClsBusinesReservierung
                 'es wird aktuelle abreise verändert'
                 If ogast.Anreise = Cnf.Arbeitsdatum Then
                     'die Anreise ist heute: der Gast wird storniert'
-                    If Mel.Message(52) = DialogResult.Cancel Then
+                    If Mel.Message(52) = MessageReturn.NO Then
                         ogast = Nothing
                         iRes = -1
                         m_CheckOutFuerGast = False
@@ -1156,7 +1156,7 @@ Friend Class ClsBusinesReservierung
                 Select Case OReservZimmer.Status
                     Case ClsReservZimmerTest.Zimmerstatus.Belegt
                         'Wird ersetzt'
-                        If Mel.Message(29) = DialogResult.OK Then
+                        If Mel.Message(29) = MessageReturn.YES Then
 
                         Else
                             bret = False
@@ -1164,7 +1164,7 @@ Friend Class ClsBusinesReservierung
                     Case ClsReservZimmerTest.Zimmerstatus.Teilbelegt
                         '1 = weitermachen'
                         'sonst abbrechen'
-                        If Mel.Message(28) = DialogResult.OK Then
+                        If Mel.Message(28) = MessageReturn.YES Then
 
                         Else
                             bret = False
