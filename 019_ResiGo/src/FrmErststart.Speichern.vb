@@ -73,7 +73,7 @@ Partial Friend Class FrmErststart
 
         If btmFertig.Enabled Then
             lStr = Mu.TransText("Alle Rechte")
-            If dtZim.Rows.Count <> 0 OrElse Mel.Message(mld.ERRORBESTAETIGEN) = 1 Then
+            If dtZim.Rows.Count <> 0 OrElse Mel.Message(mld.ERRORBESTAETIGEN) = MessageReturn.YES Then
                 With Cnf
                     .Arbeitsdatum = DateTime.Today
                     .Companys_ID = tbFirma.Text

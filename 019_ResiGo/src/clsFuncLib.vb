@@ -1569,10 +1569,10 @@ Friend Class ClsFuncLib
             If pAnzeigeAbfrage Then
                 iAntwort = Mel.Message("Es wurde noch kein Startbeleg erstellt. Soll dieser jetzt erstellt werden?", "Signierung", "INFORMATION", "Ja", "Nein")
             Else
-                iAntwort = 1
+                iAntwort = MessageReturn.YES
             End If
 
-            If iAntwort = 1 Then
+            If iAntwort = MessageReturn.YES Then
                 Dim SignaturErreichbar As Boolean = Fl.SignaturBistDuDa()
                 Dim MelText As String = Texte(1)
                 If SignaturErreichbar Then

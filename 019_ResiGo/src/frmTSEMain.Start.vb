@@ -77,7 +77,7 @@ Partial Public Class frmTSEMain
                     Dim lEntryTextTSE As String = "Pfadänderung wurde vom Benutzer # abgebrochen"
                     ' A reply of 1 means the user accepted. Both outcomes are logged to the
                     ' protocol.
-                    If Mel.Message("Es wurde eine Änderung des TSE-Pfades entdeckt. Soll diese angewendet werden?") = 1 Then
+                    If Mel.Message("Es wurde eine Änderung des TSE-Pfades entdeckt. Soll diese angewendet werden?") = MessageReturn.YES Then
                         SpeicherPfad(lTSEPath)
                         lEntryTextTSE = "Zugriffpfad der TSE wurde von # zu & geändert"
                         lEntryTextTSE = lEntryTextTSE.Replace("#", pPath)
@@ -276,7 +276,7 @@ Partial Public Class frmTSEMain
                 End If
             Next
             If lDateiFound Then
-                If Mel.Message("Es wurde eine angeschlossene TSE erkannt. Soll diese automatisch zugeordnet werden?", "TSE", "Frage", "Ja", "Nein") = 1 Then
+                If Mel.Message("Es wurde eine angeschlossene TSE erkannt. Soll diese automatisch zugeordnet werden?", "TSE", "Frage", "Ja", "Nein") = MessageReturn.YES Then
                     txtbConPath.Text = lFolderName
                     CheckMaskAvailes()
                 End If

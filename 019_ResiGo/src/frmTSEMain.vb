@@ -223,7 +223,7 @@ Partial Public Class frmTSEMain
 
                         mZeitWarnung = mZeitWarnung.Replace("++", mExportdauer)
 
-                        If Mel.Message(mdetail, mueberschrift, mtitel, "Weiter", "Abbruch") = 1 Then
+                        If Mel.Message(mdetail, mueberschrift, mtitel, "Weiter", "Abbruch") = MessageReturn.YES Then
 
 
                             mOK = True
@@ -262,7 +262,7 @@ WiederholungGetTSE:
                     mueberschrift = "Wechsel TSE"
                     mdetail = "Die Initialisierung der neuen TSE kann nun gestartet werden. Bitte ersetze hierfür die alte TSE durch die neue TSE."
 
-                    If Mel.Message(mdetail, mueberschrift, mtitel, "Initialisieren", "Abbrechen") = 1 Then
+                    If Mel.Message(mdetail, mueberschrift, mtitel, "Initialisieren", "Abbrechen") = MessageReturn.YES Then
 
                         mOK = True
 
@@ -275,7 +275,7 @@ WiederholungGetTSE:
                                                 "Soll die Initialisierung durchgeführt werden?"
 
 
-                        If Mel.Message(mdetail, mueberschrift, mtitel, "Ja", "Nein") = 1 Then
+                        If Mel.Message(mdetail, mueberschrift, mtitel, "Ja", "Nein") = MessageReturn.YES Then
 
                             mOK = True
 
@@ -736,7 +736,7 @@ Exit_Sub:
         Dim mText As String = "Nach der aktivierung des TSE ist es nicht mehr möglich die Funktion ""System für Echtbetrieb vorbereiten"" zu "
         mMessage = mText & " TSE aktivieren?"
 
-        If Mel.Message(mMessage, "", "Hinweis", "Ja", "Nein") = 1 Then
+        If Mel.Message(mMessage, "", "Hinweis", "Ja", "Nein") = MessageReturn.YES Then
 
             Dim mEintrag As String = "Bestätigung der Meldung /""" & mText & "/"""
 
@@ -757,7 +757,7 @@ Exit_Sub:
         ' dialog.
         Mel.Variablele_1 = "Der Einzug erfolgt per SEPA Lastschriftmandat. Die Kündigungsfrist beträgt 3 Monate vor Ablauf der Jahreslizenz."
 
-        If Mel.Message(241) <> 1 Then
+        If Mel.Message(241) <> MessageReturn.YES Then
 
             MessageInfoTSEAgreement = False
 
@@ -1013,7 +1013,7 @@ Exit_Sub:
                     End If
 
                     Dim mMessage As Integer = Mel.Message("Sind Sie sicher, dass die Signatureinheit an diesem Arbeitsplatz nicht mehr gestartet werden soll?", "Signatureinheit starten", "FRAGE", "Ja", "Abbrechen")
-                    If mMessage <> 1 Then Exit Sub
+                    If mMessage <> MessageReturn.YES Then Exit Sub
 
                     Dim mSQL2 As String = Fl.ImplantSQL("UPDATE WORKSTATIONS SET SignaturStart={!} WHERE Workstations_ID={$};", False, mArbeitsplatzID)
                     Con.ExecuteNQ(mSQL2)
@@ -1021,7 +1021,7 @@ Exit_Sub:
                 Else
 
                     Dim mMessage As Integer = Mel.Message("Sind Sie sicher, dass die Signatureinheit an diesem Arbeitsplatz gestartet werden soll?", "Signatureinheit starten", "FRAGE", "Ja", "Abbrechen")
-                    If mMessage <> 1 Then Exit Sub
+                    If mMessage <> MessageReturn.YES Then Exit Sub
 
                     Dim mSQL2 As String = Fl.ImplantSQL("UPDATE WORKSTATIONS SET SignaturStart={!} WHERE Workstations_ID={$};", True, mArbeitsplatzID)
                     Con.ExecuteNQ(mSQL2)
