@@ -92,8 +92,8 @@ Class ClsPrintParm
             .DocumentTyp = mDataDok.DokumentenType
             ' The printable size is paper size minus margins, e.g. width 2100 with margins 200 and
             ' 150 gives 1750.
-            BereichWidth = CInt(.PaperSizeWidth - .MarginsRight - .MarginsLeft)
-            BereichHeight = CInt(.PaperSizeHeight - .MarginsTop - .MarginsBottom)
+            BereichWidth = .PaperSizeWidth - .MarginsRight - .MarginsLeft
+            BereichHeight = .PaperSizeHeight - .MarginsTop - .MarginsBottom
         End With
         For Each D As cDruckDocument.DruckBereich In mDataDok.MyDruckbereiche
             newDruckBereich = New ClsDruckBereich

@@ -943,7 +943,7 @@ Public Class clsFibuExport
                         AddZeile(i1)
                         ' Prepayments (BuchArt 5) are booked with the prepayment account as debit
                         ' and their sign flipped, like the BuchArt 6 vouchers.
-                        AddZeile(Format(CDec(iSummeMwSt * -1), "F"))
+                        AddZeile(Format(iSummeMwSt * -1, "F"))
                         AddZeile("o")
                         SchreibZeileInDatei()
                     End If

@@ -1308,7 +1308,7 @@ Friend Class ClsFuncLib
         finfo = New FileInfo(sFile)
         Try
             If (finfo.Attributes And System.IO.FileAttributes.ReadOnly) <> 0 Then
-                finfo.Attributes = CType((finfo.Attributes Xor FileAttributes.ReadOnly), System.IO.FileAttributes)
+                finfo.Attributes = finfo.Attributes Xor FileAttributes.ReadOnly
             End If
         Catch ex As Exception
             gbl_ErrorBehandelt = True

@@ -247,8 +247,8 @@ Friend Class clsKassenbuchung
         Dim iMonat As Integer = 0
 
         iJahr = 0
-        iJahr = CInt(P \ 100)
-        iMonat = CInt(P - (iJahr * 100) + 1)
+        iJahr = P \ 100
+        iMonat = P - (iJahr * 100) + 1
         'Abfangen Silvester
         If iMonat > 12 Then
             iMonat = 1
@@ -276,10 +276,10 @@ Friend Class clsKassenbuchung
         Dim Sa As Date
 
         'Vormonat ermitteln (Jahr drop Monat)
-        iJahr = CInt(AktuellePeriode \ 100)
+        iJahr = AktuellePeriode \ 100
         ' For January the month becomes 0, so it wraps to December of the previous year, e.g.
         ' 202501 gives 202412.
-        iMonat = CInt(AktuellePeriode - (iJahr * 100)) - 1
+        iMonat = AktuellePeriode - (iJahr * 100) - 1
         If iMonat < 1 Then
             'Vorjahermittelung Monat=12 Jahr=jahr-1
             iMonat = 12
@@ -320,8 +320,8 @@ Friend Class clsKassenbuchung
         ElseIf NeuAnlegenErlaubt And saldoid = 0 Then
             'neuen anlegen
             iMonat = 0 : iJahr = 0
-            iJahr = CInt(AktuellePeriode \ 100)
-            iMonat = CInt(AktuellePeriode - (iJahr * 100))
+            iJahr = AktuellePeriode \ 100
+            iMonat = AktuellePeriode - (iJahr * 100)
             'den Neuen Monat die neue Saldo ID anlegen
             Sa = DateSerial(iJahr, iMonat, 1)
             ' The new carry-over row is dated the 1st of its month and marked as income, so the

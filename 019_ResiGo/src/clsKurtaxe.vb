@@ -106,36 +106,36 @@ Friend Class ClsKurtaxe
 		' Betrag is one night's amount; with seasons, it is the whole stay's.
 		If (S1 > 0) And (Betrag1 > 0) Then
 			If S1 = 1 Then
-				Infostring += S1.ToString & " " & Texte(0) & " " & FormatCurrency(CDec(Betrag1))
+				Infostring += S1.ToString & " " & Texte(0) & " " & FormatCurrency(Betrag1)
 			Else
-				Infostring += S1.ToString & " " & Texte(1) & " " & FormatCurrency(CDec(Betrag1))
+				Infostring += S1.ToString & " " & Texte(1) & " " & FormatCurrency(Betrag1)
 			End If
 		End If
 
 
 		If (S2 > 0) And (Betrag2 > 0) Then
 			If S2 = 1 Then
-				Infostring += S2.ToString & " " & Texte(0) & " " & FormatCurrency(CDec(Betrag2))
+				Infostring += S2.ToString & " " & Texte(0) & " " & FormatCurrency(Betrag2)
 			Else
-				Infostring += S2.ToString & " " & Texte(1) & " " & FormatCurrency(CDec(Betrag2))
+				Infostring += S2.ToString & " " & Texte(1) & " " & FormatCurrency(Betrag2)
 			End If
 		End If
 
 
 		If (S3 > 0) And (Betrag3 > 0) Then
 			If S3 = 1 Then
-				Infostring += S3.ToString & " " & Texte(0) & " " & FormatCurrency(CDec(Betrag3))
+				Infostring += S3.ToString & " " & Texte(0) & " " & FormatCurrency(Betrag3)
 			Else
-				Infostring += S3.ToString & " " & Texte(1) & " " & FormatCurrency(CDec(Betrag3))
+				Infostring += S3.ToString & " " & Texte(1) & " " & FormatCurrency(Betrag3)
 			End If
 		End If
 
 
 		If (S4 > 0) And (Betrag4 > 0) Then
 			If S4 = 1 Then
-				Infostring += S4.ToString & " " & Texte(0) & " " & FormatCurrency(CDec(Betrag4))
+				Infostring += S4.ToString & " " & Texte(0) & " " & FormatCurrency(Betrag4)
 			Else
-				Infostring += S4.ToString & " " & Texte(1) & " " & FormatCurrency(CDec(Betrag4))
+				Infostring += S4.ToString & " " & Texte(1) & " " & FormatCurrency(Betrag4)
 			End If
 		End If
 
