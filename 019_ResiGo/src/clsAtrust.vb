@@ -25,8 +25,7 @@ Friend Class clSchriftGroesse
     ''' </summary>
     Public ReadOnly Property Width As Integer
         Get
-            Dim v As Integer = stringSize.ToSize.Width + 5
-            Return v
+            Return stringSize.ToSize.Width + 5
         End Get
     End Property
     ''' <summary>
@@ -34,9 +33,7 @@ Friend Class clSchriftGroesse
     ''' </summary>
     Public ReadOnly Property Height As Integer
         Get
-            Dim v As Integer = stringSize.ToSize.Height
-
-            Return v
+            Return stringSize.ToSize.Height
         End Get
     End Property
 End Class

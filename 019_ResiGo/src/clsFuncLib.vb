@@ -2562,9 +2562,7 @@ Friend Class ClsFuncLib
     End Function
 
     Friend Function IstSignaturEintragVorhanden(ByVal pSignaturText As eSignaturFehlerText) As Boolean
-        Dim istVorhanden As Boolean = False
-
-        Return istVorhanden
+        Return False
     End Function
 
     Public Sub TSE_SetSignaturUnitCompany(ByVal pSUnit As eSignaturUnit)
