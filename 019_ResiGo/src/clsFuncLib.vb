@@ -2786,8 +2786,8 @@ Friend Class ClsFuncLib
     Friend Function KillBatch(pFilename As String, Optional pCheckProcessKilled As Boolean = True) As Boolean
         Dim Retvalue As Boolean = False
         Dim killed As Boolean = False
-        For Each parString As Process In Process.GetProcessesByName(pFilename)
-            parString.Kill()
+        For Each objProzess As Process In Process.GetProcessesByName(pFilename)
+            objProzess.Kill()
             killed = True
         Next
         If pCheckProcessKilled = True Then

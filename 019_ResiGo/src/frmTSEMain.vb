@@ -210,7 +210,7 @@ Partial Public Class frmTSEMain
                     ' argument and feeds the size and duration shown to the user.
                     If Export_TSEFile(mPath, mDateiname, True, clsTSE_SignaturDE.eTSEExportType.All, Nothing, Nothing, Nothing, Nothing, Nothing, False, True, mSize) Then
 
-                        Dim msrxpath As String = Convert_ExportSize(mSize)
+                        Dim mExportGroesse As String = Convert_ExportSize(mSize)
                         ' Estimate from Convert_ExportTime, for example 100 MB gives 25 minutes.
                         Dim mExportdauer As String = Convert_ExportTime(mSize)
 
@@ -218,7 +218,7 @@ Partial Public Class frmTSEMain
                         mueberschrift = "Vorbereitung Umstellung TSE"
                         mdetail = "Es wird vor der Umstellung ein TSE-Export erstellt. Dieser kann eine Größe von ## haben. Die geschätzte Dauer für den Export beträgt ++ Minuten. " & vbCrLf & "Soll die Umstellung durchgeführt werden?"
 
-                        mdetail = mdetail.Replace("##", msrxpath)
+                        mdetail = mdetail.Replace("##", mExportGroesse)
                         mdetail = mdetail.Replace("++", mExportdauer)
 
                         mZeitWarnung = mZeitWarnung.Replace("++", mExportdauer)
