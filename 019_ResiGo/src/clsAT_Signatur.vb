@@ -255,7 +255,7 @@ Public Class clsAT_Signatur
                 End If
             End If
         Else
-            If Status_V <> 0 Then
+            If Status_V <> eStatus.KeinFehler Then
                 Status = eStatus.KeinFehler
             End If
         End If
