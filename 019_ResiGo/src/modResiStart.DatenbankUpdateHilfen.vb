@@ -452,8 +452,8 @@ Partial Module modResiStart
         Con.ReaderClos(RecSet)
         ' Names are distinct, so all customers with the same Name1 get one shared Soundex value.
         Dim strUpdate As String = "UPDATE Kunden SET Soundex={$} WHERE Name1 ={$};"
-        For Each GarName As String In SerL
-            strSQL = Fl.ImplantSQL(strUpdate, Fl.Soundex(GarName), GarName)
+        For Each strName As String In SerL
+            strSQL = Fl.ImplantSQL(strUpdate, Fl.Soundex(strName), strName)
             Con.ExecuteNQ(strSQL)
         Next
     End Sub
