@@ -588,7 +588,7 @@ Exit_Sub:
         Dim mWSinTSE As clsCryptovisionVB.cvReturnGetECRMappsings = dd.GetERSMappings
 
 
-        If CInt(mWSinTSE.ReturnCode) = 0 Then
+        If mWSinTSE.ReturnCode = SeReturnCode.ok Then
             If mWSinTSE.listECRs.Count > 0 Then
                 For Each mws In mWSinTSE.listECRs
 
