@@ -595,9 +595,9 @@ Partial Public Class frmTSEMain
 
                         Me.RegistrationECR(crSeriaNumber)
 
-                        ' Only a company on the German signature unit (Signatur, the enum's older
-                        ' name for SignaturDE) gets the stored provider and has all devices
-                        ' registered. Otherwise the settings are just saved.
+                        ' Only a company on the German signature unit (SignaturDE) gets the stored
+                        ' provider and has all devices registered. Otherwise the settings are just
+                        ' saved.
                         If modResiStart.Fl.TSE_GetSignaturUnitCompany = ClsFuncLib.eSignaturUnit.SignaturDE Then
                             'Anpassung TSE
 

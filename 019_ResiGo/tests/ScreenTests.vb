@@ -299,7 +299,7 @@ Public Class ScreenTests
         Assert.Equal(r.Brutto, Con.ExecuteSCDec("SELECT Sum(GPreis) FROM BillItems WHERE BillNr=?;", Cnf.CID & r.BillNr))
     End Sub
 
-    ' Nine nights at 12345.67: the bill comes to 111111.03; taken as a Single the cents were lost.
+    ' Nine nights at 12345.67: the bill comes to 111111.03; taken as a Single the cents would be lost.
     <Fact>
     Public Sub Rechnung_GrosserBetragCentgenau()
         Hotel.NeuesHotel()
