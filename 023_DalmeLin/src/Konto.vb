@@ -14,6 +14,7 @@ Friend Class ClsKonto
     Private mGastID As Integer = 0
     Private mCID As String = Cnf.CID
     Private mBillNr As String = ""
+    Private mBillNrPrefix As String = ""
     Private mBillDate As Date = MinDatum
     Private mSaldo As Decimal = 0
     Private mKontenTyp As KontoTypen
@@ -60,10 +61,11 @@ Friend Class ClsKonto
                 mKontoNr = GetInt(1, Rdr)
                 mSaldo = GetDec(2, Rdr)
                 Dz = GetString(3, Rdr)
-                ' The stored bill number carries two leading characters that are dropped here. A
-                ' stored value of 6 characters gives the last 4. A value of 2 characters or fewer
-                ' counts as no bill, and the date falls back to MinDatum.
+                ' The stored bill number carries two leading characters that are kept aside here and
+                ' put back on save. A stored value of 6 characters gives the last 4. A value of 2
+                ' characters or fewer counts as no bill, and the date falls back to MinDatum.
                 If Dz.Trim.Length > 2 Then
+                    mBillNrPrefix = Dz.Substring(0, 2)
                     mBillNr = Dz.Substring(2)
                     mBillDate = GetDate(4, Rdr)
                 Else
@@ -112,7 +114,7 @@ Friend Class ClsKonto
                 Throw New Exception("Konto Speichern ohne GastID!")
             End If
             'jetzt bei der Kontoerzeugung und beim Speichern. 
-            BillNummer = mBillNr
+            BillNummer = If(mBillNr = "", "", mBillNrPrefix & mBillNr)
             ' Without NeuErzingen, an account with no number reuses the guest's open account
             ' (Berechnet False) if one exists. With NeuErzingen, a new row is always inserted when
             ' the number is 0.
@@ -377,6 +379,7 @@ Friend Class ClsKonto
         End Get
         Set(ByVal Value As String)
             mBillNr = Value
+            mBillNrPrefix = ""
         End Set
     End Property
     Friend Property BillDate() As Date

@@ -86,6 +86,19 @@ Public Class BuchungTests
     End Sub
 
     <Fact>
+    Public Sub AnAccountLoadedAndSavedAgainKeepsItsStoredBillNumber()
+        KasseEinrichten()
+        Assert.Equal(0, New clsResigoPOSUniversal().ReadFile(SchreibeDatei("OSUMSATZ.DAT", Umsatzzeile("101", GastID, "12.50"))))
+        Schreibe("UPDATE Konten SET BillNr=?, BillDate=? WHERE KontoID=?", "01004711", Arbeitsdatum, OffenesKonto())
+
+        Dim Konto As New ClsKonto(OffenesKonto())
+        Assert.Equal("004711", Konto.BillNr)
+        Konto.SaveKonto()
+
+        Assert.Equal("01004711", Lies("SELECT BillNr FROM Konten").Rows(0)(0))
+    End Sub
+
+    <Fact>
     Public Sub ALineWithoutADateStopsTheSalesFileWhichIsKeptAsAnErrorFile()
         KasseEinrichten()
         Dim Ohne As String = Umsatzzeile("101", GastID, "8.90").Replace(Arbeitsdatum.ToString("yyyyMMdd"), Space(8))
