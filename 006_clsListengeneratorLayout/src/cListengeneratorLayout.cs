@@ -93,10 +93,39 @@ namespace clsListengeneratorLayout
             System.IO.FileStream stream;
 
             cListengeneratorLayout lclLayout = new cListengeneratorLayout();
+            formatter.Binder = new LayoutBinder();
             stream = new System.IO.FileStream(Dateiname, System.IO.FileMode.Open, System.IO.FileAccess.Read);
             lclLayout = (cListengeneratorLayout)formatter.Deserialize(stream);
             stream.Close();
             return lclLayout;
+        }
+
+        /// Lässt beim Laden nur die Typen zu, die ein gespeichertes Layout enthält
+        private sealed class LayoutBinder : System.Runtime.Serialization.SerializationBinder
+        {
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                Type t = Type.GetType(typeName + ", " + assemblyName);
+                if (t == null || !Erlaubt(t))
+                    throw new System.Runtime.Serialization.SerializationException("Typ nicht erlaubt: " + typeName);
+                return t;
+            }
+
+            private static bool Erlaubt(Type t)
+            {
+                if (t.IsArray)
+                    return Erlaubt(t.GetElementType());
+                if (t.Assembly == typeof(cListengeneratorLayout).Assembly || t.IsPrimitive || t.IsEnum
+                    || t == typeof(string) || t == typeof(decimal) || t == typeof(DateTime) || t == typeof(System.Drawing.Color))
+                    return true;
+                if (t.Assembly != typeof(object).Assembly
+                    || (t.Namespace != "System.Collections" && t.Namespace != "System.Collections.Generic"))
+                    return false;
+                foreach (Type a in t.GetGenericArguments())
+                    if (!Erlaubt(a))
+                        return false;
+                return true;
+            }
         }
 
         /// Hilfslinie hinzufügen

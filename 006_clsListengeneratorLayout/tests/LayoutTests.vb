@@ -31,4 +31,15 @@ Public Class LayoutTests
         IO.File.Delete(Datei)
     End Sub
 
+    ''' A file holding some other serializable type is refused, not deserialized.
+    <Fact>
+    Public Sub LoadRefusesTypesNotInALayout()
+        Dim Datei As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Using Stream As New IO.FileStream(Datei, IO.FileMode.Create)
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(Stream, New Version(1, 0))
+        End Using
+        Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() cListengeneratorLayout.LoadState(Datei))
+        IO.File.Delete(Datei)
+    End Sub
+
 End Class
