@@ -49,7 +49,7 @@ Public Class clsStdVariablen
         End With
         ' The extra parentheses turn the argument into an expression. IList.Add already takes its
         ' parameter by value, so this behaves the same as the single-parenthesis call used for
-        ' BP050.
+        ' BP054.
         List.Add((mStdVariable))
 
         mStdVariable = New DocuEdit.clsStdVariable
@@ -1152,7 +1152,7 @@ Public Class clsStdVariablen
 
         mStdVariable = New DocuEdit.clsStdVariable
         With mStdVariable
-            .Kennung = ("BP050")
+            .Kennung = ("BP054")
             .Text = Mu.TransText("Rabattprozent")
             .Gruppe = sGruppe
             .ZonePrefers = DocuEdit.drZonenTypen.BillPosten

@@ -215,4 +215,15 @@ Public Class EditorTests
         Assert.Equal("Standard", ed.txtBeschreibung.Text)
     End Sub
 
+    ''' <summary>
+    ''' Each field of an invoice item has its own code; [BP050] is the booking date, as the stored
+    ''' standard invoice and ResiGo's merge read it.
+    ''' </summary>
+    <Fact>
+    Public Sub PostenVariablenHabenEigeneKennungen()
+        Dim Posten As List(Of clsStdVariable) = New clsStdVariablen().Cast(Of clsStdVariable).Where(Function(v) v.ZonePrefers = drZonenTypen.BillPosten).ToList
+        Assert.Equal(Posten.Count, Posten.Select(Function(v) v.Kennung).Distinct.Count)
+        Assert.Equal(Mu.TransText("Buchdatum"), Posten.Single(Function(v) v.Kennung = "BP050").Text)
+    End Sub
+
 End Class
