@@ -129,7 +129,7 @@ Public Class cTextBoxDateTime : Inherits TextBox
         Set(ByVal Value As String)
             If IsDate(Value) Then
                 mValue = CDate(Value)
-                If mValue = DateTime.MinValue Then
+                If mValue = DateTime.MinValue And Not iTime Then
                     MyBase.Text = ""
                 Else
                     MyBase.Text = FormatDateTime(mValue, mDateFormat)
@@ -184,7 +184,9 @@ Public Class cTextBoxDateTime : Inherits TextBox
                     End If
                 End If
             ElseIf iTime Then
-
+                ' A time of 00:00 parses to DateTime.MinValue, which means no value, so midnight
+                ' is kept as 00:00 of the following day.
+                If mValue = DateTime.MinValue Then mValue = mValue.AddDays(1)
             End If
         Else
             mValue = DateTime.MinValue
