@@ -311,7 +311,8 @@ Public Class ClsBucheInResiGo
     End Sub
     ''' <summary>
     ''' A stored number of 0 means the booking was never entered, so nothing is deleted or logged.
-    ''' Only the Reservations row is deleted here.
+    ''' Only the Reservations row is deleted here. The number is then stored on the cancellation
+    ''' too, so it is not loaded again as a booking without a number.
     ''' </summary>
     Private Sub DeletedResiGo(ByVal UID As Integer)
         Dim sql As String
@@ -326,6 +327,9 @@ Public Class ClsBucheInResiGo
 
             Dim Pro As String = "Reservierung gelöscht " & ResiGoResNr.ToString
             StartModulNordanex.Fl.SchreibArbeitsProtokoll(Pro, 0, "")
+
+            sql = StartModulNordanex.pp.ConNordanexDB.ImplantSQL("UPDATE Reservations SET ResiGoResNr={#} WHERE ID={#}", ResiGoResNr, UID)
+            StartModulNordanex.pp.ConNordanexDB.ExecuteNQ(sql)
         End If
 
     End Sub

@@ -82,6 +82,20 @@ Public Class NordanexTests
     End Sub
 
     <Fact>
+    Public Sub StornoWirdNurEinmalVerarbeitet()
+        S.Reservierungen(S.Buchung(14))
+        Dim f As FrmNordanex = S.Hauptfenster()
+        S.Takt(f)
+        S.Reservierungen(S.Buchung(14), S.Buchung(15))
+        S.Takt(f)
+
+        S.Takt(f)
+
+        Assert.Single(S.Zeilen("ResiGo", "SELECT WorkText FROM ArbeitsProtokoll WHERE WorkText=?;", "Reservierung gelöscht 1001"))
+        Assert.Equal({"1001"}, S.Zeilen("Nordanex", "SELECT ResiGoResNr FROM Reservations WHERE Typ=15;").Single)
+    End Sub
+
+    <Fact>
     Public Sub FreieZimmerWerdenJeKategorieGesendetUndNurGeaendertWiederholt()
         S.Schreibe("INSERT INTO Base (GastID, Datum, Rooms_ID, AnzPers, CID, Wartezimmer) VALUES (?,?,?,?,?,?);", 1, New Date(2024, 6, 5), "01102", 2, "01", False)
         Dim f As FrmNordanex = S.Hauptfenster()
