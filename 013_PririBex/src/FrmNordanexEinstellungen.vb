@@ -162,7 +162,7 @@ Public Class FrmNordanexEinstellungen
         nupMinuten.Value = cConfig.Intervall
         cbMitPreis.Checked = cConfig.MitPreis
 
-        cbxAutobuchen.Checked = cConfig.Autobuchen
+        cbxAutobuchen.Checked = cConfig.Autobuchen AndAlso iAutobuchen
         cbxRestrans.Checked = cConfig.ResTrans
 
         ' An empty stored name selects entry 0, "Kein Sound".

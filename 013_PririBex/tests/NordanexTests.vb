@@ -212,4 +212,21 @@ Public Class NordanexTests
         Assert.Contains("<EchoData><![CDATA[PririBexPing]]></EchoData>", CStr(S.Anfragen("OTA_PingRQ").Single()("body")))
         e.Close()
     End Sub
+
+    <Fact>
+    Public Sub OhneInternetIDWirdAutobuchenAusGespeichert()
+        S.Schreibe("UPDATE Artikel SET InternetID=0;")
+        Dim e As New FrmNordanexEinstellungen
+        e.Show()
+        Dim Ende As Date = Now.AddSeconds(20)
+        While e.lblStatus.ForeColor <> Drawing.Color.Green AndAlso e.lblStatus.ForeColor <> Drawing.Color.Red AndAlso Now < Ende
+            Windows.Forms.Application.DoEvents()
+        End While
+        Assert.False(e.cbxAutobuchen.Enabled)
+        Assert.False(e.cbxAutobuchen.Checked)
+
+        S.Ereignis(e, "Button1_Click")
+
+        Assert.False(New clsNordanexConfig(StartModulNordanex.DatinameConfig).Autobuchen)
+    End Sub
 End Class
