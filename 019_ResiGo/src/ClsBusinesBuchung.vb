@@ -215,6 +215,12 @@ Friend Class ClsBusinesBuchung
         ' Kontonummer holds the account of the last posted service, or 0 when none was posted.
         Dim Tse As New clsTSE_SignaturDE(Kontonummer)
         Tse.CheckSendTSEData(Nothing)
+        ' With ExtrasSelbst the services may have gone to both accounts, so the other one is
+        ' checked too.
+        If Vorausbuchung AndAlso FixKontoNummer <> Buchkonto Then
+            Tse = New clsTSE_SignaturDE(If(Kontonummer = Buchkonto, FixKontoNummer, Buchkonto))
+            Tse.CheckSendTSEData(Nothing)
+        End If
         Cursor.Current = Cursors.Default
     End Function
     ''' <summary>

@@ -241,6 +241,30 @@ Public Class ReservierungTests
         Assert.Equal(24.94D, Con.ExecuteSCDec("SELECT EPreis FROM Fixleistungen WHERE GastID=? AND Artikel_ID=? AND Datum=?;", g.GastID, Cnf.CID & "FRÜ", g.Anreise))
     End Sub
 
+    ' A guest who pays the extras himself: the room goes to the booker's account, breakfast to
+    ' his own. With the German TSE (its answers given as the signature program gives them), the
+    ' postings of both accounts are sent.
+    <Fact>
+    Public Sub Vorausbuchung_ExtrasSelbst_SendetBeideKontenAnDieTSE()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Dim g As New ClsGast(EinzigerGast(ResNr()).GastID)
+        g.ZahlStatus = Zahlerstatus.ExtrasSelbst
+        g.SaveGast()
+        Con.ExecuteNQ("UPDATE Companys SET SignaturUnit=?", CInt(ClsFuncLib.eSignaturUnit.SignaturDE))
+        Dim Signaturprogramm As New Timer With {.Interval = 50}
+        AddHandler Signaturprogramm.Tick, Sub() ConSig.ExecuteNQ("UPDATE TSESIGNATUR SET INFORMATION=?, TSEID=?, TSECOUNTER=?, ERLEDIGT=? WHERE OK=? AND ERLEDIGT=?", "sig", "1", "1", True, True, False)
+        Signaturprogramm.Start()
+        Try
+            Assert.True(Blog.Buchung.Vorausbuchung(g.GastID))
+        Finally
+            Signaturprogramm.Dispose()
+        End Try
+        Assert.Equal(2, Con.ExecuteSCInt("SELECT Count(*) FROM (SELECT DISTINCT KontenID FROM Buchungen);"))
+        Assert.Equal(0, Con.ExecuteSCInt("SELECT Count(*) FROM Buchungen WHERE TSESTATE=?;", 0))
+    End Sub
+
     <Fact>
     Public Sub Umzug_BehaeltDieKinderDerAufenthaltstage()
         Dim f As FrmReservKomplex = NeueBuchung()
