@@ -1304,7 +1304,7 @@ Friend Class ClsBusinesReservierung
                     If .Checkin Then
                         'gast ist eingecheckt, die Anreise bleibt'
                         'neue abreise muss aber größer/gleich dem Arbeitsdatum sein'
-                        If NeueAbreise < Cnf.Arbeitsdatum Then bret = False Else NeueAnreise = .Anreise
+                        If NeueAbreise < Cnf.Arbeitsdatum Then Return False Else NeueAnreise = .Anreise
                     End If
                     If bret Then
                         ' Days are added only when the new stay has more nights than the old one.

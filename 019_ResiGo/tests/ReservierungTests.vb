@@ -241,6 +241,23 @@ Public Class ReservierungTests
         Assert.Equal(24.94D, Con.ExecuteSCDec("SELECT EPreis FROM Fixleistungen WHERE GastID=? AND Artikel_ID=? AND Datum=?;", g.GastID, Cnf.CID & "FRÜ", g.Anreise))
     End Sub
 
+    ' A checked-in guest given a departure before the working date: the change is refused, and
+    ' his dates and fixed services stay as they were.
+    <Fact>
+    Public Sub AnAbreiseAendern_EingecheckterGastAbreiseVorArbeitsdatum_BleibtUnveraendert()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Dim g As New ClsGast(EinzigerGast(ResNr()).GastID)
+        g.Checkin = True
+        g.SaveGast(False)
+        Dim Fix As Integer = New ClsFixLeistungen(g.GastID).Count
+        Assert.False(Blog.Reservierung.AnAbreiseAendern(g.GastID, g.Anreise, Cnf.Arbeitsdatum.AddDays(-1)))
+        Dim Danach As New ClsGast(g.GastID)
+        Assert.Equal(g.Abreise, Danach.Abreise)
+        Assert.Equal(Fix, New ClsFixLeistungen(g.GastID).Count)
+    End Sub
+
     ' A guest who pays the extras himself: the room goes to the booker's account, breakfast to
     ' his own. With the German TSE (its answers given as the signature program gives them), the
     ' postings of both accounts are sent.
