@@ -112,12 +112,12 @@ Public Class clsSignaturMessage
     End Sub
 
     ''' <summary>
-    ''' Adds one row per log entry, ordered by Datum. The sub-item order has to match the ListView
-    ''' columns, and the selected ID is not shown.
+    ''' Adds one row per log entry from Von to Bis (both inclusive), ordered by Datum. The sub-item
+    ''' order has to match the ListView columns, and the selected ID is not shown.
     ''' </summary>
     Friend Sub FuelleListview(ByRef lv As ListView, Von As DateTime, Bis As DateTime)
 
-        Dim SQLSelect As String = Fl.ImplantSQL("SELECT Datum, UsersId, WorkText, MessageTyp, PVersion, CashboxID, SignaturTyp, AesKey,HASHCODE, ID FROM Fiskalmessage ")
+        Dim SQLSelect As String = Fl.ImplantSQL("SELECT Datum, UsersId, WorkText, MessageTyp, PVersion, CashboxID, SignaturTyp, AesKey,HASHCODE, ID FROM Fiskalmessage WHERE Datum >= ? AND Datum <= ? ")
         Dim SQLSammelbeleg As String = ""
         Dim SQLSort As String = " ORDER BY Datum "
 
@@ -126,7 +126,7 @@ Public Class clsSignaturMessage
         lv.Items.Clear()
         lv.BeginUpdate()
 
-        Dim RD As OleDb.OleDbDataReader = Con.ReaderRead(sql)
+        Dim RD As OleDb.OleDbDataReader = Con.ReaderRead(sql, Von, Bis)
         While RD.Read
 
             With lv.Items.Add(Fl.GetDate(0, RD).ToString).SubItems

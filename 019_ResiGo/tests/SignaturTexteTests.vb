@@ -93,6 +93,17 @@ Public Class SignaturTexteTests
     End Sub
 
     <Fact>
+    Public Sub Protokoll_ZeigtNurDieEintraegeDesZeitraums()
+        Hotel.NeuesHotel()
+        For Each e In {({"Vorher", "2019-12-31"}), ({"Im Zeitraum", "2020-06-01"}), ({"Nachher", "2021-01-02"})}
+            Con.ExecuteNQ("INSERT INTO FiskalMessage (WorkText, UsersID, Datum) VALUES (?, ?, ?)", e(0), Hotel.Benutzer, Date.Parse(e(1)))
+        Next
+        Dim lv As New ListView
+        Call New clsSignaturMessage().FuelleListview(lv, #1/1/2020#, #12/31/2020#)
+        Assert.Equal({"Im Zeitraum"}, lv.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(2).Text).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub Start_LiestDenArbeitsplatzDerTSE()
         Hotel.NeueDatenbank()
         ' The workstation as frmTSEMain registers it, beside the program; then the program starts.
