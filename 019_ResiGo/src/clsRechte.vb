@@ -354,9 +354,9 @@ Friend Class ClsModule : Inherits CollectionBase
 
     End Sub
 
-    Default Friend ReadOnly Property Item(ByVal Index As Integer) As ClsModule
+    Default Friend ReadOnly Property Item(ByVal Index As Integer) As cbasModul
         Get
-            Return CType(List(Index), ClsModule)
+            Return CType(List(Index), cbasModul)
         End Get
     End Property
 

@@ -23,6 +23,13 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Rechte_ModulNachIndex()
+        Hotel.NeueDatenbank()
+        Dim m As Object = Lz.AlleModule(0)
+        Assert.Equal("Backoffice", CType(m, cbasModul).Name)
+    End Sub
+
+    <Fact>
     Public Sub Anmeldung_LeeresUndFalschesPasswortAbgewiesen()
         Hotel.NeuesHotel()
         Cnf.Users_IDOhneGetUser = ""
