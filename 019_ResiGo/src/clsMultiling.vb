@@ -347,7 +347,10 @@ Friend Class clsMultiling
                 For Each TBI As ToolBarButton In tb.Buttons
                     ctrlr = tb.RectangleToScreen(TBI.Rectangle)
                     If ctrlr.IntersectsWith(SearchRec) Then
-                        cName = tb.Name & "/B" & TBI.Text
+                        ' The key holds the caption AllControls found, the source text. A translated
+                        ' button shows the text of its element in this language.
+                        cName = ConSys.ExecuteSCString("SELECT MultilingElemente.ControlName FROM MultilingElemente INNER JOIN Multiling ON MultilingElemente.TextID = Multiling.Text_ID WHERE MultilingElemente.FormName=? AND MultilingElemente.ControlName LIKE ? AND Multiling.T" & TranslateIn.ToString & "=?;", FormName, tb.Name & "/B%", TBI.Text)
+                        If cName = "" Then cName = tb.Name & "/B" & TBI.Text
                         ContainerControl = foundControl
                         Exit For
                     End If

@@ -333,6 +333,37 @@ Public Class ScreenTests
         Assert.Equal(3, IO.File.ReadAllLines(Hotel.Datenordner & "b.csv").Length)
     End Sub
 
+    ''' <summary>
+    ''' Ctrl+Alt+L on a toolbar button that shows its English text opens the translation of its
+    ''' German caption.
+    ''' </summary>
+    <Fact>
+    Public Sub Uebersetzung_ToolbarKnopfInEnglisch()
+        Hotel.NeuesHotel()
+        Cnf.UserSprache = 1
+        ConSys.ExecuteNQ("INSERT INTO Multiling (Text_ID, HashCode, T0, T1) VALUES (?, ?, ?, ?)", 90001, "Neu".GetHashCode, "Neu", "New")
+        Dim t As New Form With {.Name = "FrmUebersetzung"}
+        Dim tb As New ToolBar With {.Name = "tbTest"}
+        tb.Buttons.Add("Neu")
+        t.Controls.Add(tb)
+        Mu.TransWindow(t)
+        Dim Geoeffnet As String = Nothing
+        Hotel.Bediene(Of CFrmMulilingForm)(Sub(m)
+                                              Geoeffnet = m.txtMultiling.Text
+                                              m.Close()
+                                          End Sub)
+        Try
+            t.Show()
+            Application.DoEvents()
+            Assert.Equal("New", tb.Buttons(0).Text)
+            Dim p As Drawing.Point = tb.PointToScreen(tb.Buttons(0).Rectangle.Location + New Drawing.Size(2, 2))
+            Mu.ViewFormControl(t, p.X, p.Y)
+        Finally
+            t.Close()
+        End Try
+        Assert.Equal("New", Geoeffnet)
+    End Sub
+
     <Fact>
     Public Sub Message_ZeigtZeileUndGibtDenGeklicktenKnopf()
         Hotel.NeuesHotel()
