@@ -153,7 +153,7 @@ Module modeStart
         If System.IO.File.Exists(AppPfad & File) Then
             conStr = "File Name = " & AppPfad & File
         Else
-            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=SYSTEM_DB_PASSWORD"
+            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SystemDBPassword")
         End If
         ConSys = New ClsConection(conStr)
         Call ConSys.OpenConection()
