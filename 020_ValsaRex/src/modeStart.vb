@@ -168,7 +168,7 @@ Module modeStart
         If System.IO.File.Exists(AppPfad & File) Then
             conStr = "File Name = " & AppPfad & File
         Else
-            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGo.mdb;Jet OLEDB:Database Password=MAIN_DB_PASSWORD"
+            conStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGo.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("DBPassword")
         End If
         ConDB = New ClsConection(conStr)
         Call ConDB.OpenConection()
