@@ -154,7 +154,7 @@ Public Class FrmErrorPartner
 
             smtp.DeliveryMethod = SmtpDeliveryMethod.Network
 
-            smtp.Credentials = New System.Net.NetworkCredential("<SMTP_USER>", "<SMTP_PASSWORD>")
+            smtp.Credentials = New System.Net.NetworkCredential(Configuration.ConfigurationManager.AppSettings("ErrorMailUser"), Configuration.ConfigurationManager.AppSettings("ErrorMailPassword"))
             ' SendAsync returns at once. Only exceptions raised before sending reach the Catch,
             ' and later results arrive through SendCompleted.
             smtp.SendAsync(MailNachricht, MailNachricht)
