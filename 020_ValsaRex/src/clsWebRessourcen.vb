@@ -566,8 +566,8 @@ Public Class clsWebRessourcen
         If IO.File.Exists(ResiGoSda) And IO.File.Exists(ResiGoOK) Then
 
             Dim FTPClientResigo As New cFtpClient(If(Configuration.ConfigurationManager.AppSettings("GlobalFTP"), "ftp://upload.example/DataUpload"))
-            FTPClientResigo.Password = "<FTP_PASSWORD>"
-            FTPClientResigo.UserName = "<FTP_USER>"
+            FTPClientResigo.Password = Configuration.ConfigurationManager.AppSettings("GlobalFTPPassword")
+            FTPClientResigo.UserName = Configuration.ConfigurationManager.AppSettings("GlobalFTPUser")
 
             ' The remote name is built from Cnf.GlobalID and Cnf.GlobalPasswort. The data file and
             ' the marker differ only in their extension.
