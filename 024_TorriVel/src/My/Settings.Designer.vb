@@ -31,6 +31,26 @@ Namespace My
                 Return CType(Me("TorriVel_de_lanlavik_pmsif_LANLAVIK_x0020_PMS_Interface_x0020_Version_x0020_2_0"), String)
             End Get
         End Property
+
+        ''' <summary>
+        ''' Login of the mail account that the error report is sent through; TorriVel.exe.config
+        ''' holds it.
+        ''' </summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+        Public ReadOnly Property ErrorMailUser() As String
+            Get
+                Return CType(Me("ErrorMailUser"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+        Public ReadOnly Property ErrorMailPassword() As String
+            Get
+                Return CType(Me("ErrorMailPassword"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
