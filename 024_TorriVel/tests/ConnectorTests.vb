@@ -157,6 +157,20 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub ARoomWithoutNightsIsSkippedAndTheBookingsOtherRoomIsBooked()
+        GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Active"", ""Type"": ""Normal"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
+                   """Customer"": {""ForeName"": ""Karl"", ""FamilyName"": ""Huber"", ""Address"": {""City"": ""Graz""}}, ""Guests"": [], ""Channel"": {""UID"": 7, ""Name"": ""Booking""}, " &
+                   """Rooms"": [{""UID"": 101, ""Name"": ""Doppelzimmer"", ""Category"": ""DoubleRoom"", ""Nights"": []}, " &
+                   "{""UID"": 101, ""Name"": ""Doppelzimmer"", ""Category"": ""DoubleRoom"", ""Nights"": [{""Date"": ""2026-12-23T00:00:00"", ""Rates"": [{""UID"": 55, ""Name"": ""Standard"", ""PricePerPiece"": 120, ""Quantity"": 1, ""NumberOfPersons"": 2, ""Price"": 120}]}]}], " &
+                   """AddOns"": [], ""ThirdPartyAddOns"": []}")
+
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.NotEqual("*****FEHLERHAFTE DATEN VON LANLAVIK*****", Wert(Ordner, "Lanlavik.mdb", "SELECT Comments FROM Reservations WHERE UID=9002"))
+        Assert.Equal(1, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Guests INNER JOIN Reservations ON Guests.ReservNr=Reservations.ReservNr WHERE Reservations.ReservDurch='Lanlavik - Booking (9002)' AND Guests.GastArt=0 AND Guests.Anreise=#12/23/2026#")))
+    End Sub
+
+    <Fact>
     Public Sub AMalformedAnswerIsLoggedAndNothingIsStoredOrCommitted()
         ' A status the service's types don't know makes the whole answer unreadable.
         GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Unbekannt"", ""Created"": ""2026-12-15T09:00:00"", ""Customer"": {""FamilyName"": ""Maier""}}")
