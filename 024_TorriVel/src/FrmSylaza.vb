@@ -340,45 +340,49 @@ Public Class FrmSylaza
 
 
 
-                LeseArbeitsdatum()
-                iAenderungSetzen = False
-                If cConfig.ResTrans Then
-                    LeseReservierungenVonLanlavik()
-                    If cConfig.Autobuchen Then
-                        ' A True result triggers the sound and NewRes.txt below. The booked days
-                        ' are passed on so the following Aufgehts marks them as changed.
-                        iAenderungSetzen = cBuchen.BucheReservierungInResiGo(0)
-                        For Each inn As iBuchSave In cBuchen.iBuchList
-                            iBuchList.Add(inn)
-                        Next
+                ' An exception here still ends in the Finally, so the next tick runs again.
+                Try
+                    LeseArbeitsdatum()
+                    iAenderungSetzen = False
+                    If cConfig.ResTrans Then
+                        LeseReservierungenVonLanlavik()
+                        If cConfig.Autobuchen Then
+                            ' A True result triggers the sound and NewRes.txt below. The booked days
+                            ' are passed on so the following Aufgehts marks them as changed.
+                            iAenderungSetzen = cBuchen.BucheReservierungInResiGo(0)
+                            For Each inn As iBuchSave In cBuchen.iBuchList
+                                iBuchList.Add(inn)
+                            Next
 
+                        End If
                     End If
-                End If
-                Aufgehts()
-                pp.ConDB.CloseConnection()
-                pp.ConSys.CloseConnection()
-                pp.ConD21DB.CloseConnection()
-                ' LastAktion is saved after every run that reached this point, whether or not
-                ' sending succeeded.
-                cConfig.SaveLastAction(Now)
-                If iAenderungSetzen Then
-                    Threading.Thread.Sleep(2000)
+                    Aufgehts()
+                    pp.ConDB.CloseConnection()
+                    pp.ConSys.CloseConnection()
+                    pp.ConD21DB.CloseConnection()
+                    ' LastAktion is saved after every run that reached this point, whether or not
+                    ' sending succeeded.
+                    cConfig.SaveLastAction(Now)
+                    If iAenderungSetzen Then
+                        Threading.Thread.Sleep(2000)
 
-                    If cConfig.SoundDatei <> "" Then
-                        If IO.File.Exists(pp.Path & "Sound\" & cConfig.SoundDatei) Then mPlaySound(pp.Path & "Sound\" & cConfig.SoundDatei)
+                        If cConfig.SoundDatei <> "" Then
+                            If IO.File.Exists(pp.Path & "Sound\" & cConfig.SoundDatei) Then mPlaySound(pp.Path & "Sound\" & cConfig.SoundDatei)
+                        End If
+                        ' The file is recreated on every run that booked reservations, with a single
+                        ' space as content.
+                        Dim FliN As String = pp.Path & "NewRes.txt"
+                        If IO.File.Exists(FliN) Then IO.File.Delete(FliN)
+                        Dim sW As New IO.StreamWriter(FliN)
+                        sW.Write(" ")
+                        sW.Close()
                     End If
-                    ' The file is recreated on every run that booked reservations, with a single
-                    ' space as content.
-                    Dim FliN As String = pp.Path & "NewRes.txt"
-                    If IO.File.Exists(FliN) Then IO.File.Delete(FliN)
-                    Dim sW As New IO.StreamWriter(FliN)
-                    sW.Write(" ")
-                    sW.Close()
-                End If
-                Timer1.Interval = mInterval
-                Timer1.Enabled = True
-                mutex = False
-                BinAmArbeiten = False
+                Finally
+                    Timer1.Interval = mInterval
+                    Timer1.Enabled = True
+                    mutex = False
+                    BinAmArbeiten = False
+                End Try
                 ' Aufgehts replaces the icon when it starts, so only an error set inside Aufgehts
                 ' survives here.
                 If Not NotifyIcon1.Icon Is IconError Then NotifyIcon1.Icon = IconOK

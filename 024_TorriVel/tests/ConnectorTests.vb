@@ -171,6 +171,17 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub ATimerRunEndedByADatabaseErrorLeavesTheNextRunToWork()
+        ' Without this column of Lanlavik.mdb, reading the stored bookings for booking fails.
+        Wert(Ordner, "Lanlavik.mdb", "ALTER TABLE Reservations DROP COLUMN Url2")
+
+        Dim Fehler As Exception = Assert.ThrowsAny(Of Exception)(Sub() Lauf(Ordner, Port, "Timer1_Tick", "Timer1_Tick"))
+
+        ' The second run gets as far as the first.
+        Assert.Equal(2, Split(Fehler.Message, "Timer1_Tick: ").Length - 1)
+    End Sub
+
+    <Fact>
     Public Sub AMalformedAnswerIsLoggedAndNothingIsStoredOrCommitted()
         ' A status the service's types don't know makes the whole answer unreadable.
         GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Unbekannt"", ""Created"": ""2026-12-15T09:00:00"", ""Customer"": {""FamilyName"": ""Maier""}}")

@@ -22,14 +22,22 @@ Friend Module LaufModul
         pp.ConD21DB.CloseConnection()
         cConfig = New clsDirs21Config(DatinameConfig)
         TorriVel.My.MyProject.WebServices.DIRS21PMSInterfaceVersion20.Url = "http://127.0.0.1:" & args(0) & "/PMSInterface.asmx"
+        Dim Ergebnis As Integer = 0
         Using Form As New FrmSylaza
             For Each Handler As String In args.Skip(1)
                 cConfig.LastAktion = Today
-                GetType(FrmSylaza).GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic) _
-                    .Invoke(Form, New Object() {Form, EventArgs.Empty})
+                ' An exception ends the handler, as the program's error handler does, and the next
+                ' one runs; the runner then ends with 1 and the exceptions on stderr.
+                Try
+                    GetType(FrmSylaza).GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic) _
+                        .Invoke(Form, New Object() {Form, EventArgs.Empty})
+                Catch ex As TargetInvocationException
+                    Console.Error.WriteLine(Handler & ": " & ex.InnerException.ToString)
+                    Ergebnis = 1
+                End Try
             Next
         End Using
-        Return 0
+        Return Ergebnis
     End Function
 
 End Module
