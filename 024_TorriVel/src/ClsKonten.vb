@@ -107,7 +107,7 @@ Friend Class ClsKonten
                 Konto.UmsatzsteuerID = .UmsatzSteuerID
             End With
 
-            Konto.SaveKonto(False)
+            Konto.SaveKonto(True)
 
             Return Konto.KontoNr
 

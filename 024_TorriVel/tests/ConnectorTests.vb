@@ -182,6 +182,17 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub ANewAccountBesideTheGuestsOpenAccountIsAddedAndLeavesThatOneAsItWas()
+        Ausfuehren(Ordner, "INSERT INTO Guests (GastID, CID, ReservNr, GastArt, Name1, Anreise, Abreise, GInaktiv) VALUES (800, '01', '01900', 0, 'Huber', #12/20/2026#, #12/22/2026#, False)")
+        Ausfuehren(Ordner, "INSERT INTO Konten (GastID, CID, Name1, Berechnet, GutschriftNr, IsGutschrift) VALUES (800, '01', 'Huber', False, 'G17', True)")
+
+        Lauf(Ordner, Port, "Konto:800")
+
+        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Konten WHERE GastID=800")))
+        Assert.Equal(1, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Konten WHERE GastID=800 AND GutschriftNr='G17' AND IsGutschrift=True")))
+    End Sub
+
+    <Fact>
     Public Sub AMalformedAnswerIsLoggedAndNothingIsStoredOrCommitted()
         ' A status the service's types don't know makes the whole answer unreadable.
         GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Unbekannt"", ""Created"": ""2026-12-15T09:00:00"", ""Customer"": {""FamilyName"": ""Maier""}}")

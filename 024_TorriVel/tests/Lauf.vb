@@ -29,8 +29,15 @@ Friend Module LaufModul
                 ' An exception ends the handler, as the program's error handler does, and the next
                 ' one runs; the runner then ends with 1 and the exceptions on stderr.
                 Try
-                    GetType(FrmSylaza).GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic) _
-                        .Invoke(Form, New Object() {Form, EventArgs.Empty})
+                    If Handler.StartsWith("Konto:") Then
+                        ' Konto:GastID adds an account to the guest's accounts (ClsKonten.AddNew).
+                        pp.ConDB.OpenConnection()
+                        Call New ClsKonten(CInt(Handler.Substring(6))).AddNew()
+                        pp.ConDB.CloseConnection()
+                    Else
+                        GetType(FrmSylaza).GetMethod(Handler, BindingFlags.Instance Or BindingFlags.NonPublic) _
+                            .Invoke(Form, New Object() {Form, EventArgs.Empty})
+                    End If
                 Catch ex As TargetInvocationException
                     Console.Error.WriteLine(Handler & ": " & ex.InnerException.ToString)
                     Ergebnis = 1
