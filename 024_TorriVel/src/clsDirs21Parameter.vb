@@ -136,7 +136,7 @@ Public Class clsDirs21Parameter
                 DBPfad = ("File Name = " & mPath & UDLName)
                 'default mdb - Datei im Hostverzeichnis
             Else
-                DBPfad = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER"
+                DBPfad = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb;Jet OLEDB:Database Password=" & My.Settings.DBPassword
             End If
             ' mConDB is assigned before opening, so after a failed open ConDB returns an unopened
             ' connection rather than Nothing.
@@ -166,7 +166,7 @@ Public Class clsDirs21Parameter
                 SystemDBPfad = "File Name = " & mPath & UDLName
                 'default mdb - Datei
             Else
-                SystemDBPfad = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb;Jet OLEDB:Database Password=SYSTEM_DB_PASSWORD_PLACEHOLDER"
+                SystemDBPfad = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb;Jet OLEDB:Database Password=" & My.Settings.SystemDBPassword
             End If
 
             DBPfad = SystemDBPfad

@@ -51,6 +51,25 @@ Namespace My
                 Return CType(Me("ErrorMailPassword"), String)
             End Get
         End Property
+
+        ''' <summary>
+        ''' Passwords of ResiGo.mdb and ResiGoSystem.mdb (no UDL file); TorriVel.exe.config holds them.
+        ''' </summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+        Public ReadOnly Property DBPassword() As String
+            Get
+                Return CType(Me("DBPassword"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+        Public ReadOnly Property SystemDBPassword() As String
+            Get
+                Return CType(Me("SystemDBPassword"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
