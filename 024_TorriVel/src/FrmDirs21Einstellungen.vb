@@ -163,7 +163,7 @@ Public Class FrmDirs21Einstellungen
             header.PropertyID = cConfig.HotelID
             header.PropertyPassword = cConfig.PW
             header.ProviderName = "syrerio"
-            header.ProviderPassword = "YOUR_PROVIDER_PASSWORD"
+            header.ProviderPassword = My.Settings.ProviderPassword
             My.WebServices.DIRS21PMSInterfaceVersion20.AccessHeaderValue = header
             Dim Rooms() As Room = My.WebServices.DIRS21PMSInterfaceVersion20.ReadRooms()
             lblStatus.ForeColor = Color.Green

@@ -660,7 +660,7 @@ Public Class FrmSylaza
             header.PropertyID = cConfig.HotelID
             header.PropertyPassword = cConfig.PW
             header.ProviderName = "syrerio"
-            header.ProviderPassword = "YOUR_PROVIDER_PASSWORD"
+            header.ProviderPassword = My.Settings.ProviderPassword
             My.WebServices.DIRS21PMSInterfaceVersion20.AccessHeaderValue = header
 
             Dim bookings() As Reservation = My.WebServices.DIRS21PMSInterfaceVersion20.ReadPendingBookings(False)

@@ -380,7 +380,7 @@ Public Class clsWebRessourcen
             header.PropertyID = cConfig.HotelID
             header.PropertyPassword = cConfig.PW
             header.ProviderName = "syrerio"
-            header.ProviderPassword = "YOUR_PROVIDER_PASSWORD"
+            header.ProviderPassword = My.Settings.ProviderPassword
             My.WebServices.DIRS21PMSInterfaceVersion20.AccessHeaderValue = header
             For Each RoomID As Integer In Raeume.Keys
                 If Not My.WebServices.DIRS21PMSInterfaceVersion20.WriteDateSpanRateDetails(RoomID, Raeume(RoomID).ToArray) Then

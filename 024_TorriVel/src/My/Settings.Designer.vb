@@ -70,6 +70,17 @@ Namespace My
                 Return CType(Me("SystemDBPassword"), String)
             End Get
         End Property
+
+        ''' <summary>
+        ''' Provider password of the connector at the Lanlavik PMS interface; TorriVel.exe.config holds it.
+        ''' </summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+        Public ReadOnly Property ProviderPassword() As String
+            Get
+                Return CType(Me("ProviderPassword"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
