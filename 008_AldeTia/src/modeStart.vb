@@ -148,7 +148,7 @@ Module modeStart
         Else
             DBLokation = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                         "Data Source=" & AppPfad & "ResiGoSystem.mdb;" & _
-                        "Jet OLEDB:Database Password=<password>"
+                        "Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SystemDBPassword")
         End If
         ConSys = New ClsConection(DBLokation)
         ConSys.OpenConection()
@@ -163,7 +163,7 @@ Module modeStart
         Else
             DBLokation = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                         "Data Source=" & AppPfad & "ResiGo.mdb;" & _
-                        "Jet OLEDB:Database Password=<password>"
+                        "Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("DBPassword")
         End If
         ConDB = New ClsConection(DBLokation)
         ConDB.OpenConection()
