@@ -571,8 +571,8 @@ Public Class clsWebRessourcen
                 Dim FTP As clsFTPClient
 
                 Dim ftp_server As String = If(Configuration.ConfigurationManager.AppSettings("WebresFTP"), "ftp.webres.net")
-                Dim ftp_user As String = "<FTP_USER>"
-                Dim ftp_pasword As String = "<FTP_PASSWORD>"
+                Dim ftp_user As String = Configuration.ConfigurationManager.AppSettings("WebresFTPUser")
+                Dim ftp_pasword As String = Configuration.ConfigurationManager.AppSettings("WebresFTPPassword")
 
                 FTP = New clsFTPClient(ftp_server, ftp_user, ftp_pasword)
 
