@@ -120,7 +120,7 @@ Public Class clsNordanexParameter
                 ConnectionString = "File Name = " & mPath & UDL
             Else
                 ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb" _
-                                   & ";Jet OLEDB:Database Password=<DB_PASSWORD>"
+                                   & ";Jet OLEDB:Database Password=" & My.Settings.DBPassword
             End If
 
             mConDB = New clsConnectionOleDB(ConnectionString)
@@ -144,7 +144,7 @@ Public Class clsNordanexParameter
                 ConnectionString = "File Name = " & mPath & UDL
             Else
                 ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb" _
-                                   & ";Jet OLEDB:Database Password=<SYSTEM_DB_PASSWORD>"
+                                   & ";Jet OLEDB:Database Password=" & My.Settings.SystemDBPassword
             End If
             mConSYS = New clsConnectionOleDB(ConnectionString)
             mConSYS.OpenConnection()

@@ -57,6 +57,25 @@ Namespace My
                 Return CType(Me("NordanexServiceURL"),String)
             End Get
         End Property
+
+        '''<summary>
+        '''  Passwords of ResiGo.mdb and ResiGoSystem.mdb (no UDL file); PririBex.exe.config holds them.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property DBPassword() As String
+            Get
+                Return CType(Me("DBPassword"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property SystemDBPassword() As String
+            Get
+                Return CType(Me("SystemDBPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
