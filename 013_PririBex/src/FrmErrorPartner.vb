@@ -230,7 +230,7 @@ Friend Class FrmErrorPartner
             ' SendCompleted also fires on failure or cancel; smtp_send tells them apart.
             AddHandler smtp.SendCompleted, New SendCompletedEventHandler(AddressOf smtp_send)
             smtp.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.Network
-            smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER", "SMTP_PASSWORD")
+            smtp.Credentials = New System.Net.NetworkCredential(My.Settings.ErrorMailUser, My.Settings.ErrorMailPassword)
             ' SendAsync returns at once; only errors raised before the send starts reach the
             ' Catch.
             smtp.SendAsync(mail, mail)

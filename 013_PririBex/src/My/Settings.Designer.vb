@@ -76,6 +76,26 @@ Namespace My
                 Return CType(Me("SystemDBPassword"),String)
             End Get
         End Property
+
+        '''<summary>
+        '''  Login of the mail account that the error report is sent through; PririBex.exe.config
+        '''  holds it.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property ErrorMailUser() As String
+            Get
+                Return CType(Me("ErrorMailUser"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property ErrorMailPassword() As String
+            Get
+                Return CType(Me("ErrorMailPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
