@@ -14,9 +14,9 @@ Friend Module StartModulNordanex
     'For Errorhandler
     Friend DatinameConfig As String = ""
     Friend NichtFragen As Boolean = False
-    Friend NordanexParamAgentSine As String = """YOUR_AGENT_SINE"""
-    Friend NordanexParamAgentDutyCode As String = """YOUR_AGENT_DUTY_CODE"""
-    Friend NordanexParamSecureKey As String = "YOUR_SECURE_KEY"
+    Friend NordanexParamAgentSine As String = """" & My.Settings.NordanexAgentSine & """"
+    Friend NordanexParamAgentDutyCode As String = """" & My.Settings.NordanexAgentDutyCode & """"
+    Friend NordanexParamSecureKey As String = My.Settings.NordanexSecureKey
 
     Friend Function Initialisierung() As Boolean
         Dim text As String

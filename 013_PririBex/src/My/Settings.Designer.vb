@@ -96,6 +96,34 @@ Namespace My
                 Return CType(Me("ErrorMailPassword"),String)
             End Get
         End Property
+
+        '''<summary>
+        '''  Login at the channel's OTA interface (AgentSine, AgentDutyCode) and its secure key;
+        '''  PririBex.exe.config holds them.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property NordanexAgentSine() As String
+            Get
+                Return CType(Me("NordanexAgentSine"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property NordanexAgentDutyCode() As String
+            Get
+                Return CType(Me("NordanexAgentDutyCode"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property NordanexSecureKey() As String
+            Get
+                Return CType(Me("NordanexSecureKey"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
