@@ -2003,6 +2003,8 @@ Friend Class ClsBill
 				Posten = Me.Mwst(BillSummenVariablen.MwstKy).Prozent.ToString
 			Case "[BP046]"
 				Posten = Me.Mwst(BillSummenVariablen.MwstKyZusatz).Prozent.ToString
+			Case "[BP054]"
+				Posten = Me.BillSummenVariablen.RabattProzent.ToString
 			Case "[BP055]"
 				Posten = FormatCurrency(Me.BillSummenVariablen.RabattBetrag)
 		End Select

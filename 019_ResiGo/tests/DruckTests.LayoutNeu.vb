@@ -47,7 +47,7 @@ Partial Public Class DruckTests
                                               End Sub)
         Klicke(ed, "neu")
         Dim Zonen = ed.Controls.Find("pnlSeite1", True)(0).Controls.OfType(Of cDruckbereich.cDruckbereich).SelectMany(Function(b) b.DruckZonen.Cast(Of RgDrZone.cZone))
-        For Each zt In {({"1100", "Gast: [GT025]"}), ({"1200", "[BP020] [BP015]"})}
+        For Each zt In {({"1100", "Gast: [GT025]"}), ({"1200", "[BP020] [BP015] [BP054]%"})}
             Dim Zone As RgDrZone.cZone = Zonen.First(Function(z) z.ZonenTyp = CInt(zt(0)))
             Zone.GetType.GetMethod("CreateTextObjekt", Alle).Invoke(Zone, Nothing)
             CType(Zone.Druckobjekte(0), RgDrZone.cTextBox).Text = zt(1)
@@ -67,7 +67,7 @@ Partial Public Class DruckTests
         Dim Text As String = GedruckterText(Sub() bu.btnRechnung.PerformClick())
         bu.Close()
         Assert.Contains("Gast: Adler", Text)
-        Assert.Matches("2\s+Frühstück", Text)
+        Assert.Matches("2\s+Frühstück\s+0%", Text)
     End Sub
 
 End Class
