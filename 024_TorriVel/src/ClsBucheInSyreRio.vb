@@ -252,7 +252,7 @@ Public Class ClsBucheInResiGo
                                     GoTo dazwischen
                                 End Try
                             End If
-                            If AktZimmer.Nights.Count > 0 AndAlso IsNothing(AktZimmer.Nights(0).Rates) Then
+                            If AktZimmer.Nights.Count > 0 AndAlso (IsNothing(AktZimmer.Nights(0).Rates) OrElse AktZimmer.Nights(0).Rates.Count = 0) Then
 
                                 Try
                                     Dim ERRLOG As String = pp.Path + "ERRLOG.txt"

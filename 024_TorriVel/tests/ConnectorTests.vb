@@ -157,10 +157,11 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
-    Public Sub ARoomWithoutNightsIsSkippedAndTheBookingsOtherRoomIsBooked()
+    Public Sub ARoomWithoutNightsOrRatesIsSkippedAndTheBookingsOtherRoomIsBooked()
         GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Active"", ""Type"": ""Normal"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
                    """Customer"": {""ForeName"": ""Karl"", ""FamilyName"": ""Huber"", ""Address"": {""City"": ""Graz""}}, ""Guests"": [], ""Channel"": {""UID"": 7, ""Name"": ""Booking""}, " &
                    """Rooms"": [{""UID"": 101, ""Name"": ""Doppelzimmer"", ""Category"": ""DoubleRoom"", ""Nights"": []}, " &
+                   "{""UID"": 101, ""Name"": ""Doppelzimmer"", ""Category"": ""DoubleRoom"", ""Nights"": [{""Date"": ""2026-12-24T00:00:00"", ""Rates"": []}]}, " &
                    "{""UID"": 101, ""Name"": ""Doppelzimmer"", ""Category"": ""DoubleRoom"", ""Nights"": [{""Date"": ""2026-12-23T00:00:00"", ""Rates"": [{""UID"": 55, ""Name"": ""Standard"", ""PricePerPiece"": 120, ""Quantity"": 1, ""NumberOfPersons"": 2, ""Price"": 120}]}]}], " &
                    """AddOns"": [], ""ThirdPartyAddOns"": []}")
 
