@@ -144,7 +144,7 @@ Friend Module modStart
            If System.IO.File.Exists(AppPfad & sUdlFile) Then
                sConnString = "File Name = " & AppPfad & sUdlFile
            Else
-               sConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=<DATABASE_PASSWORD>"
+               sConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SystemDBPassword")
            End If
 
            ConSys = New ClsConection(sConnString)
