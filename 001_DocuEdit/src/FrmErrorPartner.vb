@@ -184,7 +184,7 @@ Public Class FrmErrorPartner
             smtp = New System.Net.Mail.SmtpClient("smtp.1und1.de")
             AddHandler smtp.SendCompleted, AddressOf smtp_send
             smtp.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.Network
-            smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER_PLACEHOLDER", "SMTP_PASSWORD_PLACEHOLDER")
+            smtp.Credentials = New System.Net.NetworkCredential(Configuration.ConfigurationManager.AppSettings("ErrorMailUser"), Configuration.ConfigurationManager.AppSettings("ErrorMailPassword"))
             smtp.EnableSsl = True
             ' Returns at once, so the catch only covers errors raised before sending starts; later
             ' outcomes arrive in smtp_send.
