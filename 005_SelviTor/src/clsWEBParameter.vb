@@ -342,7 +342,7 @@ Public Class clsWEBParameter
             ElseIf File.Exists(mPath & DBName) Then
                 strConDB = "File Name = " & mPath & DBName
             Else
-                strConDB = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+                strConDB = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("DBPassword")
             End If
 
             mConDB = New clsConnectionOleDB(strConDB)
@@ -369,7 +369,7 @@ Public Class clsWEBParameter
             If File.Exists(mPath & sysDBName) Then
                 strConSys = "File Name = " & mPath & sysDBName
             Else
-                strConSys = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb;Jet OLEDB:Database Password=YOUR_SYSDB_PASSWORD"
+                strConSys = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SystemDBPassword")
             End If
 
             mConSYS = New clsConnectionOleDB(strConSys)
