@@ -188,7 +188,7 @@ Friend Class FrmErrorPartner
             AddHandler smtp.SendCompleted, AddressOf smtp_send
 
             smtp.DeliveryMethod = Net.Mail.SmtpDeliveryMethod.Network
-            smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER", "SMTP_PASSWORD")
+            smtp.Credentials = New System.Net.NetworkCredential(Configuration.ConfigurationManager.AppSettings("ErrorMailUser"), Configuration.ConfigurationManager.AppSettings("ErrorMailPassword"))
 
             ' SendAsync returns at once. The Catch covers only failures raised before sending
             ' starts, and the result arrives in SendCompleted.
