@@ -274,8 +274,8 @@ Public Class FrmSyreRioWEB
         End If
         Dim hp As String = "office.vendor.example"
         Dim up As String = "SYRERIO/SyreRioAktuelleVersion"
-        Dim un As String = "<FTP_USER>"
-        Dim pw As String = "<FTP_PASSWORD>"
+        Dim un As String = System.Configuration.ConfigurationManager.AppSettings("VersionFTPUser")
+        Dim pw As String = System.Configuration.ConfigurationManager.AppSettings("VersionFTPPassword")
 
         Dim ftpc As New clsFTPClient(hp, up, un, pw)
 
