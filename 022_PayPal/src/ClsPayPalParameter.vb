@@ -113,7 +113,7 @@ Friend Class ClsPayPalParameter
             ElseIf File.Exists(mPath & "ResiGo.UDL") Then
                 strConDB = "File Name = " & mPath & "ResiGo.UDL"
             Else
-                strConDB = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+                strConDB = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & mPath & "ResiGo.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("DBPassword")
             End If
             mConDB = New ConODBC(strConDB)
             mConDB.OpenConnection()
@@ -133,7 +133,7 @@ Friend Class ClsPayPalParameter
             If File.Exists(mPath & "ResiGoSystem.UDL") Then
                 strConSys = "File Name = " & mPath & "ResiGoSystem.UDL"
             Else
-                strConSys = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb;Jet OLEDB:Database Password=YOUR_SYSDB_PASSWORD"
+                strConSys = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & mPath & "ResiGoSystem.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SystemDBPassword")
             End If
             mConSYS = New ConODBC(strConSys)
             mConSYS.OpenConnection()
