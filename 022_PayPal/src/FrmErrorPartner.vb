@@ -177,7 +177,7 @@ Friend Class FrmErrorPartner
             mSmtpClient.EnableSsl = True
             AddHandler mSmtpClient.SendCompleted, AddressOf smtp_send
             mSmtpClient.DeliveryMethod = SmtpDeliveryMethod.Network
-            mSmtpClient.Credentials = New NetworkCredential("SMTP_USER_PLACEHOLDER", "SMTP_PASSWORD_PLACEHOLDER")
+            mSmtpClient.Credentials = New NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("ErrorMailUser"), System.Configuration.ConfigurationManager.AppSettings("ErrorMailPassword"))
             ' SendAsync returns at once. Delivery failures arrive in smtp_send, not in this Catch.
             mSmtpClient.SendAsync(mMailMessage, mMailMessage)
         Catch
