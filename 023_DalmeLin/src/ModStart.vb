@@ -300,7 +300,7 @@ EndProg:
         If (System.IO.File.Exists(AppPfad & Udl)) Then
             ConString = "File Name = " & AppPfad & Udl
         Else
-            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=YOUR_SYSTEM_DB_PASSWORD"
+            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSystem.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SystemDBPassword")
         End If
         ConSys = New ClsConection(ConString)
         ConSys.OpenConection()
@@ -311,7 +311,7 @@ EndProg:
         If (System.IO.File.Exists(AppPfad & Udl)) Then
             ConString = "File Name = " & AppPfad & Udl
         Else
-            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGo.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+            ConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGo.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("DBPassword")
         End If
 
         ConDB = New ClsConection(ConString)
@@ -321,7 +321,7 @@ EndProg:
     ''' Unlike the other two connections, this one has no UDL override.
     ''' </summary>
     Private Sub MakeConectionSignatur()
-        Dim ConString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSignatur.mdb;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
+        Dim ConString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & AppPfad & "ResiGoSignatur.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SignaturDBPassword")
         ConSig = New ClsConection(ConString)
         ConSig.OpenConection()
     End Sub
