@@ -176,7 +176,7 @@ Public Class FrmErrorPartner
             smtp.EnableSsl = True
             AddHandler smtp.SendCompleted, AddressOf smtp_send
             smtp.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.Network
-            smtp.Credentials = New System.Net.NetworkCredential("SMTP_USER", "SMTP_PASSWORD")
+            smtp.Credentials = New System.Net.NetworkCredential(System.Configuration.ConfigurationManager.AppSettings("ErrorMailUser"), System.Configuration.ConfigurationManager.AppSettings("ErrorMailPassword"))
             ' Returns at once; errors raised before sending go to the Catch, completion goes to
             ' smtp_send.
             smtp.SendAsync(Msg, Msg)
