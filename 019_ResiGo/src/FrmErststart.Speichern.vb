@@ -352,7 +352,7 @@ Partial Friend Class FrmErststart
                     , tbTelefonFirma.Text, tbFaxFirma.Text, tbSteuerNr.Text, tbSteuerID.Text, txtRechNr1.Text, txtRechNr.Text, txtBestNr.Text, txtMeldeNr.Text, combNation.Text, combLand.Text, tbEmailFirma.Text, lblLandKurz.Text, lblNationKurz.Text, True _
                     , mNetto, cbNummernkeis.Checked, "1", "1", cbDoppelterSteuersatz.Checked, Rappenrundung, True)
                 Con.ExecuteNQ(sSql)
-                sSql = Fl.ImplantSQL("UPDATE Companys SET WebFTPUser={$}, WebFTPPasswort={$}, WebFTPServer={$}", "FTP-User", "<FTP_PASSWORD>", "ftp://office.example/")
+                sSql = Fl.ImplantSQL("UPDATE Companys SET WebFTPUser={$}, WebFTPPasswort={$}, WebFTPServer={$}", System.Configuration.ConfigurationManager.AppSettings("WebFTPUser"), System.Configuration.ConfigurationManager.AppSettings("WebFTPPasswort"), "ftp://office.example/")
                 Con.ExecuteNQ(sSql)
 
 
