@@ -260,7 +260,7 @@ Partial Public Class FrmSignatur
         ' Pending requests are read over this separate Jet connection. RefreshCache makes the Jet
         ' engine refresh its read cache, so rows the POS wrote through another connection are
         ' visible to the SELECT below.
-        Dim iConnectionString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & pp.Path & "ResiGoSignatur.mdb;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER"
+        Dim iConnectionString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & pp.Path & "ResiGoSignatur.mdb;Jet OLEDB:Database Password=" & Configuration.ConfigurationManager.AppSettings("SignaturDBPassword")
         cn = New ADODB.Connection
         cn.ConnectionString = iConnectionString
         ' If Open fails, only the error flag is set. The later calls on cn then throw, and the
