@@ -199,14 +199,20 @@ Public Class NordanexTests
         Assert.Empty(S.Zeilen("Nordanex", "SELECT ID FROM Reservations;"))
     End Sub
 
-    <Fact>
-    Public Sub VerbindungstestDerEinstellungen()
+    ''' <summary>The settings window, shown until its connection test at load has answered.</summary>
+    Private Shared Function ZeigeEinstellungen() As FrmNordanexEinstellungen
         Dim e As New FrmNordanexEinstellungen
         e.Show()
         Dim Ende As Date = Now.AddSeconds(20)
         While e.lblStatus.ForeColor <> Drawing.Color.Green AndAlso e.lblStatus.ForeColor <> Drawing.Color.Red AndAlso Now < Ende
             Windows.Forms.Application.DoEvents()
         End While
+        Return e
+    End Function
+
+    <Fact>
+    Public Sub VerbindungstestDerEinstellungen()
+        Dim e As FrmNordanexEinstellungen = ZeigeEinstellungen()
 
         Assert.Equal("Die Verbindung zu Nordanex wurde erfolgreich hergestellt", e.lblStatus.Text)
         Assert.Contains("<EchoData><![CDATA[PririBexPing]]></EchoData>", CStr(S.Anfragen("OTA_PingRQ").Single()("body")))
@@ -216,12 +222,7 @@ Public Class NordanexTests
     <Fact>
     Public Sub OhneInternetIDWirdAutobuchenAusGespeichert()
         S.Schreibe("UPDATE Artikel SET InternetID=0;")
-        Dim e As New FrmNordanexEinstellungen
-        e.Show()
-        Dim Ende As Date = Now.AddSeconds(20)
-        While e.lblStatus.ForeColor <> Drawing.Color.Green AndAlso e.lblStatus.ForeColor <> Drawing.Color.Red AndAlso Now < Ende
-            Windows.Forms.Application.DoEvents()
-        End While
+        Dim e As FrmNordanexEinstellungen = ZeigeEinstellungen()
         Assert.False(e.cbxAutobuchen.Enabled)
         Assert.False(e.cbxAutobuchen.Checked)
 
