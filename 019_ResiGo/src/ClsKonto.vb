@@ -682,7 +682,7 @@ Class ClsKonto
         If Not IsNothing(Buchungen) Then
             If Buchungen.Count > 0 Then
                 Dim TimeToExceed As Date = Date.Now.AddSeconds(SecondsDelay)
-                Dim sql As String = "SELECT COUNT(BuchID) FROM Buchungen WHERE KontenID={#} AND Buchdatum <={$}"
+                Dim sql As String = "SELECT COUNT(BuchID) FROM Buchungen WHERE KontenID={#} AND Buchdatum <={§}"
                 sql = Fl.ImplantSQL(sql, Me.KontoNr, TimeToExceed)
                 Dim NumOfArticleToExceed As Integer = Con.ExecuteSCInt(sql)
                 If NumOfArticleToExceed > 0 Then oKey = True

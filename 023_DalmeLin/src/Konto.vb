@@ -413,7 +413,7 @@ Friend Class ClsKonto
         If Not IsNothing(Buchungen) Then
             If Buchungen.Count > 0 Then
                 DateofBook = Date.Now.AddSeconds(ArticleSecondsOld)
-                SqlStr = "SELECT COUNT(BuchID) FROM Buchungen WHERE KontenID={#} AND Buchdatum <={$}"
+                SqlStr = "SELECT COUNT(BuchID) FROM Buchungen WHERE KontenID={#} AND Buchdatum <={§}"
                 SqlStr = ConDB.ImplantSQL(SqlStr, KontoNr, DateofBook)
                 Count = ConDB.ExecuteSCInt(SqlStr)
                 If Count > 0 Then blnReturn = True

@@ -99,6 +99,15 @@ Public Class BuchungTests
     End Sub
 
     <Fact>
+    Public Sub AnAccountWithABookingOlderThanThirtySecondsReportsIt()
+        KasseEinrichten()
+        Assert.Equal(0, New clsResigoPOSUniversal().ReadFile(SchreibeDatei("OSUMSATZ.DAT", Umsatzzeile("101", GastID, "12.50"))))
+        Schreibe("UPDATE Buchungen SET Buchdatum=?", Now.AddMinutes(-5))
+
+        Assert.True(New ClsKonto(OffenesKonto()).CheckTSE_ArticleSend())
+    End Sub
+
+    <Fact>
     Public Sub ALineWithoutADateStopsTheSalesFileWhichIsKeptAsAnErrorFile()
         KasseEinrichten()
         Dim Ohne As String = Umsatzzeile("101", GastID, "8.90").Replace(Arbeitsdatum.ToString("yyyyMMdd"), Space(8))
