@@ -52,11 +52,11 @@ Friend Class ClsConection
         mConection = New OleDbConnection(mConString)
 
         ' The provider is detected by a case-sensitive substring test. "JET." is checked first, so
-        ' a Jet string that also contains "SQL" still counts as Access. A string with neither
-        ' leaves mSQLServer False.
+        ' a Jet string that also contains "SQL" still counts as Access. SQL Server is told by the
+        ' provider, also the one a UDL file names. A string with neither leaves mSQLServer False.
         If ConectionString.IndexOf("JET.") > -1 Then
             mSQLServer = False
-        ElseIf ConectionString.IndexOf("SQL") > -1 Then
+        ElseIf mConection.Provider.IndexOf("SQL") > -1 Then
             ' The date format is read before mSQLServer is set; TestDateformat does not depend on
             ' that flag.
             TestDateformat()

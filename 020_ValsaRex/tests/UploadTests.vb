@@ -78,6 +78,14 @@ Public Class UploadTests
     End Sub
 
     <Fact>
+    Public Sub AUdlFileNamingSqlServerGivesAnSqlServerConnection()
+        ' As ResiGo's Resigo.UDL beside the program names a server.
+        File.WriteAllText(Ordner & "Resigo.UDL", "[oledb]" & vbCrLf & "; Everything after this line is an OLE DB initstring" & vbCrLf & "Provider=SQLOLEDB.1;Integrated Security=SSPI;Initial Catalog=ResiGo;Data Source=SERVER" & vbCrLf)
+
+        Assert.True(New ClsConection("File Name = " & Ordner & "Resigo.UDL").IsSQLServer)
+    End Sub
+
+    <Fact>
     Public Sub ARoomWithTwoGuestRowsCountsOnce()
         For Each Gast As Integer In {2, 3}
             ConDB.ExecuteNQ("INSERT INTO Base (CID, Datum, Rooms_ID, GastID, AnzPers, Wartezimmer) VALUES ('01', #12/15/2026#, '01102', " & Gast & ", 1, False)")
