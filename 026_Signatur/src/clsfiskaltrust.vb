@@ -730,9 +730,7 @@ nextSignatur:
             ' SAMMELBELEG uses the same case as NULLBELEG and differs only in Belegart.
             Case "NULLBELEG" : pCases = CreateHex(2) : SetBelegart(eBelegart.Nullbeleg) 'Testbeleg
             Case "MONATSBELEG" : pCases = CreateHex(5) : SetBelegart(eBelegart.Monatsbeleg)
-            ' Unlike the other kinds, the yearly receipt is built without the country prefix and
-            ' padded to 16 digits: "0000000000000006" gives 6.
-            Case "JAHRESBELEG" : pCases = CreateHex(6, True, 16) : SetBelegart(eBelegart.Jahresbeleg)
+            Case "JAHRESBELEG" : pCases = CreateHex(6) : SetBelegart(eBelegart.Jahresbeleg)
             Case "STARTBELEG" : pCases = CreateHex(3) : SetBelegart(eBelegart.StartBeleg)
             Case "ENDBELEG" : pCases = CreateHex(4) : SetBelegart(eBelegart.EndBeleg)
             Case "SAMMELBELEG" : pCases = CreateHex(2) : SetBelegart(eBelegart.SammelBeleg)

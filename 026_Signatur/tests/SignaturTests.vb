@@ -113,6 +113,20 @@ Public Class SignaturTests
     End Sub
 
     <Fact>
+    Public Sub Jahresbeleg_wird_ueber_den_Signaturdienst_signiert()
+        Using p As New Programm
+            Oesterreich(p, eSignierTyp.Fiskaltrust, p.Dienst())
+            p.Schreibe(p.DB, "INSERT INTO Bills (BillNr, Workstations_ID, Saldo, Billdate, Billowner, Storno, Nullbeleg, Tischname) VALUES (?,?,?,?,?,?,?,?)", "4712", "WS1", 0D, Now, "Anna", False, True, "**JAHRESBELEG**")
+            p.Starten()
+            Dim z As DataRow = p.Erledigt("Signatur", Beleg(p, "4712"))
+
+            ' The yearly receipt goes to the service with the country's receipt case, as every other.
+            Assert.Equal(0, CInt(z("Status")))
+            Assert.StartsWith("_R1-AT0_KASSE-1_", CStr(z("Signatur")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Transaktion_wird_in_der_TSE_gestartet_und_beendet()
         Using p As New Programm
             Dim tse As String = Path.Combine(p.Ordner, "TSE")
