@@ -879,7 +879,7 @@ SE_RETRY:
                             End If
                         End If
 
-                        If Export = True AndAlso pAfterDelete = True Then
+                        If Export = True AndAlso pAfterDelete = True AndAlso pCheckExportSize = False Then
                             mTSE_CryptoVision.DeleteStoredData(mTSEDBInformations.administrator, mTSEDBInformations.adminPin)
                         End If
                     Else

@@ -164,6 +164,26 @@ Public Class SignaturTests
     End Sub
 
     <Fact>
+    Public Sub Groessenpruefung_des_Exports_mit_Loeschen_loescht_nichts()
+        Using p As New Programm
+            Dim tse As String = Path.Combine(p.Ordner, "TSE")
+            Directory.CreateDirectory(tse)
+            Assert.Equal(0, New clsCryptovisionVB().InitializeTSE(tse, "12345", "123456", "22222", "654321", "KASSE-1", "Admin", "TimeAdmin"))
+            Deutschland(p, tse)
+            p.Schreibe(p.DB, "UPDATE TSEINFOS SET TSE_ADMINISTRATOR=?", "Admin")
+            p.Starten()
+            p.Erledigt("TSESignatur", TSEAnfrage(p, eTseTransaction.Start, New clsTSEContentClass With {.Content = "Beleg^0.00", .ProcessType = "Kassenbeleg-V1"}))
+            Dim x As DataRow = p.Erledigt("TSESignatur", p.Neu(p.Sig, "INSERT INTO TSESignatur (Signatur, Information, Erledigt) VALUES (?,?,?)", "**EXPORT**",
+                JsonConvert.SerializeObject(New clsTSEExportContentClass With {.ExportPath = Path.Combine(p.Ordner, "export.tar"), .ExportDelete = True, .ExportCheckSize = True}), False))
+
+            ' Only the size comes back; the signed step stays in the TSE.
+            Assert.Equal("OK", CStr(x("Caption")))
+            Assert.Equal("2048", CStr(x("Signatur")))
+            Assert.Single(File.ReadAllLines(Path.Combine(tse, "TSE_LOG.txt")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Abschluss_ohne_Transaktionsnummer_wird_nicht_als_signiert_gemeldet()
         Using p As New Programm
             Dim tse As String = Path.Combine(p.Ordner, "TSE")
