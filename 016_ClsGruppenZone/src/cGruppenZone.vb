@@ -971,8 +971,8 @@ Public Class cGruppenZone
     End Sub
 
     ''' <summary>
-    ''' Unlike BildAnzeigen, this load has no Layouts fallback and no catch. A missing or unreadable
-    ''' path throws after the object has already been added.
+    ''' Unlike BildAnzeigen, this load has no Layouts fallback. A picture file that no longer exists
+    ''' leaves the object without an image.
     ''' </summary>
     Public Sub AddCtlPicture(ByVal btm As cPictureBox)
         With btm
@@ -993,7 +993,7 @@ Public Class cGruppenZone
         mDruckobjekte.Add(btm)
 
         ' Proportion uses floating division: a 300 × 200 image gives 1.5.
-        If btm.Picture.Length > 0 Then
+        If btm.Picture.Length > 0 AndAlso System.IO.File.Exists(btm.Picture) Then
             Dim btmP As System.Drawing.Image
             btmP = System.Drawing.Image.FromFile(btm.Picture)
             btm.Proportion = btmP.Width / btmP.Height

@@ -21,4 +21,16 @@ Public Class BarcodeTests
         Next
     End Sub
 
+    ''' A stored picture object whose file is no longer there, neither at its path nor in Layouts, is
+    ''' still added when the layout is loaded, without an image.
+    <Fact>
+    Public Sub PictureWhoseFileIsGoneIsAddedWithoutImage()
+        Dim Zone As New cGruppenZone
+        Dim Ctl As New cPictureBox
+        Ctl.Picture = "C:\Bilder\nicht-mehr-da.png"
+        Zone.AddCtlPicture(Ctl)
+        Assert.Null(Ctl.Image)
+        Assert.True(Zone.Druckobjekte.Contains(Ctl))
+    End Sub
+
 End Class
