@@ -1026,22 +1026,25 @@ Public Class cGruppenZone
             AddHandler .KeyDown, AddressOf AllKeyDown
             AddHandler .GotFocus, AddressOf AllGotFocus
 
-            ' These are sample digits for the preview only. The test reads ChecksumAdd from the
-            ' freshly created object, which is the library's default. When the check digit is
-            ' added, EAN13 gets 12 digits and EAN8 gets 7; otherwise they get the full 13 or 8.
+            ' These are sample digits for the preview only. The test reads the ChecksumAdd stored
+            ' on the control, which is set on the object first. When the check digit is added,
+            ' EAN13 gets 12 digits and EAN8 gets 7; otherwise they get the full 13 or 8, ending in
+            ' their valid check digit.
             If .Barcode = "EAN13" Then
                 Barcode = New Lesnikowski.Barcode.BarcodeEAN13
+                Barcode.ChecksumAdd = .ChecksumAdd
                 If Barcode.ChecksumAdd = True Then
                     Barcode.Number = "123456789012"
                 Else
-                    Barcode.Number = "1234567890123"
+                    Barcode.Number = "1234567890128"
                 End If
             ElseIf .Barcode = "EAN8" Then
                 Barcode = New Lesnikowski.Barcode.BarcodeEAN8
+                Barcode.ChecksumAdd = .ChecksumAdd
                 If Barcode.ChecksumAdd = True Then
                     Barcode.Number = "1234567"
                 Else
-                    Barcode.Number = "12345678"
+                    Barcode.Number = "12345670"
                 End If
             ElseIf .Barcode = "Code39" Then
                 Barcode = New Lesnikowski.Barcode.Barcode39
