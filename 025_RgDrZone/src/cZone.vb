@@ -1396,9 +1396,9 @@ Public Class cZone
                 Dim Fsize As Single = (pnlWorkArea.Height * btm.RelativFontSize)
                 'Mindestgröße der Schrift
                 If Fsize < 6 Then Fsize = 6
-                ' The font is rebuilt as Regular, so a bold or italic style chosen in the font
-                ' dialog is not kept after scaling.
-                Dim neuFont As Font = New Font(btm.Font.Name, Fsize, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                ' The font is rebuilt in its own style, so a bold or italic style chosen in the
+                ' font dialog is kept after scaling.
+                Dim neuFont As Font = New Font(btm.Font.Name, Fsize, btm.Font.Style, GraphicsUnit.Point, CType(0, Byte))
                 btm.Font = neuFont
             ElseIf TypeOf DruckObject Is cPictureBox Then
                 With CType(DruckObject, cPictureBox)

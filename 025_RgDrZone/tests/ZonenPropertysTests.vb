@@ -63,4 +63,27 @@ Public Class ZonenPropertysTests
         Fenster.Close()
     End Sub
 
+    ''' With Zoom on, a resize scales the text's font size and keeps its style.
+    <Fact>
+    Public Sub BoldTextStaysBoldWhenTheZoneIsResized()
+        Dim Texte As New ArrayList
+        For i As Integer = 0 To 14
+            Texte.Add("Text " & i)
+        Next
+        Dim Zone As New cZone(Texte, False)
+        Zone.Zoom = True
+        Dim Fenster As New Form
+        Fenster.Controls.Add(Zone)
+        Fenster.Show()
+        Dim Text As cTextBox = Zone.AddNewText()
+        Text.Font = New Font(Text.Font.Name, 10, FontStyle.Bold Or FontStyle.Italic)
+        Text.RelativFontSize = 0.1F
+
+        Zone.Height = 200
+
+        Assert.Equal(FontStyle.Bold Or FontStyle.Italic, Text.Font.Style)
+        Assert.True(Text.Font.Size > 10)
+        Fenster.Close()
+    End Sub
+
 End Class
