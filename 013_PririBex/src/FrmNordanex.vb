@@ -505,7 +505,7 @@ Public Class FrmNordanex
         Dim Cfg As New FrmNordanexEinstellungen
         Cfg.ShowDialog()
         Me.lblMonate.Text = StartModulNordanex.cConfig.Monate.ToString
-        If Me.WindowState = FormWindowState.Minimized Then
+        If Me.WindowState = FormWindowState.Minimized OrElse mFensterOffen = False Then
             Me.Timer1.Enabled = True
         End If
 

@@ -230,4 +230,26 @@ Public Class NordanexTests
 
         Assert.False(New clsNordanexConfig(StartModulNordanex.DatinameConfig).Autobuchen)
     End Sub
+
+    <Fact>
+    Public Sub EinstellungenAusDemTrayLassenDenTaktAn()
+        Dim f As FrmNordanex = S.Hauptfenster()
+        ' Shown from the tray ("Anzeigen" sets Normal), then hidden again with "Minimieren".
+        f.WindowState = Windows.Forms.FormWindowState.Normal
+        S.Ereignis(f, "Button3_Click")
+        Dim Menue As New Windows.Forms.ContextMenu
+        Menue.MenuItems.Add("Einrichten und Einstellungen")
+        Dim Uhr As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Uhr.Tick, Sub()
+                                 For Each e As FrmNordanexEinstellungen In Windows.Forms.Application.OpenForms.OfType(Of FrmNordanexEinstellungen).ToList
+                                     Uhr.Stop()
+                                     e.Close()
+                                 Next
+                             End Sub
+        Uhr.Start()
+
+        f.GetType().GetMethod("ContextMenuClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {Menue.MenuItems(0), EventArgs.Empty})
+
+        Assert.True(f.Timer1.Enabled)
+    End Sub
 End Class
