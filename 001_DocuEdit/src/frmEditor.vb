@@ -267,143 +267,146 @@ Public Class frmEditor
         If AktiverAuftrag Then Exit Sub
         AktiverAuftrag = True
         ' The Tag strings here must match those set in ToolbarInit.
-        Select Case e.Button.Tag.ToString.ToString
-            Case "template"
-                TemplateSpeichern()
+        Try
+            Select Case e.Button.Tag.ToString.ToString
+                Case "template"
+                    TemplateSpeichern()
 
-            Case "delete" 'Das aktuelle Dokument löschen
-                ' This must match the file name pattern in SpeicherDokument, or the wrong file is
-                ' looked for.
-                Dim iFull As String = iAppPfad & "PrD00-" & CInt(iDocumentenTyp).ToString & "-" & mNation & "-" & mSprache & "-" & _
-                                       iBeschreibung & ".DAT"
+                Case "delete" 'Das aktuelle Dokument löschen
+                    ' This must match the file name pattern in SpeicherDokument, or the wrong file is
+                    ' looked for.
+                    Dim iFull As String = iAppPfad & "PrD00-" & CInt(iDocumentenTyp).ToString & "-" & mNation & "-" & mSprache & "-" & _
+                                           iBeschreibung & ".DAT"
 
-                If IO.File.Exists(iFull) Then
-                    Mel.Variablele_1 = iBeschreibung
-                    If Mel.Message(MeldungsNummern.Dokument_Löschen) = 1 Then
-                        System.IO.File.Delete(iFull)
+                    If IO.File.Exists(iFull) Then
+                        Mel.Variablele_1 = iBeschreibung
+                        If Mel.Message(MeldungsNummern.Dokument_Löschen) = 1 Then
+                            System.IO.File.Delete(iFull)
+                            pnlSeite1.Controls.Clear()
+                            pnlSeite2.Controls.Clear()
+                            ZonenTypenArray.Clear()
+                            iBeschreibung = ""
+                            iDocumentenTyp = drDocumentenTypen.Keine
+                            lblDocutyp.Text = Mu.TransText(iDocumentenTyp.ToString)
+                            txtBeschreibung.Text = iBeschreibung
+
+                            iDokument = Nothing
+                        End If
+                    End If
+
+                Case "save"
+
+                    Dim mSave As New FrmSpeichern
+                    If mSave.StartSpeichern(iBeschreibung) Then
+                        iBeschreibung = mSave.txtBeschreibung.Text
+                        SpeicherDokument()
+                    End If
+                    mSave.Close()
+
+                Case "ende"
+                    Me.Close()
+
+                Case "seite"
+                    Dim FrmSeite As New FrmSeite
+
+                    With FrmSeite
+                        .PapierFormat = PageFormat
+                        .RandLinks = RandLinks
+                        .RandOben = RandOben
+                        .RandRechts = RandRechts
+                        .RandUnten = RandUnten
+
+                        If .StartSeiteEinrichten Then
+                            PageFormat = .PapierFormat
+                            RandLinks = .RandLinks
+                            RandOben = .RandOben
+                            RandRechts = .RandRechts
+                            RandUnten = .RandUnten
+                            SeitenHmm = CInt(.nudHoehe.Value)
+                            SeitenBmm = CInt(.nudBreite.Value)
+                        End If
+                        .Close()
+                    End With
+                    FrmSeite = Nothing
+
+                    ' The page is rebuilt even if the dialog was cancelled. With unchanged values this
+                    ' only redraws it.
+                    SetzeSeitenGroesse()
+
+
+                Case "load" 'Existierendes Dokument zum ändern laden
+
+                    Dim FrmDocu As New FrmDocuLoad
+                    Dim mFile As String
+                    mFile = FrmDocu.StarteForm(mService)
+                    mNation = FrmDocu.NationKurz
+                    mSprache = FrmDocu.SpracheKurz
+                    iDocumentenTyp = FrmDocu.DocumentenTyp
+                    iBeschreibung = FrmDocu.Beschreibung
+                    txtBeschreibung.Text = iBeschreibung
+                    FrmDocu.Close()
+
+                    If mFile <> "" Then
+                        Try
+
+                            If IO.File.Exists(mFile) Then
+                                iDokument = DruckDocument.LoadState(mFile)
+                                LadeObjekte()
+                            End If
+                        Catch ex As Exception
+                            GbL_ErrorBehandelt = True
+                            Mel.Message(MeldungsNummern.DokumentenLade_Fehlgeschagen)
+                        End Try
+
+                    End If
+
+                Case "neu" 'Neues Dokument erstellen
+                    mAnfasser = Nothing
+
+                    Dim fNeuDokument As New FrmDocuNeu
+                    If fNeuDokument.StartNeuesDokument Then
+
+                        With fNeuDokument
+                            iDocumentenTyp = .DokumentenTyp
+                            iBeschreibung = .Beschreibung
+                            PageFormat = .PapierFormat
+                            RandLinks = .RandLinks
+                            RandOben = .RandOben
+                            RandRechts = .RandRechts
+                            RandUnten = .RandUnten
+                            SeitenHmm = CInt(.nudHoehe.Value)
+                            SeitenBmm = CInt(.nudBreite.Value)
+                        End With
+
+                        lblDocutyp.Text = Mu.TransText(iDocumentenTyp.ToString)
+                        txtBeschreibung.Text = iBeschreibung
+
+                        ' The new page size must be set before the template is laid out on it.
+                        SetzeSeitenGroesse()
+                        LadeTemplate()
+                    End If
+                    fNeuDokument.Close()
+
+                Case "close"
+                    If Mel.Message(MeldungsNummern.Dokument_schließen) = 1 Then
                         pnlSeite1.Controls.Clear()
                         pnlSeite2.Controls.Clear()
+                        pnlSeite1.Refresh()
+                        pnlSeite2.Refresh()
                         ZonenTypenArray.Clear()
                         iBeschreibung = ""
                         iDocumentenTyp = drDocumentenTypen.Keine
                         lblDocutyp.Text = Mu.TransText(iDocumentenTyp.ToString)
                         txtBeschreibung.Text = iBeschreibung
-
                         iDokument = Nothing
                     End If
-                End If
-
-            Case "save"
-
-                Dim mSave As New FrmSpeichern
-                If mSave.StartSpeichern(iBeschreibung) Then
-                    iBeschreibung = mSave.txtBeschreibung.Text
-                    SpeicherDokument()
-                End If
-                mSave.Close()
-
-            Case "ende"
-                Me.Close()
-
-            Case "seite"
-                Dim FrmSeite As New FrmSeite
-
-                With FrmSeite
-                    .PapierFormat = PageFormat
-                    .RandLinks = RandLinks
-                    .RandOben = RandOben
-                    .RandRechts = RandRechts
-                    .RandUnten = RandUnten
-
-                    If .StartSeiteEinrichten Then
-                        PageFormat = .PapierFormat
-                        RandLinks = .RandLinks
-                        RandOben = .RandOben
-                        RandRechts = .RandRechts
-                        RandUnten = .RandUnten
-                        SeitenHmm = CInt(.nudHoehe.Value)
-                        SeitenBmm = CInt(.nudBreite.Value)
-                    End If
-                    .Close()
-                End With
-                FrmSeite = Nothing
-
-                ' The page is rebuilt even if the dialog was cancelled. With unchanged values this
-                ' only redraws it.
-                SetzeSeitenGroesse()
 
 
-            Case "load" 'Existierendes Dokument zum ändern laden
+            End Select
 
-                Dim FrmDocu As New FrmDocuLoad
-                Dim mFile As String
-                mFile = FrmDocu.StarteForm(mService)
-                mNation = FrmDocu.NationKurz
-                mSprache = FrmDocu.SpracheKurz
-                iDocumentenTyp = FrmDocu.DocumentenTyp
-                iBeschreibung = FrmDocu.Beschreibung
-                txtBeschreibung.Text = iBeschreibung
-                FrmDocu.Close()
-
-                If mFile <> "" Then
-                    Try
-
-                        If IO.File.Exists(mFile) Then
-                            iDokument = DruckDocument.LoadState(mFile)
-                            LadeObjekte()
-                        End If
-                    Catch ex As Exception
-                        GbL_ErrorBehandelt = True
-                        Mel.Message(MeldungsNummern.DokumentenLade_Fehlgeschagen)
-                    End Try
-
-                End If
-
-            Case "neu" 'Neues Dokument erstellen
-                mAnfasser = Nothing
-
-                Dim fNeuDokument As New FrmDocuNeu
-                If fNeuDokument.StartNeuesDokument Then
-
-                    With fNeuDokument
-                        iDocumentenTyp = .DokumentenTyp
-                        iBeschreibung = .Beschreibung
-                        PageFormat = .PapierFormat
-                        RandLinks = .RandLinks
-                        RandOben = .RandOben
-                        RandRechts = .RandRechts
-                        RandUnten = .RandUnten
-                        SeitenHmm = CInt(.nudHoehe.Value)
-                        SeitenBmm = CInt(.nudBreite.Value)
-                    End With
-
-                    lblDocutyp.Text = Mu.TransText(iDocumentenTyp.ToString)
-                    txtBeschreibung.Text = iBeschreibung
-
-                    ' The new page size must be set before the template is laid out on it.
-                    SetzeSeitenGroesse()
-                    LadeTemplate()
-                End If
-                fNeuDokument.Close()
-
-            Case "close"
-                If Mel.Message(MeldungsNummern.Dokument_schließen) = 1 Then
-                    pnlSeite1.Controls.Clear()
-                    pnlSeite2.Controls.Clear()
-                    pnlSeite1.Refresh()
-                    pnlSeite2.Refresh()
-                    ZonenTypenArray.Clear()
-                    iBeschreibung = ""
-                    iDocumentenTyp = drDocumentenTypen.Keine
-                    lblDocutyp.Text = Mu.TransText(iDocumentenTyp.ToString)
-                    txtBeschreibung.Text = iBeschreibung
-                    iDokument = Nothing
-                End If
-
-
-        End Select
-
-        AktiverAuftrag = False
+        Finally
+            AktiverAuftrag = False
+        End Try
 
     End Sub
 

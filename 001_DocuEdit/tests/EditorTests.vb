@@ -215,6 +215,32 @@ Public Class EditorTests
         Assert.Equal("Standard", ed.txtBeschreibung.Text)
     End Sub
 
+    <Fact>
+    Public Sub NachFehlgeschlagenemLoeschenNimmtDieLeisteWiederKlicksAn()
+        Dim ed As frmEditor = NeuerEditor(True)
+        Beantworte(Of FrmDocuNeu)(Sub(d)
+                                      d.cbbDocuTyp.SelectedIndex = drDocumentenTypen.Rechnung
+                                      d.txtBeschreibung.Text = "Standard"
+                                      d.Button1.PerformClick()
+                                  End Sub)
+        Klicke(ed, "neu")
+        Dim Datei As String = Path.Combine(Ordner, "Layouts", "PrD00-1-DE-DE-Standard.DAT")
+        File.WriteAllText(Datei, "")
+
+        ' A file that cannot be deleted (immutable here, as a locked one on Windows): "Löschen" fails.
+        Process.Start("chattr", "+i """ & Datei & """").WaitForExit()
+        Try
+            Beantworte(Of FrmMessage)(Sub(m) m.Button1.PerformClick())
+            Assert.Throws(Of TargetInvocationException)(Sub() Klicke(ed, "delete"))
+        Finally
+            Process.Start("chattr", "-i """ & Datei & """").WaitForExit()
+        End Try
+
+        Beantworte(Of FrmMessage)(Sub(m) m.Button1.PerformClick())
+        Klicke(ed, "delete")
+        Assert.False(File.Exists(Datei))
+    End Sub
+
     ''' <summary>
     ''' Each field of an invoice item has its own code; [BP050] is the booking date, as the stored
     ''' standard invoice and ResiGo's merge read it.
