@@ -656,10 +656,10 @@ Partial Friend Class CFrmBLPGastinfo
 
             If OptionsDat <= Cnf.Arbeitsdatum Then
 
-                Dim Differenz As Long = DateDiff(DateInterval.Day, OptionsDat, Cnf.Arbeitsdatum) - 1
+                Dim Differenz As Long = DateDiff(DateInterval.Day, OptionsDat.Date, Cnf.Arbeitsdatum) + 1
 
                 If Differenz >= 1 Then
-                    OptionsDat = DateAdd(DateInterval.Day, Differenz * -1, dtpAnreise.Value)
+                    OptionsDat = DateAdd(DateInterval.Day, Differenz, OptionsDat)
                 End If
 
             End If

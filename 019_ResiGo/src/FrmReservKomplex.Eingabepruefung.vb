@@ -180,12 +180,12 @@ Partial Friend Class FrmReservKomplex
         'testen ob Confdatum<Abreisedatum 
         If Me.chkOption.Checked And udOptionsDatumX.Value > MinDatum Then
             Dim xABD As Date = DateAdd(DateInterval.Day, CDbl(unOptionBisTageX.Value * -1), dtpAnreise.Value)
-            ' A derived date on or before the working date is pulled toward arrival. Example:
-            ' arrival 20th, 5 days gives the 15th; with working date 18th DiffDays is 2 and the
-            ' date becomes the 18th.
+            ' A derived date on or before the working date is moved to the day after it. Example:
+            ' arrival 20th, 5 days gives the 15th; with working date 18th DiffDays is 4 and the
+            ' date becomes the 19th.
             If xABD <= Cnf.Arbeitsdatum Then
-                Dim DiffDays As Long = DateDiff(DateInterval.Day, xABD, Cnf.Arbeitsdatum) - 1
-                If DiffDays >= 1 Then xABD = DateAdd(DateInterval.Day, DiffDays * -1, dtpAnreise.Value)
+                Dim DiffDays As Long = DateDiff(DateInterval.Day, xABD.Date, Cnf.Arbeitsdatum) + 1
+                If DiffDays >= 1 Then xABD = DateAdd(DateInterval.Day, DiffDays, xABD)
             End If
             udOptionsDatumX.Value = xABD
             ' Errors are not shown here; a date that still fails only removes the option.

@@ -132,6 +132,27 @@ Public Class ReservierungTests
         p.Close()
     End Sub
 
+    ' An option of 8 days before an arrival in 10 days; arrival moved to 3 days ahead: the option
+    ' date, 5 days before the working date, moves to the day after it and the option stays.
+    <Fact>
+    Public Sub Gastinfo_AnreiseVorverlegt_OptionRueckt()
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Dim p As New CFrmBLPGastinfo
+        p.ZeigGastInfo(EinzigerGast(ResNr()).GastID)
+        p.dtpAnreise.Value = Cnf.Arbeitsdatum.AddDays(10)
+        Ereignis(p.dtpAnreise, "OnValidating", New System.ComponentModel.CancelEventArgs)
+        p.chkOption.Checked = True
+        p.unOptionBisTage.Value = 8
+        Ereignis(p.unOptionBisTage, "OnValidating", New System.ComponentModel.CancelEventArgs)
+        p.dtpAnreise.Value = Cnf.Arbeitsdatum.AddDays(3).AddHours(14)
+        Ereignis(p.dtpAnreise, "OnValidating", New System.ComponentModel.CancelEventArgs)
+        Assert.True(p.chkOption.Checked)
+        Assert.Equal(Cnf.Arbeitsdatum.AddDays(1), p.udOptionsDatum.Value.Date)
+        p.Close()
+    End Sub
+
     ''' <summary>
     ''' A second guest of the first one's category gets its price; a click on a guest line shows
     ''' that guest's totals and the save keeps them; an Austrian booker gets its states and its short
