@@ -38,13 +38,14 @@ Public Class clsQRCodeCreate
         Using L_Bitmap As New Bitmap(Size, Size)
         L_Graphics = Graphics.FromImage(L_Bitmap)
         Using L_Graphics
-        m_Renderer.Measure(m_QrCode.Matrix.Width)
-
+        ' The code is scaled to fill the requested Size x Size bitmap.
+        Dim L_Seite As Integer = m_Renderer.Measure(m_QrCode.Matrix.Width).Width
+        L_Graphics.ScaleTransform(CSng(Size / L_Seite), CSng(Size / L_Seite))
         m_Renderer.Draw(L_Graphics, m_QrCode.Matrix)
         End Using
-        End Using
         ' The file is always written as BMP, whatever extension DateiName carries.
-        m_Renderer.CreateImageFile(m_QrCode.Matrix, DateiName, ImageFormat.Bmp)
+        L_Bitmap.Save(DateiName, ImageFormat.Bmp)
+        End Using
 
     End Sub
     Private Sub UpdateQrCodeCache(Text As String)

@@ -4,7 +4,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The start fills the failure texts of an Austrian signature and reads the workstation
-''' that German TSE requests name.
+''' that German TSE requests name; the receipt's QR image.
 ''' </summary>
 Public Class SignaturTexteTests
 
@@ -113,6 +113,18 @@ Public Class SignaturTexteTests
         ConSig.CloseConection()
         Assert.True(StarteDaten(Hotel.Datenordner))
         Assert.Equal("KASSE-2", iWorkstationID)
+    End Sub
+
+    ' The receipt's QR code is written at the asked size, the code filling it to its white margin.
+    <Fact>
+    Public Sub QRCode_BildHatDieVerlangteGroesse()
+        Dim Datei As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bmp")
+        Call New clsQRCodeCreate().NewText("KASSE-1_1_2020-06-01T12:00:00_10.00", Datei, 400)
+        Using b As New Drawing.Bitmap(Datei)
+            Assert.Equal(New Drawing.Size(400, 400), b.Size)
+            Assert.Equal(Drawing.Color.White.ToArgb, b.GetPixel(399, 399).ToArgb)
+        End Using
+        File.Delete(Datei)
     End Sub
 
 End Class
