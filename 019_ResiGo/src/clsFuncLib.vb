@@ -2611,7 +2611,7 @@ Friend Class ClsFuncLib
         Return myUnit
     End Function
     Public Function TSE_GetSignaturProvider() As eTSEprovider
-        Dim Sql = Fl.ImplantSQL("SELECT SignaturUnit FROM Companys")
+        Dim Sql = Fl.ImplantSQL("SELECT SignaturUnitOperator FROM Companys")
         Return Con.ExecuteSCInt(Sql)
     End Function
 

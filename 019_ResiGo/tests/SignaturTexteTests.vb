@@ -4,7 +4,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The start fills the failure texts of an Austrian signature and reads the workstation
-''' that German TSE requests name; the receipt's QR image.
+''' that German TSE requests name; the TSE provider and the receipt's QR image.
 ''' </summary>
 Public Class SignaturTexteTests
 
@@ -113,6 +113,13 @@ Public Class SignaturTexteTests
         ConSig.CloseConection()
         Assert.True(StarteDaten(Hotel.Datenordner))
         Assert.Equal("KASSE-2", iWorkstationID)
+    End Sub
+
+    <Fact>
+    Public Sub TSEAnbieter_KommtAusDemAnbieterfeld()
+        Hotel.NeuesHotel()
+        Con.ExecuteNQ("UPDATE Companys SET SignaturUnit=?, SignaturUnitOperator=?", CInt(ClsFuncLib.eSignaturUnit.SignaturDE), CInt(ClsFuncLib.eTSEprovider.Swissbit))
+        Assert.Equal(ClsFuncLib.eTSEprovider.Swissbit, Fl.TSE_GetSignaturProvider())
     End Sub
 
     ' The receipt's QR code is written at the asked size, the code filling it to its white margin.
