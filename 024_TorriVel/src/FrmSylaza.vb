@@ -713,7 +713,7 @@ Public Class FrmSylaza
                         .AgentUID = objBooking.Agent.UID
                     End If
 
-                    If Not IsNothing(objBooking.Customer.Address) Then
+                    If Not IsNothing(objBooking.Customer) AndAlso Not IsNothing(objBooking.Customer.Address) Then
                         If Not IsNothing(objBooking.Customer) Then
                             .City = objBooking.Customer.Address.City
                             .Country = objBooking.Customer.Address.Country

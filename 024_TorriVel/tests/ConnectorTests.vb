@@ -172,6 +172,17 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub ABookingWithoutCustomerDataIsStoredAndCommitted()
+        GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Active"", ""Type"": ""Normal"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
+                   """Guests"": [], ""Channel"": {""UID"": 7, ""Name"": ""Booking""}, ""Rooms"": [], ""AddOns"": [], ""ThirdPartyAddOns"": []}")
+
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Assert.Equal(1, CInt(Wert(Ordner, "Lanlavik.mdb", "SELECT Count(*) FROM Reservations WHERE UID=9002")))
+        Assert.Equal({9001, 9002}, UIDs("committed"))
+    End Sub
+
+    <Fact>
     Public Sub ATimerRunEndedByADatabaseErrorLeavesTheNextRunToWork()
         ' Without this column of Lanlavik.mdb, reading the stored bookings for booking fails.
         Wert(Ordner, "Lanlavik.mdb", "ALTER TABLE Reservations DROP COLUMN Url2")
