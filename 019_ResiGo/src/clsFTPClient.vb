@@ -186,9 +186,9 @@ Public Class clsFTPClient
             mErrorText = ""
             Dim mFTPFolder As String
             If Wildcard <> "" Then
-                mFTPFolder = "ftp://" & mHost & "/" & Wildcard
+                mFTPFolder = "ftp://" & mHost & If(mVerzeichnis <> "", "/" & mVerzeichnis, "") & "/" & Wildcard
             Else
-                mFTPFolder = "ftp://" & mHost
+                mFTPFolder = "ftp://" & mHost & If(mVerzeichnis <> "", "/" & mVerzeichnis, "")
             End If
             Dim mFTPRequest As FtpWebRequest = CType(FtpWebRequest.Create(mFTPFolder), FtpWebRequest)
             mFTPRequest.Credentials = New NetworkCredential(mUser, mPasswort)

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports Xunit
 
-''' <summary>Company data, messages, manager report, credit note, card payment, exports.</summary>
+''' <summary>Company data, messages, manager report, credit note, card payment, exports, the FTP file list.</summary>
 Public Class ScreenTests
 
     ''' <summary>The toolbar button with Tag of the mask control (ClsMaskCtrl) on Fenster, clicked as a user does.</summary>
@@ -331,6 +331,37 @@ Public Class ScreenTests
         Dim Feld() As String = Zeilen(3).Split(";"c)
         Assert.Equal({"""H""", """1590""", """1000"""}, {Feld(1), Feld(6), Feld(7)})
         Assert.Equal(3, IO.File.ReadAllLines(Hotel.Datenordner & "b.csv").Length)
+    End Sub
+
+    ' A client with a folder lists that folder on the server (the FTP stand-in), not the server's root.
+    <Fact>
+    Public Sub FtpDateiliste_ImVerzeichnis()
+        Dim Wurzel As String = IO.Path.Combine(IO.Path.GetTempPath(), "ResiGo.Tests", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(Wurzel, "Web"))
+        IO.File.WriteAllText(IO.Path.Combine(Wurzel, "Web", "a.txt"), "")
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim Port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim Repo As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until IO.File.Exists(IO.Path.Combine(Repo.FullName, "ResiGo.sln"))
+            Repo = Repo.Parent
+        Loop
+        Dim Server As Process = Process.Start(New ProcessStartInfo("/usr/bin/python3", String.Format("""{0}"" ""{1}"" --port {2}", IO.Path.Combine(Repo.FullName, "stubs", "FtpServer", "ftpserver.py"), Wurzel, Port)) With {.UseShellExecute = False})
+        Try
+            Dim c As New clsFTPClient("127.0.0.1:" & Port, "Web", "test", "test")
+            Dim Liste As List(Of String) = c.Filelist()
+            ' Until the stand-in answers.
+            For i As Integer = 1 To 50
+                If c.ErrorText = "" Then Exit For
+                Threading.Thread.Sleep(100)
+                Liste = c.Filelist()
+            Next
+            Assert.Equal({"a.txt"}, Liste)
+        Finally
+            Server.Kill()
+            Server.WaitForExit()
+        End Try
     End Sub
 
     ''' <summary>
