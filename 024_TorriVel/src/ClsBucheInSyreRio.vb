@@ -802,8 +802,8 @@ dazwischen:
                                     End With
 
                                     ' This average is used only for agency bookings. There the
-                                    ' nightly charge is average price times persons times nights.
-                                    ' Example: 90 × 2 × 3 = 540.
+                                    ' nightly charge is average price times persons.
+                                    ' Example: 90 × 2 = 180.
                                     Dim GesamtPreis As Decimal = 0
                                     Dim PreisCount As Integer = 0
                                     For Each NACht As clsD21Night In AktZimmer.Nights
@@ -868,7 +868,7 @@ dazwischen:
 
                                                     If FirmReserv Then
 
-                                                        NeuFixleist.EPreis = GesamtPreis * CDec(iPersonen) * CDec(AnzTage)
+                                                        NeuFixleist.EPreis = GesamtPreis * CDec(iPersonen)
                                                         NeuFixleist.GPreis = NeuFixleist.EPreis
                                                         NeuFixleist.BasisPreis = NeuFixleist.EPreis
                                                     Else

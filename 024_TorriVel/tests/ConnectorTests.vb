@@ -88,6 +88,21 @@ Public Class ConnectorTests
     End Sub
 
     <Fact>
+    Public Sub AnAgencyBookingChargesEachNightItsOwnPrice()
+        ' Booking 9002 from an agency (External), one person in room 101 on 26 and 27 December.
+        Dim Nacht As String = "{{""Date"": ""2026-12-{0}T00:00:00"", ""Rates"": [{{""UID"": 55, ""Name"": ""Standard"", ""PricePerPiece"": 120, ""Quantity"": 1, ""NumberOfPersons"": 1, ""Price"": 120}}]}}"
+        GibBuchung(Port, "{""UID"": 9002, ""Status"": ""Active"", ""Type"": ""External"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
+                   """Customer"": {""FamilyName"": ""Huber"", ""Address"": {""City"": ""Graz""}}, ""Guests"": [], ""Channel"": {""UID"": 7, ""Name"": ""Booking""}, " &
+                   """Rooms"": [{""UID"": 101, ""Name"": ""Doppelzimmer"", ""Category"": ""DoubleRoom"", ""Nights"": [" & String.Format(Nacht, 26) & ", " & String.Format(Nacht, 27) & "]}], " &
+                   """AddOns"": [{""UID"": 1, ""Category"": ""PerDay"", ""Name"": ""Agentur"", ""PrimarySelected"": 0, ""SecondarySelected"": 0, ""PricePerPiece"": 0, ""Price"": 0}], ""ThirdPartyAddOns"": []}")
+
+        Lauf(Ordner, Port, "Timer1_Tick")
+
+        Dim GastID As Integer = Wert(Ordner, "ResiGo.mdb", "SELECT GastID FROM Guests WHERE GastArt=0 AND Anreise=#12/26/2026#")
+        Assert.Equal(2, CInt(Wert(Ordner, "ResiGo.mdb", "SELECT Count(*) FROM Fixleistungen WHERE GastID=? AND EPreis=120", GastID)))
+    End Sub
+
+    <Fact>
     Public Sub ACancellationMarksTheBookedReservationAndKeepsItsNights()
         Lauf(Ordner, Port, "Timer1_Tick")
         GibBuchung(Port, "{""UID"": 9001, ""Status"": ""Cancelled"", ""Type"": ""Normal"", ""Created"": ""2026-12-15T09:00:00"", ""Currency"": ""EUR"", " &
