@@ -862,8 +862,8 @@ Public Class ClsDatevExport
             If mGastauslagen > 0 Then
                 lSQL = "SELECT Sum(BillItems.GPreis) AS X " & _
                        "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " & _
-                       "INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " & _
-                       "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=3;"
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) " & _
+                       "AND Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=3;"
 
                 lSQL = Fl.ImplantSQL(lSQL, {lDatum, False})
                 lGutschein = Con.ReaderRead(lSQL)
@@ -888,8 +888,8 @@ Public Class ClsDatevExport
             If mTip > 0 Then
                 lSQL = "SELECT Sum(BillItems.GPreis) AS X " & _
                        "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " & _
-                       "INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " & _
-                       "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=4;"
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) " & _
+                       "AND Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=4;"
 
                 lSQL = Fl.ImplantSQL(lSQL, {lDatum, False})
                 lGutschein = Con.ReaderRead(lSQL)
@@ -908,8 +908,8 @@ Public Class ClsDatevExport
             If mGutschein > 0 Then
                 lSQL = "SELECT Sum(BillItems.GPreis) AS X " & _
                        "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " & _
-                       "INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " & _
-                       "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=6;"
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) " & _
+                       "AND Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=6;"
 
                 lSQL = Fl.ImplantSQL(lSQL, {lDatum, False})
                 lGutschein = Con.ReaderRead(lSQL)
@@ -932,8 +932,8 @@ Public Class ClsDatevExport
 
                 lSQL = "SELECT Sum(BillItems.GPreis) AS X " & _
                        "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " & _
-                       "INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " & _
-                       "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=7;"
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) " & _
+                       "AND Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=7;"
 
                 lSQL = Fl.ImplantSQL(lSQL, {lDatum, False})
                 lGutschein = Con.ReaderRead(lSQL)
@@ -954,8 +954,8 @@ Public Class ClsDatevExport
 
                 lSQL = "SELECT Sum(BillItems.GPreis) AS X " & _
                        "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " & _
-                       "INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " & _
-                       "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=5;"
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) " & _
+                       "AND Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillItems.BuchArt=5;"
 
                 lSQL = Fl.ImplantSQL(lSQL, {lDatum, False})
                 lGutschein = Con.ReaderRead(lSQL)
@@ -974,7 +974,7 @@ Public Class ClsDatevExport
             End If
 
 
-            lSQL = "SELECT Sum(Bills.Zahlbetrag) AS X, Guests.DebitorNr, Bills.Name1, Bills.Vorname, Bills.BillNr " & _
+            lSQL = "SELECT Sum(BillZahlarten.Betrag) AS X, Guests.DebitorNr, Bills.Name1, Bills.Vorname, Bills.BillNr " & _
                    "FROM (Bills INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr) " & _
                    "INNER JOIN Guests ON Bills.GastID = Guests.GastID " & _
                    "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillZahlarten.Zahlartgruppe={#} AND GInaktiv={!} " & _
@@ -1014,7 +1014,7 @@ Public Class ClsDatevExport
             End While
             Con.ReaderClos(lGutschein)
 
-            lSQL = "SELECT Sum(Bills.Zahlbetrag) AS X, BillZahlarten.Zahlartgruppe " & _
+            lSQL = "SELECT Sum(BillZahlarten.Betrag) AS X, BillZahlarten.Zahlartgruppe " & _
                     "FROM Bills INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " & _
                     "WHERE Bills.Billdate ={@} AND Bills.FiBuTrans={!} AND BillZahlarten.Zahlartgruppe<>2 " & _
                     "GROUP BY BillZahlarten.Zahlartgruppe;"

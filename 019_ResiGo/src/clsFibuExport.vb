@@ -801,8 +801,8 @@ Public Class clsFibuExport
             'Gastauslagen
             If mGastauslagen > 0 Then
                 iSql = "SELECT Sum(BillItems.GPreis) AS X " &
-                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " &
-                       "WHERE Bills.Billdate ={@} AND " &
+                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " &
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) AND Bills.Billdate ={@} AND " &
                              "Bills.FiBuTrans={!} AND " &
                              "BillItems.BuchArt=3;"
                 '****************************************************  
@@ -832,8 +832,8 @@ Public Class clsFibuExport
             'Tip
             If mTip > 0 Then
                 iSql = "SELECT Sum(BillItems.GPreis) AS X " &
-                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " &
-                       "WHERE Bills.Billdate ={@} AND " &
+                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " &
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) AND Bills.Billdate ={@} AND " &
                              "Bills.FiBuTrans={!} AND " &
                              "BillItems.BuchArt=4;"
                 '****************************************************  
@@ -861,8 +861,8 @@ Public Class clsFibuExport
 
             If mGutschein > 0 Then
                 iSql = "SELECT Sum(BillItems.GPreis) AS X " &
-                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " &
-                       "WHERE Bills.Billdate ={@} AND " &
+                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " &
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) AND Bills.Billdate ={@} AND " &
                              "Bills.FiBuTrans={!} AND " &
                              "BillItems.BuchArt=6;"
                 '****************************************************  
@@ -889,8 +889,8 @@ Public Class clsFibuExport
                 End While
                 Con.ReaderClos(iReader)
                 iSql = "SELECT Sum(BillItems.GPreis) AS X " &
-                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " &
-                       "WHERE Bills.Billdate ={@} AND " &
+                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " &
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) AND Bills.Billdate ={@} AND " &
                              "Bills.FiBuTrans={!} AND " &
                              "BillItems.BuchArt=7;"
                 '****************************************************  
@@ -924,8 +924,8 @@ Public Class clsFibuExport
             If mVorauszahlung > 0 Then
                 i1 = Mu.TransText("Vorauszahlung")
                 iSql = "SELECT Sum(BillItems.GPreis) AS X " &
-                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " &
-                       "WHERE Bills.Billdate ={@} AND " &
+                       "FROM (Bills INNER JOIN BillItems ON Bills.BillNr = BillItems.BillNr) " &
+                       "WHERE Bills.BillNr IN (SELECT BillNr FROM BillZahlarten) AND Bills.Billdate ={@} AND " &
                              "Bills.FiBuTrans={!} AND " &
                              "BillItems.BuchArt=5;"
                 '****************************************************  
@@ -952,7 +952,7 @@ Public Class clsFibuExport
             End If
 
             'Rechnungszahlungen
-            iSql = "SELECT Sum(Bills.Zahlbetrag) AS X, Guests.DebitorNr, Bills.Name1, Bills.Vorname, Bills.BillNr " &
+            iSql = "SELECT Sum(BillZahlarten.Betrag) AS X, Guests.DebitorNr, Bills.Name1, Bills.Vorname, Bills.BillNr " &
                    "FROM (Bills INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr) INNER JOIN Guests ON Bills.GastID = Guests.GastID " &
                    "WHERE Bills.Billdate ={@} AND " &
                          "Bills.FiBuTrans={!} AND " &
@@ -1000,7 +1000,7 @@ Public Class clsFibuExport
 
             '---------------------------------------------------------
             'Kasse und Kreditkarten
-            iSql = "SELECT Sum(Bills.Zahlbetrag) AS X, BillZahlarten.Zahlartgruppe " &
+            iSql = "SELECT Sum(BillZahlarten.Betrag) AS X, BillZahlarten.Zahlartgruppe " &
                    "FROM Bills INNER JOIN BillZahlarten ON Bills.BillNr = BillZahlarten.BillNr " &
                    "WHERE Bills.Billdate ={@} AND " &
                          "Bills.FiBuTrans={!} AND " &

@@ -288,6 +288,26 @@ Public Class ScreenTests
         Assert.Equal(1, Con.ExecuteSCInt("SELECT Count(*) FROM Bills WHERE FiBuTrans=?;", True))
     End Sub
 
+    ' A night of 110 and an expense of 20 on one bill, paid 50 in cash and 80 by card: each amount is passed on once.
+    <Fact>
+    Public Sub DatevExport_AuslageZweiZahlarten()
+        Hotel.NeuesHotel()
+        Dim g As Integer = Reserviere("Adler", "101", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum.AddDays(1), 2)
+        Buche(g, "DZ2", 1)
+        Dim a As New ClsBuchung With {.GastID = g, .KontoNr = Konto(g), .Anzahl = 1, .EPreis = 20D, .GPreis = 20D, .Bezeichnung = "Auslage",
+                                      .BuchArt = eBuchArten.Auslage, .Buchdatum = Cnf.Arbeitsdatum, .BelegDatum = Cnf.Arbeitsdatum, .UserID = Cnf.Users_ID}
+        a.SaveBuchung()
+        Dim r As ClsBill = Rechnung(g, ZahlArten.Bar)
+        Con.ExecuteNQ("UPDATE BillZahlarten SET Betrag=? WHERE BillNr=?;", 50D, Cnf.CID & r.BillNr)
+        Con.ExecuteNQ("INSERT INTO BillZahlarten (BillNr, CID, Betrag, ZahlartGruppe) VALUES (?,?,?,?);", Cnf.CID & r.BillNr, Cnf.CID, r.Zahlbetrag - 50D, CInt(ZahlArten.Kreditkarte))
+        Dim e As New ClsDatevExport With {.Zusammenfassen = True, .Kasse = 1000, .Kreditkarten = 1361, .Gastauslagen = 1590, .Verrechnung = 1360, .Erlöse_2 = 8300, .Pfad = Hotel.Datenordner}
+        e.SpeicherEinstellungen()
+        Assert.Equal("", New ClsDatevExport().StartExport("a.csv", Cnf.Arbeitsdatum, Cnf.Arbeitsdatum))
+        Dim Zeilen = IO.File.ReadAllLines(Hotel.Datenordner & "a.csv", Text.Encoding.GetEncoding(1252)).Skip(3).Select(Function(z) String.Join(";", z.Split(";"c).Take(8)))
+        Assert.Equal({"""110"";""H"";"""";"""";"""";"""";""8300"";""1360""", """20,00"";""H"";"""";"""";"""";"""";""1590"";""1360""",
+                      """50,00"";""S"";"""";"""";"""";"""";""1000"";""1360""", """80,00"";""S"";"""";"""";"""";"""";""1361"";""1360"""}, Zeilen)
+    End Sub
+
     ' Two of an arrangement (a night with a breakfast of 10 in it): the stored items add up to the bill.
     <Fact>
     Public Sub Rechnung_ArrangementZweimal()
