@@ -233,9 +233,9 @@ Public Class clsFTPClient
         Try
             Dim UrlPfad As String
             If Wildcard <> "" Then
-                UrlPfad = "ftp://" & mHost & "/" & Wildcard
+                UrlPfad = "ftp://" & mHost & If(mVerzeichnis <> "", "/" & mVerzeichnis, "") & "/" & Wildcard
             Else
-                UrlPfad = "ftp://" & mHost
+                UrlPfad = "ftp://" & mHost & If(mVerzeichnis <> "", "/" & mVerzeichnis, "")
             End If
             Dim listRequest As FtpWebRequest = DirectCast(WebRequest.Create(UrlPfad), FtpWebRequest)
 

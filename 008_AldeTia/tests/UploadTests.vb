@@ -86,6 +86,15 @@ Public Class UploadTests
         Assert.False(File.Exists(Ordner & "WebTrans.dat"))
     End Sub
 
+    ''' <summary>A client with a folder lists that folder on the FTP stand-in, not its root.</summary>
+    <Fact>
+    Public Sub FileListOfAClientWithAFolderListsThatFolder()
+        Directory.CreateDirectory(FtpWurzel & "Web")
+        File.WriteAllText(Path.Combine(FtpWurzel & "Web", "a.txt"), "")
+
+        Assert.Equal("a.txt", New clsFTPClient("127.0.0.1:" & Port, "Web", "test", "test").Filelist()(0))
+    End Sub
+
     <Fact>
     Public Sub RunWithoutLicenceDoesNothing()
         ' A program folder as installed, with the databases and the FTP stand-in set, in which a run
