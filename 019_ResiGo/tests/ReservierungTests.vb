@@ -28,6 +28,14 @@ Public Class ReservierungTests
         Return f
     End Function
 
+    ''' <summary>Saves the booking NeueBuchung fills and closes the window, as the user does; returns its guest's id.</summary>
+    Private Shared Function GespeicherterGast() As Integer
+        Dim f As FrmReservKomplex = NeueBuchung()
+        Klick(f, "save")
+        f.Close()
+        Return EinzigerGast(ResNr()).GastID
+    End Function
+
     ''' <summary>Raises a control's event (OnClick, OnDoubleClick, OnValidating) as the user's click or leaving the field does.</summary>
     Private Shared Sub Ereignis(ByVal c As Control, ByVal Methode As String, Optional ByVal e As EventArgs = Nothing)
         GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {If(e, EventArgs.Empty)})
@@ -116,10 +124,7 @@ Public Class ReservierungTests
 
     <Fact>
     Public Sub Gastinfo_SpeichertGeaendertenGast()
-        Dim f As FrmReservKomplex = NeueBuchung()
-        Klick(f, "save")
-        f.Close()
-        Dim GastID As Integer = EinzigerGast(ResNr()).GastID
+        Dim GastID As Integer = GespeicherterGast()
         Dim p As New CFrmBLPGastinfo
         p.ZeigGastInfo(GastID)
         p.tbTelefonGast.Text = "089 123456"
@@ -136,11 +141,9 @@ Public Class ReservierungTests
     ' date, 5 days before the working date, moves to the day after it and the option stays.
     <Fact>
     Public Sub Gastinfo_AnreiseVorverlegt_OptionRueckt()
-        Dim f As FrmReservKomplex = NeueBuchung()
-        Klick(f, "save")
-        f.Close()
+        Dim GastID As Integer = GespeicherterGast()
         Dim p As New CFrmBLPGastinfo
-        p.ZeigGastInfo(EinzigerGast(ResNr()).GastID)
+        p.ZeigGastInfo(GastID)
         p.dtpAnreise.Value = Cnf.Arbeitsdatum.AddDays(10)
         Ereignis(p.dtpAnreise, "OnValidating", New System.ComponentModel.CancelEventArgs)
         p.chkOption.Checked = True
@@ -248,12 +251,10 @@ Public Class ReservierungTests
     ' 24.94 on the first day, to the cent.
     <Fact>
     Public Sub Fixleistung_EigenerPreisEinmalGebucht_CentGenau()
-        Dim f As FrmReservKomplex = NeueBuchung()
-        Klick(f, "save")
-        f.Close()
+        Dim GastID As Integer = GespeicherterGast()
         Con.ExecuteNQ("UPDATE Artikel SET Pauschale=? WHERE Artikel_ID=?;", True, Cnf.CID & "FRÜ")
         Con.ExecuteNQ("INSERT INTO Pauschalen (Artikel_ID, EinmalBuchen) VALUES (?,?);", Cnf.CID & "FRÜ", True)
-        Dim g As New ClsGast(EinzigerGast(ResNr()).GastID)
+        Dim g As New ClsGast(GastID)
         g.FixArtikel2 = "FRÜ"
         g.FixAnzahl2 = 1
         g.FixAbwPr2 = True
@@ -266,10 +267,7 @@ Public Class ReservierungTests
     ' his dates and fixed services stay as they were.
     <Fact>
     Public Sub AnAbreiseAendern_EingecheckterGastAbreiseVorArbeitsdatum_BleibtUnveraendert()
-        Dim f As FrmReservKomplex = NeueBuchung()
-        Klick(f, "save")
-        f.Close()
-        Dim g As New ClsGast(EinzigerGast(ResNr()).GastID)
+        Dim g As New ClsGast(GespeicherterGast())
         g.Checkin = True
         g.SaveGast(False)
         Dim Fix As Integer = New ClsFixLeistungen(g.GastID).Count
@@ -284,10 +282,7 @@ Public Class ReservierungTests
     ' postings of both accounts are sent.
     <Fact>
     Public Sub Vorausbuchung_ExtrasSelbst_SendetBeideKontenAnDieTSE()
-        Dim f As FrmReservKomplex = NeueBuchung()
-        Klick(f, "save")
-        f.Close()
-        Dim g As New ClsGast(EinzigerGast(ResNr()).GastID)
+        Dim g As New ClsGast(GespeicherterGast())
         g.ZahlStatus = Zahlerstatus.ExtrasSelbst
         g.SaveGast()
         Con.ExecuteNQ("UPDATE Companys SET SignaturUnit=?", CInt(ClsFuncLib.eSignaturUnit.SignaturDE))
